@@ -1,0 +1,73 @@
+Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
+Partial Public NotInheritable Class MajCotisation
+    Inherits GallaTor.Winforms.Krypton.Forms.BaseForm
+    Implements Global.Lordaren.Facturation.Winforms.Krypton.Forms.CompteTiers.IMajCotisationForm
+
+    Private WithEvents dtxtUbeVache As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents dtxtUbeBovins As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents panRemboursementN98 As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Private WithEvents dtxtStockN98 As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents dtxtStockN98Rembourse As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents dtxtFranchise As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents KryptonLabel13 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel14 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents btnRechargerStockN98 As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Private WithEvents lblStockN98 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel16 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Private WithEvents txtNbPages As GallaTor.Winforms.Krypton.Controls.LabeledDecimalTextBox
+    Private WithEvents txtDtEditLivreBovin As GallaTor.Winforms.Krypton.Controls.LabeledDateSelector
+    Private WithEvents txtNbBovins As GallaTor.Winforms.Krypton.Controls.LabeledDecimalTextBox
+    Private WithEvents txtSectCL As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents cmbCategorie As GallaTor.Winforms.Krypton.Controls.LabeledComboBox
+    Private WithEvents txtAnnee As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents txtTypeCotisation As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents txtNbArticles As GallaTor.Winforms.Krypton.Controls.LabeledDecimalTextBox
+    Private WithEvents txtTotalTTC As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents txtTotalTva As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents txtTotalHT As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents txtOrganisme As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents chkElevageVeauxBoucherie As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Private WithEvents lblElevageVeauxBoucherie As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents panElevageVeauxBoucherie As System.Windows.Forms.Panel
+    Private WithEvents tabPanels As System.Windows.Forms.TabControl
+    Private WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Private WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Private WithEvents panForfaitElevageOC As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Private WithEvents KryptonLabel15 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents lblExplicationForfaitOC As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents panCvoOvins As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Private WithEvents lblCvoOvins As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents txtOvinsEngr As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Private WithEvents KryptonLabel18 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel17 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents txtOvinReproLait As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents lblTitreOvinsEngr As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents txtOvinReproViande As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents lblTitreOvinsRepro As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel26 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel25 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents txtUbeOvinsEngr As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents txtUbeOvinRepro As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents txtTotalOvinsEngr As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents txtTotalOvinRepro As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents LabeledTextBox1 As GallaTor.Winforms.Krypton.Controls.LabeledTextBox
+    Private WithEvents KryptonLabel27 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents lblValeurUBEOvinRepro As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents lblValeurUBEOvinEngr As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Private WithEvents panCvoCaprins As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Private WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Private WithEvents txtUbeCaprinsEngr As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents txtUbeCaprinRepro As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents txtTotalCaprinsEngr As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+    Private WithEvents txtTotalCaprinRepro As GallaTor.Winforms.Krypton.Controls.DecimalTextBox
+End Class
+End Namespace

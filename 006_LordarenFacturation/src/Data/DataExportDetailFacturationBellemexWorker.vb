@@ -1,0 +1,6 @@
+Imports Lordaren.Facturation.Objets
+Imports GallaTor.Data
+Imports GallaTor.SqlServer
+Imports GallaTor.Objets.Core
+Namespace Data
+End Namespace

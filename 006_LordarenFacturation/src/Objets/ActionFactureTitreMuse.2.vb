@@ -1,0 +1,2 @@
+Namespace Objets
+End Namespace

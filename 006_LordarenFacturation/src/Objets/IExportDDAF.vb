@@ -1,0 +1,4 @@
+Imports Lordaren.Facturation.Objets
+Namespace Objets
+
+End Namespace

@@ -1,0 +1,11 @@
+Imports Lordaren.Facturation.Objets
+Imports GallaTor.Objets.References
+Imports Lordaren.Facturation.Extraction
+Imports GallaTor.Objets.WordManaging
+Imports Lordaren.Facturation.Data
+Imports GallaTor.Objets.Core
+Imports System.IO.Compression
+Imports GallaTor.SqlServer
+Imports GallaTor.Data
+Namespace Process.Export
+End Namespace

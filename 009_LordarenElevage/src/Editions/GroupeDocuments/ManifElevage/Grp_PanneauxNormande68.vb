@@ -1,0 +1,34 @@
+Imports GallaTor.Objets.Editions
+Imports Lordaren.Elevage.Editions.Documents.ManifElevage
+Imports Lordaren.Elevage.Objets.ManifElevage
+
+Namespace Editions.GroupeDocuments.ManifElevage
+    ''' <summary>
+    ''' Group for the model 68 Normande placard, made of one sheet,
+    ''' Doc_ManifElevage_PanneauxNormande68.
+    ''' </summary>
+    Friend NotInheritable Class Grp_PanneauxNormande68
+        Inherits GrpBaseManifElevageBovin
+
+        Public Sub New()
+            Using doc As New Doc_ManifElevage_PanneauxNormande68()
+                Me.AddDocument(doc)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Model codes 1 to 11 are each used once across these groups.
+        ''' </summary>
+        Public Overrides ReadOnly Property CodeModele() As Integer
+            Get
+                Return 10
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Titre() As String
+            Get
+                Return ("[Modèle 68] Pancarte - Race Normande")
+            End Get
+        End Property
+    End Class
+End Namespace

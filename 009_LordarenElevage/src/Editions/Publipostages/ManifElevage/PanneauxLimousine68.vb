@@ -1,0 +1,49 @@
+Imports GallaTor.Objets.Editions
+Imports Lordaren.Elevage.Editions.GroupeDocuments.ManifElevage
+
+Namespace Editions.Publipostages.ManifElevage
+    ''' <summary>
+    ''' Selectable entry for the model 68 Limousine placard. The constructor binds it to
+    ''' Grp_PanneauxLimousine68 (model code 9).
+    ''' </summary>
+    Public NotInheritable Class PanneauxLimousine68
+        Inherits PanneauBovinBasePublipostage
+
+        Public Sub New()
+            MyBase.New(New Grp_PanneauxLimousine68())
+        End Sub
+
+        Public Overrides ReadOnly Property FormatPapier() As String
+            Get
+                Return "A3 Paysage"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property TypeImpression() As String
+            Get
+                Return "Couleur"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property ImageExemple() As System.Drawing.Bitmap
+            Get
+                Return My.Resources.ImagesPanneaux.Panneaux_Limousine68
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property CategoriesPossibles() As String
+            Get
+                Return "Toutes catégories d'animaux"
+            End Get
+        End Property
+        ''' <summary>
+        ''' Accepts every breed; only the Holstein, Montbéliarde and Quarelia Jersiaise entries name a
+        ''' single breed.
+        ''' </summary>
+        Public Overrides ReadOnly Property RacesPossibles() As String
+            Get
+                Return "Toutes races"
+            End Get
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,47 @@
+Namespace Belterex.DictionarySpecialized
+
+''' <summary>
+''' Process-wide cache of the MODFIL codes. Get it through NewInstance, which reads the database
+''' only on the first call.
+''' </summary>
+<Serializable()> _
+Public NotInheritable Class CodeFiliereDictionary
+    Inherits Lordaren.Elevage.Objets.Belterex.DictionarySpecialized.BaseBelterexDiversDictionary
+
+    Private Shared _Instance As CodeFiliereDictionary
+    Private Shared ReadOnly _Mylock As New Object()
+
+    Private Sub New()
+        MyBase.New("MODFIL")
+    End Sub
+
+    Private Sub New( _
+    ByVal info As Runtime.Serialization.SerializationInfo, _
+    ByVal context As Runtime.Serialization.StreamingContext _
+    )
+        MyBase.New(info, context)
+    End Sub
+
+    <System.Security.SecurityCritical()> _
+    Public Overrides Sub GetObjectData( _
+    ByVal info As Runtime.Serialization.SerializationInfo, _
+    ByVal context As Runtime.Serialization.StreamingContext _
+    )
+        MyBase.GetObjectData(info, context)
+    End Sub
+
+    Public Shared Function NewInstance() As CodeFiliereDictionary
+        ' The lock stops concurrent first calls from loading twice; every later call still takes
+        ' it.
+        SyncLock CodeFiliereDictionary._Mylock
+            If (CodeFiliereDictionary._Instance Is Nothing) Then
+                CodeFiliereDictionary._Instance = New CodeFiliereDictionary()
+            End If
+
+            Return CodeFiliereDictionary._Instance
+        End SyncLock
+    End Function
+
+End Class
+
+End Namespace

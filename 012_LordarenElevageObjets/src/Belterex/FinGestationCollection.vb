@@ -1,0 +1,87 @@
+Imports Lordaren.Belterex.Data
+Imports GallaTor.Objets.Core
+Imports System.Runtime.Serialization
+Imports GallaTor.Data
+Imports Microsoft.Data.SqlClient
+
+Namespace Belterex
+
+    ''' <summary>
+    ''' All ends of gestation of one cow. The constructors are private, so a collection comes only
+    ''' from NewInstance or Load.
+    ''' </summary>
+    <Serializable()> _
+    Public NotInheritable Class FinGestationCollection
+        Inherits BaseDataEntityCollection(Of FinGestation)
+
+        Private Sub New()
+            MyBase.New()
+        End Sub
+
+        Private Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.New(info, context)
+        End Sub
+
+        <System.Security.SecurityCritical()> _
+        Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.GetObjectData(info, context)
+        End Sub
+
+        Public Shared Shadows Function NewInstance() As FinGestationCollection
+            Return New FinGestationCollection()
+        End Function
+
+        Public Shared Shadows Function NewInstance(ByVal queryResult As IEnumerable(Of FinGestation)) As FinGestationCollection
+            Dim col As FinGestationCollection = NewInstance()
+            col.InitializeCollection(queryResult)
+            Return col
+        End Function
+
+        ''' <summary>
+        ''' The BaseBovin overloads pass bov.Numero, so they load the same records as the
+        ''' IdentifiantBovin overloads.
+        ''' </summary>
+        Public Shared Shadows Function Load(ByVal bov As BaseBovin) As FinGestationCollection
+            If bov Is Nothing Then Throw New ArgumentNullException("bov")
+            Return InternalLoad(bov.Numero, Nothing)
+        End Function
+
+        Public Shared Shadows Function Load(ByVal bov As BaseBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationCollection
+            If bov Is Nothing Then Throw New ArgumentNullException("bov")
+            Return InternalLoad(bov.Numero, handler)
+        End Function
+
+        Public Shared Shadows Function Load(ByVal bovin As IdentifiantBovin) As FinGestationCollection
+            If bovin Is Nothing Then Throw New ArgumentNullException("bovin")
+            Return InternalLoad(bovin, Nothing)
+        End Function
+
+        Public Shared Shadows Function Load(ByVal bovin As IdentifiantBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationCollection
+            If bovin Is Nothing Then Throw New ArgumentNullException("bovin")
+            Return InternalLoad(bovin, handler)
+        End Function
+
+        ''' <summary>
+        ''' This method has no null check of its own. Every public Load checks its argument first,
+        ''' and any new caller must do the same.
+        ''' </summary>
+        Private Shared Shadows Function InternalLoad(ByVal bovin As IdentifiantBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationCollection
+            Dim dataWorker As BelterexDataWorker = BelterexDataWorker.NewInstance()
+            Dim col As FinGestationCollection = NewInstance()
+            ConnectDataProcessingEvents(col, dataWorker, handler)
+            ' The cow is identified only by its country code and national number. All its records
+            ' are returned, with no date filter.
+            Dim dtl As DataTable = dataWorker.GetDataTable(handler, CommandType.StoredProcedure, "belterex.sp_getcol_FG", New SqlParameter("@CpMere", bovin.CodePays), New SqlParameter("@NumMere", bovin.NumeroNational))
+            ' When the procedure returns no table, the result is Nothing, not an empty collection.
+            If dtl Is Nothing Then
+                col = Nothing
+            Else
+                col.Fill(True, dtl)
+            End If
+            DisconnectDataProcessingEvents(col, dataWorker, handler)
+            Return col
+        End Function
+
+    End Class
+
+End Namespace

@@ -1,0 +1,10 @@
+Namespace Belterex
+   ''' <summary>
+   ''' Values are explicit, so reordering members does not change their numbers.
+   ''' </summary>
+   Public Enum Sexe As Integer
+      NonDefini = 0
+      Mâle = 1
+      Femelle = 2
+   End Enum
+End Namespace

@@ -1,0 +1,65 @@
+Imports Lordaren.Core
+Imports Lordaren.InterServices
+Imports Lordaren.InterServices.Objets
+Imports GallaTor.Objets
+Imports GallaTor.Objets.Editions
+Imports GallaTor.Objets.References
+Imports GallaTor.Office.Interop
+Imports Lordaren.Elevage
+Imports GallaTor.Extensions
+Imports Lordaren.Facturation.Objets
+Imports GallaTor.Objets.Exceptions
+Imports GallaTor.Objets.Core
+Imports GallaTor.Core
+Imports Lordaren.Core.Editions
+
+Namespace Editions.Documents.FenbeLor
+
+    ''' <summary>
+    ''' Information notice for an amendment to a direct-debit membership. The template is printed
+    ''' unchanged, and no field is filled from the AdhesionPrelAuto.
+    ''' </summary>
+    Friend NotInheritable Class Doc_Info_AvenantPrelevementAuto
+        Inherits LordarenWordDocument(Of AdhesionPrelAuto)
+
+        Private ReadOnly _Annee As Annee
+
+        Public Sub New(ByVal nombreExemplaires As Integer, ByVal annee As Annee)
+            MyBase.New(nombreExemplaires)
+            If annee Is Nothing Then Throw New ArgumentNullException("annee")
+            _Annee = annee
+        End Sub
+
+        Public Overrides ReadOnly Property Description As String
+            Get
+                ' Years up to 2013 get the pre-SEPA wording and later years the SEPA wording. Keep
+                ' this cut-off aligned with the template path in OnLoadingDocuments.
+                Return If(_Annee <= 2013, "Notice d'information - Avenant à l'adhésion au prélèvement automatique (TELBEVAN Elevage)", "Notice d'information - Avenant à l'adhésion au prélèvement automatique SEPA (TELBEVAN Elevage)")
+            End Get
+        End Property
+
+        Protected Overrides Sub OnLoadingDocuments(ByVal e As LoadingDocumentsInteropEventArgs)
+            If e Is Nothing Then Throw New ArgumentNullException("e")
+            MyBase.OnLoadingDocuments(e)
+            ' Same 2013 cut-off as Description, so the title and the template never disagree.
+            e.ModeleFileName = If(_Annee <= 2013,
+                                  ModeleDirectory & "\Facturation\CARAE - Avenant Adhésion Prélèvement Automatique - Explications.doc",
+                                  ModeleDirectory & "\Facturation\CARAE - Avenant Adhésion Prélèvement Automatique SEPA - Explications.doc")
+        End Sub
+
+        Protected Overrides Sub OnDocumentBeginWriteData(ByVal e As DocumentWriteDataEventArgs(Of AdhesionPrelAuto, WordDocument))
+            If e Is Nothing Then Throw New ArgumentNullException("e")
+            MyBase.OnDocumentBeginWriteData(e)
+
+            ' Nothing is written into the template. Setting Handled only marks the data as
+            ' processed.
+            e.Handled = True
+        End Sub
+
+        Protected Overrides Sub OnDocumentResetWrittenData(ByVal e As DocumentWriteDataEventArgs(Of AdhesionPrelAuto, WordDocument))
+            MyBase.OnDocumentResetWrittenData(e)
+            e.Handled = True
+        End Sub
+
+    End Class
+End Namespace

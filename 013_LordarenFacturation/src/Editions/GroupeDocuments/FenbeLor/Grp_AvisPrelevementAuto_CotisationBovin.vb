@@ -1,0 +1,27 @@
+Imports GallaTor.Objets.References
+
+
+Namespace Editions.GroupeDocuments.FenbeLor
+    ''' <summary>
+    ''' Debit notice for cattle dues. It derives from Grp_Cotisation_BaseAvisPrelevementAuto, not
+    ''' Grp_BaseAvisPrelevementAuto.
+    ''' </summary>
+    Friend NotInheritable Class Grp_AvisPrelevementAuto_CotisationBovin : Inherits Grp_Cotisation_BaseAvisPrelevementAuto
+
+        Public Sub New(annee As Annee)
+            MyBase.New(annee)
+        End Sub
+
+        Public Overrides ReadOnly Property CodeModele As Integer
+            Get
+                Return 40105
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Titre As String
+            Get
+                Return "Avis de prélèvement - Cotisation Bovins"
+            End Get
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,80 @@
+Imports System.ComponentModel
+Imports Lordaren.Facturation.Editions.Documents.FenbeLor
+Imports Lordaren.Facturation.Editions.GroupeDocuments
+Imports Lordaren.Facturation.Objets
+Imports GallaTor.Objets.References
+
+Namespace Editions.GroupeDocuments.FenbeLor
+''' <summary>
+''' An order-form group derived from GrpBaseCommande, unlike the invoice and fee groups.
+''' </summary>
+<Localizable(False)>
+Friend NotInheritable Class Grp_SangliersBonCommandeChevillot
+    Inherits GrpBaseCommande
+
+#Region "Constructeur"
+
+    Public Sub New(annee As Annee)
+        MyBase.New(annee)
+
+        ' This is the only document, built for the given year and disposed as soon as AddDocument
+        ' returns.
+        Using bonCommandeChevillot As New Doc_BonCommandeSangliersChevillot(1, annee)
+            AddDocument(bonCommandeChevillot)
+        End Using
+    End Sub
+
+#End Region
+
+
+#Region "Propriétés"
+
+    Public Overrides ReadOnly Property CodeModele As Integer
+        Get
+            Return 42202
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property Titre As String
+        Get
+            Return "Sangliers - Bon de commande fabricant - Chevillot"
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
+        Get
+            Return TypeDocEdit.BonCommande
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property Annees As AnneeCollection
+        Get
+            ' Only 2014 is listed. The pig order form lists 2013 instead.
+            Return Annee.GetAnnees(2014)
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property HasReedition As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property ShowInList As Boolean
+        Get
+            ' Not offered in the list.
+            Return False
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property CodeOrganisme As String
+        Get
+            Return Elevage.FenbeLorGlobals.ServiceElevageCara
+        End Get
+    End Property
+
+#End Region
+
+End Class
+
+End Namespace

@@ -1,0 +1,25 @@
+Imports GallaTor.Objets.References
+
+Namespace Editions.GroupeDocuments.Quarelia
+
+	''' <summary>
+	''' Only the code and title are overridden. The documents, years, owner and type come from
+	''' Grp_BaseAvisPrelevementAuto.
+	''' </summary>
+	Friend NotInheritable Class Grp_AvisPrelevementAuto_ControlePerfViande : Inherits Grp_BaseAvisPrelevementAuto
+		Public Sub New(ByVal annee As Annee)
+			MyBase.New(annee)
+		End Sub
+
+		Public Overrides ReadOnly Property CodeModele() As Integer
+			Get
+				Return 25102
+			End Get
+		End Property
+		Public Overrides ReadOnly Property Titre() As String
+			Get
+				Return "Avis de prélèvement - Contrôle Perf. Viande"
+			End Get
+		End Property
+	End Class
+End Namespace

@@ -1,0 +1,160 @@
+Imports GallaTor.Objets.Editions
+Imports Lordaren.Facturation.Objets
+
+Namespace Editions.Publipostages.QuareliaVolaille
+    ''' <summary>
+    ''' Mass mailing of poultry ATM contributions. OnLoadingGroupeDocuments picks the document group
+    ''' for each mode, and the class also tracks replies and reminders.
+    ''' </summary>
+    Public NotInheritable Class CotisationAtmVolaille
+        Inherits ElevageFacturationBasePublipostage(Of Cotisation)
+        Implements IEditionMasseCotisationElevage, ISuiviReponse, IEditionRelance
+
+        ''' <summary>
+        ''' Parameterless constructor that delegates to the year constructor with a fixed year.
+        ''' Callers should pass their own year instead, and the Obsolete attribute warns at compile
+        ''' time.
+        ''' </summary>
+        <Obsolete("Cette surcharge de Sub New() ne doit pas être utilisée directement.")>
+        Public Sub New()
+            Me.New(New GallaTor.Objets.References.Annee(1950))
+        End Sub
+
+        Public Sub New(ByVal annee As GallaTor.Objets.References.Annee)
+            MyBase.New(annee)
+        End Sub
+
+        Protected Overrides ReadOnly Property OpenExternalApplicationOnEachElement() As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property HasReedition() As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property CodeModele() As Integer
+            Get
+                ' This value is also passed to LoadForEdition, so changing it changes which
+                ' contributions the mass search returns. 30101 and 30102 belong to the Chair and
+                ' Label mailings.
+                Return 30103
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property ShowInList() As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Titre() As String
+            Get
+                Return "Volailles - Cotisation ATM"
+            End Get
+        End Property
+
+        Protected Overrides ReadOnly Property AllowChooseDocuments() As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Every history entry must be an EditHistoFact, or DirectCast throws InvalidCastException.
+        ''' Null is rejected first, so the error names the parameter.
+        ''' </summary>
+        Protected Overrides Function LoadEntity(ByVal edit As IEditHisto) As Cotisation
+            If edit Is Nothing Then
+                Throw New ArgumentNullException("edit")
+            End If
+            ' The entity is the contribution attached to the invoice, not the invoice itself.
+            Return DirectCast(edit, EditHistoFact).LinkedFacture.ComplementCotisation
+        End Function
+
+        Protected Overrides Sub OnLoadingGroupeDocuments(ByVal e As LoadingGroupeDocumentsEventArgs(Of Cotisation))
+            MyBase.OnLoadingGroupeDocuments(e)
+            If e Is Nothing Then
+                Throw New ArgumentNullException("e")
+            End If
+            ' Edition and mass edition share the main group, and both reminder modes share the
+            ' _Rappel group. Each branch returns, so the Clear below is skipped.
+            If e.Mode = ModeEditionDocument.Edition Or e.Mode = ModeEditionDocument.EditionMasse Then
+                e.Groupes.Add(New GroupeDocuments.QuareliaVolaille.Grp_CotisationAtmVolaille(MyBase.Annee))
+                Return
+            End If
+            If e.Mode = ModeEditionDocument.Relance Or e.Mode = ModeEditionDocument.RelanceMasse Then
+                e.Groupes.Add(New GroupeDocuments.QuareliaVolaille.Grp_CotisationAtmVolaille_Rappel(MyBase.Annee))
+                Return
+            End If
+            ' Any other mode ends with no groups, which also drops anything the base call added.
+            e.Groupes.Clear()
+        End Sub
+
+        Public Overrides ReadOnly Property Annees() As GallaTor.Objets.References.AnneeCollection
+            Get
+                Return GallaTor.Objets.References.Annee.GetAnnees(2011)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property CodeOrganisme() As String
+            Get
+                Return Lordaren.Elevage.QuareliaGlobals.QuareliaVolaille
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
+            Get
+                Return TypeDocEdit.CotisationVolaille
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' typeCotis is required. The other arguments are passed straight to LoadForEdition, with
+        ''' the membership flags in the order Cpl, Cpv, Hcp, Cplv.
+        ''' </summary>
+        Public Sub RechercheEditMasse(ByVal maxRecords As Integer, ByVal typeCotis As TypeCotisation, ByVal dept As GallaTor.Objets.References.Departement, ByVal mode As Lordaren.Facturation.UIWorkers.ModeRechercheMasse, ByVal estAdherantHcp As Boolean, ByVal estAdherantCpl As Boolean, ByVal estAdherantCpv As Boolean, ByVal estAdherantCplv As Boolean) Implements IEditionMasseCotisationElevage.RechercheEditMasse
+            If typeCotis Is Nothing Then
+                Throw New ArgumentNullException("typeCotis")
+            End If
+            ' The cursor and status are restored only after the result is handed on. With no
+            ' Try/Finally, an exception during the load leaves them as set here.
+            MyBase.ParentCursorSetHourglass()
+            MyBase.ParentStatusSetInfo(GallaTor.UI.Core.FormIcons.Loupe, "Recherche des cotisations restant à éditer en masse ...")
+            Dim cotisations As CotisationCollection = CotisationCollection.LoadForEdition(maxRecords, CodeModele, typeCotis, dept, mode, estAdherantCpl, estAdherantCpv, estAdherantHcp, estAdherantCplv)
+            MyBase.InternalRechercheMasseResult(cotisations)
+            MyBase.ParentCursorSetDefaut()
+            MyBase.ParentResetAllStatusInfo()
+        End Sub
+
+        ''' <summary>
+        ''' Reply tracking and reminder searches are passed unchanged to the base class.
+        ''' </summary>
+        Public Sub EnregistreReponse(ByVal codeReponse As String) Implements ISuiviReponse.EnregistreReponse
+            MyBase.InternalEnregistreReponse(codeReponse)
+        End Sub
+
+        Public Sub RechercheNonReponse(ByVal dept As GallaTor.Objets.References.Departement) Implements ISuiviReponse.RechercheNonReponse
+            MyBase.InternalFacturationRechercheNonReponse(dept)
+        End Sub
+
+        Public Sub RechercheRelance(ByVal maxRecords As Integer, ByVal nbJoursDernierEnvoi As Integer) Implements IEditionRelance.RechercheRelance
+            MyBase.InternalFacturationRechercheRelance(maxRecords, nbJoursDernierEnvoi)
+        End Sub
+
+        ''' <summary>
+        ''' Called through Me, so these calls go through normal virtual dispatch.
+        ''' </summary>
+        Public Sub AjouterElementRelance(ByVal edit As BaseEditHisto) Implements IEditionRelance.AjouterElementRelance
+            Me.InternalAjouterElementRelance(edit)
+        End Sub
+
+        Public Sub SupprimerElementRelance(ByVal edit As BaseEditHisto) Implements IEditionRelance.SupprimerElementRelance
+            Me.InternalSupprimerElementRelance(edit)
+        End Sub
+
+    End Class
+End Namespace

@@ -1,0 +1,81 @@
+Imports Lordaren.Facturation
+Imports Lordaren.Elevage.Objets
+Imports GallaTor.Objets
+Imports GallaTor.Objets.References
+Imports Lordaren.Elevage.Objets.Belterex
+Imports GallaTor.Objets.Editions
+Imports Lordaren.Elevage.Editions
+Imports Lordaren.Elevage.Objets.Sante
+
+Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
+
+	''' <summary>Bon de commande Ovins/Caprins (2ème repère) en Quarelia.</summary>
+    Public NotInheritable Class OvinCaprinBonCommandeI2
+        Inherits ElevageBaseArchivePublipostage(Of Belterex.Cheptel)
+
+#Region "Constructeurs"
+
+        ''' <summary>
+        ''' The parameterless form only chains to the year 1950. The Obsolete attribute turns any
+        ''' direct use into a compiler warning.
+        ''' </summary>
+        <Obsolete("Cette surcharge de Sub New() ne doit pas être utilisée directement.")> _
+        Public Sub New()
+            Me.New(New Annee(1950))
+        End Sub
+
+        Public Sub New(ByVal annee As Annee)
+            MyBase.New(annee)
+        End Sub
+
+#End Region
+
+#Region "Edition"
+
+        ''' <summary>
+        ''' Nothing gives ArgumentNullException. A history entry of another type fails the
+        ''' DirectCast with InvalidCastException.
+        ''' </summary>
+        Protected Overrides Function LoadEntity(ByVal edit As GallaTor.Objets.Editions.IEditHisto) As Objets.Belterex.Cheptel
+            If edit Is Nothing Then Throw New ArgumentNullException("edit")
+            Return DirectCast(edit, EditHistoElevage).LinkedCheptel
+        End Function
+
+        Public Overrides ReadOnly Property CodeModele As Integer
+            Get
+                ' Unlike the other ovine forms' 2100x codes, the second-tag form uses 21201.
+                Return 21201
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Titre As String
+            Get
+                Return "Ovins/Caprins - Bon de commande (2ème repere)"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
+            Get
+                Return TypeDocEdit.BonCommande
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Annees As AnneeCollection
+            Get
+                ' Both bounds are 2009, so the collection holds only that year.
+                Return Annee.GetAnnees(2009, 2009)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property CodeOrganisme() As String
+            Get
+                Return QuareliaGlobals.ServiceElevageQuarelia
+            End Get
+        End Property
+
+#End Region
+
+
+    End Class
+
+End Namespace

@@ -1,0 +1,72 @@
+namespace GallaTor.Net.Http {
+	using System;
+	
+	
+	/// <summary>
+	///   Une classe de ressource fortement typée destinée, entre autres, à la consultation des chaînes localisées.
+	/// </summary>
+	// Cette classe a été générée automatiquement par la classe StronglyTypedResourceBuilder
+	// à l'aide d'un outil, tel que ResGen ou Visual Studio.
+	// Pour ajouter ou supprimer un membre, modifiez votre fichier .ResX, puis réexécutez ResGen
+	// avec l'option /str ou régénérez votre projet VS.
+	[global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0")]
+	[global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+	[global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
+	internal class CB_Net_Http {
+		
+		private static global::System.Resources.ResourceManager resourceMan;
+		
+		private static global::System.Globalization.CultureInfo resourceCulture;
+		
+		[global::System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")]
+		internal CB_Net_Http() {
+		}
+		
+		/// <summary>
+		///   Retourne l'instance de ResourceManager mise en cache utilisée par cette classe.
+		/// </summary>
+		[global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+		internal static global::System.Resources.ResourceManager ResourceManager {
+			get {
+				if ((resourceMan == null)) {
+					global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("GallaTor.Net.Http.CB_Net_Http", typeof(CB_Net_Http).Assembly);
+					resourceMan = temp;
+				}
+				return resourceMan;
+			}
+		}
+		
+		/// <summary>
+		///   Remplace la propriété CurrentUICulture du thread actuel pour toutes
+		///   les recherches de ressources à l'aide de cette classe de ressource fortement typée.
+		/// </summary>
+		[global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+		internal static global::System.Globalization.CultureInfo Culture {
+			get {
+				return resourceCulture;
+			}
+			set {
+				resourceCulture = value;
+			}
+		}
+		
+		/// <summary>
+		///   Recherche une chaîne localisée semblable à Header '{0}' already exists. Valid HttpHeader name are &apos;User-Agent&apos;, &apos;Accept&apos;, &apos;Authorization&apos;,
+		///&apos;Content-Type&apos;, &apos;Accept-Language&apos;..
+		/// </summary>
+		internal static string ApiCall_AddHttpHeader_InvalidOperationException {
+			get {
+				return ResourceManager.GetString("ApiCall_AddHttpHeader_InvalidOperationException", resourceCulture);
+			}
+		}
+		
+		/// <summary>
+		///   Recherche une chaîne localisée semblable à Key &apos;{0}&apos; already exists.
+		/// </summary>
+		internal static string EndpointBuilder_AddParam_InvalidOperationException {
+			get {
+				return ResourceManager.GetString("EndpointBuilder_AddParam_InvalidOperationException", resourceCulture);
+			}
+		}
+	}
+}

@@ -1,0 +1,53 @@
+Imports Lordaren.InterServices.Objets
+Imports GallaTor.Objets.Core
+Imports GallaTor.Objets.Editions
+Imports GallaTor.Objets.References
+
+Namespace Lordaren.Core.UI
+	''' <summary>Fournit les propriétés et méthodes nécessaires pour la gestion de l'enregistrement des réponses de publipostage.</summary>
+	Public Interface IEnregistreReponsesUIWorker
+		''' <summary>Retourne le publipostage contenant les tiers à éditer.</summary>
+		ReadOnly Property Publipostage() As IBasePublipostage
+
+		''' <summary>
+		''' Retourne la collection d'informations de publipostage pour l'ensemble
+		''' des tiers trouvés.
+		''' </summary>
+		''' <returns>Une instance de <see cref="IEntityCollection">IEntityCollection</see> représentant
+		''' la liste de tiers à éditer.</returns>
+		ReadOnly Property Items() As IEntityCollection
+
+		''' <summary>Charge la liste des éditions suivant leur année et leur organisme.</summary>
+		''' <param name="an">Année d'édition.</param>
+		''' <param name="orga">Organisme concerné.</param>
+		''' <returns>Liste des éditions.</returns>
+		Function LoadEditions(ByVal an As Annee, ByVal orga As Organisme)
+
+		''' <summary>Charge un publipostage modèle afin d'y préparer et d'y insérer les tiers à éditer.</summary>
+		''' <param name="modele">Modèle d'édition.</param>
+		''' <param name="an">Année de l'édition.</param>
+		Sub LoadPublipostage(ByVal modele As BaseModeleEdition, ByVal an As Annee)
+
+		''' <summary>Redéfinit le publipostage à null.</summary>
+		Sub ResetPublipostage()
+
+		''' <summary>Enregistre une réponse de l'éditon.</summary>
+		''' <param name="codeReponse">Code de la réponse.</param>
+		Sub EnregistreReponse(ByVal codeReponse As String)
+
+		''' <summary>Retourne la liste des tiers n'ayant pas répondu au mailing.</summary>
+		''' <param name="dept">Departement de recherche des tiers.</param>
+		Sub RechercheNonReponse(ByVal dept As Departement)
+
+		''' <summary>Retourne le document à rééditer.</summary>
+		''' <param name="editView">Vue de l'historique de l'édition.</param>
+		Sub Reedition(ByVal editView As IEditHistoView)
+
+		''' <summary>Coche les documents sélectionnés dans une édition de mise à jour.</summary>
+		Sub SelectAll()
+
+		''' <summary>Décoche les documents sélectionnés dans une édition de mise à jour.</summary>
+		Sub SelectNone()
+
+	End Interface
+End Namespace

@@ -1,0 +1,44 @@
+Imports Lordaren.Core.Data
+
+Namespace Lordaren.Data
+
+    ''' <summary>
+    ''' Worker sur la base BELTEREX_PERF
+    ''' </summary>
+    Public NotInheritable Class NewBelterexPerfDataWorker
+        Inherits NewLordarenDataWorker
+
+#Region "Instance"
+
+        ''' <summary>
+        ''' Retourne une nouvelle instance (non partagée) de NewBelterexPerfDataWorker
+        ''' </summary>
+        Public Shared Function NewInstance() As NewLordarenDataWorker
+
+            'Préparation de la Connection String
+            Dim cnxName As String = If(LordarenSqlServerWorker.Contexte.Site = LordarenSqlServerWorker.Sites.Developpement,
+                                       "BELTEREX_PERF_DEV", "BELTEREX_PERF_TEST")
+            ' Every site other than Developpement gets the _TEST connection name. The database
+            ' enum value is passed alongside the name, so the two must refer to the same database.
+            Return NewLordarenDataWorker.NewInstance(cnxName, LordarenDatabases.BelterexPerf)
+
+        End Function
+
+#End Region
+
+#Region "Constructor"
+
+        ''' <summary>
+        ''' Constructeur privé utilisé uniquement par NewInstance
+        ''' </summary>
+        Private Sub New()
+            ' Private, so this class cannot be instantiated from outside. NewInstance does not
+            ' call it and returns the base type.
+            MyBase.New()
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

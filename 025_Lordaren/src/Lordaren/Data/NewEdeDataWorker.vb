@@ -1,0 +1,45 @@
+Imports Lordaren.Core.Data
+
+Namespace Lordaren.Data
+
+    ''' <summary>
+    ''' Worker sur la base EDE
+    ''' </summary>
+    <DebuggerStepThrough()>
+    Public NotInheritable Class NewEdeDataWorker
+        Inherits NewLordarenDataWorker
+
+#Region "Instance"
+
+        ''' <summary>
+        ''' Retourne une nouvelle instance (non partagée) de NewEdeDataWorker
+        ''' </summary>
+        Public Shared Function NewInstance() As NewLordarenDataWorker
+
+            'Préparation de la Connection String
+            Dim cnxName As String = If(LordarenSqlServerWorker.Contexte.Site = LordarenSqlServerWorker.Sites.Developpement,
+                                       "EDE_DEV", "EDE_TEST")
+            ' Every site other than Developpement gets the _TEST connection name. The EdeNew enum
+            ' value is passed alongside the name, so the two must refer to the same database.
+            Return NewLordarenDataWorker.NewInstance(cnxName, LordarenDatabases.EdeNew)
+
+        End Function
+
+#End Region
+
+#Region "Constructor"
+
+        ''' <summary>
+        ''' Constructeur privé utilisé uniquement par NewInstance
+        ''' </summary>
+        Private Sub New()
+            ' Private, so this class cannot be instantiated from outside. NewInstance does not
+            ' call it and returns the base type.
+            MyBase.New()
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

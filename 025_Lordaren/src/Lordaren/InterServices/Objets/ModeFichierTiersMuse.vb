@@ -1,0 +1,13 @@
+Namespace Lordaren.InterServices.Objets
+	''' <summary>Enumère les différent mode de recherche des fichiers Muse.</summary>
+	Public Enum ModeFichierTiersMuse
+		''' <summary>Mode non défini.</summary>
+		NonDefini
+
+		''' <summary>Fichier Muse 24.</summary>
+		TiersFiche24
+
+		''' <summary>Fichier Muse 30.</summary>
+		TiersFiche30
+	End Enum
+End Namespace

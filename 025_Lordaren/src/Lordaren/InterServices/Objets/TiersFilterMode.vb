@@ -1,0 +1,19 @@
+Namespace Lordaren.InterServices.Objets
+	''' <summary>Enumère les différents modes de sélection d'un tiers.</summary>
+	Public Enum TiersFilterMode
+		''' <summary>Aucun mode de sélection.</summary>
+		NonDefini = 0
+
+		''' <summary>Sélection uniquement les tiers de type cheptel.</summary>
+		OnlyCheptel = TypeTiersEnum.Cheptel
+
+		''' <summary>Sélection uniquement les tiers de type Bellemex.</summary>
+		OnlyBellemex = TypeTiersEnum.EntrepriseBellemex
+
+		''' <summary>Sélection les tiers de type cheptel ou Bellemex.</summary>
+		CheptelOrBellemex = 10
+
+		''' <summary>Sélection les trois types de tiers.</summary>
+		All = 99
+	End Enum
+End Namespace
