@@ -9,13 +9,13 @@ Namespace Lordaren.Data
         End Sub
 
         ''' <summary>
-        ''' The Martigny68 site uses the DEV database and every other site the TEST one. The worker
+        ''' The Home site uses the DEV database and every other site the TEST one. The worker
         ''' comes from the shared cache in NewLordarenDataWorker.
         ''' </summary>
         Public Shared Shadows Function NewInstance() As NewLordarenDataWorker
             Dim dbName As String
             Select Case LordarenSqlServerWorker.Contexte.Site
-                Case Progs.Objets.Security.SiteExecProg.Martigny68
+                Case Progs.Objets.Security.SiteExecProg.Home
                     dbName = "BELTEREX_CPB_DEV"
                 Case Else
                     dbName = "BELTEREX_CPB_TEST"

@@ -16,9 +16,9 @@ Namespace Lordaren.Data
         Public Shared Function NewInstance() As NewLordarenDataWorker
 
             'Préparation de la Connection String
-            Dim cnxName As String = If(LordarenSqlServerWorker.Contexte.Site = LordarenSqlServerWorker.Sites.Developpement,
+            Dim cnxName As String = If(LordarenSqlServerWorker.Contexte.Site = Progs.Objets.Security.SiteExecProg.Home,
                                        "BELTEREX_IPG_DEV", "BELTEREX_IPG_TEST")
-            ' Every site other than Developpement gets the _TEST connection name. The database
+            ' Every site other than Home gets the _TEST connection name. The database
             ' enum value is passed alongside the name, so the two must refer to the same database.
             Return NewLordarenDataWorker.NewInstance(cnxName, LordarenDatabases.BelterexIpg)
 

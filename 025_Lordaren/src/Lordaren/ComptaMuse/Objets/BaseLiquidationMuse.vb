@@ -59,7 +59,7 @@ Namespace Lordaren.ComptaMuse.Objets
         ''' <summary>
         ''' Adds no data of its own to the standard serialization and only defers to the base.
         ''' </summary>
-        <Security.SecurityCritical()> _
+        <System.Security.SecurityCritical()> _
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub

@@ -31,7 +31,7 @@ Namespace Lordaren.ComptaMuse.Objets
 
 #Region "Shared - Constructors"
 
-        Public Shared Function NewInstance() As TiersMuseCollection
+        Public Overloads Shared Function NewInstance() As TiersMuseCollection
             Return New TiersMuseCollection
         End Function
 

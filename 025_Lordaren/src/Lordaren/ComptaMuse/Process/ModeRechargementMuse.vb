@@ -9,6 +9,11 @@ Namespace Lordaren.ComptaMuse.Process
 		NonDefini
 
 		''' <summary>
+		''' Autre nom de NonDefini, celui que MuseLoader emploie.
+		''' </summary>
+		None = NonDefini
+
+		''' <summary>
 		''' Recharge complet de toutes les tables.
 		''' </summary>
 		Complet

@@ -29,6 +29,12 @@ public static class LordarenDatabases
 
     public static DBId InterServicesNew { get; private set; } = new(DatabaseTypeEnum.SqlServer, "INTER_SERVICES_NEW");
 
+    public static DBId InterServices { get; private set; } = new(DatabaseTypeEnum.SqlServer, "INTER_SERVICES");
+
+    public static DBId EdeSchemaPasBelterex { get; private set; } = new(DatabaseTypeEnum.SqlServer, "EDE");
+
+    public static DBId EdeSchemaBelterex { get; private set; } = new(DatabaseTypeEnum.SqlServer, "EDE_BELTEREX");
+
     /// <summary>
     /// The only PostgreSQL entry; its settings property is named Bellemex, not BellemexProd.
     /// </summary>

@@ -326,19 +326,19 @@ Namespace Lordaren.Progs.Objets.Security
             Return AffectationUsersCollection.InternalLoad(handler)
         End Function
 
-        Public Shared Function Load(ByVal util As RegisteredUser) As AffectationUsersCollection
+        Public Shared Shadows Function Load(ByVal util As RegisteredUser) As AffectationUsersCollection
             Return AffectationUsersCollection.InternalLoad(util, Nothing)
         End Function
 
-        Public Shared Function Load(ByVal util As RegisteredUser, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As AffectationUsersCollection
+        Public Shared Shadows Function Load(ByVal util As RegisteredUser, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As AffectationUsersCollection
             Return AffectationUsersCollection.InternalLoad(util, handler)
         End Function
 
-        Public Shared Function Load(ByVal prof As Profil) As AffectationUsersCollection
+        Public Shared Shadows Function Load(ByVal prof As Profil) As AffectationUsersCollection
             Return AffectationUsersCollection.InternalLoad(prof, Nothing)
         End Function
 
-        Public Shared Function Load(ByVal prof As Profil, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As AffectationUsersCollection
+        Public Shared Shadows Function Load(ByVal prof As Profil, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As AffectationUsersCollection
             Return AffectationUsersCollection.InternalLoad(prof, handler)
         End Function
 

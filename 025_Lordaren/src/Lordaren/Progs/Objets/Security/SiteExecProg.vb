@@ -15,6 +15,11 @@ Namespace Lordaren.Progs.Objets.Security
 		''' <summary>Connexion VPN.</summary>
 		VpnCrage
 
+		''' <summary>
+		''' Autre nom de VpnCrage, celui que SiteExecutionFinder emploie.
+		''' </summary>
+		VpnAlnofen = VpnCrage
+
 		''' <summary>Réseau interne GDS67.</summary>
 		Gds67
 

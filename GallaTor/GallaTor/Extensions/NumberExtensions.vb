@@ -1,0 +1,81 @@
+Imports System.Globalization
+Imports System.Runtime.CompilerServices
+
+Namespace GallaTor.Extensions
+
+	''' <summary>
+	''' Extensions on numbers.
+	''' </summary>
+	Public Module NumberExtensions
+
+		''' <summary>Julian day number of 0001-01-01.</summary>
+		Private Const JulianDayOfDateMinValue As Integer = 1721426
+
+		''' <summary>
+		''' The number written with at least the given count of digits, left-filled with zeros
+		''' (7 with 4 gives "0007").
+		''' </summary>
+		<Extension>
+		Public Function ToNumberFixedString(ByVal value As Integer, ByVal digits As Integer) As String
+			Return value.ToString("D" & digits.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+		End Function
+
+		<Extension>
+		Public Function ToNumberFixedString(ByVal value As Short, ByVal digits As Integer) As String
+			Return CInt(value).ToNumberFixedString(digits)
+		End Function
+
+		<Extension>
+		Public Function ToNumberFixedString(ByVal value As Long, ByVal digits As Integer) As String
+			Return value.ToString("D" & digits.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+		End Function
+
+		''' <summary>
+		''' The number with the given count of decimals, "." as separator, no group separator
+		''' (12.5 with 2 gives "12.50").
+		''' </summary>
+		<Extension>
+		Public Function ToNumberInvariantString(ByVal value As Decimal, ByVal decimals As Integer) As String
+			Return value.ToString("F" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+		End Function
+
+		<Extension>
+		Public Function ToNumberInvariantString(ByVal value As Double, ByVal decimals As Integer) As String
+			Return value.ToString("F" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+		End Function
+
+		''' <summary>
+		''' The number formatted with a custom format and the invariant culture.
+		''' </summary>
+		<Extension>
+		Public Function ToCustomString(ByVal value As Integer, ByVal format As String) As String
+			Return value.ToString(format, CultureInfo.InvariantCulture)
+		End Function
+
+		<Extension>
+		Public Function ToCustomString(ByVal value As Long, ByVal format As String) As String
+			Return value.ToString(format, CultureInfo.InvariantCulture)
+		End Function
+
+		<Extension>
+		Public Function ToCustomString(ByVal value As Decimal, ByVal format As String) As String
+			Return value.ToString(format, CultureInfo.InvariantCulture)
+		End Function
+
+		''' <summary>
+		''' Converts a date stored by Oracle as a Julian day number (the "J" format: 2451545 is
+		''' 2000-01-01) to a Date. With zeroIsMinValue, a value of 0 or less (no date) gives
+		''' Date.MinValue; otherwise such a value throws ArgumentOutOfRangeException.
+		''' </summary>
+		<Extension>
+		Public Function ToOracleDate(ByVal value As Integer, Optional ByVal zeroIsMinValue As Boolean = True) As Date
+			If value <= 0 AndAlso zeroIsMinValue Then Return Date.MinValue
+			If value < JulianDayOfDateMinValue Then
+				Throw New ArgumentOutOfRangeException(NameOf(value), value, "Le nombre n'est pas un jour julien valide.")
+			End If
+			Return Date.MinValue.AddDays(value - JulianDayOfDateMinValue)
+		End Function
+
+	End Module
+
+End Namespace

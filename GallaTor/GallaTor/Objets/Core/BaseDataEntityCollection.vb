@@ -1,0 +1,106 @@
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports GallaTor.Data
+
+Namespace GallaTor.Objets.Core
+
+    ''' <summary>
+    ''' Collection d'entités chargées depuis une table de données : <see cref="Fill"/> crée une
+    ''' entité par ligne avec son constructeur (DataRow, Integer).
+    ''' </summary>
+    <Serializable()>
+    Public MustInherit Class BaseDataEntityCollection(Of T As DataEntity)
+        Inherits BaseEntityCollection(Of T)
+
+#Region " Evènements "
+        ''' <summary>
+        ''' Progression du chargement de la collection (début, chaque ligne, fin), et exécution
+        ''' des requêtes du worker relié par <see cref="ConnectDataProcessingEvents"/>.
+        ''' </summary>
+        Public Event DataProcessingEventOccured As EventHandler(Of DataProcessingEventArgs)
+#End Region
+
+#Region " Constructeurs "
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
+        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.New(info, context)
+        End Sub
+#End Region
+
+#Region " Chargement "
+        ''' <summary>
+        ''' Ajoute une entité par ligne de <paramref name="dTable"/>, dans l'ordre des lignes,
+        ''' après avoir vidé la collection si <paramref name="bClearCollectionBefore"/> est vrai.
+        ''' La collection notifie ensuite une réinitialisation (mise à jour de synchronisation).
+        ''' </summary>
+        Public Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal dTable As DataTable)
+            If dTable Is Nothing Then Throw New ArgumentNullException("dTable")
+
+            Dim blockId As Guid = Guid.NewGuid()
+            Dim total As Integer = dTable.Rows.Count
+            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.BeginLoadData, New BeginLoadDataEventArgs(total, blockId)))
+
+            Dim raiseEvents As Boolean = RaiseListChangedEvents
+            BeginMajSync()
+            Try
+                RaiseListChangedEvents = False
+                If bClearCollectionBefore Then Clear()
+                For position As Integer = 0 To total - 1
+                    Add(CreateItemFromDataRow(dTable.Rows(position), position))
+                    OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.DataLoading, New DataLoadingEventArgs(position + 1, total, blockId)))
+                Next
+                RaiseListChangedEvents = raiseEvents
+                If raiseEvents Then ResetBindings()
+            Finally
+                RaiseListChangedEvents = raiseEvents
+                EndMajSync()
+            End Try
+
+            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.EndLoadData, New EndLoadDataEventArgs(blockId)))
+        End Sub
+
+        ''' <summary>
+        ''' Crée l'entité d'une ligne par son constructeur (DataRow, Integer), public ou non.
+        ''' </summary>
+        Protected Overridable Function CreateItemFromDataRow(ByVal dRow As DataRow, ByVal rowPosition As Integer) As T
+            Try
+                Return DirectCast(Activator.CreateInstance(GetType(T), BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic,
+                                                           Nothing, New Object() {dRow, rowPosition}, Nothing), T)
+            Catch ex As TargetInvocationException When ex.InnerException IsNot Nothing
+                Throw ex.InnerException
+            End Try
+        End Function
+
+        Protected Overridable Sub OnDataProcessingEventOccured(ByVal e As DataProcessingEventArgs)
+            RaiseEvent DataProcessingEventOccured(Me, e)
+        End Sub
+#End Region
+
+#Region " Liaison des évènements "
+        ''' <summary>
+        ''' Relie <paramref name="handler"/> au chargement de <paramref name="col"/> et aux
+        ''' exécutions de requête de <paramref name="worker"/>. Sans effet si handler est Nothing.
+        ''' </summary>
+        Protected Shared Sub ConnectDataProcessingEvents(ByVal col As BaseDataEntityCollection(Of T), ByVal worker As DBWorker, ByVal handler As EventHandler(Of DataProcessingEventArgs))
+            If handler Is Nothing Then Return
+            If col IsNot Nothing Then AddHandler col.DataProcessingEventOccured, handler
+            DataProcessingEventsConnector.Connect(worker, handler)
+        End Sub
+
+        ''' <summary>
+        ''' Défait la liaison faite par <see cref="ConnectDataProcessingEvents"/>. La collection
+        ''' peut être Nothing (chargement échoué) : la liaison au worker est quand même défaite.
+        ''' </summary>
+        Protected Shared Sub DisconnectDataProcessingEvents(ByVal col As BaseDataEntityCollection(Of T), ByVal worker As DBWorker, ByVal handler As EventHandler(Of DataProcessingEventArgs))
+            If handler Is Nothing Then Return
+            If col IsNot Nothing Then RemoveHandler col.DataProcessingEventOccured, handler
+            DataProcessingEventsConnector.Disconnect(worker, handler)
+        End Sub
+#End Region
+
+    End Class
+
+End Namespace

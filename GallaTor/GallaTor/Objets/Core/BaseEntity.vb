@@ -1,0 +1,98 @@
+Imports System.ComponentModel
+Imports System.Runtime.Serialization
+
+Namespace GallaTor.Objets.Core
+
+    ''' <summary>
+    ''' Entité métier sérialisable qui notifie les changements de ses propriétés. Elle se désigne
+    ''' dans les messages par son type (<see cref="TypeEntiteMetier"/>) et son identité
+    ''' (<see cref="IdentiteEntiteMetier"/>).
+    ''' </summary>
+    <Serializable()>
+    Public MustInherit Class BaseEntity
+        Inherits SerializableObject
+        Implements INotifyPropertyChanged, INotifyPropertyChanging
+
+#Region " Evènements "
+        Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
+        Public Event PropertyChanging As PropertyChangingEventHandler Implements INotifyPropertyChanging.PropertyChanging
+
+        ' Vrai pendant une notification qui ne modifie pas l'état de l'entité (chargement,
+        ' synchronisation). Les collections s'en servent pour marquer leurs propres évènements.
+        Private _IsNotifyingSilently As Boolean
+#End Region
+
+#Region " Constructeurs "
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
+        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.New(info, context)
+        End Sub
+#End Region
+
+#Region " Identité métier "
+        ''' <summary>
+        ''' Identité de l'instance sous forme de texte (clé métier).
+        ''' </summary>
+        Public MustOverride ReadOnly Property IdentiteEntiteMetier As String
+
+        ''' <summary>
+        ''' Nom du type d'entité pour les interfaces utilisateur.
+        ''' </summary>
+        Public MustOverride ReadOnly Property TypeEntiteMetier As String
+
+        Public Overrides Function ToString() As String
+            Return String.Format(Globalization.CultureInfo.CurrentCulture, "{0} {1}", TypeEntiteMetier, IdentiteEntiteMetier)
+        End Function
+#End Region
+
+#Region " Notifications "
+        Friend ReadOnly Property IsNotifyingSilently As Boolean
+            Get
+                Return _IsNotifyingSilently
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Lève PropertyChanging pour chaque nom donné, dans l'ordre.
+        ''' </summary>
+        Protected Overridable Sub OnPropertyChanging(ByVal ParamArray propertyNames() As String)
+            If propertyNames Is Nothing Then Return
+            For Each name As String In propertyNames
+                RaiseEvent PropertyChanging(Me, New PropertyChangingEventArgs(name))
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Lève PropertyChanged pour chaque nom donné, dans l'ordre.
+        ''' </summary>
+        Protected Overridable Sub OnPropertyChanged(ByVal ParamArray propertyNames() As String)
+            If propertyNames Is Nothing Then Return
+            For Each name As String In propertyNames
+                RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Lève PropertyChanged en signalant aux collections que le changement ne vient pas
+        ''' d'une saisie (les parents ne doivent pas se marquer modifiés).
+        ''' </summary>
+        Protected Sub RaisePropertyChangedSilently(ByVal ParamArray propertyNames() As String)
+            Dim previous As Boolean = _IsNotifyingSilently
+            _IsNotifyingSilently = True
+            Try
+                If propertyNames Is Nothing Then Return
+                For Each name As String In propertyNames
+                    RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
+                Next
+            Finally
+                _IsNotifyingSilently = previous
+            End Try
+        End Sub
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,139 @@
+Imports System.ComponentModel
+Imports System.Runtime.Serialization
+Imports System.Security
+
+Namespace GallaTor.Objets.Core
+
+    ''' <summary>
+    ''' Liste liable (<see cref="BindingList(Of T)"/>) sérialisable. Pendant une mise à jour de
+    ''' synchronisation (chargement, enregistrement) ou quand un élément notifie un changement
+    ''' sans modification d'état, ListChanged reçoit un <see cref="MajSyncListChangedEventArgs"/> :
+    ''' voir <see cref="UpdatableDataEntity.GetElementIsProcessingMajSync"/>.
+    ''' </summary>
+    <Serializable()>
+    Public MustInherit Class BaseGenericCollection(Of T)
+        Inherits BindingList(Of T)
+        Implements ISerializable, IDeserializationCallback
+
+        Private Const ItemsKey As String = "Items"
+
+#Region " Champs "
+        <NonSerialized()>
+        Private _MajSyncLevel As Integer
+        ' Eléments reçus par le constructeur de désérialisation, ajoutés en fin de désérialisation.
+        <NonSerialized()>
+        Private _PendingItems As Object()
+#End Region
+
+#Region " Constructeurs "
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
+        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.New()
+            If info Is Nothing Then Throw New ArgumentNullException("info")
+            _PendingItems = DirectCast(info.GetValue(ItemsKey, GetType(Object())), Object())
+        End Sub
+#End Region
+
+#Region " Sérialisation "
+        <SecurityCritical()>
+        Public Overridable Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
+            If info Is Nothing Then Throw New ArgumentNullException("info")
+            Dim values(Count - 1) As Object
+            For i As Integer = 0 To Count - 1
+                values(i) = Items(i)
+            Next
+            info.AddValue(ItemsKey, values, GetType(Object()))
+        End Sub
+
+        ''' <summary>
+        ''' Ajoute les éléments désérialisés, une fois ceux-ci complètement restaurés.
+        ''' </summary>
+        Protected Overridable Sub OnDeserialization(ByVal sender As Object) Implements IDeserializationCallback.OnDeserialization
+            If _PendingItems Is Nothing Then Return
+            Dim values() As Object = _PendingItems
+            _PendingItems = Nothing
+            BeginMajSync()
+            Try
+                For Each value As Object In values
+                    Dim callback As IDeserializationCallback = TryCast(value, IDeserializationCallback)
+                    If callback IsNot Nothing Then callback.OnDeserialization(sender)
+                    Add(DirectCast(value, T))
+                Next
+            Finally
+                EndMajSync()
+            End Try
+        End Sub
+#End Region
+
+#Region " Initialisation "
+        ''' <summary>
+        ''' Ajoute les éléments du résultat de requête, dans leur ordre, comme une mise à jour de
+        ''' synchronisation.
+        ''' </summary>
+        Protected Sub InitializeCollection(ByVal queryResult As IEnumerable(Of T))
+            If queryResult Is Nothing Then Throw New ArgumentNullException("queryResult")
+            BeginMajSync()
+            Try
+                For Each item As T In queryResult
+                    Add(item)
+                Next
+            Finally
+                EndMajSync()
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Appelée après chaque insertion d'élément (ajout direct ou chargement).
+        ''' </summary>
+        Protected Overridable Sub AfterInsertItem(ByVal index As Integer, ByVal item As T)
+        End Sub
+
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            AfterInsertItem(index, item)
+        End Sub
+#End Region
+
+#Region " Synchronisation "
+        ''' <summary>
+        ''' Vrai pendant un chargement ou un enregistrement de la collection.
+        ''' </summary>
+        Public ReadOnly Property IsProcessingMajSync As Boolean
+            Get
+                Return _MajSyncLevel > 0
+            End Get
+        End Property
+
+        Protected Sub BeginMajSync()
+            _MajSyncLevel += 1
+        End Sub
+
+        Protected Sub EndMajSync()
+            If _MajSyncLevel > 0 Then _MajSyncLevel -= 1
+        End Sub
+
+        ''' <summary>
+        ''' Marque les évènements d'une mise à jour de synchronisation, y compris le changement
+        ''' d'un élément notifié sans modification d'état.
+        ''' </summary>
+        Protected Overrides Sub OnListChanged(ByVal e As ListChangedEventArgs)
+            Dim isSync As Boolean = IsProcessingMajSync
+            If Not isSync AndAlso e IsNot Nothing AndAlso e.ListChangedType = ListChangedType.ItemChanged AndAlso
+               e.NewIndex >= 0 AndAlso e.NewIndex < Count Then
+                Dim entity As BaseEntity = TryCast(Items(e.NewIndex), BaseEntity)
+                isSync = entity IsNot Nothing AndAlso entity.IsNotifyingSilently
+            End If
+            If isSync AndAlso e IsNot Nothing AndAlso Not TypeOf e Is MajSyncListChangedEventArgs Then
+                MyBase.OnListChanged(New MajSyncListChangedEventArgs(e, True))
+            Else
+                MyBase.OnListChanged(e)
+            End If
+        End Sub
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,117 @@
+Imports System.Runtime.Serialization
+Imports System.Security
+Imports GallaTor.Data
+
+Namespace GallaTor.Objets.Core
+
+    ''' <summary>
+    ''' Collection d'entités modifiables. Retirer un élément déjà enregistré le marque pour
+    ''' suppression ; <see cref="SaveToDatabase"/> enregistre ces suppressions puis chaque élément
+    ''' modifié ou ajouté.
+    ''' </summary>
+    <Serializable()>
+    Public MustInherit Class BaseUpdatableDataEntityCollection(Of T As UpdatableDataEntity)
+        Inherits BaseDataEntityCollection(Of T)
+
+        Private Const DeletedItemsKey As String = "DeletedItems"
+
+#Region " Champs "
+        ' Eléments retirés de la liste dont la suppression reste à enregistrer.
+        Private ReadOnly _DeletedItems As New List(Of T)
+        <NonSerialized()>
+        Private _PendingDeletedItems As Object()
+#End Region
+
+#Region " Constructeurs "
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
+        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.New(info, context)
+            _PendingDeletedItems = DirectCast(info.GetValue(DeletedItemsKey, GetType(Object())), Object())
+        End Sub
+#End Region
+
+#Region " Sérialisation "
+        <SecurityCritical()>
+        Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            MyBase.GetObjectData(info, context)
+            info.AddValue(DeletedItemsKey, _DeletedItems.Cast(Of Object)().ToArray(), GetType(Object()))
+        End Sub
+
+        Protected Overrides Sub OnDeserialization(ByVal sender As Object)
+            MyBase.OnDeserialization(sender)
+            If _PendingDeletedItems Is Nothing Then Return
+            For Each value As Object In _PendingDeletedItems
+                Dim callback As IDeserializationCallback = TryCast(value, IDeserializationCallback)
+                If callback IsNot Nothing Then callback.OnDeserialization(sender)
+                _DeletedItems.Add(DirectCast(value, T))
+            Next
+            _PendingDeletedItems = Nothing
+        End Sub
+#End Region
+
+#Region " Etat "
+        ''' <summary>
+        ''' Worker des mises à jour de la collection (celui de ses éléments).
+        ''' </summary>
+        Protected MustOverride ReadOnly Property UpdateDataWorker As DBWorker
+
+        ''' <summary>
+        ''' Vrai si un élément a des changements à enregistrer ou si une suppression est en attente.
+        ''' </summary>
+        Public ReadOnly Property IsDirty As Boolean
+            Get
+                If _DeletedItems.Any(Function(item) item.IsDirty) Then Return True
+                Return Items.Any(Function(item) item IsNot Nothing AndAlso item.IsDirty)
+            End Get
+        End Property
+
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            Dim item As T = Items(index)
+            MyBase.RemoveItem(index)
+            If item Is Nothing OrElse IsProcessingMajSync Then Return
+            item.MarkAsDeleted()
+            If item.IsDirty AndAlso Not _DeletedItems.Contains(item) Then _DeletedItems.Add(item)
+        End Sub
+
+        ''' <summary>
+        ''' Vider la collection oublie ses éléments sans les supprimer.
+        ''' </summary>
+        Protected Overrides Sub ClearItems()
+            _DeletedItems.Clear()
+            MyBase.ClearItems()
+        End Sub
+#End Region
+
+#Region " Enregistrement "
+        ''' <summary>
+        ''' Enregistre les suppressions en attente puis chaque élément modifié. S'arrête au premier
+        ''' échec et renvoie False ; les enregistrements déjà faits sont conservés.
+        ''' </summary>
+        Public Overridable Function SaveToDatabase() As Boolean
+            If Not IsDirty Then Return True
+            BeginMajSync()
+            Try
+                Return SaveItems()
+            Finally
+                EndMajSync()
+            End Try
+        End Function
+
+        Private Function SaveItems() As Boolean
+            For Each item As T In _DeletedItems.ToArray()
+                If Not item.SaveToDatabase() Then Return False
+                _DeletedItems.Remove(item)
+            Next
+            For Each item As T In Items.ToArray()
+                If item IsNot Nothing AndAlso item.IsDirty AndAlso Not item.SaveToDatabase() Then Return False
+            Next
+            Return True
+        End Function
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,26 @@
+Namespace GallaTor.Objets.Core
+
+    ''' <summary>
+    ''' Etat d'une entité par rapport à la base de données. Plusieurs noms désignent le même état
+    ''' (par exemple Added, Create, Insert et AddedPending) : les valeurs comptent, pas les noms.
+    ''' </summary>
+    Public Enum DataState As Integer
+        ''' <summary>Identique à la base (ou rien à enregistrer).</summary>
+        Unchanged = 0
+        NoChanges = 0
+        Pristine = 0
+        ''' <summary>Nouvelle entité, pas encore insérée.</summary>
+        Added = 1
+        AddedPending = 1
+        Create = 1
+        Insert = 1
+        ''' <summary>Entité existante modifiée depuis son chargement.</summary>
+        Modified = 2
+        Update = 2
+        Updated = 2
+        ''' <summary>Entité marquée pour suppression (ou supprimée).</summary>
+        Deleted = 3
+        Delete = 3
+    End Enum
+
+End Namespace

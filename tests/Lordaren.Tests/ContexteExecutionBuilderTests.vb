@@ -1,0 +1,60 @@
+Imports GallaTor.Config
+Imports Lordaren.Progs.Objets.Security
+
+Public Class ContexteExecutionBuilderTests
+
+    <Theory>
+    <InlineData(SiteExecProg.CA67, "S:\IPG\99 - Deploiement GestIPG\")>
+    <InlineData(SiteExecProg.CA68, "S:\IPG\99 - Deploiement GestIPG\")>
+    <InlineData(SiteExecProg.VpnCrage, "S:\IPG\99 - Deploiement GestIPG\")>
+    <InlineData(SiteExecProg.Gds67, "\\10.67.2.2\\Déploiement\gestIPG\")>
+    <InlineData(SiteExecProg.Gds68, "\\10.67.2.2\\Déploiement\gestIPG\")>
+    <InlineData(SiteExecProg.Home, "\\progs.maison.example\ReleasedProgs\")>
+    <InlineData(SiteExecProg.Unknown, "S:\IPG\99 - Deploiement GestIPG\")>
+    Public Sub EachSiteGetsItsPublicationFolderPerMode(site As SiteExecProg, pubDir As String)
+        Dim prod As ContexteExecution = ContexteExecutionBuilder.GetContexte(site, ModeExecProg.NORMAL, False, False)
+        Dim preProd As ContexteExecution = ContexteExecutionBuilder.GetContexte(site, ModeExecProg.TESTEUR, True, False)
+
+        Assert.Equal(pubDir & "Prod", prod.PublicationDirectory)
+        Assert.Equal(pubDir & "PreProd", preProd.PublicationDirectory)
+        Assert.Equal(site, prod.Site)
+        Assert.Equal(ModeExecProg.PreProduction, preProd.Mode)
+        Assert.True(preProd.RunningWithAppTesteur)
+    End Sub
+
+    <Fact>
+    Public Sub OfficeSitesShareOneHostWithOldAndNewPorts()
+        Dim ctx As ContexteExecution = ContexteExecutionBuilder.GetContexte(SiteExecProg.Gds68, ModeExecProg.NORMAL, False, True)
+
+        Assert.Equal(ctx.OldServeurSql.ServerNameOrIp, ctx.NewServeurSql.ServerNameOrIp)
+        Assert.Equal(10433, ctx.OldServeurSql.ServerPort)
+        Assert.Equal(1433, ctx.NewServeurSql.ServerPort)
+        Assert.Equal("concepteur@chambre.example", ctx.MailConcepteur)
+    End Sub
+
+    <Fact>
+    Public Sub TestDataSwitchesOnlyTheNewServerAtHome()
+        Dim real As ContexteExecution = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
+        Dim test As ContexteExecution = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, True)
+
+        Assert.Equal("mssql-caa.maison.example", real.NewServeurSql.ServerNameOrIp)
+        Assert.Equal("mssql-dev-01.maison.example", test.NewServeurSql.ServerNameOrIp)
+        Assert.Equal(real.OldServeurSql.ServerNameOrIp, test.OldServeurSql.ServerNameOrIp)
+    End Sub
+
+    <Fact>
+    Public Sub UnlistedSiteOrModeGivesNoContext()
+        Assert.Null(ContexteExecutionBuilder.GetContexte(CType(42, SiteExecProg), ModeExecProg.NORMAL, False, False))
+        Assert.Null(ContexteExecutionBuilder.GetContexte(SiteExecProg.CA67, CType(42, ModeExecProg), False, False))
+    End Sub
+
+    <Fact>
+    Public Sub RefusalMessageNamesThePropertySiteAndMode()
+        Dim ex As New ContexteInitialisationException("PublicationDirectory", SiteExecProg.Home, CType(42, ModeExecProg))
+
+        Assert.Equal("PublicationDirectory", ex.PropertyName)
+        Assert.Contains("PublicationDirectory", ex.Message)
+        Assert.Contains("Home", ex.Message)
+    End Sub
+
+End Class
