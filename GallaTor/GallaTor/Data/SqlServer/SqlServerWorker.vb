@@ -163,42 +163,7 @@ Namespace GallaTor.Data.SqlServer
 			Return valeur
 		End Function
 
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Boolean)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Byte)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Int16)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Int32)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Int64)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Single)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Double)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
-
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Decimal)) As Object
+		Public Shared Function FillParameter(Of T As Structure)(ByVal valeur As Nullable(Of T)) As Object
 			If (Not valeur.HasValue) Then Return DBNull.Value
 			Return valeur.Value
 		End Function
@@ -208,10 +173,6 @@ Namespace GallaTor.Data.SqlServer
 			Return FillParameter(valeur.Value)
 		End Function
 
-		Public Shared Function FillParameter(ByVal valeur As Nullable(Of Guid)) As Object
-			If (Not valeur.HasValue) Then Return DBNull.Value
-			Return valeur.Value
-		End Function
 #End Region
 
 	End Class
