@@ -247,15 +247,19 @@ Namespace GallaTor.Data
 			SyncLock Me._Lock
 				If (Not Me._TxIds.Contains(transactionId)) Then Return False
 
-				Me._TxIds.Clear()
-				Try
-					Me._Tx.Rollback()
-				Finally
-					Me.CloseTransaction()
-				End Try
+				Me.RollbackAndClose()
 				Return True
 			End SyncLock
 		End Function
+
+		Private Sub RollbackAndClose()
+			Me._TxIds.Clear()
+			Try
+				Me._Tx.Rollback()
+			Finally
+				Me.CloseTransaction()
+			End Try
+		End Sub
 
 		Private Sub CloseTransaction()
 			If (Me._Tx IsNot Nothing) Then Me._Tx.Dispose()
@@ -492,12 +496,7 @@ Namespace GallaTor.Data
 
 			SyncLock Me._Lock
 				If (Me._Tx IsNot Nothing) Then
-					Me._TxIds.Clear()
-					Try
-						Me._Tx.Rollback()
-					Finally
-						Me.CloseTransaction()
-					End Try
+					Me.RollbackAndClose()
 				End If
 			End SyncLock
 		End Sub

@@ -4,17 +4,9 @@ Imports System.Runtime.CompilerServices
 Namespace GallaTor.Extensions
 
 	''' <summary>
-	''' Extensions on Date and TimeSpan.
+	''' Extensions on TimeSpan (dates take NumberExtensions.ToCustomString).
 	''' </summary>
 	Public Module DateExtensions
-
-		''' <summary>
-		''' The date formatted with a custom format and the invariant culture ("ddMMyyyy").
-		''' </summary>
-		<Extension>
-		Public Function ToCustomString(ByVal value As Date, ByVal format As String) As String
-			Return value.ToString(format, CultureInfo.InvariantCulture)
-		End Function
 
 		''' <summary>
 		''' A duration as "hh:mm:ss", preceded by the days when there are any ("2j 03:04:05").

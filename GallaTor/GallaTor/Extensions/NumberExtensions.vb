@@ -45,20 +45,10 @@ Namespace GallaTor.Extensions
 		End Function
 
 		''' <summary>
-		''' The number formatted with a custom format and the invariant culture.
+		''' The number or date formatted with a custom format and the invariant culture.
 		''' </summary>
 		<Extension>
-		Public Function ToCustomString(ByVal value As Integer, ByVal format As String) As String
-			Return value.ToString(format, CultureInfo.InvariantCulture)
-		End Function
-
-		<Extension>
-		Public Function ToCustomString(ByVal value As Long, ByVal format As String) As String
-			Return value.ToString(format, CultureInfo.InvariantCulture)
-		End Function
-
-		<Extension>
-		Public Function ToCustomString(ByVal value As Decimal, ByVal format As String) As String
+		Public Function ToCustomString(Of T As IFormattable)(ByVal value As T, ByVal format As String) As String
 			Return value.ToString(format, CultureInfo.InvariantCulture)
 		End Function
 
