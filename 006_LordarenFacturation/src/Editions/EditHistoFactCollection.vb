@@ -67,7 +67,7 @@ Namespace Editions
       ''' <summary>
       ''' Créer un objet collection vide
       ''' </summary>
-      Public Shared Function NewInstance() As EditHistoFactCollection
+      Public Shared Shadows Function NewInstance() As EditHistoFactCollection
          Return New EditHistoFactCollection
       End Function
 

@@ -74,7 +74,7 @@ Namespace Editions
       ''' <summary>
       ''' Créer un objet collection vide
       ''' </summary>
-      Public Shared Function NewInstance() As EditHistoSuiviFactCollection
+      Public Shared Shadows Function NewInstance() As EditHistoSuiviFactCollection
          Return New EditHistoSuiviFactCollection
       End Function
 

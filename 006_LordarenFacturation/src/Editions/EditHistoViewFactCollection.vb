@@ -30,7 +30,7 @@ Namespace Editions
         Private Sub New(info As Runtime.Serialization.SerializationInfo, context As Runtime.Serialization.StreamingContext)
             MyBase.New(info, context)
         End Sub
-        <Security.SecurityCritical()>
+        <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(info As Runtime.Serialization.SerializationInfo,
                                            context As Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)

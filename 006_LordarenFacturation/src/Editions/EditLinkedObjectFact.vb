@@ -22,7 +22,7 @@ Namespace Editions
         ''' <summary>
         ''' Serialization is left to the base, so this class adds no state of its own.
         ''' </summary>
-        <Security.SecurityCritical()>
+        <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(info As Runtime.Serialization.SerializationInfo,
                                            context As Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)

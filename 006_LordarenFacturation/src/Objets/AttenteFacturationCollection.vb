@@ -23,7 +23,7 @@ Namespace Objets
             MyBase.New(info, context)
         End Sub
 
-        <Security.SecurityCritical()>
+        <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub

@@ -91,7 +91,7 @@ Namespace Objets
             MyBase.New(info, context)
         End Sub
 
-        <Security.SecurityCritical()>
+        <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub

@@ -143,7 +143,7 @@ Namespace Objets
 
 #Region " GetObjectData "
 
-		<Security.SecurityCritical>
+		<System.Security.SecurityCritical>
 		Public Overrides Sub GetObjectData(ByVal info As Runtime.Serialization.SerializationInfo, ByVal context As Runtime.Serialization.StreamingContext)
 			MyBase.GetObjectData(info, context)
 		End Sub

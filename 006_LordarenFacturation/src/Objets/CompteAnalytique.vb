@@ -93,7 +93,7 @@ Namespace Objets
         ''' <param name="info">Buffer de données dans lequel les données sérialisées doivent aller</param>
         ''' <param name="context">Information supplémentaires relatives à la sérialisation</param>
         ''' <remarks></remarks>
-        <Security.SecurityCritical()>
+        <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
 
             ' Sauvegarder les variables internes de la classe parente
@@ -881,7 +881,7 @@ Namespace Objets
                 MyBase.New(info, context)
             End Sub
 
-            <Security.SecurityCritical()>
+            <System.Security.SecurityCritical()>
             Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
                 MyBase.GetObjectData(info, context)
             End Sub

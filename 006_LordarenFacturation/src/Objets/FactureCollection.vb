@@ -121,7 +121,7 @@ Namespace Objets
     ''' <summary>
     ''' Retourne une nouvelle instance de la classe <see cref="FactureCollection"/>
     ''' </summary>
-    Public Shared Function NewInstance() As FactureCollection
+    Public Overloads Shared Function NewInstance() As FactureCollection
 
         Return New FactureCollection
 
@@ -235,12 +235,12 @@ Namespace Objets
     ''' <summary>
     ''' Charge l'ensemble des pré-factures
     ''' </summary>
-    Public Shared Function Load() As FactureCollection
+    Public Overloads Shared Function Load() As FactureCollection
 
         Return LoadAll(False, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal events As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
+    Public Overloads Shared Function Load(ByVal events As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
 
         Return LoadAll(False, events)
 
@@ -251,12 +251,12 @@ Namespace Objets
     ''' </summary>
     ''' <remarks>Cette surcharge permet de forcer le recalcul des montants des factures 
     ''' (y compris taxes) avant renouvellement de la liste des montants de taxes.</remarks>
-    Public Shared Function Load(ByVal bForceLoadTotaux As Boolean) As FactureCollection
+    Public Overloads Shared Function Load(ByVal bForceLoadTotaux As Boolean) As FactureCollection
 
         Return LoadAll(bForceLoadTotaux, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal bForceLoadTotaux As Boolean, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
+    Public Overloads Shared Function Load(ByVal bForceLoadTotaux As Boolean, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
 
         Return LoadAll(bForceLoadTotaux, handler)
 
@@ -303,12 +303,12 @@ Namespace Objets
     ''' Charge les pré-factures associées au bordereau spécifié
     ''' </summary>
     ''' <param name="bord">Le bordereau pour lequel les pré-factures seront chargées.</param>
-    Public Shared Function Load(ByVal bord As Bordereau) As FactureCollection
+    Public Overloads Shared Function Load(ByVal bord As Bordereau) As FactureCollection
 
         Return LoadBord(bord, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal bord As Bordereau, _
+    Public Overloads Shared Function Load(ByVal bord As Bordereau, _
                                 ByVal handler As EventHandler(Of GallaTor.Data.DataProcessingEventArgs)) As FactureCollection
 
         Return LoadBord(bord, handler)
@@ -384,12 +384,12 @@ Namespace Objets
     ''' Charge les pré-factures associées au Muse/Titre spécifié
     ''' </summary>
     ''' <param name="tit">Le Muse/Titre pour lequel les pré-factures seront chargées.</param>
-    Public Shared Function Load(ByVal tit As TitreMuse) As FactureCollection
+    Public Overloads Shared Function Load(ByVal tit As TitreMuse) As FactureCollection
 
         Return LoadTitreMuse(tit, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal tit As TitreMuse, _
+    Public Overloads Shared Function Load(ByVal tit As TitreMuse, _
                                 ByVal handler As EventHandler(Of GallaTor.Data.DataProcessingEventArgs)) As FactureCollection
 
         Return LoadTitreMuse(tit, handler)
@@ -460,12 +460,12 @@ Namespace Objets
     ''' Charge les factures associées au bordereau de transfert de dette ATM spécifié
     ''' </summary>
     ''' <param name="bord">Le bordereau pour lequel les pré-factures seront chargées.</param>
-    Public Shared Function Load(ByVal bord As BordereauTransDetteAtm) As FactureCollection
+    Public Overloads Shared Function Load(ByVal bord As BordereauTransDetteAtm) As FactureCollection
 
         Return LoadBordTransDetteAtm(bord, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal bord As BordereauTransDetteAtm, _
+    Public Overloads Shared Function Load(ByVal bord As BordereauTransDetteAtm, _
                                 ByVal handler As EventHandler(Of GallaTor.Data.DataProcessingEventArgs)) As FactureCollection
 
         Return LoadBordTransDetteAtm(bord, handler)
@@ -680,12 +680,12 @@ Namespace Objets
     ''' Charge les pré-factures associées à la demande de facturation spécifiée.
     ''' </summary>
     ''' <param name="demFact">La demande de facturation pour laquelle les pré-factures seront chargées.</param>
-    Public Shared Function Load(ByVal demFact As DemandeFacturation) As FactureCollection
+    Public Overloads Shared Function Load(ByVal demFact As DemandeFacturation) As FactureCollection
 
         Return LoadDemFact(demFact, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal demFact As DemandeFacturation, _
+    Public Overloads Shared Function Load(ByVal demFact As DemandeFacturation, _
                                 ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
 
         Return LoadDemFact(demFact, handler)
@@ -761,12 +761,12 @@ Namespace Objets
     ''' Charge les pré-factures associées au lot de paiements spécifié.
     ''' </summary>
     ''' <param name="lotPaie">Le lot de paiements pour lequel les pré-factures seront chargées.</param>
-    Public Shared Function Load(ByVal lotPaie As LotPaiements) As FactureCollection
+    Public Overloads Shared Function Load(ByVal lotPaie As LotPaiements) As FactureCollection
 
         Return LoadLotPaie(lotPaie, Nothing)
 
     End Function
-    Public Shared Function Load(ByVal lotPaie As LotPaiements, _
+    Public Overloads Shared Function Load(ByVal lotPaie As LotPaiements, _
                                 ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
 
         Return LoadLotPaie(lotPaie, handler)

@@ -37,7 +37,7 @@ Namespace Objets
       Return New InventaireDocCircCollection
     End Function
 
-    Public Overloads Shared Function NewInstance(ByVal queryResult As IEnumerable(Of InventaireDocCirc)) As InventaireDocCircCollection
+    Public Shadows Shared Function NewInstance(ByVal queryResult As IEnumerable(Of InventaireDocCirc)) As InventaireDocCircCollection
       ' Built through NewInstance, then filled from the query result.
       Dim col As InventaireDocCircCollection = InventaireDocCircCollection.NewInstance()
       col.InitializeCollection(queryResult)

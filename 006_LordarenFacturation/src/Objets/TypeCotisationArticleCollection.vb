@@ -328,7 +328,7 @@ Namespace Objets
         ''' <summary>
         ''' Wraps an existing sequence, such as a LINQ query result, in a new collection.
         ''' </summary>
-        Public Shared Overloads Function NewInstance(ByVal queryResult As System.Collections.Generic.IEnumerable(Of TypeCotisationArticle)) As TypeCotisationArticleCollection
+        Public Shared Shadows Function NewInstance(ByVal queryResult As System.Collections.Generic.IEnumerable(Of TypeCotisationArticle)) As TypeCotisationArticleCollection
             Dim col As TypeCotisationArticleCollection = NewInstance()
             col.InitializeCollection(queryResult)
             Return col

@@ -63,7 +63,7 @@ Namespace Objets
             Return New TypeCotisationCollection
         End Function
 
-        Public Shared Overloads Function NewInstance(ByVal queryResult As System.Collections.Generic.IEnumerable(Of TypeCotisation)) As TypeCotisationCollection
+        Public Shared Shadows Function NewInstance(ByVal queryResult As System.Collections.Generic.IEnumerable(Of TypeCotisation)) As TypeCotisationCollection
             Dim col As TypeCotisationCollection = NewInstance()
             col.InitializeCollection(queryResult)
             Return col

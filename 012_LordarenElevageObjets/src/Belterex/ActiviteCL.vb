@@ -39,7 +39,7 @@ Namespace Belterex
         ''' Adds nothing to the base. This class's own fields are written only in
         ''' InternalSerializeOwnedData.
         ''' </summary>
-        <Security.SecurityCritical>
+        <System.Security.SecurityCritical>
         Public Overrides Sub GetObjectData(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub

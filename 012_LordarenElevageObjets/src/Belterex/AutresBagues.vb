@@ -44,7 +44,7 @@ Namespace Belterex
         '***************************
         ' SERIALISATION
         '***************************
-        <Security.SecurityCritical()> _
+        <System.Security.SecurityCritical()> _
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             ' This collection declares no fields of its own, so forwarding to the base writes its
             ' whole state.
@@ -61,7 +61,7 @@ Namespace Belterex
         ''' <summary>
         ''' Crée une nouvelle collection de boucles OC
         ''' </summary>
-        Public Shared Function NewInstance() As BoucleOvinCaprinCollection
+        Public Shared Shadows Function NewInstance() As BoucleOvinCaprinCollection
             ' The parameterless constructor is private, so callers get instances only through
             ' NewInstance or the Load methods.
             Dim bOC As New BoucleOvinCaprinCollection

@@ -186,7 +186,7 @@ Namespace Belterex
 #End Region
 
 #Region "Factories"
-        Public Shared Function NewInstance() As BoucleNaissBovinCollection
+        Public Overloads Shared Function NewInstance() As BoucleNaissBovinCollection
             Return New BoucleNaissBovinCollection
         End Function
         ''' <summary>

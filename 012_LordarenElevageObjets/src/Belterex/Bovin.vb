@@ -523,7 +523,7 @@ Namespace Belterex
         ''' Crée une nouvelle instance de collection
         ''' </summary>
         ''' <returns>La collection</returns>
-        Public Shared Function NewInstance() As BovinCollection
+        Public Shared Shadows Function NewInstance() As BovinCollection
             ' The parameterless constructor is private, so instances come only from NewInstance or
             ' the Load methods.
             Dim cpx As New BovinCollection

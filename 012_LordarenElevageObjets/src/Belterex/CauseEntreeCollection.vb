@@ -37,7 +37,7 @@ Namespace Belterex
         ''' <summary>
         ''' Builds a collection from entities already in memory, without a database call.
         ''' </summary>
-        Public Overloads Shared Function NewInstance(ByVal queryResult As IEnumerable(Of CauseEntree)) As CauseEntreeCollection
+        Public Shared Shadows Function NewInstance(ByVal queryResult As IEnumerable(Of CauseEntree)) As CauseEntreeCollection
             Dim col As CauseEntreeCollection = CauseEntreeCollection.NewInstance()
             col.InitializeCollection(queryResult)
             Return col

@@ -37,7 +37,7 @@ Namespace Belterex
         ''' <summary>
         ''' Builds a collection from entities already in memory, without a database call.
         ''' </summary>
-        Public Overloads Shared Function NewInstance(ByVal queryResult As IEnumerable(Of CauseSortie)) As CauseSortieCollection
+        Public Shared Shadows Function NewInstance(ByVal queryResult As IEnumerable(Of CauseSortie)) As CauseSortieCollection
             Dim col As CauseSortieCollection = CauseSortieCollection.NewInstance()
             col.InitializeCollection(queryResult)
             Return col

@@ -393,7 +393,7 @@ Public Class Cheptel
     Protected Overrides Sub LoadAdresseCourrier()
         ' The mail address comes from this holding's own data, not from the current holder. It is
         ' set before the base call. When none is found, the base runs with nothing set here.
-        Dim adresse As AdresseCourrier = AdresseCourrier.Load(Me)
+        Dim adresse As AdresseCourrier = Belterex.AdresseCourrier.Load(Me)
         If adresse IsNot Nothing Then
             Me.SetAdresseCourrier(adresse.ToAdresse)
         End If

@@ -41,22 +41,22 @@ Namespace Belterex
         ''' The BaseBovin overloads pass bov.Numero on to the same loader as the IdentifiantBovin
         ''' overloads.
         ''' </summary>
-        Public Shared Shadows Function Load(ByVal bov As BaseBovin) As FinGestationCollection
+        Public Shared Shadows Function Load(ByVal bov As BaseBovin) As FinGestationVosgienneCollection
             If bov Is Nothing Then Throw New ArgumentNullException("bov")
             Return InternalLoad(bov.Numero, Nothing)
         End Function
 
-        Public Shared Shadows Function Load(ByVal bov As BaseBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationCollection
+        Public Shared Shadows Function Load(ByVal bov As BaseBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationVosgienneCollection
             If bov Is Nothing Then Throw New ArgumentNullException("bov")
             Return InternalLoad(bov.Numero, handler)
         End Function
 
-        Public Shared Shadows Function Load(ByVal bovin As IdentifiantBovin) As FinGestationCollection
+        Public Shared Shadows Function Load(ByVal bovin As IdentifiantBovin) As FinGestationVosgienneCollection
             If bovin Is Nothing Then Throw New ArgumentNullException("bovin")
             Return InternalLoad(bovin, Nothing)
         End Function
 
-        Public Shared Shadows Function Load(ByVal bovin As IdentifiantBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationCollection
+        Public Shared Shadows Function Load(ByVal bovin As IdentifiantBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationVosgienneCollection
             If bovin Is Nothing Then Throw New ArgumentNullException("bovin")
             Return InternalLoad(bovin, handler)
         End Function
@@ -65,9 +65,9 @@ Namespace Belterex
         ''' This method has no null check of its own. Every public Load checks its argument first,
         ''' and any new caller must do the same.
         ''' </summary>
-        Private Shared Shadows Function InternalLoad(ByVal bovin As IdentifiantBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationCollection
+        Private Shared Shadows Function InternalLoad(ByVal bovin As IdentifiantBovin, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As FinGestationVosgienneCollection
             Dim dataWorker As BelterexDataWorker = BelterexDataWorker.NewInstance()
-            Dim col As FinGestationCollection = FinGestationCollection.NewInstance()
+            Dim col As FinGestationVosgienneCollection = FinGestationVosgienneCollection.NewInstance()
             ConnectDataProcessingEvents(col, dataWorker, handler)
             ' All Vosgienne records of the cow are returned, identified by country code and
             ' national number, with no date filter.

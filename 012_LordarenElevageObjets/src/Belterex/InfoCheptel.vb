@@ -649,7 +649,7 @@ Namespace Belterex
                 Return _GrpV
             End Get
         End Property
-        Public ReadOnly Property Categorie() As String
+        Public ReadOnly Property Categorie() As String Implements ICheptelInfo.Categorie
             Get
                 Return _Categorie
             End Get

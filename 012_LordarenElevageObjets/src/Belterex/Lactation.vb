@@ -111,7 +111,7 @@ Namespace Belterex
         '----------------------------------------------------------------------
         ' Copy doit être redéfinie pour retourner le type de l'objet en cours de copie.
         '----------------------------------------------------------------------
-        Public Shadows Function Copy() As Lactation
+        Public Shadows Function Copy() As Lactation Implements ICopyable(Of Lactation).Copy
             ' CopyCore builds the copy; the cast gives callers a Lactation without casting it
             ' themselves.
             Return DirectCast(MyBase.CopyCore(), Lactation)

@@ -109,7 +109,7 @@ Namespace Belterex
         '----------------------------------------------------------------------
         ' Copy doit être redéfinie pour retourner le type de l'objet en cours de copie.
         '----------------------------------------------------------------------
-        Public Shadows Function Copy() As LactationVosgienne
+        Public Shadows Function Copy() As LactationVosgienne Implements ICopyable(Of LactationVosgienne).Copy
             ' CopyCore builds the copy; the cast gives callers a LactationVosgienne without
             ' casting it themselves.
             Return DirectCast(MyBase.CopyCore(), LactationVosgienne)

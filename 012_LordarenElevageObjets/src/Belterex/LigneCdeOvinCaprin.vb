@@ -148,7 +148,7 @@ Namespace Belterex
         '----------------------------------------------------------------------
         ' Copy doit être redéfinie pour retourner le type de l'objet en cours de copie.
         '----------------------------------------------------------------------
-        Public Shadows Function Copy() As LigneCdeOvinCaprin
+        Public Shadows Function Copy() As LigneCdeOvinCaprin Implements ICopyable(Of LigneCdeOvinCaprin).Copy
             ' CopyCore builds the copy; the cast gives callers a LigneCdeOvinCaprin without
             ' casting it themselves.
             Return DirectCast(MyBase.CopyCore(), LigneCdeOvinCaprin)

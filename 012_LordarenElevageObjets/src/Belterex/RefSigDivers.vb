@@ -23,7 +23,7 @@ Namespace Belterex
 #End Region
 
 #Region "Constructeurs"
-        Private Sub New(ByVal dRow As Data.DataRow, ByVal rowPosition As Integer)
+        Private Sub New(ByVal dRow As System.Data.DataRow, ByVal rowPosition As Integer)
             MyBase.New(dRow, rowPosition)
         End Sub
         Private Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
@@ -96,7 +96,7 @@ Namespace Belterex
         ''' A reload looks the row up again by the code and value pair, so both must still match a
         ''' row in the table.
         ''' </summary>
-        Protected Overrides ReadOnly Property ReloadDataRow() As Data.DataRow
+        Protected Overrides ReadOnly Property ReloadDataRow() As System.Data.DataRow
             Get
                 Return RefSigDivers.ReadData(_CodeParam, _ValParam)
             End Get
@@ -122,7 +122,7 @@ Namespace Belterex
 #End Region
 
 #Region "Chargement"
-        Private Shared Function ReadData(ByVal codeParam As String, ByVal valParam As String) As Data.DataRow
+        Private Shared Function ReadData(ByVal codeParam As String, ByVal valParam As String) As System.Data.DataRow
             Dim workerDB As BelterexDataWorker = BelterexDataWorker.NewInstance()
             Return workerDB.GetDataRow(System.Data.CommandType.StoredProcedure, _
                         "belterex.sp_get_RFPADI", _
@@ -134,7 +134,7 @@ Namespace Belterex
         ''' for a single entity.
         ''' </summary>
         Public Shared Function Load(ByVal codeParam As String, ByVal valParam As String) As RefSigDivers
-            Dim dRow As Data.DataRow = RefSigDivers.ReadData(codeParam, valParam)
+            Dim dRow As System.Data.DataRow = RefSigDivers.ReadData(codeParam, valParam)
             If dRow Is Nothing Then Return Nothing
             Return New RefSigDivers(dRow, 1)
         End Function

@@ -61,7 +61,7 @@ Namespace Belterex
             ' The handler is connected before the query and disconnected after it, so it receives
             ' the events raised by this load only.
             BaseDataEntityCollection(Of RefSigDivers).ConnectDataProcessingEvents(secteurCol, dataAccess, handler)
-            Dim sdr As Data.DataTable = dataAccess.GetDataTable(handler, Data.CommandType.StoredProcedure, "belterex.sp_getcol_RFPADI", New Microsoft.Data.SqlClient.SqlParameter("@COPARA", codeParam))
+            Dim sdr As System.Data.DataTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_RFPADI", New Microsoft.Data.SqlClient.SqlParameter("@COPARA", codeParam))
             ' A Nothing table gives a Nothing collection instead of an empty one.
             ' RefSigDiversDictionary.Load passes that straight to its constructor, which then
             ' throws ArgumentNullException.

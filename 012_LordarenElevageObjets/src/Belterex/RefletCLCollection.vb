@@ -99,8 +99,8 @@ Namespace Belterex
             ' The handler is attached to the collection and the worker before the query and
             ' detached after it, so it receives the events raised during this load.
             BaseDataEntityCollection(Of RefletCL).ConnectDataProcessingEvents(elevageCol, dataAccess, handler)
-            Dim sdr As Data.DataTable
-            sdr = dataAccess.GetDataTable(handler, Data.CommandType.StoredProcedure, "belterex.sp_getcol_V_CL_REFLETS_Cheptel", New Microsoft.Data.SqlClient.SqlParameter("@Cheptel", numeroCheptel.Numero))
+            Dim sdr As System.Data.DataTable
+            sdr = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_V_CL_REFLETS_Cheptel", New Microsoft.Data.SqlClient.SqlParameter("@Cheptel", numeroCheptel.Numero))
             ' A Nothing table gives a Nothing result, not an empty collection. Callers must test
             ' for Nothing before iterating.
             If sdr Is Nothing Then
@@ -127,7 +127,7 @@ Namespace Belterex
 
             Dim elevageCol As RefletCLCollection = RefletCLCollection.NewInstance()
             BaseDataEntityCollection(Of RefletCL).ConnectDataProcessingEvents(elevageCol, dataAccess, handler)
-            Dim sdr As Data.DataTable
+            Dim sdr As System.Data.DataTable
             Dim storedProcedure As String
             ' Both procedures take the same three parameters. The flag only chooses which one
             ' runs, and the _HorsGenere procedure is used when exclureGenereAuto is True.
@@ -138,7 +138,7 @@ Namespace Belterex
             End If
             ' The bounds reach the procedure unchanged, time of day included. Their order is not
             ' checked here.
-            sdr = dataAccess.GetDataTable(handler, Data.CommandType.StoredProcedure, storedProcedure, _
+            sdr = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, storedProcedure, _
                                                             New Microsoft.Data.SqlClient.SqlParameter("@Cheptel", numeroCheptel.Numero), _
                                                             New Microsoft.Data.SqlClient.SqlParameter("@DtDeb", dtDeb), New Microsoft.Data.SqlClient.SqlParameter("@DtFin", dtFin))
             If sdr Is Nothing Then

@@ -31,7 +31,7 @@ Namespace Belterex
 #End Region
 
 #Region "Constructeurs"
-        Private Sub New(ByVal dRow As Data.DataRow, ByVal rowPosition As Integer)
+        Private Sub New(ByVal dRow As System.Data.DataRow, ByVal rowPosition As Integer)
             MyBase.New(dRow, rowPosition)
         End Sub
         Private Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
@@ -192,7 +192,7 @@ Namespace Belterex
             Me._Region = If(dRow.IsNull("Region") = False, dRow("Region").ToString(), String.Empty)
             Me._LibRegion = If(dRow.IsNull("LibRegion") = False, dRow("LibRegion").ToString(), String.Empty)
         End Sub
-        Protected Overrides ReadOnly Property ReloadDataRow() As Data.DataRow
+        Protected Overrides ReadOnly Property ReloadDataRow() As System.Data.DataRow
             Get
                 Return Secteur.ReadData(_NumSecteur)
             End Get
@@ -296,10 +296,10 @@ Namespace Belterex
         Public Function CompareAdresse(ByVal otherAdresse As ISimpleAdresse) As Boolean Implements GallaTor.Objets.Core.ISimpleAdresse.CompareAdresse
             Return Me._MyAdresse.CompareAdresse(otherAdresse)
         End Function
-        Public Function ToAdresse() As GallaTor.Objets.Core.Adresse
+        Public Function ToAdresse() As GallaTor.Objets.Core.Adresse Implements GallaTor.Objets.Core.ISimpleAdresse.ToAdresse
             Return Me._MyAdresse.ToAdresse()
         End Function
-        Public Function ToAdresse(ByVal pays As String) As GallaTor.Objets.Core.Adresse
+        Public Function ToAdresse(ByVal pays As String) As GallaTor.Objets.Core.Adresse Implements GallaTor.Objets.Core.ISimpleAdresse.ToAdresse
             Return Me._MyAdresse.ToAdresse(pays)
         End Function
 
@@ -387,7 +387,7 @@ Namespace Belterex
         ''' <summary>
         ''' The reload key is the trimmed sector number stored by FillEntityFromDataRow.
         ''' </summary>
-        Private Shared Function ReadData(ByVal numSect As String) As Data.DataRow
+        Private Shared Function ReadData(ByVal numSect As String) As System.Data.DataRow
             Dim workerDB As BelterexDataWorker = BelterexDataWorker.NewInstance()
             Return workerDB.GetDataRow(System.Data.CommandType.StoredProcedure, _
                         "belterex.sp_get_CL_AGTS", _

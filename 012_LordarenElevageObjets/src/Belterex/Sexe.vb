@@ -6,5 +6,10 @@ Namespace Belterex
       NonDefini = 0
       Mâle = 1
       Femelle = 2
+      ' Names the callers use for the same values.
+      Indefini = NonDefini
+      None = NonDefini
+      Male = Mâle
+      Female = Femelle
    End Enum
 End Namespace

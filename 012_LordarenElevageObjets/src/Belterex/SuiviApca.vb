@@ -125,7 +125,7 @@ Namespace Belterex
         ''' <summary>
         ''' This hides the base Copy to return the concrete type.
         ''' </summary>
-        Public Shadows Function Copy() As SuiviApca
+        Public Shadows Function Copy() As SuiviApca Implements ICopyable(Of SuiviApca).Copy
 
             Return CType(MyBase.CopyCore(), SuiviApca)
 
@@ -135,7 +135,7 @@ Namespace Belterex
 
 #Region " Business methods "
 
-        Public Overrides ReadOnly Property IdentiteEntiteMetier() As String Implements ICopyable(Of SuiviApca).IdentiteEntiteMetier
+        Public Overrides ReadOnly Property IdentiteEntiteMetier() As String
             Get
                 ' Formatted with the invariant culture as "herd-period [criterion]", for example
                 ' "H-2020 [C1]" for herd H, period "2020" and criterion "C1". It reads
@@ -144,7 +144,7 @@ Namespace Belterex
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TypeEntiteMetier() As String Implements ICopyable(Of SuiviApca).TypeEntiteMetier
+        Public Overrides ReadOnly Property TypeEntiteMetier() As String
             Get
                 Return "Suivi Qualité APCA"
             End Get

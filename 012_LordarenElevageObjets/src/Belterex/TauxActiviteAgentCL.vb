@@ -124,7 +124,7 @@ Namespace Belterex
 
 #Region " Cloning support "
 
-        Public Shadows Function Copy() As TauxActiviteAgentCL
+        Public Shadows Function Copy() As TauxActiviteAgentCL Implements ICopyable(Of TauxActiviteAgentCL).Copy
 
             Return DirectCast(MyBase.CopyCore(), TauxActiviteAgentCL)
 
@@ -134,7 +134,7 @@ Namespace Belterex
 
 #Region " Business methods "
 
-        Public Overrides ReadOnly Property IdentiteEntiteMetier() As String Implements ICopyable(Of TauxActiviteAgentCL).IdentiteEntiteMetier
+        Public Overrides ReadOnly Property IdentiteEntiteMetier() As String
             Get
                 ' The start date goes through ToShortDateString, which follows the current
                 ' culture. The same record can therefore give different identity text on different
@@ -143,7 +143,7 @@ Namespace Belterex
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TypeEntiteMetier() As String Implements ICopyable(Of TauxActiviteAgentCL).TypeEntiteMetier
+        Public Overrides ReadOnly Property TypeEntiteMetier() As String
             Get
                 Return "Taux d'activité d'un agent CL"
             End Get

@@ -63,7 +63,7 @@ Public NotInheritable Class Element
 #End Region
 
 #Region "Sérialisation / Désérialisation"
-    <Security.SecurityCritical()> _
+    <System.Security.SecurityCritical()> _
     Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         MyBase.GetObjectData(info, context)
     End Sub

@@ -7,5 +7,10 @@ Namespace MajIC
       PasEffacement
       EffacementTotal
       EffacementParSql
+      ' Names the callers use for the same values.
+      Inconnu = NonDefini
+      Aucun = PasEffacement
+      Total = EffacementTotal
+      SelonInstructionSql = EffacementParSql
    End Enum
 End Namespace

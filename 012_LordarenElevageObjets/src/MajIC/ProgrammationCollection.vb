@@ -44,7 +44,7 @@ Public NotInheritable Class ProgrammationCollection
 
 #Region " Methods "
 
-    Public Shared Function NewInstance() As ProgrammationCollection
+    Public Shared Shadows Function NewInstance() As ProgrammationCollection
         Return New ProgrammationCollection()
     End Function
 

@@ -103,7 +103,7 @@ Public NotInheritable Class RefProgramme
 
 #Region " Methods "
 
-    Public Shadows Function Copy() As RefProgramme
+    Public Shadows Function Copy() As RefProgramme Implements ICopyable(Of RefProgramme).Copy
         Return DirectCast(MyBase.CopyCore, RefProgramme)
     End Function
 

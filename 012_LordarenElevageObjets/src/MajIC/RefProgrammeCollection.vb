@@ -40,7 +40,7 @@ Public NotInheritable Class RefProgrammeCollection
 
 #Region " Methods "
 
-    Public Shared Function NewInstance() As RefProgrammeCollection
+    Public Shared Shadows Function NewInstance() As RefProgrammeCollection
         Return New RefProgrammeCollection()
     End Function
 

@@ -20,12 +20,12 @@ Namespace Editions
         Protected Function DetermineDepartementAppartenance(ti As Tiers) As Departement
             If ti Is Nothing Then Throw New ArgumentNullException(NameOf(ti))
 
-            ' Only Sociétaire takes its département from the tiers number. Every other type goes
+            ' Only a Cheptel takes its département from the tiers number. Every other type goes
             ' by postal code, and Nothing in CodePostal throws.
             Select Case ti.NumeroTiers.TypeTiers
-                Case TypeTiersEnum.Sociétaire
+                Case TypeTiersEnum.Cheptel
                     Return ti.NumeroTiers.ToDepartement()
-                Case TypeTiersEnum.Fermage, TypeTiersEnum.Colonage, TypeTiersEnum.Squatteur
+                Case TypeTiersEnum.EntrepriseBellemex, TypeTiersEnum.CheptelOSVosgienne
                     ' A postal code starting with "68" gives 68. Any other code gives 67, since
                     ' the default branch applies the same rule.
                     Return If(ti.CodePostal.StartsWith("68", StringComparison.Ordinal), Departement._68, Departement._67)

@@ -221,6 +221,20 @@ Namespace GallaTor.Data
 		End Function
 
 		''' <summary>
+		''' Comme <see cref="BeginTransaction(IsolationLevel)"/> ; avec <paramref name="nouvelleTransaction"/>
+		''' à True, la transaction doit être la première du worker : une transaction déjà ouverte
+		''' lève InvalidOperationException au lieu d'être partagée.
+		''' </summary>
+		Public Function BeginTransaction(ByVal isolationLevel As IsolationLevel, ByVal nouvelleTransaction As Boolean) As Guid
+			SyncLock Me._Lock
+				If (nouvelleTransaction AndAlso Me._Tx IsNot Nothing) Then
+					Throw New InvalidOperationException(String.Format(Globalization.CultureInfo.CurrentCulture, "Une transaction est déjà ouverte sur la base <{0}>.", Me._DatabaseName))
+				End If
+				Return Me.BeginTransaction(isolationLevel)
+			End SyncLock
+		End Function
+
+		''' <summary>
 		''' Valide la transaction quand l'identifiant est le dernier encore ouvert. Rend False si
 		''' l'identifiant n'est plus ouvert (transaction déjà annulée).
 		''' </summary>
@@ -281,6 +295,54 @@ Namespace GallaTor.Data
 
 			If (failure IsNot Nothing) Then Return New QueryResult(False, -1, failure)
 			Return New QueryResult(True, count, Nothing)
+		End Function
+
+		''' <summary>
+		''' Commande avec son propre délai d'exécution (en secondes) au lieu de <see cref="CommandTimeout"/>.
+		''' </summary>
+		Public Function ExecuteNonQuery(ByVal commandType As CommandType, ByVal commandText As String, ByVal timeOut As Integer, ByVal ParamArray parameters As DbParameter()) As QueryResult
+			Dim failure As Exception = Nothing
+			Dim count As Integer = Me.Execute(Of Integer)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteNonQuery(), failure, timeOut)
+			If (failure IsNot Nothing) Then Return New QueryResult(False, -1, failure)
+			Return New QueryResult(True, count, Nothing)
+		End Function
+
+		''' <summary>
+		''' Commande exécutée sur sa propre connexion, hors de la transaction ouverte du worker (par
+		''' exemple une maintenance que SQL Server refuse dans une transaction).
+		''' </summary>
+		Public Function ExecuteNonQueryNotTransactionnal(ByVal commandType As CommandType, ByVal commandText As String, ByVal timeOut As Integer, ByVal ParamArray parameters As DbParameter()) As QueryResult
+			Dim failure As Exception = Nothing
+			Dim count As Integer = Me.Execute(Of Integer)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteNonQuery(), failure, timeOut, True)
+			If (failure IsNot Nothing) Then Return New QueryResult(False, -1, failure)
+			Return New QueryResult(True, count, Nothing)
+		End Function
+
+		''' <summary>
+		''' Lit le résultat ligne à ligne : <paramref name="onRead"/> reçoit le lecteur placé sur chaque
+		''' ligne et rend False pour arrêter la lecture en échec. Le résultat compte les lignes lues
+		''' (QueryResult.NbRecords).
+		''' </summary>
+		Public Function ExecuteReader(ByVal commandType As CommandType, ByVal commandText As String, ByVal timeOut As Integer, ByVal onRead As Func(Of DbDataReader, Boolean), ByVal ParamArray parameters As DbParameter()) As QueryResult
+			If (onRead Is Nothing) Then Throw New ArgumentNullException("onRead")
+			Dim failure As Exception = Nothing
+			Dim stopped As Boolean = False
+			Dim count As Integer = Me.Execute(Of Integer)(commandType, commandText, parameters,
+														  Function(cmd)
+															  Dim n As Integer = 0
+															  Using reader As DbDataReader = cmd.ExecuteReader()
+																  While reader.Read()
+																	  n += 1
+																	  If (Not onRead(reader)) Then
+																		  stopped = True
+																		  Exit While
+																	  End If
+																  End While
+															  End Using
+															  Return n
+														  End Function, failure, timeOut)
+			If (failure IsNot Nothing) Then Return New QueryResult(False, -1, failure)
+			Return New QueryResult(Not stopped, count, Nothing)
 		End Function
 
 		''' <summary>
@@ -351,7 +413,8 @@ Namespace GallaTor.Data
 		''' connexion de la transaction en cours ou connexion propre à la commande.
 		''' </summary>
 		Private Function Execute(Of T)(ByVal commandType As CommandType, ByVal commandText As String, ByVal parameters As DbParameter(),
-									   ByVal action As Func(Of DbCommand, T), ByRef failure As Exception) As T
+									   ByVal action As Func(Of DbCommand, T), ByRef failure As Exception,
+									   Optional ByVal timeOut As Integer = -1, Optional ByVal horsTransaction As Boolean = False) As T
 			If (String.IsNullOrWhiteSpace(commandText)) Then
 				Throw New ArgumentNullException("commandText")
 			End If
@@ -364,7 +427,7 @@ Namespace GallaTor.Data
 
 				Dim result As T
 				Try
-					result = Me.RunCommand(commandType, commandText, parameters, action)
+					result = Me.RunCommand(commandType, commandText, parameters, action, timeOut, horsTransaction)
 				Catch ex As DbException
 					failure = ex
 				Catch ex As InvalidOperationException
@@ -385,10 +448,11 @@ Namespace GallaTor.Data
 			End Try
 		End Function
 
-		Private Function RunCommand(Of T)(ByVal commandType As CommandType, ByVal commandText As String, ByVal parameters As DbParameter(), ByVal action As Func(Of DbCommand, T)) As T
+		Private Function RunCommand(Of T)(ByVal commandType As CommandType, ByVal commandText As String, ByVal parameters As DbParameter(), ByVal action As Func(Of DbCommand, T),
+										  ByVal timeOut As Integer, ByVal horsTransaction As Boolean) As T
 			SyncLock Me._Lock
 				Dim ownConnection As DbConnection = Nothing
-				Dim cnx As DbConnection = Me._TxConnection
+				Dim cnx As DbConnection = If(horsTransaction, Nothing, Me._TxConnection)
 				If (cnx Is Nothing) Then
 					ownConnection = Me.CreateConnection(Me._ChaineConnexion)
 					cnx = ownConnection
@@ -398,8 +462,8 @@ Namespace GallaTor.Data
 					Using cmd As DbCommand = cnx.CreateCommand()
 						cmd.CommandType = commandType
 						cmd.CommandText = commandText
-						cmd.CommandTimeout = Me._CommandTimeout
-						cmd.Transaction = Me._Tx
+						cmd.CommandTimeout = If(timeOut >= 0, timeOut, Me._CommandTimeout)
+						If (ownConnection Is Nothing) Then cmd.Transaction = Me._Tx
 						If (parameters IsNot Nothing) Then
 							For Each prm As DbParameter In parameters
 								If (prm IsNot Nothing) Then cmd.Parameters.Add(prm)

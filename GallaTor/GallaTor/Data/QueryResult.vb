@@ -45,6 +45,13 @@ Namespace GallaTor.Data
 		''' <summary>
 		''' L'exception du fournisseur quand Success vaut False, sinon Nothing.
 		''' </summary>
+		''' <summary>Nombre de lignes traitées (lignes modifiées, ou lues par ExecuteReader).</summary>
+		Public ReadOnly Property NbRecords As Integer
+			Get
+				Return Me._RowsAffected
+			End Get
+		End Property
+
 		Public ReadOnly Property Exception As Exception
 			Get
 				Return Me._Exception

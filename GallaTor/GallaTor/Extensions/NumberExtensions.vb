@@ -45,6 +45,53 @@ Namespace GallaTor.Extensions
 		End Function
 
 		''' <summary>
+		''' The whole number with "." conventions and no group separator (1234 gives "1234").
+		''' </summary>
+		<Extension>
+		Public Function ToNumberInvariantString(ByVal value As Integer) As String
+			Return value.ToString(CultureInfo.InvariantCulture)
+		End Function
+
+		<Extension>
+		Public Function ToNumberInvariantString(ByVal value As Long) As String
+			Return value.ToString(CultureInfo.InvariantCulture)
+		End Function
+
+		''' <summary>
+		''' The number as shown to the user: current culture, group separators and the given count
+		''' of decimals (none by default), so 1234 gives "1 234" in French.
+		''' </summary>
+		<Extension>
+		Public Function ToNumberString(ByVal value As Decimal, Optional ByVal decimals As Integer = 0) As String
+			Return value.ToString("N" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+		End Function
+
+		<Extension>
+		Public Function ToNumberString(ByVal value As Double, Optional ByVal decimals As Integer = 0) As String
+			Return value.ToString("N" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+		End Function
+
+		<Extension>
+		Public Function ToNumberString(ByVal value As Long, Optional ByVal decimals As Integer = 0) As String
+			Return CDec(value).ToNumberString(decimals)
+		End Function
+
+		<Extension>
+		Public Function ToNumberString(ByVal value As Integer, Optional ByVal decimals As Integer = 0) As String
+			Return CDec(value).ToNumberString(decimals)
+		End Function
+
+		<Extension>
+		Public Function ToNumberString(ByVal value As Short, Optional ByVal decimals As Integer = 0) As String
+			Return CDec(value).ToNumberString(decimals)
+		End Function
+
+		<Extension>
+		Public Function ToNumberString(ByVal value As Byte, Optional ByVal decimals As Integer = 0) As String
+			Return CDec(value).ToNumberString(decimals)
+		End Function
+
+		''' <summary>
 		''' The number or date formatted with a custom format and the invariant culture.
 		''' </summary>
 		<Extension>

@@ -163,7 +163,7 @@ Public NotInheritable Class TaureauPotentiel
         ''' This hides the base Copy to return the concrete type. DirectCast throws if CopyCore ever
         ''' returns another type.
         ''' </summary>
-        Public Shadows Function Copy() As TaureauPotentiel
+        Public Shadows Function Copy() As TaureauPotentiel Implements ICopyable(Of TaureauPotentiel).Copy
 
             Return DirectCast(MyBase.CopyCore(), TaureauPotentiel)
 
@@ -176,7 +176,7 @@ Public NotInheritable Class TaureauPotentiel
         ''' <summary>
         ''' The identity text is "bull - herd". It is empty when no bull number is set.
         ''' </summary>
-        Public Overrides ReadOnly Property IdentiteEntiteMetier() As String Implements ICopyable(Of TaureauPotentiel).IdentiteEntiteMetier
+        Public Overrides ReadOnly Property IdentiteEntiteMetier() As String
             Get
                 If _NumBovin IsNot Nothing Then
                     Return _NumBovin.ToString() & " - " & _NumeroCheptelPresence.ToString()
@@ -185,7 +185,7 @@ Public NotInheritable Class TaureauPotentiel
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TypeEntiteMetier() As String Implements ICopyable(Of TaureauPotentiel).TypeEntiteMetier
+        Public Overrides ReadOnly Property TypeEntiteMetier() As String
             Get
                 Return "Taureau potentiel"
             End Get

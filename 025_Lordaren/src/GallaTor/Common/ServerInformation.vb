@@ -13,6 +13,11 @@ Namespace GallaTor.Common
 		Private _UserName As String
 		Private _Password As String
 
+		''' <summary>
+		''' When set (from a program's settings), every server created afterwards is reached on this host instead of the one written in the code.
+		''' </summary>
+		Public Shared Property RedirectedHost As String
+
 		Public Sub New(ByVal serverName As String)
 			Me.New(serverName, 0, False, String.Empty, String.Empty)
 		End Sub
@@ -26,7 +31,7 @@ Namespace GallaTor.Common
 		End Sub
 
 		Public Sub New(ByVal serverName As String, ByVal serverPort As Int32, ByVal useSSL As Boolean, ByVal userName As String, ByVal password As String)
-			Me._ServerNameOrIp = serverName
+			Me._ServerNameOrIp = If(String.IsNullOrEmpty(RedirectedHost), serverName, RedirectedHost)
 			Me._ServerPort = serverPort
 			Me._UseSSL = useSSL
 			Me._UserName = userName

@@ -22,7 +22,7 @@ namespace GallaTor.Hosting
         /// <param name="onlySealedClasses"><see langword="true"/> si l'on ne veut enregistrer que les classes scellées (<see langword="sealed"/>)</param>
         /// <param name="assemblyNameFilters">Filtres de chargement des assemblies</param>
         /// <returns>Services container initialisé</returns>
-        public static IServiceCollection RegisterDerivedClassesFrom<TBaseType>(this IServiceCollection services, ILoggerFactory loggerFactory, DIRegisterModeEnum mode, bool onlySealedClasses, params string[] assemblyNameFilters)
+        public static IServiceCollection RegisterDerivedClassesFrom<TBaseType>(this IServiceCollection services, ILoggerFactory loggerFactory, DIRegisterMode mode, bool onlySealedClasses, params string[] assemblyNameFilters)
         {
             ArgumentNullException.ThrowIfNull(services, nameof(services));
             ArgumentNullException.ThrowIfNull(loggerFactory, nameof(loggerFactory));
@@ -73,7 +73,7 @@ namespace GallaTor.Hosting
         /// <param name="mode">Mode d'enregistrement de la classe dans le container (singleton, scoped ou transient)</param>
         /// <param name="onlySealedClasses"><see langword="true"/> si l'on ne veut enregistrer que les classes scellées (<see langword="sealed"/>)</param>
         /// <returns>Liste mise à jour des classes dérivées</returns>
-        private static List<Type> InnerRegisterDerivedClassesFrom<TBaseType>(IServiceCollection services, IEnumerable<Assembly> assemblies, ILogger logger, string logTitle, List<Type> derivedClasses, DIRegisterModeEnum mode, bool onlySealedClasses)
+        private static List<Type> InnerRegisterDerivedClassesFrom<TBaseType>(IServiceCollection services, IEnumerable<Assembly> assemblies, ILogger logger, string logTitle, List<Type> derivedClasses, DIRegisterMode mode, bool onlySealedClasses)
         {
             foreach (Assembly assembly in assemblies)
             {
@@ -108,7 +108,7 @@ namespace GallaTor.Hosting
             return derivedClasses;
         }
 
-        private static bool RegisterItem(IServiceCollection services, Type item, DIRegisterModeEnum mode, bool onlySealedClasses)
+        private static bool RegisterItem(IServiceCollection services, Type item, DIRegisterMode mode, bool onlySealedClasses)
         {
             // A non-short-circuit & is used, but both operands are plain bools, so the result is
             // the same as &&.
@@ -122,18 +122,18 @@ namespace GallaTor.Hosting
             // registered here.
             switch (mode)
             {
-                case DIRegisterModeEnum.Singleton:
+                case DIRegisterMode.Singleton:
                     services.TryAddSingleton(item);
                     break;
-                case DIRegisterModeEnum.Scoped:
+                case DIRegisterMode.Scoped:
                     services.TryAddScoped(item);
                     break;
-                case DIRegisterModeEnum.Transient:
+                case DIRegisterMode.Transient:
                     services.TryAddTransient(item);
                     break;
                 default:
                     // Only the three known modes are accepted; any other enum value throws.
-                    throw new ArgumentException($"Le mode {Enum.GetName(typeof(DIRegisterModeEnum), mode)} n'est pas prise en charge pour l'injection de dépendances.");
+                    throw new ArgumentException($"Le mode {Enum.GetName(typeof(DIRegisterMode), mode)} n'est pas prise en charge pour l'injection de dépendances.");
             }
             return true;
         }

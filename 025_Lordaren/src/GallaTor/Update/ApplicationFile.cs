@@ -22,7 +22,7 @@ public sealed class ApplicationFile : IApplicationFile
 
 		// Relative directory of the file, for example "sub" for root/sub/a.dll, or "." for a file
 		// directly in the root.
-		this.CheminRelatif = fileSystem.Path.GetRelativePath(rootDirectory.FullName, fichier.DirectoryName!);
+		this.CheminRelatif = Path.GetRelativePath(rootDirectory.FullName, fichier.DirectoryName!);
 
 		Extension = fichier.Extension;
 

@@ -90,6 +90,12 @@ Namespace GallaTor.Data.SqlServer
 			End Get
 		End Property
 
+		''' <summary>
+		''' Délai d'exécution des commandes de l'étape, en secondes (négatif : celui du worker). Posé
+		''' par l'upgrader qui joue l'étape.
+		''' </summary>
+		Friend Property CommandTimeout As Integer = -1
+
 		Protected ReadOnly Property DatabaseWorker As SqlServerWorker
 			Get
 				Return Me._Worker
@@ -173,7 +179,7 @@ Namespace GallaTor.Data.SqlServer
 		End Function
 
 		Private Function Run(ByVal text As String, ByVal parameters As SqlParameter()) As Boolean
-			Dim result As QueryResult = Me._Worker.ExecuteNonQuery(CommandType.Text, text, parameters)
+			Dim result As QueryResult = Me._Worker.ExecuteNonQuery(CommandType.Text, text, Me.CommandTimeout, parameters)
 			If (result.Success) Then Return True
 
 			Me._LastError = result.Exception

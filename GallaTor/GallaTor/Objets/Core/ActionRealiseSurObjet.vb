@@ -11,12 +11,19 @@ Namespace GallaTor.Objets.Core
         Add = 1
         Create = 1
         Insert = 1
+        Ajouté = 1
         Modification = 2
         Update = 2
         Modifie = 2
+        Modifié = 2
         Suppression = 3
         Delete = 3
         Supprime = 3
+        ''' <summary>Saisie abandonnée : l'objet a été relu sans enregistrer les changements.</summary>
+        Abandon = 4
+        Annulé = 4
+        ''' <summary>Objet relu depuis la base.</summary>
+        Lecture = 5
     End Enum
 
 End Namespace

@@ -18,6 +18,9 @@ Namespace GallaTor.Objets.Core
         ''' des requêtes du worker relié par <see cref="ConnectDataProcessingEvents"/>.
         ''' </summary>
         Public Event DataProcessingEventOccured As EventHandler(Of DataProcessingEventArgs)
+
+        <NonSerialized()>
+        Private _IsAutoValidateOnElementLoading As Boolean
 #End Region
 
 #Region " Constructeurs "
@@ -30,6 +33,18 @@ Namespace GallaTor.Objets.Core
         End Sub
 #End Region
 
+#Region " Etat "
+        ''' <summary>
+        ''' Les éléments qui ne sont pas marqués pour suppression, dans l'ordre de la collection
+        ''' (une nouvelle liste à chaque lecture).
+        ''' </summary>
+        Public ReadOnly Property ActiveItems As List(Of T)
+            Get
+                Return Items.Where(Function(item) item IsNot Nothing AndAlso item.DataState <> DataState.Deleted).ToList()
+            End Get
+        End Property
+#End Region
+
 #Region " Chargement "
         ''' <summary>
         ''' Ajoute une entité par ligne de <paramref name="dTable"/>, dans l'ordre des lignes,
@@ -37,6 +52,16 @@ Namespace GallaTor.Objets.Core
         ''' La collection notifie ensuite une réinitialisation (mise à jour de synchronisation).
         ''' </summary>
         Public Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal dTable As DataTable)
+            Fill(bClearCollectionBefore, False, dTable)
+        End Sub
+
+        ''' <summary>
+        ''' Comme Fill(Boolean, DataTable) : chaque entité créée passe par
+        ''' <see cref="ProcessLoadingElement"/>, puis n'est ajoutée que si
+        ''' <see cref="CheckElementLoading"/> l'accepte. <paramref name="bAutoValidateOnElementLoading"/>
+        ''' est gardé pendant le chargement (<see cref="IsAutoValidateOnElementLoading"/>).
+        ''' </summary>
+        Public Overridable Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal bAutoValidateOnElementLoading As Boolean, ByVal dTable As DataTable)
             If dTable Is Nothing Then Throw New ArgumentNullException("dTable")
 
             Dim blockId As Guid = Guid.NewGuid()
@@ -48,19 +73,45 @@ Namespace GallaTor.Objets.Core
             Try
                 RaiseListChangedEvents = False
                 If bClearCollectionBefore Then Clear()
+                _IsAutoValidateOnElementLoading = bAutoValidateOnElementLoading
                 For position As Integer = 0 To total - 1
-                    Add(CreateItemFromDataRow(dTable.Rows(position), position))
+                    Dim element As T = ProcessLoadingElement(CreateItemFromDataRow(dTable.Rows(position), position))
+                    If CheckElementLoading(element) Then Add(element)
                     OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.DataLoading, New DataLoadingEventArgs(position + 1, total, blockId)))
                 Next
                 RaiseListChangedEvents = raiseEvents
                 If raiseEvents Then ResetBindings()
             Finally
+                _IsAutoValidateOnElementLoading = False
                 RaiseListChangedEvents = raiseEvents
                 EndMajSync()
             End Try
 
             OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.EndLoadData, New EndLoadDataEventArgs(blockId)))
         End Sub
+
+        ''' <summary>
+        ''' Vrai pendant un Fill qui demande la validation des éléments chargés.
+        ''' </summary>
+        Protected ReadOnly Property IsAutoValidateOnElementLoading As Boolean
+            Get
+                Return _IsAutoValidateOnElementLoading
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Traite chaque entité créée pendant un Fill avant son contrôle (liaison d'évènements...).
+        ''' </summary>
+        Protected Overridable Function ProcessLoadingElement(ByVal element As T) As T
+            Return element
+        End Function
+
+        ''' <summary>
+        ''' Décide si une entité créée pendant un Fill entre dans la collection (toujours par défaut).
+        ''' </summary>
+        Protected Overridable Function CheckElementLoading(ByVal element As T) As Boolean
+            Return True
+        End Function
 
         ''' <summary>
         ''' Crée l'entité d'une ligne par son constructeur (DataRow, Integer), public ou non.

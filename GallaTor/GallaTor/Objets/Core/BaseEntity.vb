@@ -11,7 +11,7 @@ Namespace GallaTor.Objets.Core
     <Serializable()>
     Public MustInherit Class BaseEntity
         Inherits SerializableObject
-        Implements INotifyPropertyChanged, INotifyPropertyChanging
+        Implements INotifyPropertyChanged, INotifyPropertyChanging, IEntity
 
 #Region " Evènements "
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
@@ -25,6 +25,7 @@ Namespace GallaTor.Objets.Core
 #Region " Constructeurs "
         Protected Sub New()
             MyBase.New()
+            _ObjectId = Guid.NewGuid().ToString()
         End Sub
 
         Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
@@ -32,16 +33,41 @@ Namespace GallaTor.Objets.Core
         End Sub
 #End Region
 
+#Region " Identifiant d'instance "
+        ' Pas d'initialiseur : il s'exécuterait après la désérialisation faite par la base.
+        Private _ObjectId As String
+
+        ''' <summary>
+        ''' Identifiant unique (Guid) de l'instance, gardé par ses copies : une copie modifiée
+        ''' retrouve l'original dans une liste (voir BaseEntityCollection.FindObjectIndexByGuid).
+        ''' </summary>
+        Public ReadOnly Property ObjectId As String
+            Get
+                Return _ObjectId
+            End Get
+        End Property
+
+        Protected Overrides Sub InternalSerializeOwnedData(ByVal writer As GallaTor.FastSerializer.SerializationWriter, ByVal context As Object)
+            MyBase.InternalSerializeOwnedData(writer, context)
+            writer.WriteOptimized(_ObjectId)
+        End Sub
+
+        Protected Overrides Sub InternalDeserializeOwnedData(ByVal reader As GallaTor.FastSerializer.SerializationReader, ByVal context As Object)
+            MyBase.InternalDeserializeOwnedData(reader, context)
+            _ObjectId = reader.ReadOptimizedString()
+        End Sub
+#End Region
+
 #Region " Identité métier "
         ''' <summary>
         ''' Identité de l'instance sous forme de texte (clé métier).
         ''' </summary>
-        Public MustOverride ReadOnly Property IdentiteEntiteMetier As String
+        Public MustOverride ReadOnly Property IdentiteEntiteMetier As String Implements IEntity.IdentiteEntiteMetier
 
         ''' <summary>
         ''' Nom du type d'entité pour les interfaces utilisateur.
         ''' </summary>
-        Public MustOverride ReadOnly Property TypeEntiteMetier As String
+        Public MustOverride ReadOnly Property TypeEntiteMetier As String Implements IEntity.TypeEntiteMetier
 
         Public Overrides Function ToString() As String
             Return String.Format(Globalization.CultureInfo.CurrentCulture, "{0} {1}", TypeEntiteMetier, IdentiteEntiteMetier)

@@ -24,6 +24,17 @@ Namespace GallaTor.Objets.Core
             End Get
         End Property
 
+        ''' <summary>
+        ''' Position de l'élément d'identifiant <paramref name="objectId"/> (voir
+        ''' <see cref="BaseEntity.ObjectId"/>), -1 s'il n'est pas dans la collection.
+        ''' </summary>
+        Public Function FindObjectIndexByGuid(ByVal objectId As String) As Integer
+            For i As Integer = 0 To Count - 1
+                If Items(i) IsNot Nothing AndAlso Items(i).ObjectId = objectId Then Return i
+            Next
+            Return -1
+        End Function
+
     End Class
 
 End Namespace

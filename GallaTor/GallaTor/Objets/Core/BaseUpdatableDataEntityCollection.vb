@@ -87,6 +87,17 @@ Namespace GallaTor.Objets.Core
 
 #Region " Enregistrement "
         ''' <summary>
+        ''' Marque tous les éléments pour suppression ; ils restent dans la collection (hors de
+        ''' ActiveItems) jusqu'à l'enregistrement par <see cref="SaveToDatabase"/>.
+        ''' </summary>
+        Public Function DeleteAll() As Boolean
+            For Each item As T In Items.ToArray()
+                If item IsNot Nothing Then item.MarkAsDeleted()
+            Next
+            Return True
+        End Function
+
+        ''' <summary>
         ''' Enregistre les suppressions en attente puis chaque élément modifié. S'arrête au premier
         ''' échec et renvoie False ; les enregistrements déjà faits sont conservés.
         ''' </summary>

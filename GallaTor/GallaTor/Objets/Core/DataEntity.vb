@@ -80,7 +80,7 @@ Namespace GallaTor.Objets.Core
 #End Region
 
 #Region " Etat "
-        Public ReadOnly Property DataState As DataState
+        Public Overridable ReadOnly Property DataState As DataState
             Get
                 Return _DataState
             End Get
@@ -114,12 +114,28 @@ Namespace GallaTor.Objets.Core
         End Property
 
         ''' <summary>
+        ''' Marque l'entité comme représentant des données existantes en base (état Unchanged),
+        ''' par exemple une entité construite depuis sa clé avant d'être rechargée.
+        ''' </summary>
+        Protected Sub SetPersistentDataLoaded()
+            SetDataState(DataState.Unchanged)
+        End Sub
+
+        ''' <summary>
         ''' Change l'état et le notifie sans marquer les parents modifiés.
         ''' </summary>
         Protected Friend Sub SetDataState(ByVal state As DataState)
             If _DataState = state Then Return
+            Dim previous As DataState = _DataState
             _DataState = state
             RaisePropertyChangedSilently("DataState", "IsDirty")
+            OnDataStateChanged(New DataStateChangedEventArgs(previous, state))
+        End Sub
+
+        ''' <summary>
+        ''' Appelé après chaque changement d'état (les entités modifiables lèvent DataStateChanged).
+        ''' </summary>
+        Protected Overridable Sub OnDataStateChanged(ByVal e As DataStateChangedEventArgs)
         End Sub
 #End Region
 
@@ -188,6 +204,7 @@ Namespace GallaTor.Objets.Core
                 _DataState = DataState.Modified
                 MyBase.OnPropertyChanged(propertyNames)
                 RaisePropertyChangedSilently("DataState", "IsDirty")
+                OnDataStateChanged(New DataStateChangedEventArgs(DataState.Unchanged, DataState.Modified))
             Else
                 MyBase.OnPropertyChanged(propertyNames)
             End If

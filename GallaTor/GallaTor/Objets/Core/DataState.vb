@@ -9,11 +9,13 @@ Namespace GallaTor.Objets.Core
         Unchanged = 0
         NoChanges = 0
         Pristine = 0
+        None = 0
         ''' <summary>Nouvelle entité, pas encore insérée.</summary>
         Added = 1
         AddedPending = 1
         Create = 1
         Insert = 1
+        NewEntity = 1
         ''' <summary>Entité existante modifiée depuis son chargement.</summary>
         Modified = 2
         Update = 2
@@ -21,6 +23,9 @@ Namespace GallaTor.Objets.Core
         ''' <summary>Entité marquée pour suppression (ou supprimée).</summary>
         Deleted = 3
         Delete = 3
+        ToBeDeleted = 3
+        ToDelete = 3
+        DeletedNotSaved = 3
     End Enum
 
 End Namespace

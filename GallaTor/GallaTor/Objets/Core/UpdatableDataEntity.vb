@@ -16,6 +16,7 @@ Namespace GallaTor.Objets.Core
     <Serializable()>
     Public MustInherit Class UpdatableDataEntity
         Inherits DataEntity
+        Implements IUpdatableDataEntity
 
         Public Const ModeInsert As String = "I"
         Public Const ModeUpdate As String = "U"
@@ -35,6 +36,11 @@ Namespace GallaTor.Objets.Core
         ''' Levé par <see cref="OnValidating"/> avant chaque enregistrement.
         ''' </summary>
         Public Event Validating As EventHandler(Of ValidatingEventArgs)
+
+        ''' <summary>
+        ''' Levé après chaque changement d'état (ajout, modification, enregistrement, suppression).
+        ''' </summary>
+        Public Event DataStateChanged As EventHandler(Of DataStateChangedEventArgs) Implements IUpdatableDataEntity.DataStateChanged
 #End Region
 
 #Region " Constructeurs "
@@ -85,10 +91,21 @@ Namespace GallaTor.Objets.Core
 #End Region
 
 #Region " Etat "
+        Private ReadOnly Property IUpdatableDataEntity_DataState As DataState Implements IUpdatableDataEntity.DataState
+            Get
+                Return DataState
+            End Get
+        End Property
+
+        Protected Overrides Sub OnDataStateChanged(ByVal e As DataStateChangedEventArgs)
+            MyBase.OnDataStateChanged(e)
+            RaiseEvent DataStateChanged(Me, e)
+        End Sub
+
         ''' <summary>
         ''' Une entité supprimée en base n'a plus rien à enregistrer.
         ''' </summary>
-        Public Overrides ReadOnly Property IsDirty As Boolean
+        Public Overrides ReadOnly Property IsDirty As Boolean Implements IEntitySaveSupport.IsDirty
             Get
                 If DataState = DataState.Deleted Then Return Not _IsDeletedFromDatabase
                 Return MyBase.IsDirty
@@ -192,7 +209,7 @@ Namespace GallaTor.Objets.Core
         ''' l'enregistrement a réussi ; une entité refusée par un droit ou la validation garde son
         ''' état.
         ''' </summary>
-        Public Overridable Function SaveToDatabase() As Boolean
+        Public Overridable Function SaveToDatabase() As Boolean Implements IEntitySaveSupport.SaveToDatabase
             Select Case DataState
                 Case DataState.Added
                     If Not CheckRight(_IsAllowedAjout, "l'ajout") Then Return False

@@ -9,7 +9,7 @@ Namespace GallaTor.Objets.Editions
     ''' </summary>
     <Serializable()> _
     Public MustInherit Class BaseEditHistoView
-        Inherits DataEntity
+        Inherits UpdatableDataEntity
         Implements IEditHistoView
 
 #Region " Constructeurs "
@@ -43,6 +43,30 @@ Namespace GallaTor.Objets.Editions
         Public MustOverride ReadOnly Property IdentifiantTiers() As String
 
 #End Region
+
+        ''' <summary>Rank of the printing in the history.</summary>
+        Public MustOverride ReadOnly Property Rang As Byte Implements IEditHistoView.Rang
+
+        ''' <summary>When the document was printed.</summary>
+        Public MustOverride ReadOnly Property DateHeureEdition As Date Implements IEditHistoView.DateHeureEdition
+
+        ''' <summary>Model the document was printed from.</summary>
+        Public MustOverride ReadOnly Property Modele As BaseModeleEdition
+
+        ''' <summary>Whether this printing is the last one (highest rank) of its document.</summary>
+        Public MustOverride ReadOnly Property EstDernierRang As Boolean
+
+        ''' <summary>Whether the printed document is known.</summary>
+        Public MustOverride ReadOnly Property IsDefinedEdit As Boolean
+
+        ''' <summary>Whether the follow-up of this printing is known.</summary>
+        Public MustOverride ReadOnly Property IsDefinedSuivi As Boolean
+
+        ''' <summary>Whether this printing waits for an answer.</summary>
+        Public MustOverride ReadOnly Property SuiviReponse As Boolean
+
+        ''' <summary>Code of the answer received ("OK", "RE" ...), empty while none.</summary>
+        Public MustOverride ReadOnly Property CodeReponse As String
 
     End Class
 

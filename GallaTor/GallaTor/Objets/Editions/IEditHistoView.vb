@@ -5,6 +5,13 @@ Namespace GallaTor.Objets.Editions
     ''' re-printed by the history screens.
     ''' </summary>
     Public Interface IEditHistoView
+
+        ''' <summary>Rank of the printing in the history (0 for the first one, then 1, 2 ... for the reminders).</summary>
+        ReadOnly Property Rang As Byte
+
+        ''' <summary>When the document was printed.</summary>
+        ReadOnly Property DateHeureEdition As Date
+
     End Interface
 
 End Namespace

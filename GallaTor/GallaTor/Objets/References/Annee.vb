@@ -137,6 +137,11 @@ Namespace GallaTor.Objets.References
 
 #Region " Méthodes "
 
+        ''' <summary>The day <paramref name="jour"/> of the month <paramref name="mois"/> of this year.</summary>
+        Public Function DonneJour(ByVal mois As Integer, ByVal jour As Integer) As Date
+            Return New Date(_Annee, mois, jour)
+        End Function
+
         ''' <summary>Last day of the month <paramref name="mois"/> (1 to 12) of this year.</summary>
         Public Function DonneDernierJourPeriode(ByVal mois As Integer) As Date
             If mois < 1 OrElse mois > 12 Then Throw New ArgumentOutOfRangeException("mois", mois, "Le mois doit être compris entre 1 et 12.")

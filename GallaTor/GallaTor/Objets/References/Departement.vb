@@ -110,6 +110,18 @@ Namespace GallaTor.Objets.References
         _68_Haut_Rhin = _68
         HautRhin = _68
         Departement68 = _68
+        Dept67 = _67
+        DEPT_DALTERIO = _67
+        Haut_Rhin = _68
+        DEPT_HAUT_RHIN = _68
+        cd68Haut_Rhin = _68
+        ''' <summary>Both Alsace departments, 67 and 68, taken together.</summary>
+        Quarelia = 6768
+        DEPT_META_67_68 = Quarelia
+        ''' <summary>Every department (no filter on the department).</summary>
+        SpecialAll = 999
+        ToutDepart = SpecialAll
+        Toutdept = SpecialAll
     End Enum
 
 End Namespace

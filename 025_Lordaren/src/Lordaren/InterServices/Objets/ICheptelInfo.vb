@@ -30,5 +30,24 @@ Namespace Lordaren.InterServices.Objets
 
 		''' <summary>Retourne une valeur indiquant si le tiers courant bénéficie d'un passeport (du fait d'activité ou du PAC).</summary>
 		ReadOnly Property EstFlaguePasseport() As Boolean
+		' Herd characteristics read from the Belterex herd record (Belterex.InfoCheptel).
+		ReadOnly Property EstAdherantHcp() As Boolean
+		ReadOnly Property EstAdherantGds() As Boolean
+		ReadOnly Property EstProducteurCommercial() As Boolean
+		ReadOnly Property EstProducteurReproducteurs() As Boolean
+		ReadOnly Property NaisseurBroutards() As Boolean
+		ReadOnly Property CaprinLait() As Boolean
+		ReadOnly Property CaprinViande() As Boolean
+		ReadOnly Property OvinLait() As Boolean
+		ReadOnly Property OvinViande() As Boolean
+		ReadOnly Property Chevaux() As Boolean
+		ReadOnly Property AvicultureCuniculture() As Boolean
+		ReadOnly Property Pisciculture() As Boolean
+		ReadOnly Property EstHabiliteN98() As Boolean
+		ReadOnly Property EditerRecapitulatifFiscal() As Boolean
+		ReadOnly Property EstHabiliteR2() As Boolean
+		ReadOnly Property CodeAgentHabituel() As String
+		ReadOnly Property TypeExploitation() As String
+		ReadOnly Property TypeBoucleElectroniqueBovine() As String
 	End Interface
 End Namespace

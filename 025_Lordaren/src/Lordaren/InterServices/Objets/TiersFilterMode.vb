@@ -3,15 +3,19 @@ Namespace Lordaren.InterServices.Objets
 	Public Enum TiersFilterMode
 		''' <summary>Aucun mode de sélection.</summary>
 		NonDefini = 0
+		None = NonDefini
 
 		''' <summary>Sélection uniquement les tiers de type cheptel.</summary>
 		OnlyCheptel = TypeTiersEnum.Cheptel
+		Cheptel = OnlyCheptel
 
 		''' <summary>Sélection uniquement les tiers de type Bellemex.</summary>
 		OnlyBellemex = TypeTiersEnum.EntrepriseBellemex
+		EntreprisesAgricoles = OnlyBellemex
 
 		''' <summary>Sélection les tiers de type cheptel ou Bellemex.</summary>
 		CheptelOrBellemex = 10
+		EntreprisesAgricolesEtCheptel = CheptelOrBellemex
 
 		''' <summary>Sélection les trois types de tiers.</summary>
 		All = 99

@@ -1,0 +1,36 @@
+Namespace GallaTor.Winforms.Krypton.Controls
+
+    ''' <summary>Base of the application's composite controls: a user control with a background style.</summary>
+    Public Class KryptonUserControl
+        Inherits UserControl
+        Implements ISupportInitialize
+
+        Private _BackStyleType As BackStyleType = BackStyleType.[Default]
+
+        <DefaultValue(BackStyleType.[Default])>
+        Public Property BackStyleType As BackStyleType
+            Get
+                Return _BackStyleType
+            End Get
+            Set(value As BackStyleType)
+                _BackStyleType = value
+                BackColor = BackStyleHelper.BackColorOf(value, Parent)
+            End Set
+        End Property
+
+        ''' <summary>The user the program runs for (the thread's principal).</summary>
+        Protected ReadOnly Property CurrentUser As GallaTor.Objets.Security.BaseUser
+            Get
+                Return TryCast(Threading.Thread.CurrentPrincipal, GallaTor.Objets.Security.BaseUser)
+            End Get
+        End Property
+
+        Public Overridable Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Overridable Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+
+    End Class
+
+End Namespace

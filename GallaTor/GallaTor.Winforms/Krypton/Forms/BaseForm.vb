@@ -1,0 +1,315 @@
+Imports System.Threading
+Imports GallaTor.Data
+Imports GallaTor.Objets.Core
+Imports GallaTor.Objets.Security
+Imports GallaTor.UI.Core
+Imports GallaTor.Winforms.Core
+
+Namespace GallaTor.Winforms.Krypton.Forms
+
+    ''' <summary>
+    ''' Base of the application's forms: an optional banner (image, title, text) at the top, a
+    ''' status strip (icon and message, progress bar) at the bottom, the data-processing events
+    ''' of the workers shown there, and placement on show.
+    ''' </summary>
+    Public Class BaseForm
+        Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
+        Implements IShowWinform
+
+        Private ReadOnly _Banniere As Panel
+        Private ReadOnly _BanniereImage As PictureBox
+        Private ReadOnly _BanniereTitre As Label
+        Private ReadOnly _BanniereTexte As Label
+        Private ReadOnly _StatusStrip As StatusStrip
+        Private ReadOnly _StatusLabel As ToolStripStatusLabel
+        Private ReadOnly _ProgressBar As ToolStripProgressBar
+        Private _FormLoadedRaised As Boolean
+        Private _PaintingSuspend As Boolean
+
+        ''' <summary>Raised once, when the form is first shown.</summary>
+        Public Event FormLoaded As EventHandler
+
+        Public Sub New()
+            _BanniereImage = New PictureBox With {.Dock = DockStyle.Left, .Width = 64, .SizeMode = PictureBoxSizeMode.CenterImage}
+            _BanniereTitre = New Label With {.Dock = DockStyle.Top, .Height = 26, .Font = New Font(Control.DefaultFont.FontFamily, 11.0!, FontStyle.Bold), .TextAlign = ContentAlignment.MiddleLeft}
+            _BanniereTexte = New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.TopLeft}
+            _Banniere = New Panel With {.Dock = DockStyle.Top, .Height = 76, .BackColor = Color.White, .Visible = False, .Name = "Banniere"}
+            _Banniere.Controls.Add(_BanniereTexte)
+            _Banniere.Controls.Add(_BanniereTitre)
+            _Banniere.Controls.Add(_BanniereImage)
+
+            _StatusLabel = New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
+            _ProgressBar = New ToolStripProgressBar With {.Visible = False}
+            _StatusStrip = New StatusStrip With {.Visible = False, .Name = "BaseStatusStrip"}
+            _StatusStrip.Items.Add(_StatusLabel)
+            _StatusStrip.Items.Add(_ProgressBar)
+
+            Controls.Add(_Banniere)
+            Controls.Add(_StatusStrip)
+        End Sub
+
+#Region " Propriétés "
+
+        Public Property KryptonMode As KryptonConfigurationMode = KryptonConfigurationMode.General
+
+        Public Property ShowBanniere As Boolean
+            Get
+                Return _Banniere.Visible
+            End Get
+            Set(value As Boolean)
+                _Banniere.Visible = value
+            End Set
+        End Property
+
+        Public Property BanniereImage As Image
+            Get
+                Return _BanniereImage.Image
+            End Get
+            Set(value As Image)
+                _BanniereImage.Image = value
+            End Set
+        End Property
+
+        Public Property BanniereTitre As String
+            Get
+                Return _BanniereTitre.Text
+            End Get
+            Set(value As String)
+                _BanniereTitre.Text = value
+            End Set
+        End Property
+
+        Public Property BanniereTexte As String
+            Get
+                Return _BanniereTexte.Text
+            End Get
+            Set(value As String)
+                _BanniereTexte.Text = value
+            End Set
+        End Property
+
+        Public Property ShowStatusStrip As Boolean
+            Get
+                Return _StatusStrip.Visible
+            End Get
+            Set(value As Boolean)
+                _StatusStrip.Visible = value
+            End Set
+        End Property
+
+        Public Property ShowSizeGrip As Boolean
+            Get
+                Return _StatusStrip.SizingGrip
+            End Get
+            Set(value As Boolean)
+                _StatusStrip.SizingGrip = value
+            End Set
+        End Property
+
+        ''' <summary>The user the program runs for (the thread's principal).</summary>
+        Public ReadOnly Property CurrentUser As BaseUser
+            Get
+                Return TryCast(Thread.CurrentPrincipal, BaseUser)
+            End Get
+        End Property
+
+        ''' <summary>True while the form's layout and painting are suspended.</summary>
+        Protected ReadOnly Property PaintingSuspend As Boolean
+            Get
+                Return _PaintingSuspend
+            End Get
+        End Property
+
+#End Region
+
+#Region " Affichage "
+
+        Public Overloads Sub Show(ByVal position As InitialFormPosition) Implements IShowWinform.Show
+            Show(position, Nothing)
+        End Sub
+
+        Public Overloads Sub Show(ByVal position As InitialFormPosition, ByVal owner As IWin32Window)
+            PlaceForm(position, owner)
+            If owner IsNot Nothing Then MyBase.Show(owner) Else MyBase.Show()
+        End Sub
+
+        Public Overloads Function ShowDialog(ByVal position As InitialFormPosition) As DialogResult
+            Return ShowDialog(position, Nothing)
+        End Function
+
+        Public Overloads Function ShowDialog(ByVal position As InitialFormPosition, ByVal owner As IWin32Window) As DialogResult Implements IShowWinform.ShowDialog
+            PlaceForm(position, owner)
+            If owner IsNot Nothing Then Return MyBase.ShowDialog(owner)
+            Return MyBase.ShowDialog()
+        End Function
+
+        Private Sub PlaceForm(ByVal position As InitialFormPosition, ByVal owner As IWin32Window)
+            Dim ownerForm As Form = If(TryCast(owner, Form), If(Me.MdiParent, Me.Owner))
+            Select Case position
+                Case InitialFormPosition.CenterScreen
+                    StartPosition = FormStartPosition.CenterScreen
+                Case InitialFormPosition.CenterParent
+                    StartPosition = If(ownerForm Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent)
+                Case InitialFormPosition.MdiCentered
+                    If Me.MdiParent IsNot Nothing Then
+                        StartPosition = FormStartPosition.Manual
+                        Dim client As Size = Me.MdiParent.ClientSize
+                        Location = New Point(Math.Max(0, (client.Width - Width) \ 2), Math.Max(0, (client.Height - Height) \ 2))
+                    Else
+                        StartPosition = FormStartPosition.CenterScreen
+                    End If
+                Case InitialFormPosition.FormAlignedBottomRight
+                    If ownerForm IsNot Nothing Then
+                        StartPosition = FormStartPosition.Manual
+                        Location = New Point(ownerForm.Right - Width, ownerForm.Bottom - Height)
+                    Else
+                        StartPosition = FormStartPosition.WindowsDefaultLocation
+                    End If
+                Case Else
+                    StartPosition = FormStartPosition.WindowsDefaultLocation
+            End Select
+        End Sub
+
+        Protected Overrides Sub OnShown(ByVal e As EventArgs)
+            MyBase.OnShown(e)
+            If Not _FormLoadedRaised Then
+                _FormLoadedRaised = True
+                RaiseEvent FormLoaded(Me, EventArgs.Empty)
+            End If
+        End Sub
+
+#End Region
+
+#Region " Statut, curseur, barre de progression "
+
+        Public Sub StatusSetInfo(ByVal icon As FormIcons, ByVal text As String, ByVal ParamArray args() As Object)
+            _StatusLabel.Text = If(args Is Nothing OrElse args.Length = 0, text, String.Format(text, args))
+            _StatusLabel.Tag = icon
+        End Sub
+
+        Public Sub StatusClearInfo()
+            _StatusLabel.Text = String.Empty
+            _StatusLabel.Tag = Nothing
+        End Sub
+
+        Public Sub ResetAllStatusInfo()
+            StatusClearInfo()
+            ProgressBarReset()
+            CursorSetDefaut()
+        End Sub
+
+        Public Sub CursorSetHourglass()
+            Cursor = Cursors.WaitCursor
+        End Sub
+
+        Public Sub CursorSetDefaut()
+            Cursor = Cursors.Default
+        End Sub
+
+        Public Sub ProgressBarInitialize(ByVal maxValue As Integer)
+            _ProgressBar.Minimum = 0
+            _ProgressBar.Maximum = Math.Max(0, maxValue)
+            _ProgressBar.Value = 0
+            _ProgressBar.Visible = True
+        End Sub
+
+        Public Sub ProgressBarSetValue(ByVal value As Integer)
+            _ProgressBar.Value = Math.Max(_ProgressBar.Minimum, Math.Min(_ProgressBar.Maximum, value))
+        End Sub
+
+        Public Sub ProgressBarReset()
+            _ProgressBar.Value = 0
+            _ProgressBar.Visible = False
+        End Sub
+
+        ''' <summary>Counts the elements shown and refreshes what depends on them (see <see cref="OnCompteElements"/>).</summary>
+        Public Sub CompteElements()
+            OnCompteElements(EventArgs.Empty)
+        End Sub
+
+        Protected Overridable Sub OnCompteElements(ByVal e As EventArgs)
+        End Sub
+
+        ''' <summary>Suspends the layout of the form until <see cref="ResumeRefresh"/>.</summary>
+        Protected Sub SuspendRefresh()
+            If _PaintingSuspend Then Return
+            _PaintingSuspend = True
+            SuspendLayout()
+        End Sub
+
+        Protected Sub ResumeRefresh()
+            If Not _PaintingSuspend Then Return
+            _PaintingSuspend = False
+            ResumeLayout(True)
+        End Sub
+
+#End Region
+
+#Region " Evènements de traitement des données "
+
+        Protected Overridable Sub BeginExecQueryAction(ByVal e As BeginExecQueryEventArgs)
+            CursorSetHourglass()
+        End Sub
+
+        Protected Overridable Sub EndExecQueryAction(ByVal e As EndExecQueryEventArgs)
+            CursorSetDefaut()
+        End Sub
+
+        Protected Overridable Sub ExecQueryErrorAction(ByVal e As ExecQueryErrorEventArgs)
+            ResetAllStatusInfo()
+        End Sub
+
+        Protected Overridable Sub BeginLoadDataAction(ByVal e As BeginLoadDataEventArgs)
+            CursorSetHourglass()
+            ProgressBarInitialize(e.MaxValue)
+        End Sub
+
+        Protected Overridable Sub DataLoadingAction(ByVal e As DataLoadingEventArgs)
+            ProgressBarSetValue(e.Position)
+        End Sub
+
+        Protected Overridable Sub EndLoadDataAction(ByVal e As EndLoadDataEventArgs)
+            ProgressBarReset()
+            CursorSetDefaut()
+            CompteElements()
+        End Sub
+
+        ''' <summary>Handler given to the loaders: passes each data-processing event to its action.</summary>
+        Public Sub HandleBaseFormEvents(ByVal sender As Object, ByVal e As DataProcessingEventArgs)
+            If e Is Nothing Then Return
+            If InvokeRequired Then
+                Invoke(New EventHandler(Of DataProcessingEventArgs)(AddressOf HandleBaseFormEvents), sender, e)
+                Return
+            End If
+            Select Case e.EventType
+                Case DataProcessingEventType.BeginExecQuery, DataProcessingEventType.EclaExecQueryBegin
+                    BeginExecQueryAction(TryCast(e.EventArgs, BeginExecQueryEventArgs))
+                Case DataProcessingEventType.EndExecQuery, DataProcessingEventType.EclaExecQueryEnd
+                    EndExecQueryAction(TryCast(e.EventArgs, EndExecQueryEventArgs))
+                Case DataProcessingEventType.ExecQueryError, DataProcessingEventType.EclaExecQueryError
+                    ExecQueryErrorAction(TryCast(e.EventArgs, ExecQueryErrorEventArgs))
+                Case DataProcessingEventType.BeginLoadData, DataProcessingEventType.EclaLoadDataBegin
+                    BeginLoadDataAction(TryCast(e.EventArgs, BeginLoadDataEventArgs))
+                Case DataProcessingEventType.DataLoading, DataProcessingEventType.EclaLoadData
+                    DataLoadingAction(TryCast(e.EventArgs, DataLoadingEventArgs))
+                Case DataProcessingEventType.EndLoadData, DataProcessingEventType.EclaLoadDataEnd
+                    EndLoadDataAction(TryCast(e.EventArgs, EndLoadDataEventArgs))
+            End Select
+        End Sub
+
+        ''' <summary>Shows the data-processing events of <paramref name="source"/> in this form.</summary>
+        Public Sub ConnectBaseFormEvents(ByVal source As IDataProcesssingEvents)
+            If source Is Nothing Then Return
+            AddHandler source.DataProcessingEventOccured, AddressOf HandleBaseFormEvents
+        End Sub
+
+        Public Sub DisconnectBaseFormEvents(ByVal source As IDataProcesssingEvents)
+            If source Is Nothing Then Return
+            RemoveHandler source.DataProcessingEventOccured, AddressOf HandleBaseFormEvents
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,19 @@
+Imports GallaTor.UI.Core
+
+Namespace GallaTor.UI.Specialized
+
+    ''' <summary>A combo entry whose id is a Integer.</summary>
+    Public Class IntegerComboItem
+        Inherits ComboItem(Of Integer, String)
+
+        Public Sub New(ByVal id As Integer, ByVal description As String)
+            MyBase.New(id, description)
+        End Sub
+
+        Public Sub New(ByVal id As Integer, ByVal description As String, ByVal model As Object)
+            MyBase.New(id, description, model)
+        End Sub
+
+    End Class
+
+End Namespace
