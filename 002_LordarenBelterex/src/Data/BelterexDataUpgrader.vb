@@ -180,8 +180,8 @@ Namespace Lordaren.Belterex.Data
                     docSpecificUpdater = New Version0062To0063Updater()
                 Case 63
                     docSpecificUpdater = New Version0063To0064Updater()
-                Case 64
-                    docSpecificUpdater = New Version0064To0065Updater()
+                ' No file holds Version0064To0065Updater and the steps beside it don't tell what it did,
+                ' so version 64 has no Case: a database at 64 is refused by Case Else.
                 Case 65
                     docSpecificUpdater = New Version0065To0066Updater()
                 Case 66

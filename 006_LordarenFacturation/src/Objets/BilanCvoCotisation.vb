@@ -44,7 +44,7 @@ Namespace Objets
 #Region " Sérialisation / Désérialisation "
 
         <SecurityCritical()> _
-        Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ICopyable(Of BilanCvoCotisation).GetObjectData
+        Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub
 

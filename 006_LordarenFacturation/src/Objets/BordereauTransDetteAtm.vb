@@ -79,7 +79,7 @@ Namespace Objets
         ''' <summary>
         ''' détermine si la sérialisation binaire doit être personalisée ou standard
         ''' </summary>
-        Protected Overrides ReadOnly Property UseCustomBinarySerialization() As Boolean
+        Protected ReadOnly Property UseCustomBinarySerialization() As Boolean
             Get
                 Return False
             End Get

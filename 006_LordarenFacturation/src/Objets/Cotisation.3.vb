@@ -853,7 +853,7 @@ Partial Public Class Cotisation
 
 #Region "Proxy Mapped Properties"
 
-    Public Property NumeroTiers() As IdentifiantTiers Implements ITiersInformation.NumeroTiers, IFactureEntity.NumeroTiers
+    Public Property NumeroTiers() As IdentifiantTiers Implements IFactureEntity.NumeroTiers
 
         Get
             Return _NumeroTiers

@@ -969,22 +969,5 @@ Partial Public Class Cotisation
 
 #End Region
 
-#Region "Implémentation des propriétés"
-
-    Public Property DateValeur() As DateTime Implements IFactureEntity.DateValeur
-        Get
-            ' Only the date part is returned, dropping any time of day the setter stored. An unset
-            ' value, DateTime.MinValue, is returned unchanged.
-            If _DtValeur <> Nothing Then Return _DtValeur.Date
-            Return Nothing
-        End Get
-        Set(ByVal value As DateTime)
-            ' This setter raises no change notification and refreshes no article.
-            _DtValeur = value
-        End Set
-    End Property
-
-#End Region
-
 End Class
 End Namespace

@@ -525,7 +525,7 @@ Namespace Objets
 
 #Region " Tiers "
 
-		Public ReadOnly Property Tiers() As Tiers Implements ITiersInformation.Tiers, IFactureEntity.Tiers
+		Public ReadOnly Property Tiers() As Tiers Implements IFactureEntity.Tiers
 			Get
 				Me.LoadRelatedTiers()
 				Return Me._Tiers

@@ -265,7 +265,7 @@ Namespace Objets
         ''' Copie l'objet courant
         ''' </summary>
         ''' <returns>Un nouvel objet comatible avec l'objet courant</returns>
-        Public Shadows Function Copy() As DetailCotisationVolaille
+        Public Shadows Function Copy() As DetailCotisationVolaille Implements ICopyable(Of DetailCotisationVolaille).Copy
 
             ' Shadows hides the base Copy so callers get a typed DetailCotisationVolaille without
             ' a cast.

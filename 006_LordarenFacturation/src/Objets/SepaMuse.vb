@@ -154,7 +154,7 @@ Namespace Objets
         ''' <summary>
         ''' Retrieve the object data access worker instance.
         ''' </summary>
-        Protected Overrides Function GetDataWorker() As SqlServerWorker
+        Protected Function GetDataWorker() As SqlServerWorker
             Return InterServicesDataWorker.NewInstance
         End Function
 

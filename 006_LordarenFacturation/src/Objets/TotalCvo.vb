@@ -107,7 +107,7 @@ Namespace Objets
                 Return Dico
             End Get
         End Property
-        Public Sub AddCvo(elt As ITotauxCvo, enablePiecesCount As Boolean) Implements ITotauxCvo.AddCvo
+        Public Sub AddCvo(elt As ITotauxCvo, enablePiecesCount As Boolean)
             ' Elements without CVO are skipped whole, so their amounts are never added.
             If elt.HasCvo Then
                 With elt

@@ -13,13 +13,13 @@ Namespace UIWorkers
         ''' This is a constant False, so invoice mass mailings never show the reply-tracking option
         ''' or the bovine breeding panel.
         ''' </summary>
-        Public ReadOnly Property ShowSuiviReponse() As Boolean
+        Public ReadOnly Property ShowSuiviReponse() As Boolean Implements IEditionMasseCotisationUIWorker.ShowSuiviReponse
             Get
                 Return False
             End Get
         End Property
 
-        Public ReadOnly Property ShowTypeElevageBovinPanel() As Boolean
+        Public ReadOnly Property ShowTypeElevageBovinPanel() As Boolean Implements IEditionMasseCotisationUIWorker.ShowTypeElevageBovinPanel
             Get
                 Return False
             End Get
@@ -232,7 +232,7 @@ Namespace UIWorkers
             facturationPubli.EnregistreReponse(codeReponse)
         End Sub
 
-        Public Sub RechercheNonReponse(ByVal dept As GallaTor.Objets.References.Departement) Implements Lordaren.Core.UI.IEnregistreReponsesUIWorker.RechercheNonReponses
+        Public Sub RechercheNonReponse(ByVal dept As GallaTor.Objets.References.Departement) Implements Lordaren.Core.UI.IEnregistreReponsesUIWorker.RechercheNonReponse
             Dim facturationPubli As GallaTor.Objets.Editions.ISuiviReponse
             ' This uses the same ISuiviReponse cast as EnregistreReponse, so it has the same
             ' precondition on the loaded publipostage.

@@ -8,6 +8,7 @@ Namespace Belterex
       Femelle = 2
       ' Names the callers use for the same values.
       Indefini = NonDefini
+      Indéfini = NonDefini
       None = NonDefini
       Male = Mâle
       Female = Femelle

@@ -7,5 +7,10 @@ Namespace Belterex
         Laitier
         Viande
         Mixte
+        ' Names of the EDE 67 codes (stored 1 lait, 2 viande, 3 mixte) that the callers use.
+        BV = Laitier
+        BL = Viande
+        BIM = Mixte
+        Aucune = NonDefini
     End Enum
 End Namespace

@@ -138,9 +138,9 @@ Public NotInheritable Class FenetrePrincipale
 
         'Chargement des types d'informations à afficher
         Dim typesInfoAffiche As New TypeInfoAfficheComboItemCollection()
-        typesInfoAffiche.Add(TypeInfoAffiche.DateDerniereMaj, "Date de dernière MAJ")
-        typesInfoAffiche.Add(TypeInfoAffiche.TempsChargement, "Temps de chargement")
-        typesInfoAffiche.Add(TypeInfoAffiche.NbEnregistrements, "Nb enregistrements")
+        typesInfoAffiche.Add(TypeInfoAffiche.DateMajOk, "Date de dernière MAJ")
+        typesInfoAffiche.Add(TypeInfoAffiche.TempsExecution, "Temps de chargement")
+        typesInfoAffiche.Add(TypeInfoAffiche.NombreEnregristrement, "Nb enregistrements")
         Me.cmbInfoAffiche.Initialize(typesInfoAffiche)
 
         TaskIcon.Text = "MAJ_IC"

@@ -103,6 +103,13 @@ namespace NetOffice.ExcelApi
             set { foreach (var c in EachCell()) c.FormulaLocal = value; }
         }
 
+        /// <summary>The formula in R1C1 notation written in the first cell; setting writes every cell of the range.</summary>
+        public string FormulaR1C1
+        {
+            get { return _sheet.CellStore.TryGetValue((Row, Column), out var c) ? c.FormulaR1C1 : null; }
+            set { foreach (var c in EachCell()) c.FormulaR1C1 = value; }
+        }
+
         public object NumberFormat
         {
             get { return _sheet.CellStore.TryGetValue((Row, Column), out var c) ? c.NumberFormat : null; }

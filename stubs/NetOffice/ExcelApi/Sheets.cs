@@ -141,6 +141,7 @@ namespace NetOffice.ExcelApi
     {
         public object Value;
         public string FormulaLocal;
+        public string FormulaR1C1;
         public object NumberFormat;
     }
 

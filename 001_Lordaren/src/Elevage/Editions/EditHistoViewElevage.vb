@@ -12,7 +12,7 @@ Namespace Elevage.Editions
 #Region " EntityView "
     <Serializable()> _
     Public NotInheritable Class EditHistoViewElevage
-        Inherits Objets.Editions.SqlServer.SqlServerBaseEditHistoView
+        Inherits GallaTor.Objets.Editions.SqlServer.SqlServerBaseEditHistoView
 
 #Region " Constructeurs "
         ''' <summary>
@@ -20,7 +20,7 @@ Namespace Elevage.Editions
         ''' </summary>
         Public Sub New(ByVal editHisto As EditHistoElevage, ByVal rang As Byte)
 
-            MyBase.New(CType(editHisto, Objets.Editions.SqlServer.SqlServerBaseEditHisto), rang)
+            MyBase.New(CType(editHisto, GallaTor.Objets.Editions.SqlServer.SqlServerBaseEditHisto), rang)
         End Sub
         <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Usage", "CA2214:DoNotCallOverridableMethodsInConstructors")> _
         Private Sub New(ByVal dRow As DataRow, ByVal rowPosition As Integer)
@@ -262,7 +262,7 @@ Namespace Elevage.Editions
 
     <Serializable()> _
     Public NotInheritable Class EditHistoViewElevageCollection
-        Inherits Objets.Core.BaseUpdatableDataEntityCollection(Of EditHistoViewElevage)
+        Inherits GallaTor.Objets.Core.BaseUpdatableDataEntityCollection(Of EditHistoViewElevage)
 
 #Region " Constructeurs "
         Private Sub New()
@@ -396,18 +396,18 @@ Namespace Elevage.Editions
             If (an Is Nothing) Then Throw New NullReferenceException("an")
             Return Load_AttenteReponse(dtLimite, idEdition, an, dept, handler)
         End Function
-        Public Overloads Shared Function Load(ByVal idModele As IdPublipostage, ByVal modeEdit As Objets.Editions.ModeEdition) As EditHistoViewElevageCollection
+        Public Overloads Shared Function Load(ByVal idModele As IdPublipostage, ByVal modeEdit As GallaTor.Objets.Editions.ModeEdition) As EditHistoViewElevageCollection
             Return Load_ModeleMode(idModele, modeEdit, Nothing)
         End Function
 
-        Public Overloads Shared Function Load(ByVal idModele As IdPublipostage, ByVal modeEdit As Objets.Editions.ModeEdition, _
+        Public Overloads Shared Function Load(ByVal idModele As IdPublipostage, ByVal modeEdit As GallaTor.Objets.Editions.ModeEdition, _
                 ByVal handler As EventHandler(Of DataProcessingEventArgs)) As EditHistoViewElevageCollection
             Return Load_ModeleMode(idModele, modeEdit, handler)
         End Function
 #End Region
 
 #Region " Load_Tiers "
-        Private Shared Function Load_Tiers(ByVal ti As Tiers, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As EditHistoViewElevageCollection
+        Private Overloads Shared Function Load_Tiers(ByVal ti As Tiers, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As EditHistoViewElevageCollection
 
             If (ti Is Nothing) Then Throw New ArgumentNullException("ti")
 
@@ -525,7 +525,7 @@ Namespace Elevage.Editions
             DisconnectDataProcessingEvents(col, workerDataBase, handler)
             Return col
         End Function
-        Private Shared Function Load_ModeleMode(ByVal idModele As IdPublipostage, ByVal modeEdit As Objets.Editions.ModeEdition, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As EditHistoViewElevageCollection
+        Private Shared Function Load_ModeleMode(ByVal idModele As IdPublipostage, ByVal modeEdit As GallaTor.Objets.Editions.ModeEdition, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As EditHistoViewElevageCollection
             'Chargement des EditHisto rapportés au modèle et au mode d'édition spécifiés
             Dim queryResultEditHisto As IEnumerable(Of EditHistoElevage) = _
                 From ed As EditHistoElevage In EditHistoElevageCollection.Load(idModele, modeEdit, handler) _
@@ -547,7 +547,7 @@ Namespace Elevage.Editions
     ''' </summary>
     <Serializable()> _
     Public NotInheritable Class EditLinkedObjectElevage
-        Inherits Objets.Editions.BaseEditLinkedObject
+        Inherits GallaTor.Objets.Editions.BaseEditLinkedObject
 
 #Region " Constructeurs "
         ''' <summary>

@@ -26,7 +26,7 @@ Public NotInheritable Class CotisationBovineForVerif
     Private Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
     End Sub
-    <Security.SecurityCritical()> _
+    <System.Security.SecurityCritical()> _
     Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.GetObjectData(info, context)
     End Sub

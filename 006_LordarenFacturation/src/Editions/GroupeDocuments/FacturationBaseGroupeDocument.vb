@@ -53,7 +53,7 @@ Namespace Editions.GroupeDocuments
       End With
       Return edit
     End Function
-    Public ReadOnly Property Annee As Annee Implements IFacturationCapaciteGroupeDocument.Annee
+    Public ReadOnly Property Annee As Annee
       Get
         Return _Annee
       End Get

@@ -82,7 +82,7 @@ Namespace Editions.Publipostages
       If modif Is Nothing Then Return False
       Return modif.SaveToDatabase()
     End Function
-    Public ReadOnly Property Annee As Annee Implements IFacturationCapaciteEdition.Annee
+    Public ReadOnly Property Annee As Annee
       Get
         Return _Annee
       End Get

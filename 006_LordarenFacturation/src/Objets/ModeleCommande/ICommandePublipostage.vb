@@ -7,6 +7,6 @@ Namespace Objets.ModeleCommande
     Public Interface ICommandePublipostage
         Inherits IBonPublipostage
         Sub LoadPublipostageBonFabricant(cde As Commande)
-        Sub AjouterElement(cde As Commande)
+        Overloads Sub AjouterElement(cde As Commande)
     End Interface
 End Namespace

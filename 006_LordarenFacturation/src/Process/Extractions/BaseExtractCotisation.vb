@@ -63,7 +63,7 @@ Namespace Process.Extractions
         End Property
 
         Private _IsExecutingQuery As Boolean = False
-        Public ReadOnly Property IsExecutingQuery As Boolean Implements IDataQueryExec.IsExecutingQuery
+        Public ReadOnly Property IsExecutingQuery As Boolean Implements IDataQueryExecEvents.IsExecutingQuery
             Get
                 Return Me._IsExecutingQuery
             End Get

@@ -50,7 +50,7 @@ Public NotInheritable Class MajICPanel : Inherits GallaTor.Winforms.Core.BaseUse
         ' Ajoutez tout code d'initialisation après l'appel InitializeComponent().
         If oElt Is Nothing Then Throw New ArgumentNullException(NameOf(oElt))
 
-        _TypeInfoAffiche = TypeInfoAffiche.DateMaj
+        _TypeInfoAffiche = TypeInfoAffiche.DateMajOk
 
         ' Only the position is taken from oElt; the element must still be assigned through
         ' CurrentElement before Refresh or any checkbox method is called.
@@ -70,7 +70,7 @@ Public NotInheritable Class MajICPanel : Inherits GallaTor.Winforms.Core.BaseUse
         InitializeComponent()
         ' Ajoutez tout code d'initialisation après l'appel InitializeComponent().
 
-        _TypeInfoAffiche = TypeInfoAffiche.DateMaj
+        _TypeInfoAffiche = TypeInfoAffiche.DateMajOk
 
         _NumLigne = numLigne
         _NumColonne = numColonne
@@ -225,13 +225,13 @@ Public NotInheritable Class MajICPanel : Inherits GallaTor.Winforms.Core.BaseUse
                 End If
 
                 Select Case _TypeInfoAffiche
-                    Case TypeInfoAffiche.DateMaj
+                    Case TypeInfoAffiche.DateMajOk
                         ' A default date shows N/A. Otherwise the date is formatted as two-digit
                         ' day, month and year, whatever the user's culture.
                         LblInfoMaj.Text = If(_Element.DateMajOk = Nothing, "N/A", _Element.DateMajOk.ToString("dd/MM/yy", Globalization.CultureInfo.InvariantCulture))
-                    Case TypeInfoAffiche.DureeExec
+                    Case TypeInfoAffiche.TempsExecution
                         LblInfoMaj.Text = _Element.DureeExecution
-                    Case TypeInfoAffiche.Count
+                    Case TypeInfoAffiche.NombreEnregristrement
                         ' 0 means no count and -1 means the element spans several tables; any
                         ' other value is shown grouped.
                         If _Element.NombreEnregristrements = 0 Then

@@ -103,8 +103,8 @@ Public NotInheritable Class MajElement
 
         ' Mode de rechargement
         Dim oLstMODREC As New ModeRechargementComboItemCollection
-        oLstMODREC.Add(ModeRechargement.ParTransaction, "Par transaction (petites tables)")
-        oLstMODREC.Add(ModeRechargement.ParLot, "Par lot non transactionnel (grosses tables)")
+        oLstMODREC.Add(ModeRechargement.Transactionnel, "Par transaction (petites tables)")
+        oLstMODREC.Add(ModeRechargement.ParLotNonTransactionnel, "Par lot non transactionnel (grosses tables)")
         cmbMODREC.Initialize(oLstMODREC)
     End Sub
 

@@ -91,9 +91,9 @@ Public NotInheritable Class MajInstruction
         typeConnex.Add(ConnexionRechargement.EDE67, "Infocentre EDE67 - Dept. 67")
         typeConnex.Add(ConnexionRechargement.EDE68, "Infocentre EDE68 - Dept. 68")
         typeConnex.Add(ConnexionRechargement.EDE52, "Infocentre EDE52 - Dept. 52")
-        typeConnex.Add(ConnexionRechargement.Cenapi, "Infocentre 3CE - Dept. 52/57/67/68")
+        typeConnex.Add(ConnexionRechargement.Info3CE, "Infocentre 3CE - Dept. 52/57/67/68")
         typeConnex.Add(ConnexionRechargement.OSVosgienne, "Infocentre OS Vosgienne")
-        typeConnex.Add(ConnexionRechargement.InfocentreComplementaire, "Infocentre complémentaire (icmirroir)")
+        typeConnex.Add(ConnexionRechargement.ICMirroir, "Infocentre complémentaire (icmirroir)")
         typeConnex.Add(ConnexionRechargement.GDS67, "Infocentre GDS 67")
         typeConnex.Add(ConnexionRechargement.GDS68, "Infocentre GDS 68")
 

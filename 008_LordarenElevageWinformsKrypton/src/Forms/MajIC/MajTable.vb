@@ -273,7 +273,7 @@ Public NotInheritable Class MajTable : Inherits BaseForm
             Dim intr = New InstructionSql() With {.CodeTable = _Table.IdTable,
                                                   .Ordre = dBindInstructions.Count + 1,
                                                   .AvecDepartement = False,
-                                                  .CodeConnexion = ConnexionRechargement.Aucune,
+                                                  .CodeConnexion = ConnexionRechargement.NonDefini,
                                                   .TimeOutHours = 6}
             Using fMajInstruction = New MajInstruction(_ModeAdmin, intr, ModeMajObjet.Creation)
                 AddHandler fMajInstruction.InstructionUpdated, AddressOf fMajInstruction_InstructionUpdated

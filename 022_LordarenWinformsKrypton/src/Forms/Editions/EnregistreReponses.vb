@@ -115,6 +115,21 @@ Public Class EnregistreReponses
     End Sub
 
     ''' <summary>
+    ''' clique dans le bouton rééditer
+    ''' </summary>
+    ''' <param name="sender">objet qui a généré l'événement</param>
+    ''' <param name="e">arguments associés à l'événement</param>
+    ''' <remarks>réimprime le courrier de la ligne courante</remarks>
+    Private Sub Btn_Reedition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim editView As GallaTor.Objets.Editions.IEditHistoView = TryCast(dBind_Reponses.Current, GallaTor.Objets.Editions.IEditHistoView)
+        If editView Is Nothing Then Exit Sub
+
+        Me.ConnectBaseFormEvents(_UiWorker.Publipostage)
+        _UiWorker.Reedition(editView)
+        Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+    End Sub
+
+    ''' <summary>
     ''' changement de valeur d'une cellule
     ''' </summary>
     ''' <param name="sender">objet qui a généré l'événement</param>

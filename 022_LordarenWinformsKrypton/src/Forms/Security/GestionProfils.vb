@@ -145,6 +145,14 @@ Namespace Forms.Security
 
 #Region "Méthodes Privées"
 
+    Private Sub LoadProfils()
+      ' Without an application (see the constructor) there are no profiles to list.
+      If _Appl Is Nothing Then Return
+      _Profils = ProfilCollection.Load(_Appl, AddressOf HandleBaseFormEvents)
+      dBindProfils.DataSource = _Profils
+      CompteElements()
+    End Sub
+
     Private Sub ModifierDroits()
 
       Dim currProfil As Profil = DirectCast(dBindProfils.Current, Profil)

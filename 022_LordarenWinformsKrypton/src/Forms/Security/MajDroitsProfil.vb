@@ -172,6 +172,22 @@ Namespace Forms.Security
 
 #Region " Methodes privées "
 
+        ''' <summary>
+        ''' Charge les droits disponibles (ceux de l'application que le profil n'a pas) et des copies
+        ''' des droits du profil, que TraiterAffectationDroits reprend à l'enregistrement.
+        ''' </summary>
+        Private Sub LoadElements()
+            If _BSuspendDataLoading OrElse _Profil Is Nothing Then Exit Sub
+
+            Dim dispo As TypeDroitCollection = TypeDroitCollection.LoadDispoForProfil(_Profil, AddressOf HandleBaseFormEvents)
+            _ElementsDispo = New BindingList(Of TypeDroit)(If(dispo Is Nothing, New List(Of TypeDroit), dispo.ToList()))
+            _ElementsSelect = New BindingList(Of AffectationDroit)(_Profil.Droits.Select(Function(d) d.Copy()).ToList())
+
+            dBindElementsDispo.DataSource = _ElementsDispo
+            dBindElementsRattaches.DataSource = _ElementsSelect
+            MyBase.CompteElements()
+        End Sub
+
         Private Function ExitWithoutSaving() As Boolean
 
             ' The prompt appears only when the profile is dirty and at least one assigned right is

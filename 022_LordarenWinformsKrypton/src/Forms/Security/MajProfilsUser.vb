@@ -244,6 +244,22 @@ Public NotInheritable Class MajProfilsUser
 #End Region
 
 #Region "Fcts privées"
+    ''' <summary>
+    ''' Charge les profils disponibles (non affectés à l'utilisateur) et des copies des affectations
+    ''' de l'utilisateur, que TraiterAffectationProfils reprend à l'enregistrement.
+    ''' </summary>
+    Private Sub LoadElements()
+        If _BSuspendDataLoading OrElse _User Is Nothing Then Exit Sub
+
+        Dim dispo As Progs.Objets.Security.ProfilCollection = Progs.Objets.Security.ProfilCollection.LoadDispoForUser(_User, AddressOf HandleBaseFormEvents)
+        _ElementsDispo = New BindingList(Of Progs.Objets.Security.Profil)(If(dispo Is Nothing, New List(Of Progs.Objets.Security.Profil), dispo.ToList()))
+        _ElementsSelect = New BindingList(Of Progs.Objets.Security.AffectationUsers)(_User.Profils.Select(Function(a) a.Copy()).ToList())
+
+        dBindElementsDispo.DataSource = _ElementsDispo
+        dBindElementsRattaches.DataSource = _ElementsSelect
+        CompteElements()
+    End Sub
+
     Private Sub AjouterElement()
         If _User Is Nothing Then Exit Sub
 

@@ -159,6 +159,22 @@ Partial Public NotInheritable Class MajUsersProfil
 
 #Region "Méthodes privées"
 
+    ''' <summary>
+    ''' Charge les utilisateurs disponibles (non affectés au profil) et des copies des affectations
+    ''' du profil, que TraiterAffectationUtilisateurs reprend à l'enregistrement.
+    ''' </summary>
+    Private Sub LoadElements()
+        If _BSuspendDataLoading OrElse _Profil Is Nothing Then Exit Sub
+
+        Dim dispo As RegisteredUserCollection = RegisteredUserCollection.LoadDispoForProfil(_Profil, AddressOf HandleBaseFormEvents)
+        _ElementsDispo = New BindingList(Of RegisteredUser)(If(dispo Is Nothing, New List(Of RegisteredUser), dispo.ToList()))
+        _ElementsSelect = New BindingList(Of AffectationUsers)(_Profil.Utilisateurs.Select(Function(a) a.Copy()).ToList())
+
+        dBindElementsDispo.DataSource = _ElementsDispo
+        dBindElementsRattaches.DataSource = _ElementsSelect
+        MyBase.CompteElements()
+    End Sub
+
     Private Function ExitWithoutSaving() As Boolean
         If _Profil Is Nothing OrElse Not _Profil.IsDirty Then
             Return True

@@ -51,7 +51,7 @@ Namespace GallaTor.Objets.Core
         ''' après avoir vidé la collection si <paramref name="bClearCollectionBefore"/> est vrai.
         ''' La collection notifie ensuite une réinitialisation (mise à jour de synchronisation).
         ''' </summary>
-        Public Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal dTable As DataTable)
+        Public Overridable Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal dTable As DataTable)
             Fill(bClearCollectionBefore, False, dTable)
         End Sub
 

@@ -16,6 +16,7 @@ Namespace GallaTor.Objets.Core
         Implements ISerializable, IDeserializationCallback
 
         Private Const ItemsKey As String = "Items"
+        Private Const OwnedDataKey As String = "OwnedData"
 
 #Region " Champs "
         <NonSerialized()>
@@ -23,6 +24,16 @@ Namespace GallaTor.Objets.Core
         ' Eléments reçus par le constructeur de désérialisation, ajoutés en fin de désérialisation.
         <NonSerialized()>
         Private _PendingItems As Object()
+        ' Données propres des classes dérivées, relues en fin de désérialisation.
+        <NonSerialized()>
+        Private _PendingOwnedData As Byte()
+        <NonSerialized()>
+        Private _PendingContext As Object
+        ' Verrou des évènements ListChanged (voir LockListChangedEvent).
+        <NonSerialized()>
+        Private _ListChangedLock As Guid
+        <NonSerialized()>
+        Private _ListChangedRaiseBeforeLock As Boolean
 #End Region
 
 #Region " Constructeurs "
@@ -34,6 +45,10 @@ Namespace GallaTor.Objets.Core
             MyBase.New()
             If info Is Nothing Then Throw New ArgumentNullException("info")
             _PendingItems = DirectCast(info.GetValue(ItemsKey, GetType(Object())), Object())
+            For Each entry As SerializationEntry In info
+                If entry.Name = OwnedDataKey Then _PendingOwnedData = DirectCast(entry.Value, Byte())
+            Next
+            _PendingContext = context.Context
         End Sub
 #End Region
 
@@ -46,6 +61,25 @@ Namespace GallaTor.Objets.Core
                 values(i) = Items(i)
             Next
             info.AddValue(ItemsKey, values, GetType(Object()))
+            Using writer As New GallaTor.FastSerializer.SerializationWriter()
+                writer.Context = context.Context
+                InternalSerializeOwnedData(writer, writer.Context)
+                info.AddValue(OwnedDataKey, writer.ToArray())
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Ecrit les champs propres à la collection dérivée (les éléments sont écrits à part). Une
+        ''' surcharge appelle d'abord la base.
+        ''' </summary>
+        Protected Overridable Sub InternalSerializeOwnedData(ByVal writer As GallaTor.FastSerializer.SerializationWriter, ByVal context As Object)
+        End Sub
+
+        ''' <summary>
+        ''' Relit les champs propres à la collection dérivée, dans l'ordre de leur écriture, une fois
+        ''' les éléments rajoutés.
+        ''' </summary>
+        Protected Overridable Sub InternalDeserializeOwnedData(ByVal reader As GallaTor.FastSerializer.SerializationReader, ByVal context As Object)
         End Sub
 
         ''' <summary>
@@ -65,6 +99,15 @@ Namespace GallaTor.Objets.Core
             Finally
                 EndMajSync()
             End Try
+            If _PendingOwnedData IsNot Nothing Then
+                Dim data() As Byte = _PendingOwnedData
+                _PendingOwnedData = Nothing
+                Using reader As New GallaTor.FastSerializer.SerializationReader(data)
+                    reader.Context = _PendingContext
+                    _PendingContext = Nothing
+                    InternalDeserializeOwnedData(reader, reader.Context)
+                End Using
+            End If
         End Sub
 #End Region
 
@@ -113,6 +156,25 @@ Namespace GallaTor.Objets.Core
 
         Protected Sub EndMajSync()
             If _MajSyncLevel > 0 Then _MajSyncLevel -= 1
+        End Sub
+
+        ''' <summary>
+        ''' Suspend les évènements ListChanged jusqu'à <see cref="UnlockListChangedEvent"/> avec le
+        ''' jeton renvoyé. Un verrou déjà posé renvoie Guid.Empty : seul le premier jeton lève le
+        ''' verrou.
+        ''' </summary>
+        Protected Function LockListChangedEvent() As Guid
+            If _ListChangedLock <> Guid.Empty Then Return Guid.Empty
+            _ListChangedLock = Guid.NewGuid()
+            _ListChangedRaiseBeforeLock = RaiseListChangedEvents
+            RaiseListChangedEvents = False
+            Return _ListChangedLock
+        End Function
+
+        Protected Sub UnlockListChangedEvent(ByVal lockId As Guid)
+            If lockId = Guid.Empty OrElse lockId <> _ListChangedLock Then Return
+            _ListChangedLock = Guid.Empty
+            RaiseListChangedEvents = _ListChangedRaiseBeforeLock
         End Sub
 
         ''' <summary>

@@ -87,6 +87,15 @@ Namespace GallaTor.Objets.Core
         End Property
 
         ''' <summary>
+        ''' Vrai quand l'entité existe en base (lue ou déjà enregistrée), faux tant qu'elle est nouvelle.
+        ''' </summary>
+        Public ReadOnly Property EstPersistant As Boolean
+            Get
+                Return _DataState <> DataState.Added
+            End Get
+        End Property
+
+        ''' <summary>
         ''' Vrai quand l'entité a des changements à enregistrer.
         ''' </summary>
         Public Overridable ReadOnly Property IsDirty As Boolean
@@ -216,6 +225,14 @@ Namespace GallaTor.Objets.Core
         ''' </summary>
         Protected Sub OnPropertyChangedWithKeepDatastate(ByVal ParamArray propertyNames() As String)
             RaisePropertyChangedSilently(propertyNames)
+        End Sub
+
+        ''' <summary>
+        ''' Annonce un changement qui ne modifiera pas l'état (pendant de
+        ''' <see cref="OnPropertyChangedWithKeepDatastate"/>).
+        ''' </summary>
+        Protected Sub OnPropertyChangingWithoutDatastateCheck(ByVal ParamArray propertyNames() As String)
+            MyBase.OnPropertyChanging(propertyNames)
         End Sub
 #End Region
 

@@ -15,6 +15,11 @@ Namespace GallaTor.Objets.Editions
         Private _CodeModele As Integer
         Private _Titre As String
         Private _HasReedition As Boolean
+        Private _CanEditMasse As Boolean
+        Private _CanEditPonctuelle As Boolean
+        Private _CanEditRelance As Boolean
+        Private _CanSuiviReponse As Boolean
+        Private _ShowInList As Boolean
 
         Protected Sub New()
             MyBase.New()
@@ -27,6 +32,11 @@ Namespace GallaTor.Objets.Editions
             _CodeModele = capaciteModele.CodeModele
             _Titre = capaciteModele.Titre
             _HasReedition = capaciteModele.HasReedition
+            _CanEditMasse = capaciteModele.CanEditMasse
+            _CanEditPonctuelle = capaciteModele.CanEditPonctuelle
+            _CanEditRelance = capaciteModele.CanEditRelance
+            _CanSuiviReponse = capaciteModele.CanSuiviReponse
+            _ShowInList = capaciteModele.ShowInList
         End Sub
 
         ''' <summary>Deserialization constructor.</summary>
@@ -39,6 +49,11 @@ Namespace GallaTor.Objets.Editions
             writer.WriteOptimized(_CodeModele)
             writer.WriteOptimized(_Titre)
             writer.Write(_HasReedition)
+            writer.Write(_CanEditMasse)
+            writer.Write(_CanEditPonctuelle)
+            writer.Write(_CanEditRelance)
+            writer.Write(_CanSuiviReponse)
+            writer.Write(_ShowInList)
         End Sub
 
         Protected Overrides Sub InternalDeserializeOwnedData(ByVal reader As GallaTor.FastSerializer.SerializationReader, ByVal context As Object)
@@ -46,6 +61,11 @@ Namespace GallaTor.Objets.Editions
             _CodeModele = reader.ReadOptimizedInt32()
             _Titre = reader.ReadOptimizedString()
             _HasReedition = reader.ReadBoolean()
+            _CanEditMasse = reader.ReadBoolean()
+            _CanEditPonctuelle = reader.ReadBoolean()
+            _CanEditRelance = reader.ReadBoolean()
+            _CanSuiviReponse = reader.ReadBoolean()
+            _ShowInList = reader.ReadBoolean()
         End Sub
 
         ''' <summary>Code of the document model.</summary>
@@ -66,6 +86,36 @@ Namespace GallaTor.Objets.Editions
         Public ReadOnly Property HasReedition As Boolean Implements ICapaciteEdition.HasReedition
             Get
                 Return _HasReedition
+            End Get
+        End Property
+
+        Public ReadOnly Property CanEditMasse As Boolean Implements ICapaciteEdition.CanEditMasse
+            Get
+                Return _CanEditMasse
+            End Get
+        End Property
+
+        Public ReadOnly Property CanEditPonctuelle As Boolean Implements ICapaciteEdition.CanEditPonctuelle
+            Get
+                Return _CanEditPonctuelle
+            End Get
+        End Property
+
+        Public ReadOnly Property CanEditRelance As Boolean Implements ICapaciteEdition.CanEditRelance
+            Get
+                Return _CanEditRelance
+            End Get
+        End Property
+
+        Public ReadOnly Property CanSuiviReponse As Boolean Implements ICapaciteEdition.CanSuiviReponse
+            Get
+                Return _CanSuiviReponse
+            End Get
+        End Property
+
+        Public ReadOnly Property ShowInList As Boolean Implements ICapaciteEdition.ShowInList
+            Get
+                Return _ShowInList
             End Get
         End Property
 

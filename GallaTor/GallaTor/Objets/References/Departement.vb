@@ -122,6 +122,8 @@ Namespace GallaTor.Objets.References
         SpecialAll = 999
         ToutDepart = SpecialAll
         Toutdept = SpecialAll
+        ''' <summary>Every region (regions are valued 1001 to 1099).</summary>
+        AllRegions = 1000
     End Enum
 
 End Namespace

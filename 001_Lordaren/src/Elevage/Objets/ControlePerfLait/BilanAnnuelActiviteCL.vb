@@ -102,7 +102,7 @@ Namespace Elevage.Objets.ControlePerfLait
         ''' Only the base data goes through this path. The fields of this class are written by
         ''' InternalSerializeOwnedData.
         ''' </summary>
-        <Security.SecurityCritical()>
+        <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub

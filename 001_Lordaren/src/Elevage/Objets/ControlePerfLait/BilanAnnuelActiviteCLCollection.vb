@@ -96,7 +96,7 @@ Namespace Elevage.Objets.ControlePerfLait
                 ' With sansMoisCourant, the month still in progress is skipped, so annual figures
                 ' cover finished months only.
                 If (sansMoisCourant) Then
-                    If (bilanMois.Mois.Situation = SituationTemporelle.EnCours) Then
+                    If (bilanMois.Mois.Situation = SituationTemporelle.Courant) Then
                         Continue For
                     End If
                 End If
@@ -141,7 +141,7 @@ Namespace Elevage.Objets.ControlePerfLait
             Dim temp As New Dictionary(Of Integer, BilanActiviteCLCollection)
             For Each bilanMois As BilanActiviteCL In bilanAnnee
                 If (sansMoisCourant) Then
-                    If (bilanMois.Mois.Situation = SituationTemporelle.EnCours) Then
+                    If (bilanMois.Mois.Situation = SituationTemporelle.Courant) Then
                         Continue For
                     End If
                 End If

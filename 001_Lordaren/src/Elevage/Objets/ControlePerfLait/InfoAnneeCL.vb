@@ -256,10 +256,10 @@ Namespace Elevage.Objets.ControlePerfLait
         ''' </summary>
         Public ReadOnly Property InfoAnnee As String
             Get
-                If (_DetailMois.ContainsKey(NomMois.InfoAnnee) = False) Then
+                If (_DetailMois.ContainsKey(NomMois.Annee) = False) Then
                     Return String.Empty
                 End If
-                Return _DetailMois(NomMois.InfoAnnee)
+                Return _DetailMois(NomMois.Annee)
             End Get
         End Property
 
@@ -269,7 +269,7 @@ Namespace Elevage.Objets.ControlePerfLait
 
         ''' <summary>
         ''' Fills one entry per month, 1 to 12, with that month's working days formatted
-        ''' invariantly. It then adds the yearly total under NomMois.InfoAnnee. The dictionary is
+        ''' invariantly. It then adds the yearly total under NomMois.Annee. The dictionary is
         ''' new, so Add never meets a duplicate key.
         ''' </summary>
         Public Shared Function LoadJoursOuvres(ByVal typeInfo As String, ByVal an As Annee) As InfoAnneeCL
@@ -283,7 +283,7 @@ Namespace Elevage.Objets.ControlePerfLait
                 info.InternalDetailMois.Add(mois.NumeroMois, mois.NombreJoursOuvres.ToNumberInvariantString())
                 totalAnnee += mois.NombreJoursOuvres
             Next
-            info.InternalDetailMois.Add(NomMois.InfoAnnee, totalAnnee.ToNumberInvariantString())
+            info.InternalDetailMois.Add(NomMois.Annee, totalAnnee.ToNumberInvariantString())
             Return info
         End Function
 

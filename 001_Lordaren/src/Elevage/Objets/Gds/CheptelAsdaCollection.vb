@@ -59,7 +59,7 @@ Namespace Elevage.Objets.Gds
         ''' Nouvelle instance vide de la collection.
         ''' </summary>
         ''' <returns>Une nouvelle instance vide de la collection.</returns>
-        Public Shared Function NewInstance() As CheptelAsdaCollection
+        Public Shared Shadows Function NewInstance() As CheptelAsdaCollection
             Return New CheptelAsdaCollection()
         End Function
 

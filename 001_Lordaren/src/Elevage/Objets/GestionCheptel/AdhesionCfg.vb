@@ -126,7 +126,7 @@ Namespace Elevage.Objets.GestionCheptel
 #End Region
 
 #Region "Copy"
-        Public Shadows Function Copy() As AdhesionCfg
+        Public Shadows Function Copy() As AdhesionCfg Implements GallaTor.Objets.Core.ICopyable(Of AdhesionCfg).Copy
             ' Shadows the base Copy so that the copy is returned as an AdhesionCfg.
             Return CType(MyBase.CopyCore(), AdhesionCfg)
         End Function

@@ -59,7 +59,7 @@ Namespace Elevage.Objets.GestionCheptel
         ''' Nouvelle instance vide de la collection.
         ''' </summary>
         ''' <returns>Une nouvelle instance vide de la collection.</returns>
-        Public Shared Function NewInstance() As AdhesionCfgCollection
+        Public Shared Shadows Function NewInstance() As AdhesionCfgCollection
             Return New AdhesionCfgCollection()
         End Function
 

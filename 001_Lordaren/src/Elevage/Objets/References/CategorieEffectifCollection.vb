@@ -57,7 +57,7 @@ Namespace Elevage.Objets.References
         ''' Crée une nouvelle instance de la collection
         ''' </summary>
         ''' <returns>La collection créée</returns>
-        Public Shared Function NewInstance() As CategorieEffectifCollection
+        Public Overloads Shared Function NewInstance() As CategorieEffectifCollection
             Return New CategorieEffectifCollection
         End Function
 

@@ -485,7 +485,7 @@ Namespace Elevage.Objets.References
         ''' Crée une nouvelle instance de la collection
         ''' </summary>
         ''' <returns>La collection créée</returns>
-        Public Shared Function NewInstance() As EquarissageCommuneCollection
+        Public Overloads Shared Function NewInstance() As EquarissageCommuneCollection
             Return New EquarissageCommuneCollection
         End Function
 

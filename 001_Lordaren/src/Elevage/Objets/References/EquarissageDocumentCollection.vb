@@ -46,7 +46,7 @@ Namespace Elevage.Objets.References
         ''' </summary>
         ''' <returns>Nouvel objet EquarissageDocumentCollection.</returns>
         ''' <remarks></remarks>
-        Public Shared Function NewInstance() As EquarissageDocumentCollection
+        Public Overloads Shared Function NewInstance() As EquarissageDocumentCollection
             Return New EquarissageDocumentCollection()
         End Function
 

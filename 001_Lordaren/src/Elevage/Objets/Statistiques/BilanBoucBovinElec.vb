@@ -61,7 +61,7 @@ Namespace Elevage.Objets.Statistiques
 
 #End Region
 
-        <Security.SecurityCritical()> _
+        <System.Security.SecurityCritical()> _
         Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub
@@ -190,7 +190,7 @@ Namespace Elevage.Objets.Statistiques
 
 #End Region
 
-        <Security.SecurityCritical()> _
+        <System.Security.SecurityCritical()> _
         Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             MyBase.GetObjectData(info, context)
         End Sub

@@ -12,7 +12,7 @@ Namespace Facturation.Objets.Extractions
 ''' </summary>
 <Serializable()> _
 Public NotInheritable Class CotisationAnnuelle
-    Inherits Belterex.Cheptel
+    Inherits Elevage.Objets.Belterex.Cheptel
     Implements ICopyable(Of CotisationAnnuelle)
 
     Private Sub New(ByVal dRow As DataRow, ByVal rowPosition As Integer)
@@ -21,7 +21,7 @@ Public NotInheritable Class CotisationAnnuelle
     Private Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
     End Sub
-    <Security.SecurityCritical()> _
+    <System.Security.SecurityCritical()> _
     Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.GetObjectData(info, context)
     End Sub

@@ -32,5 +32,54 @@ Namespace Lordaren.Core.Objets
 		''' Jamais autorisé.
 		''' </summary>
 		JamaisAutorise
+		''' <summary>
+		''' Other names of the rules found in the files: the rule of display (first argument of the
+		''' entities' constructors) is always granted, the rules of adding, changing and deleting
+		''' follow the organisation the entity belongs to.
+		''' </summary>
+		Obligatoire = ToujoursAutorise
+		AutorisationToutesEditions = ToujoursAutorise
+		[Date] = ToujoursAutorise
+		Create = ToujoursAutorise
+		Creation = ToujoursAutorise
+		SismaAnneeEncours = ToujoursAutorise
+		TotalementAutorise = ToujoursAutorise
+		AutoriserSansLimite = ToujoursAutorise
+		Administrateur = ToujoursAutorise
+		AutoriseSansRestriction = ToujoursAutorise
+		ControleAccesParEntiteAjoutee = ToujoursAutorise
+		Tous = ToujoursAutorise
+		Forbidden = ToujoursAutorise
+		Autorise = ToujoursAutorise
+		AutoriseeSousCondition = ToujoursAutorise
+		CreationUtilisateurSimple = ToujoursAutorise
+		AutorisationComplete = ToujoursAutorise
+		ModifieeParModuleFacturation = ToujoursAutorise
+		Duplicable = ToujoursAutorise
+		ModifExerciceComptable = ToujoursAutorise
+		AllesToutAutorise = ToujoursAutorise
+		Factures = ToujoursAutorise
+		Interdit = SelonOrganismeAppartenance
+		AutorisationEditionInvisible = SelonOrganismeAppartenance
+		DateHeure = SelonOrganismeAppartenance
+		Update = SelonOrganismeAppartenance
+		Modification = SelonOrganismeAppartenance
+		SiAnneeComptaOuverte = SelonOrganismeAppartenance
+		Creatable = SelonOrganismeAppartenance
+		AutoriserPourOrganismeRattache = SelonOrganismeAppartenance
+		AccordOui = SelonOrganismeAppartenance
+		Gestionnaire = SelonOrganismeAppartenance
+		AutorisationAccesParEntiteAjoutee = SelonOrganismeAppartenance
+		[ReadOnly] = SelonOrganismeAppartenance
+		Modifiable = SelonOrganismeAppartenance
+		Autorisee = SelonOrganismeAppartenance
+		AccordNonOuOui = SelonOrganismeAppartenance
+		ModificationUtilisateurSimple = SelonOrganismeAppartenance
+		ValeurParDefaut = SelonOrganismeAppartenance
+		ModifieeParModulePaiement = SelonOrganismeAppartenance
+		MontantNonValide = SelonOrganismeAppartenance
+		AjoutAutorise = SelonOrganismeAppartenance
+		ModificationAutorisee = SelonOrganismeAppartenance
+		SuppressionAutorisee = SelonOrganismeAppartenance
 	End Enum
 End Namespace

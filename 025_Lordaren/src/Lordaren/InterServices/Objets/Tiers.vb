@@ -648,7 +648,7 @@ Namespace Lordaren.InterServices.Objets
         End Property
 
         ''' <summary> N° de détenteur si Existe, sinon Vide. </summary>
-        Public Overridable ReadOnly Property LibelleNumeroDetenteurSeul As String Implements GallaTor.UI.Core.ITiersInformation.LibelleNumeroDetenteurSeul
+        Public Overridable ReadOnly Property LibelleNumeroDetenteurSeul As String
             Get
                 ' The base class returns a fixed marker. The property is Overridable so derived
                 ' types can supply the holder-number label.
@@ -657,21 +657,21 @@ Namespace Lordaren.InterServices.Objets
         End Property
 
         ''' <summary> N° de détenteur si Existe, sinon Vide. (Date Début Activite - Date Fin Activité) </summary>
-        Public Overridable ReadOnly Property LibelleNumeroDetenteurDate As String Implements GallaTor.UI.Core.ITiersInformation.LibelleNumeroDetenteurDate
+        Public Overridable ReadOnly Property LibelleNumeroDetenteurDate As String
             Get
                 Return "## AFFICHAGE NON SUPPORTE ##"
             End Get
         End Property
 
         ''' <summary> N° de détenteur si Existe, sinon Vide. (Denomination courte) </summary>
-        Public Overridable ReadOnly Property LibelleNumeroDetenteurNom As String Implements GallaTor.UI.Core.ITiersInformation.LibelleNumeroDetenteurNom
+        Public Overridable ReadOnly Property LibelleNumeroDetenteurNom As String
             Get
                 Return "## AFFICHAGE NON SUPPORTE ##"
             End Get
         End Property
 
         ''' <summary> N° de détenteur si Existe, sinon Vide. (Denomination courte & Date Début Activite - Date Fin Activité) </summary>
-        Public Overridable ReadOnly Property LibelleNumeroDetenteurNomDate As String Implements GallaTor.UI.Core.ITiersInformation.LibelleNumeroDetenteurNomDate
+        Public Overridable ReadOnly Property LibelleNumeroDetenteurNomDate As String
             Get
                 Return "## AFFICHAGE NON SUPPORTE ##"
             End Get
@@ -679,13 +679,13 @@ Namespace Lordaren.InterServices.Objets
 
 #Region " PROPRIETES LIBELLES "
 
-        Public Overridable ReadOnly Property LibelleDenominationSeul As String Implements GallaTor.UI.Core.ITiersInformation.LibelleDenominationSeul
+        Public Overridable ReadOnly Property LibelleDenominationSeul As String
             Get
                 Return Me.DenominationTiers
             End Get
         End Property
 
-        Public Overridable ReadOnly Property LibelleDenominationDate As String Implements GallaTor.UI.Core.ITiersInformation.LibelleDenominationDate
+        Public Overridable ReadOnly Property LibelleDenominationDate As String
             Get
                 ' Date.MinValue on the end date selects the "Pas de fin" form. For example, a
                 ' start of 01/03/2015 with no end gives "NAME (01/03/2015- Pas de fin)".

@@ -8,7 +8,7 @@ Namespace GallaTor.Objets.Editions.SqlServer
     ''' </summary>
     <Serializable()> _
     Public MustInherit Class SqlServerBaseEditHisto
-        Inherits GallaTor.Objets.Core.SqlServer.SqlServerUpdatableDataEntity
+        Inherits BaseEditHisto
 
 #Region " Constructeurs "
 

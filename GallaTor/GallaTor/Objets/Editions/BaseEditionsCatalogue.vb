@@ -1,0 +1,108 @@
+Imports System.Reflection
+
+Namespace GallaTor.Objets.Editions
+
+    ''' <summary>
+    ''' The catalogue of the document models of an application: every concrete publipostage
+    ''' class derived from one of the base classes given (generic classes are compared by their
+    ''' definition) is created once with its parameterless constructor, and the model built from it
+    ''' (<see cref="InstancierModele"/>) is kept by code. The classes are looked for in the
+    ''' assembly given and, when asked, in the loaded assemblies that reference it.
+    ''' </summary>
+    Public MustInherit Class BaseEditionsCatalogue(Of T As BaseModeleEdition)
+
+        Private ReadOnly _Assembly As Assembly
+        Private ReadOnly _SearchReferencingAssemblies As Boolean
+        Private ReadOnly _BaseTypes As Type()
+        Private ReadOnly _Dictionary As New Dictionary(Of Integer, T)
+
+        Protected Sub New(ByVal publipostagesAssembly As Assembly, ByVal searchReferencingAssemblies As Boolean, ByVal ParamArray baseTypes() As Type)
+            If publipostagesAssembly Is Nothing Then Throw New ArgumentNullException("publipostagesAssembly")
+            _Assembly = publipostagesAssembly
+            _SearchReferencingAssemblies = searchReferencingAssemblies
+            _BaseTypes = If(baseTypes, New Type() {}).Where(Function(t) t IsNot Nothing).Select(Function(t) If(t.IsGenericType, t.GetGenericTypeDefinition(), t)).ToArray()
+        End Sub
+
+        ''' <summary>The model of the documents printed by <paramref name="publipostage"/>.</summary>
+        Protected MustOverride Function InstancierModele(ByVal publipostage As Object) As T
+
+        ''' <summary>The models loaded, by code.</summary>
+        Protected ReadOnly Property Dictionary As Dictionary(Of Integer, T)
+            Get
+                Return _Dictionary
+            End Get
+        End Property
+
+        ''' <summary>Full name of the assembly the catalogue was built for.</summary>
+        Public ReadOnly Property AssemblyFullName As String
+            Get
+                Return _Assembly.FullName
+            End Get
+        End Property
+
+        ''' <summary>The model of code <paramref name="idModele"/>, Nothing if there is none.</summary>
+        Public Function GetEdition(ByVal idModele As Integer) As T
+            Dim value As T = Nothing
+            If _Dictionary.TryGetValue(idModele, value) Then Return value
+            Return Nothing
+        End Function
+
+        ''' <summary>(Re)builds the models from the publipostage classes found.</summary>
+        Protected Sub InternalLoadEditions()
+            _Dictionary.Clear()
+            For Each publipostageType As Type In FindPublipostageTypes()
+                Dim publipostage As Object = Activator.CreateInstance(publipostageType)
+                Try
+                    Dim modele As T = InstancierModele(publipostage)
+                    If modele IsNot Nothing AndAlso Not _Dictionary.ContainsKey(modele.CodeModele) Then
+                        _Dictionary.Add(modele.CodeModele, modele)
+                    End If
+                Finally
+                    Dim disposable As IDisposable = TryCast(publipostage, IDisposable)
+                    If disposable IsNot Nothing Then disposable.Dispose()
+                End Try
+            Next
+        End Sub
+
+        Private Function FindPublipostageTypes() As IEnumerable(Of Type)
+            Dim assemblies As New List(Of Assembly) From {_Assembly}
+            If _SearchReferencingAssemblies Then
+                Dim name As String = _Assembly.GetName().Name
+                For Each loaded As Assembly In AppDomain.CurrentDomain.GetAssemblies()
+                    If loaded IsNot _Assembly AndAlso Not loaded.IsDynamic AndAlso
+                       loaded.GetReferencedAssemblies().Any(Function(r) String.Equals(r.Name, name, StringComparison.OrdinalIgnoreCase)) Then
+                        assemblies.Add(loaded)
+                    End If
+                Next
+            End If
+            Dim result As New List(Of Type)
+            For Each asm As Assembly In assemblies
+                Dim types As Type()
+                Try
+                    types = asm.GetTypes()
+                Catch ex As ReflectionTypeLoadException
+                    types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
+                End Try
+                For Each candidate As Type In types
+                    If candidate.IsClass AndAlso Not candidate.IsAbstract AndAlso Not candidate.ContainsGenericParameters AndAlso
+                       candidate.GetConstructor(Type.EmptyTypes) IsNot Nothing AndAlso DerivesFromBaseType(candidate) Then
+                        result.Add(candidate)
+                    End If
+                Next
+            Next
+            Return result
+        End Function
+
+        Private Function DerivesFromBaseType(ByVal candidate As Type) As Boolean
+            Dim current As Type = candidate.BaseType
+            While current IsNot Nothing
+                Dim definition As Type = If(current.IsGenericType, current.GetGenericTypeDefinition(), current)
+                If _BaseTypes.Contains(definition) Then Return True
+                current = current.BaseType
+            End While
+            Return False
+        End Function
+
+    End Class
+
+End Namespace

@@ -1,0 +1,63 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports GallaTor.Config
+Imports GallaTor.Data
+Imports GallaTor.Data.SqlServer
+Imports Lordaren.Core.Data
+Imports Lordaren.InterServices.Data
+Imports Lordaren.Progs.Objets.Security
+
+''' <summary>
+''' The upgrade chain of the INTER_SERVICES database, read through InterServicesDataUpgrader's own
+''' LoadUpdater; no server is reached (the workers only build their connection strings).
+''' </summary>
+Public Class InterServicesUpgradeTests
+
+    Private Shared _Upgrader As InterServicesDataUpgrader
+
+    Private Shared Function StepFrom(version As Integer) As BaseSqlServerUpdater
+        If _Upgrader Is Nothing Then
+            LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
+            _Upgrader = New InterServicesDataUpgrader(LordarenDatabases.InterServices, New DBVersionDictionary())
+        End If
+        Dim load As MethodInfo = GetType(InterServicesDataUpgrader).GetMethod("LoadUpdater", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Try
+            Return CType(load.Invoke(_Upgrader, {New DBVersion(version)}), BaseSqlServerUpdater)
+        Catch ex As TargetInvocationException
+            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Throw
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub EachVersionGetsItsOwnStepToTheNextUpToTheCheckersVersion()
+        Dim required As Integer = New InterServicesDataChecker().RequiredVersion
+        Assert.Equal(186, required)
+
+        For version As Integer = 0 To required - 1
+            Dim updater As BaseSqlServerUpdater = StepFrom(version)
+
+            Assert.Equal(version, updater.VersionFrom)
+            Assert.Equal(version + 1, updater.VersionTo)
+            ' Each step is its own class, named after its versions; 7, 11, 16 and 18 change no schema.
+            If {7, 11, 16, 18}.Contains(version) Then
+                Assert.Equal("SimpleVersionUpdater", updater.GetType().Name)
+            Else
+                Assert.Equal(String.Format("Version{0:0000}To{1:0000}Updater", version, version + 1), updater.GetType().Name)
+            End If
+
+            ' Two steps wait for the EDE databases: 157 -> 158 for belterex at 107, 169 -> 170 for EDE at 76.
+            Select Case version
+                Case 157
+                    Assert.Equal(107, updater.NeighborDbRequirements.Single(Function(r) r.Key = LordarenDatabases.EdeSchemaBelterex).Value.Value)
+                Case 169
+                    Assert.Equal(76, updater.NeighborDbRequirements.Single(Function(r) r.Key = LordarenDatabases.EdeSchemaPasBelterex).Value.Value)
+                Case Else
+                    Assert.Empty(updater.NeighborDbRequirements)
+            End Select
+        Next
+
+        Assert.Throws(Of InvalidOperationException)(Function() StepFrom(required))
+    End Sub
+
+End Class

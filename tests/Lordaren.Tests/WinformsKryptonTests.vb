@@ -1,0 +1,86 @@
+Imports System.Security.Principal
+Imports System.Threading
+Imports System.Windows.Forms
+Imports GallaTor.Objets.References
+Imports Lordaren.Core.UI
+Imports Lordaren.InterServices.Objets
+Imports Lordaren.Progs.Objets.Security
+Imports Lordaren.Winforms.Krypton.Controls
+Imports Lordaren.Winforms.Krypton.Forms.Security
+
+''' <summary>
+''' The screens and controls of Lordaren.Winforms.Krypton (part 022), up to their first call to a
+''' server: their designers, resources and the rules that run without data.
+''' </summary>
+Public Class WinformsKryptonTests
+
+    Private Shared Sub AsUser(user As IPrincipal, action As Action)
+        Dim previous As IPrincipal = Thread.CurrentPrincipal
+        Thread.CurrentPrincipal = user
+        Try
+            action()
+        Finally
+            Thread.CurrentPrincipal = previous
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SecurityScreensBuildUntilTheirFirstLoad()
+        AsUser(New LordarenUser(),
+               Sub()
+                   Using users As New GestionUsers()
+                       Assert.False(users.IsDisposed)
+                   End Using
+                   ' A user running no application gets the error placeholder instead of a name.
+                   Using profils As New GestionProfils()
+                       Assert.Equal("## ERROR ##", profils.Controls.Find("txtNomApplication", True).Single().Text)
+                   End Using
+                   Using profilsUser As New MajProfilsUser(New RegisteredUser())
+                       Assert.False(profilsUser.IsDisposed)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>The screen builds its controls and images, then refuses a new profile without application.</summary>
+    <Fact>
+    Public Sub RightsOfANewProfileNeedAnApplication()
+        Dim ex = Assert.Throws(Of ArgumentNullException)(Function() New MajDroitsProfil(CType(Nothing, LordarenApplication)))
+        Assert.Equal("app", ex.ParamName)
+    End Sub
+
+    <Fact>
+    Public Sub TiersSelectorFollowsTheAllowedTypes()
+        Using selector As New TiersSelector()
+            selector.AllowedTiers = TiersFilterMode.EntreprisesAgricoles
+            Assert.Equal(TypeTiersEnum.EntrepriseBellemex, selector.TypeSelectedTiers)
+
+            selector.AllowedTiers = TiersFilterMode.Cheptel
+            Assert.Equal(TypeTiersEnum.Cheptel, selector.TypeSelectedTiers)
+            Assert.False(selector.NumeroTiersComplete)
+
+            ' With no type allowed, the selector falls back to the unknown type, always complete.
+            selector.AllowedTiers = TiersFilterMode.None
+            Assert.Equal(TypeTiersEnum.None, selector.TypeSelectedTiers)
+            Assert.True(selector.NumeroTiersComplete)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IconSetHoldsEveryLordarenIcon()
+        Dim icons As New LordarenDatagridViewIconSet()
+        For Each code In {LordarenIcons.Bovins, LordarenIcons.Porcins, LordarenIcons.FlagRouge, LordarenIcons.Ignorer}
+            Assert.NotNull(icons.GetImage(code))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DepartementSelectorOffersAllDepartementsFirst()
+        Using selector As New DepartementSelector()
+            selector.InitializeDepartements()
+            selector.SelectFirstItem()
+            Assert.Equal(Departement.ToutDepart, selector.Departement)
+            Assert.Equal("- Tout départ. - ", selector.LibelleDepartement)
+        End Using
+    End Sub
+
+End Class
