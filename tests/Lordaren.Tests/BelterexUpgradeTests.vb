@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.ExceptionServices
 Imports GallaTor.Config
 Imports GallaTor.Data
 Imports GallaTor.Data.SqlServer
@@ -69,17 +67,15 @@ Public Class BelterexUpgradeTests
             LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
             _Belterex = New BelterexDataUpgrader(LordarenDatabases.EdeSchemaBelterex, New DBVersionDictionary())
         End If
-        Dim load As MethodInfo = GetType(BelterexDataUpgrader).GetMethod("LoadUpdater", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Try
-            Return CType(load.Invoke(_Belterex, {New DBVersion(version)}), BaseSqlServerUpdater)
-        Catch ex As TargetInvocationException
-            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-            Throw
-        End Try
+        Return LoadStep(_Belterex, version)
     End Function
 
     <Fact>
     Public Sub EachVersionGetsTheStepToTheNextUpTo111()
+        ' The programs ask the belterex schema for the version its last step writes.
+        LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
+        Assert.Equal(111, New BelterexDataChecker().RequiredVersion)
+
         For version As Integer = 0 To 110
             If version = 64 Then Continue For
             Dim updater As BaseSqlServerUpdater = StepFrom(version)

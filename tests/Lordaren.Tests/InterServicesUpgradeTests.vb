@@ -13,13 +13,14 @@ Imports Lordaren.Progs.Objets.Security
 ''' </summary>
 Public Class InterServicesUpgradeTests
 
-    Private Shared _Upgrader As InterServicesDataUpgrader
+    Private Shared ReadOnly _Upgrader As InterServicesDataUpgrader
+
+    Shared Sub New()
+        LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
+        _Upgrader = New InterServicesDataUpgrader(LordarenDatabases.InterServices, New DBVersionDictionary())
+    End Sub
 
     Private Shared Function StepFrom(version As Integer) As BaseSqlServerUpdater
-        If _Upgrader Is Nothing Then
-            LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
-            _Upgrader = New InterServicesDataUpgrader(LordarenDatabases.InterServices, New DBVersionDictionary())
-        End If
         Dim load As MethodInfo = GetType(InterServicesDataUpgrader).GetMethod("LoadUpdater", BindingFlags.Instance Or BindingFlags.NonPublic)
         Try
             Return CType(load.Invoke(_Upgrader, {New DBVersion(version)}), BaseSqlServerUpdater)

@@ -350,6 +350,30 @@ Namespace GallaTor.Objets.Editions
             Graphics.DrawArc(pen, rect, startAngle, sweepAngle)
         End Sub
 
+        ''' <summary>
+        ''' Draws the lines of a table of <paramref name="nbLignes"/> rows <paramref name="hLigne"/> high
+        ''' and <paramref name="nbColonnes"/> columns <paramref name="lColonne"/> wide from <paramref name="coin"/>;
+        ''' returns the y just below it.
+        ''' </summary>
+        Protected Function PrintTableau(ByVal coin As PointF, ByVal nbLignes As Integer, ByVal nbColonnes As Integer, ByVal hLigne As Single, ByVal lColonne As Single) As Single
+            Dim largeur As Single = nbColonnes * lColonne
+            Dim hauteur As Single = nbLignes * hLigne
+            For i As Integer = 0 To nbLignes
+                DrawLine(Pens.Black, coin.X, coin.Y + i * hLigne, coin.X + largeur, coin.Y + i * hLigne)
+            Next
+            For j As Integer = 0 To nbColonnes
+                DrawLine(Pens.Black, coin.X + j * lColonne, coin.Y, coin.X + j * lColonne, coin.Y + hauteur)
+            Next
+            Return coin.Y + hauteur
+        End Function
+
+        ''' <summary>The cell (<paramref name="ligne"/>, <paramref name="colonne"/>, from 0) of a table drawn by PrintTableau, less <paramref name="marges"/>.</summary>
+        Protected Shared Function GetCaseTableau(ByVal coin As PointF, ByVal ligne As Integer, ByVal colonne As Integer, ByVal hLigne As Single, ByVal lColonne As Single, ByVal marges As Margins) As RectangleF
+            If marges Is Nothing Then marges = New Margins(0, 0, 0, 0)
+            Return New RectangleF(coin.X + colonne * lColonne + marges.Left, coin.Y + ligne * hLigne + marges.Top,
+                                  lColonne - marges.Left - marges.Right, hLigne - marges.Top - marges.Bottom)
+        End Function
+
         ''' <summary>A rectangle with corners rounded to <paramref name="rayon"/>.</summary>
         Protected Sub DrawCurvedRectangle(ByVal pen As Pen, ByVal rect As RectangleF, ByVal rayon As Single)
             Dim d As Single = Math.Min(2 * rayon, Math.Min(rect.Width, rect.Height))

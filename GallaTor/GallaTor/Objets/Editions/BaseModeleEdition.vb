@@ -20,6 +20,8 @@ Namespace GallaTor.Objets.Editions
         Private _CanEditRelance As Boolean
         Private _CanSuiviReponse As Boolean
         Private _ShowInList As Boolean
+        ' Class of the publipostage that prints the model's documents.
+        Private _ClassType As Type
 
         Protected Sub New()
             MyBase.New()
@@ -37,6 +39,7 @@ Namespace GallaTor.Objets.Editions
             _CanEditRelance = capaciteModele.CanEditRelance
             _CanSuiviReponse = capaciteModele.CanSuiviReponse
             _ShowInList = capaciteModele.ShowInList
+            _ClassType = capaciteModele.GetType()
         End Sub
 
         ''' <summary>Deserialization constructor.</summary>
@@ -54,6 +57,7 @@ Namespace GallaTor.Objets.Editions
             writer.Write(_CanEditRelance)
             writer.Write(_CanSuiviReponse)
             writer.Write(_ShowInList)
+            writer.WriteOptimized(If(_ClassType Is Nothing, String.Empty, _ClassType.AssemblyQualifiedName))
         End Sub
 
         Protected Overrides Sub InternalDeserializeOwnedData(ByVal reader As GallaTor.FastSerializer.SerializationReader, ByVal context As Object)
@@ -66,6 +70,8 @@ Namespace GallaTor.Objets.Editions
             _CanEditRelance = reader.ReadBoolean()
             _CanSuiviReponse = reader.ReadBoolean()
             _ShowInList = reader.ReadBoolean()
+            Dim className As String = reader.ReadOptimizedString()
+            _ClassType = If(String.IsNullOrEmpty(className), Nothing, Type.GetType(className))
         End Sub
 
         ''' <summary>Code of the document model.</summary>
@@ -110,6 +116,13 @@ Namespace GallaTor.Objets.Editions
         Public ReadOnly Property CanSuiviReponse As Boolean Implements ICapaciteEdition.CanSuiviReponse
             Get
                 Return _CanSuiviReponse
+            End Get
+        End Property
+
+        ''' <summary>Class of the publipostage that prints the model's documents.</summary>
+        Public ReadOnly Property ClassType As Type
+            Get
+                Return _ClassType
             End Get
         End Property
 

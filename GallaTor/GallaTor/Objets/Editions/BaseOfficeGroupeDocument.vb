@@ -61,6 +61,18 @@ Namespace GallaTor.Objets.Editions
         ''' <summary>The history entry <paramref name="edit"/> once a reminder of it is printed.</summary>
         Protected MustOverride Function CreateEditionRelance(edit As IEditHisto, suiviReponse As Boolean) As IEditHisto
 
+        ''' <summary>The history entry of a first printing, Nothing when the group keeps no history.</summary>
+        Friend Function CreerEditionInitiale(entity As TEntity, modeEdition As ModeEdition, suiviReponse As Boolean) As IEditHisto
+            If Not CanHistoriseEdition Then Return Nothing
+            Return CreateEditionInitiale(entity, modeEdition, suiviReponse)
+        End Function
+
+        ''' <summary>The history entry once a reminder is printed, Nothing when the group keeps no history.</summary>
+        Friend Function CreerEditionRelance(edit As IEditHisto, suiviReponse As Boolean) As IEditHisto
+            If Not CanHistoriseEdition Then Return Nothing
+            Return CreateEditionRelance(edit, suiviReponse)
+        End Function
+
 #End Region
 
 #Region "Documents"

@@ -40,6 +40,46 @@ Namespace GallaTor.Objets.Editions
         ''' <summary>Unselects every recipient.</summary>
         Sub SelectNone()
 
+        ''' <summary>Prints the document for the selected recipients, the answers followed or not.</summary>
+        Sub Print(ByVal avecSuiviReponse As Boolean)
+
+        ''' <summary>
+        ''' Prints the document for the selected recipients; the printer is the one of
+        ''' <paramref name="ePrinter"/> or, when Nothing and <paramref name="choosePrinter"/> is
+        ''' True, the one the user chooses.
+        ''' </summary>
+        Sub Print(ByVal avecSuiviReponse As Boolean, ByVal choosePrinter As Boolean, ByVal ePrinter As GallaTor.UI.Core.ChoosePrinterEventArgs)
+
+        ''' <summary>Prints again the document of the history shown by <paramref name="edit"/>.</summary>
+        Sub Reedition(ByVal edit As IEditHistoView)
+
+        ''' <summary>The recipients loaded for a mass or one-off printing.</summary>
+        ReadOnly Property UntypedItems As GallaTor.Objets.Core.IEntityCollection
+
+        ''' <summary>The printed documents waiting for an answer.</summary>
+        ReadOnly Property UntypedAttenteReponseItems As GallaTor.Objets.Core.IEntityCollection
+
+        ''' <summary>The printed documents to remind.</summary>
+        ReadOnly Property UntypdedRelanceItems As GallaTor.Objets.Core.IEntityCollection
+
+        ''' <summary>A mass search found recipients.</summary>
+        Event EditMasseLoaded As EventHandler
+
+        ''' <summary>A mass search found nothing.</summary>
+        Event NoMasseData As EventHandler
+
+        ''' <summary>A search of the documents to remind found some.</summary>
+        Event RelanceDataLoaded As EventHandler
+
+        ''' <summary>A search of the documents to remind found nothing.</summary>
+        Event NoRelanceData As EventHandler
+
+        ''' <summary>A search of the documents waiting for an answer found some.</summary>
+        Event ReponseDataLoaded As EventHandler
+
+        ''' <summary>A search of the documents waiting for an answer found nothing.</summary>
+        Event NoReponseData As EventHandler
+
     End Interface
 
 End Namespace

@@ -62,7 +62,7 @@ Namespace GallaTor.Objets.Editions.SqlServer
         End Sub
 
         ''' <summary>The document of the history the view shows.</summary>
-        Protected ReadOnly Property InternalEditHisto As SqlServerBaseEditHisto
+        Protected Friend ReadOnly Property InternalEditHisto As SqlServerBaseEditHisto
             Get
                 Return _EditHisto
             End Get
@@ -148,6 +148,19 @@ Namespace GallaTor.Objets.Editions.SqlServer
                 Return suivi.CodeReponse
             End Get
         End Property
+
+        ''' <summary>
+        ''' Records the answer <paramref name="codeReponse"/> on the printing shown; the view is then
+        ''' to be stored (it stores its document).
+        ''' </summary>
+        Friend Sub EnregistreReponse(ByVal codeReponse As String)
+            Dim suivi As IEditHistoSuivi = InternalSuivi
+            If suivi Is Nothing Then Return
+            OnPropertyChanging("CodeReponse")
+            suivi.CodeReponse = codeReponse
+            suivi.DateReponse = Date.Now
+            OnPropertyChanged("CodeReponse")
+        End Sub
 
 #End Region
 
