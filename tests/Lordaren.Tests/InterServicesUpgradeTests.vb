@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.ExceptionServices
 Imports GallaTor.Config
 Imports GallaTor.Data
 Imports GallaTor.Data.SqlServer
@@ -21,13 +19,7 @@ Public Class InterServicesUpgradeTests
     End Sub
 
     Private Shared Function StepFrom(version As Integer) As BaseSqlServerUpdater
-        Dim load As MethodInfo = GetType(InterServicesDataUpgrader).GetMethod("LoadUpdater", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Try
-            Return CType(load.Invoke(_Upgrader, {New DBVersion(version)}), BaseSqlServerUpdater)
-        Catch ex As TargetInvocationException
-            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-            Throw
-        End Try
+        Return LoadStep(_Upgrader, version)
     End Function
 
     <Fact>

@@ -56,16 +56,16 @@ Namespace GallaTor.Data
 		''' Vérifie que le serveur répond sur son port dans le délai (millisecondes), que la base
 		''' s'ouvre et que sa version atteint <see cref="RequiredVersion"/>. Un port nul ou négatif
 		''' prend le port par défaut du moteur. En cas d'échec, l'explication est dans LastMessage et,
-		''' sauf en mode silencieux (exécution sous automate de test) ou hors session interactive,
-		''' elle est affichée à l'utilisateur.
+		''' sauf en mode silencieux (exécution sous automate de test), elle est donnée à l'utilisateur
+		''' par UserMessage (boîte de message d'un programme fenêtré, console d'un traitement).
 		''' </summary>
 		Public Function CheckDatabase(ByVal serverNameOrIp As String, ByVal port As Integer, ByVal timeout As Integer, Optional ByVal silent As Boolean = False) As Boolean
 			Dim message As String = Me.FindProblem(serverNameOrIp, port, timeout)
 			Me._LastMessage = If(message, String.Empty)
 			If (message Is Nothing) Then Return True
 
-			If (Not silent AndAlso Environment.UserInteractive) Then
-				MessageBox.Show(message, "Base de données " & Me.DataWorker.DatabaseName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+			If (Not silent) Then
+				UI.Core.UserMessage.MessageCritical("Base de données " & Me.DataWorker.DatabaseName, "{0}", message)
 			End If
 			Return False
 		End Function

@@ -16,12 +16,17 @@ Namespace GallaTor.Extensions
 		''' (7 with 4 gives "0007").
 		''' </summary>
 		<Extension>
-		Public Function ToNumberFixedString(ByVal value As Integer, ByVal digits As Integer) As String
+		Public Function ToNumberFixedString(ByVal value As Integer, Optional ByVal digits As Integer = 0) As String
 			Return value.ToString("D" & digits.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
 		End Function
 
 		<Extension>
 		Public Function ToNumberFixedString(ByVal value As Short, ByVal digits As Integer) As String
+			Return CInt(value).ToNumberFixedString(digits)
+		End Function
+
+		<Extension>
+		Public Function ToNumberFixedString(ByVal value As Byte, Optional ByVal digits As Integer = 0) As String
 			Return CInt(value).ToNumberFixedString(digits)
 		End Function
 
@@ -111,6 +116,52 @@ Namespace GallaTor.Extensions
 				Throw New ArgumentOutOfRangeException(NameOf(value), value, "Le nombre n'est pas un jour julien valide.")
 			End If
 			Return Date.MinValue.AddDays(value - JulianDayOfDateMinValue)
+		End Function
+
+		''' <summary>
+		''' The amount as shown to the user: current culture with its currency symbol and the given
+		''' count of decimals (2 by default), so 1234.5 gives "1 234,50 €" in French.
+		''' </summary>
+		<Extension>
+		Public Function ToCurrencyString(ByVal value As Decimal, Optional ByVal decimals As Integer = 2) As String
+			Return value.ToString("C" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+		End Function
+
+		<Extension>
+		Public Function ToCurrencyString(ByVal value As Double, Optional ByVal decimals As Integer = 2) As String
+			Return value.ToString("C" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+		End Function
+
+		''' <summary>
+		''' A rate given as a fraction written as a percentage, "." as separator: 0.2 with 2 gives
+		''' "20.00 %".
+		''' </summary>
+		<Extension>
+		Public Function ToPourcentString(ByVal value As Decimal, Optional ByVal decimals As Integer = 2) As String
+			Return value.ToString("P" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+		End Function
+
+		<Extension>
+		Public Function ToPourcentString(ByVal value As Single, Optional ByVal decimals As Integer = 2) As String
+			Return CDec(value).ToPourcentString(decimals)
+		End Function
+
+		''' <summary>
+		''' The amount rounded to the given count of decimals, halves away from zero (2.345 with 2
+		''' gives 2.35).
+		''' </summary>
+		<Extension>
+		Public Function Arrondi(ByVal value As Decimal, ByVal decimals As Integer) As Decimal
+			Return Math.Round(value, decimals, MidpointRounding.AwayFromZero)
+		End Function
+
+		''' <summary>
+		''' The number with the given count of decimals, "." as separator and no group separator
+		''' (1234.5 with 2 gives "1234.50").
+		''' </summary>
+		<Extension>
+		Public Function ToNumberInvariantStringWithoutThousandSeparator(ByVal value As Decimal, ByVal decimals As Integer) As String
+			Return value.ToNumberInvariantString(decimals)
 		End Function
 
 	End Module

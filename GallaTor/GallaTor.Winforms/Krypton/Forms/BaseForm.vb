@@ -122,6 +122,19 @@ Namespace GallaTor.Winforms.Krypton.Forms
 
 #End Region
 
+#Region " Libération "
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            AdditionnalDispose(disposing)
+            MyBase.Dispose(disposing)
+        End Sub
+
+        ''' <summary>Frees what a derived form created in code (not through the designer); called on Dispose.</summary>
+        Protected Overridable Sub AdditionnalDispose(ByVal disposing As Boolean)
+        End Sub
+
+#End Region
+
 #Region " Affichage "
 
         Public Overloads Sub Show(ByVal position As InitialFormPosition) Implements IShowWinform.Show
