@@ -14,7 +14,7 @@ Public Class BelterexUpgradeTests
     ''' <summary>
     ''' A SQL Server worker whose schema version is set by the test.
     ''' </summary>
-    Private NotInheritable Class FixedVersionWorker : Inherits SqlServerWorker
+    Friend NotInheritable Class FixedVersionWorker : Inherits SqlServerWorker
         Public Version As DBVersion
 
         Public Sub New(version As Integer)
@@ -35,9 +35,9 @@ Public Class BelterexUpgradeTests
         End Function
     End Class
 
-    Private NotInheritable Class FixedVersionChecker : Inherits BaseDatabaseChecker(Of FixedVersionWorker)
-        Public Sub New(version As Integer)
-            MyBase.New(New FixedVersionWorker(version), 111)
+    Friend NotInheritable Class FixedVersionChecker : Inherits BaseDatabaseChecker(Of FixedVersionWorker)
+        Public Sub New(version As Integer, Optional required As Integer = 111)
+            MyBase.New(New FixedVersionWorker(version), required)
         End Sub
     End Class
 

@@ -10,7 +10,7 @@ namespace Lordaren.Belterex.Mappings;
 /// </summary>
 public sealed class PaysCheptelModelKeyProfile : MappingProfile<PaysCheptelModelKey, PaysCheptelId>
 {
-    public PaysCheptelModelKeyProfile() : base(ProfileMode.Both)
+    public PaysCheptelModelKeyProfile() : base(ProfileMode.Bidirectional)
     {
     }
 

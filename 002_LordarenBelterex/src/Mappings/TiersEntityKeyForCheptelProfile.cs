@@ -21,7 +21,7 @@ public sealed class TiersEntityKeyForCheptelProfile : MappingProfile<TiersEntity
         // The country code is always "FR" here, whatever the key holds. TiersEntityKey has no
         // country column, so every third party resolved through this profile is treated as French.
         // src.TypeTiers is not read in this direction.
-        return new TiersCheptelId("FR", src.NumeroTiers, src.NumDetenteur, src.CodeBellemex, src.DtDebActivite);
+        return new TiersCheptelId("FR", src.NumeroTiers, src.CodeBellemex, src.NumDetenteur, src.DtDebActivite);
     }
 
     /// <inheritdoc />

@@ -9,7 +9,7 @@ namespace Lordaren.Belterex.Mappings;
 /// </summary>
 public sealed class TiersModelKeyForCheptelProfile : MappingProfile<TiersModelKey, TiersCheptelId>
 {
-    public TiersModelKeyForCheptelProfile() : base(ProfileMode.Both)
+    public TiersModelKeyForCheptelProfile() : base(ProfileMode.Bidirectional)
     {
     }
 
@@ -19,7 +19,7 @@ public sealed class TiersModelKeyForCheptelProfile : MappingProfile<TiersModelKe
     /// </summary>
     protected override TiersCheptelId InternalMap(TiersModelKey src)
     {
-        return new TiersCheptelId("FR", src.NumeroTiers, src.NumDetenteur, src.CodeBellemex, src.DtDebActivite);
+        return new TiersCheptelId("FR", src.NumeroTiers, src.CodeBellemex, src.NumDetenteur, src.DtDebActivite);
     }
 
     /// <summary>

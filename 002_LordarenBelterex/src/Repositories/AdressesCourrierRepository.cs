@@ -1,13 +1,9 @@
 using GallaTor.Data;
 using GallaTor.Data.Repositories;
-using GallaTor.ExceptionExtensions;
-using GallaTor.TypeExtensions;
 using Lordaren.Belterex.Entities;
-using Lordaren.Belterex.Extensions;
 using Lordaren.Belterex.Models;
 using Lordaren.Belterex.StrongIds;
 using Lordaren.Core.Data;
-using Lordaren.Core.Shared;
 using Dapper;
 
 namespace Lordaren.Belterex.Repositories;

@@ -74,7 +74,7 @@ public class CheptelsRepository(IRepositoryServicesAggregate services)
             Departement._68 => "(a.Cheptel LIKE '68%')",
             Departement._57 => "(a.Cheptel LIKE '57%')",
             Departement._52 => "(a.Cheptel LIKE '52%')",
-            Departement._67or68 => "((a.Cheptel LIKE '67%') OR (a.Cheptel LIKE '68%'))",
+            Departement.Quarelia => "((a.Cheptel LIKE '67%') OR (a.Cheptel LIKE '68%'))",
             _ => throw new NotImplementedException($"La recherche sur le département '{departement}' n'est pas prévue pour le moment.")
         };
 
@@ -114,7 +114,7 @@ public class CheptelsRepository(IRepositoryServicesAggregate services)
             Departement._68 => "(a.Cheptel LIKE '68%')",
             Departement._57 => "(a.Cheptel LIKE '57%')",
             Departement._52 => "(a.Cheptel LIKE '52%')",
-            Departement._67or68 => "((a.Cheptel LIKE '67%') OR (a.Cheptel LIKE '68%'))",
+            Departement.Quarelia => "((a.Cheptel LIKE '67%') OR (a.Cheptel LIKE '68%'))",
             _ => throw new NotImplementedException($"La recherche sur le département '{departement}' n'est pas prévue pour le moment.")
         };
 

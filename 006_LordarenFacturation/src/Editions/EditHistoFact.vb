@@ -251,6 +251,26 @@ Namespace Editions
             End Get
         End Property
 
+        ''' <summary>Le dernier envoi (rang le plus élevé) du document, Nothing s'il n'en a aucun.</summary>
+        Public ReadOnly Property DernierSuivi As EditHistoSuiviFact
+            Get
+                If Suivis Is Nothing Then Return Nothing
+                Return Suivis.OrderBy(Function(s) s.Rang).LastOrDefault()
+            End Get
+        End Property
+
+        ''' <summary>Les vues de chaque envoi du document (une par rang), sans changer son état.</summary>
+        Public ReadOnly Property EditHistoViewCollection As EditHistoViewFactCollection
+            Get
+                Dim lockId As Guid = LockDateStateValue()
+                Try
+                    Return EditHistoViewFactCollection.NewInstance(Me)
+                Finally
+                    UnlockDataStateValue(lockId)
+                End Try
+            End Get
+        End Property
+
         ''' <summary>Le modèle qui a servi à éditer ce document.</summary>
         Public Shadows ReadOnly Property Modele As FacturationModeleEdition
             Get

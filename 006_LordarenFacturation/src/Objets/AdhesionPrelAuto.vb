@@ -1026,7 +1026,7 @@ Namespace Objets
             paramIdAdhesion.Value = SqlServerWorker.FillParameter(adhPrelAuto.IdAdhesion)
             ' NumeroTiers must not be Nothing here. OnValidating checks the tiers before calling
             ' this.
-            paramTypeTiers.Value = SqlServerWorker.FillParameter(adhPrelAuto.NumeroTiers.TypeTiers)
+            paramTypeTiers.Value = SqlServerWorker.FillParameter(CInt(adhPrelAuto.NumeroTiers.TypeTiers))
             paramNumeroTiers.Value = SqlServerWorker.FillParameter(adhPrelAuto.NumeroTiers.Numero)
             paramCdOrganisme.Value = SqlServerWorker.FillParameter(adhPrelAuto.CodeOrganisme)
             paramCdCatPrest.Value = SqlServerWorker.FillParameter(adhPrelAuto.CodeCategoriePrestation)

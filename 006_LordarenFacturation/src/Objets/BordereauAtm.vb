@@ -1150,12 +1150,12 @@ Echec_Validation:
         Dim totVerse As New TotalCvo()
         If bordereauxAnnee.Any Then
             For Each calc In bordereauxAnnee
-                totVerse.AddCvo(calc)
+                totVerse.AddCvo(calc, True)
             Next
         End If
         If facturesAnnee.Any Then
             For Each calcs In facturesAnnee
-                totVerse.AddCvo(calcs)
+                totVerse.AddCvo(calcs, True)
             Next
         End If
         If Not totVerse.HasCvo Then

@@ -866,7 +866,7 @@ Namespace Objets
 
                 ' Dictionary.Add throws ArgumentException if queryResult holds two accounts with
                 ' the same id.
-                For Each item In queryResult
+                For Each item As CompteAnalytique In queryResult
                     Me.Add(item.IdCompteAnalytique, item)
                 Next
             End Sub

@@ -594,7 +594,7 @@ Namespace Objets
             If idCotis <= 0 Then Return Nothing
             Dim dr As DataRow = ReadData(idCotis)
             If dr Is Nothing Then Return Nothing
-            Return New Cotisation(dr)
+            Return New Cotisation(dr, 1)
         End Function
 
 
@@ -613,7 +613,7 @@ Namespace Objets
 
             If dr Is Nothing Then Return Nothing
 
-            Return New Cotisation(dr)
+            Return New Cotisation(dr, 1)
         End Function
 
 #End Region

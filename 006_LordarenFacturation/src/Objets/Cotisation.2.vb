@@ -311,7 +311,7 @@ ERROR_EXIT:
          Dim typeTiers As Lordaren.InterServices.Objets.TypeTiersEnum = CType(CInt(dRow.Item("TypeTiers")), Lordaren.InterServices.Objets.TypeTiersEnum)
          ' The holder number is used only for members whose NumDetenteur is not null, and it is
          ' trimmed. All other tiers are identified by number and type alone.
-         Me._NumeroTiers = If(typeTiers = InterServices.Objets.TypeTiersEnum.Adherent And Not dRow.IsNull("NumDetenteur"),
+         Me._NumeroTiers = If(typeTiers = InterServices.Objets.TypeTiersEnum.Cheptel And Not dRow.IsNull("NumDetenteur"),
             New Lordaren.InterServices.Objets.IdentifiantTiers(dRow.Item("NumeroTiers").ToString, typeTiers, dRow.Item("NumDetenteur").ToString.Trim),
             New Lordaren.InterServices.Objets.IdentifiantTiers(dRow.Item("NumeroTiers").ToString, typeTiers))
 

@@ -762,7 +762,7 @@ Namespace Objets
 			'Suppression de l'idDemFact dans les factures : Evite une violation de contrainte de clé étrangère dans la BDD
 			If Me.Factures.Count > 0 Then
 				For Each fact In Me.Factures
-					fact.OterDemandeFacturationEVSAREL()
+					fact.OterDemandeFacturationCA67()
 				Next
 			End If
 

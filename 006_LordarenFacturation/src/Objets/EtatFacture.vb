@@ -15,5 +15,8 @@ Namespace Objets
         TransfertDette = 5
         Transmis = 6
         Gratuit = 7
+        ' Partly paid, due dates not passed (waiting for the rest), or past the limit (unpaid).
+        PartiellementPaye = Attente
+        PartiellementPayeHorsLimite = Impaye
     End Enum
 End Namespace

@@ -478,7 +478,7 @@ Partial Public Class Facture
         ' Créateur de la facture
         Dim type As InterServices.Objets.TypeTiersEnum = CType(CInt(dRow("TypeTiers")), Global.Lordaren.InterServices.Objets.TypeTiersEnum)
         ' #4632 : incident survenu sur la 45521, probablement un ancien enregistrement issu d'anciennes versions de Pringles ??
-        If type = Lordaren.InterServices.Objets.TypeTiersEnum.Detenteur And Not dRow.IsNull("NumDetenteur") Then
+        If type = Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel And Not dRow.IsNull("NumDetenteur") Then
             ' The holder number is attached only when the row is of holder type and NumDetenteur
             ' is not NULL, and it is trimmed. Other holder rows load without it, and OnValidating
             ' then refuses to save them.
@@ -749,7 +749,7 @@ Partial Public Class Facture
         End If
 
         ' Both sides of And are evaluated; _NumeroTiers must not be Nothing here.
-        If _NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Detenteur And String.IsNullOrEmpty(_NumeroTiers.NumeroDetenteur) Then
+        If _NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel And String.IsNullOrEmpty(_NumeroTiers.NumeroDetenteur) Then
             UserMessage.MessageWarning(WarnTitleSaisieIncomplete, "Un numéro de détenteur doit être associé à un tiers de type cheptel !")
             e.Validated = False
             Exit Sub

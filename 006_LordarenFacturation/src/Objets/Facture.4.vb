@@ -312,7 +312,7 @@ Namespace Objets
 
                 ' The cattle number is filled only for a tiers whose NumeroTiers is of type
                 ' Personne. Other tiers get an empty string.
-                If _Tiers IsNot Nothing AndAlso _Tiers.NumeroTiers IsNot Nothing AndAlso _Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Personne Then
+                If _Tiers IsNot Nothing AndAlso _Tiers.NumeroTiers IsNot Nothing AndAlso _Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
                     Return _Tiers.NumeroTiers.ToString
                 End If
                 Return String.Empty
@@ -326,7 +326,7 @@ Namespace Objets
 
                 ' The department is derived from NumeroTiers only for a Personne tiers. In every
                 ' other case the result is Nothing.
-                If _Tiers IsNot Nothing AndAlso _Tiers.NumeroTiers IsNot Nothing AndAlso _Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Personne Then
+                If _Tiers IsNot Nothing AndAlso _Tiers.NumeroTiers IsNot Nothing AndAlso _Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
                     Return _Tiers.NumeroTiers.ToDepartement
                 End If
 

@@ -65,7 +65,7 @@ Namespace Objets
             Return
           End If
 
-          If _NumeroTiers.TypeTiers = TypeTiersEnum.Detenteur Then
+          If _NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
 
             ' Reset on every holder load so a flag from an earlier load does not carry over.
             _TiersNotActif = False

@@ -82,7 +82,7 @@ Namespace Objets
         ''' Reads one invoice row by id. The Load overloads treat Nothing as no such invoice.
         ''' </summary>
         Protected Shared Function ReadData(ByVal idFacture As Integer) As DataRow
-            Return CType(Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_Id",
+            Return CType(InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_Id",
                                                                              New SqlParameter("@IdFacture", idFacture)), DataRow)
         End Function
 
@@ -104,7 +104,7 @@ Namespace Objets
         Public Shared Function Load(ByVal cde As Commande) As Facture
             If cde Is Nothing Then Throw New ArgumentNullException("cde")
             If cde.IdCommande <= 0 Then Return Nothing
-            Dim dRow = CType(Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_Cde",
+            Dim dRow = CType(InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_Cde",
                                                                                  New SqlParameter("@CdCommande", cde.IdCommande)), DataRow)
             If dRow Is Nothing Then Return Nothing
             Return New Facture(dRow, 1)
@@ -117,7 +117,7 @@ Namespace Objets
         Public Shared Function Load(ByVal cotis As Cotisation) As Facture
             If cotis Is Nothing Then Throw New ArgumentNullException("cotis")
             If cotis.IdComplementCotisation <= 0 Then Return Nothing
-            Dim dRow = CType(Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_ComplCotisation",
+            Dim dRow = CType(InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_ComplCotisation",
                                                                                  New SqlParameter("@CdComplCotisation", cotis.IdComplementCotisation)), DataRow)
             If dRow Is Nothing Then Return Nothing
             Return New Facture(dRow, 1)
@@ -132,7 +132,7 @@ Namespace Objets
             If cdAnnee Is Nothing Then Throw New ArgumentNullException("cdAnnee")
             If orga Is Nothing Then Throw New ArgumentNullException("orga")
 
-            Dim dRow = CType(Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_NumAnneeOrganisme",
+            Dim dRow = CType(InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_NumAnneeOrganisme",
                                                                                  New SqlParameter("@NumOrdre", sNumFact),
                                                                                  New SqlParameter("@Annee", cdAnnee),
                                                                                  New SqlParameter("@CdOrganisme", orga.IdOrganisme)), DataRow)
@@ -152,7 +152,7 @@ Namespace Objets
         Public Shared Function LoadFromTrfAtm(ByVal cotis As BilanCvoCotisation) As Facture
             If cotis Is Nothing Then Throw New ArgumentNullException("cotis")
             If cotis.CodeCotisation <= 0 Then Return Nothing
-            Dim dRow = CType(Data.InterServicesDataWorker.NewInstance.GetDataRow(
+            Dim dRow = CType(InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(
                     CommandType.StoredProcedure, "dbo.sp_get_FAC_FACTURE_ComplCotisationAtm",
                     New SqlParameter("@CdComplCotisTrfAtm", cotis.CodeCotisation)), DataRow)
             If dRow Is Nothing Then Return Nothing
@@ -167,7 +167,7 @@ Namespace Objets
         Public Shared Function TitreExists(ByVal fact As Facture) As Boolean
             If fact Is Nothing Then Throw New ArgumentNullException("fact")
             If fact.AnneeTitre Is Nothing OrElse fact.NumeroTitre = 0 Then Return False
-            Return CInt(Data.InterServicesDataWorker.NewInstance.ExecuteScalar(
+            Return CInt(InterServices.Data.InterServicesDataWorker.NewInstance.ExecuteScalar(
                     CommandType.StoredProcedure, "dbo.sp_getexists_FAC_FACTURE_NumTitre",
                     New SqlParameter("@CdAnneeTitre", fact.AnneeTitre.Notation2Chiffres),
                     New SqlParameter("@NumTitre", fact.NumeroTitre),
@@ -182,7 +182,7 @@ Namespace Objets
         Public Shared Function OrdreDansLotPaiementsExists(ByVal fact As Facture) As Boolean
             If fact Is Nothing Then Throw New ArgumentNullException("fact")
             If fact.LotPaiements Is Nothing OrElse fact.OrdreLotPaiements = 0 Then Return False
-            Return CInt(Data.InterServicesDataWorker.NewInstance.ExecuteScalar(
+            Return CInt(InterServices.Data.InterServicesDataWorker.NewInstance.ExecuteScalar(
                     CommandType.StoredProcedure, "dbo.sp_getexists_FAC_FACTURE_OrdrePourLotPaiements",
                     New SqlParameter("@CdLotPaiements", fact.CodeLotPaiements),
                     New SqlParameter("@OrdreLotPaiements", fact.OrdreLotPaiements),

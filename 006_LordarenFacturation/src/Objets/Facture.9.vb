@@ -128,7 +128,7 @@ Namespace Objets
                         fact.Paiements.UnlockListChangedEvent(eventLock)
                     End If
 
-                    If fact.ModeArrondiArticle = TypeModeArrondi.Fact Then
+                    If fact.ModeArrondiArticle = Global.Lordaren.Facturation.Objets.ModeArrondiArticle.Arrondi Then
                         ' In invoice rounding mode each side is rounded to 2 decimals before
                         ' subtracting, using Decimal.Round's default midpoint-to-even rule:
                         ' 100.125 - 50.004 gives 100.12 - 50.00 = 50.12 instead of 50.121.
@@ -410,6 +410,7 @@ Namespace Objets
         Protected Friend Enum TypeDateFind
             First
             Last
+            PremiereEdition = First
         End Enum
 
         Private Enum TypeMajDemFact

@@ -136,11 +136,7 @@ Namespace Objets
                 c = Nothing
             Else
                 ' The loading event is fired, and dispatchEventChanged is false.
-                c.Fill( _
-                    fireLoadingEvent:=True, _
-                    dispatchEventChanged:=False, _
-                    data:=dt _
-                    )
+                c.Fill(True, dt)
             End If
 
             BaseDataEntityCollection(Of FacturePaiementMuse).DisconnectDataProcessingEvents(c, w, handler)
@@ -168,11 +164,7 @@ Namespace Objets
             If (dt Is Nothing) Then
                 c = Nothing
             Else
-                c.Fill( _
-                    fireLoadingEvent:=True, _
-                    dispatchEventChanged:=False, _
-                    data:=dt _
-                    )
+                c.Fill(True, dt)
             End If
 
             BaseDataEntityCollection(Of FacturePaiementMuse).DisconnectDataProcessingEvents(c, w, handler)
@@ -201,11 +193,7 @@ Namespace Objets
             If (dt Is Nothing) Then
                 c = Nothing
             Else
-                c.Fill( _
-                    fireLoadingEvent:=True, _
-                    dispatchEventChanged:=False, _
-                    data:=dt _
-                    )
+                c.Fill(True, dt)
             End If
 
             BaseDataEntityCollection(Of FacturePaiementMuse).DisconnectDataProcessingEvents(c, w, handler)

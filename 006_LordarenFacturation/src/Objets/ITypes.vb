@@ -16,6 +16,9 @@ Namespace Objets
         NonDefini
         ReprisePrelNational
         MandatSepa
+        ' Mandates taken over from the national direct debits (reference "++...") and new ones.
+        Constituee = ReprisePrelNational
+        EnCours = MandatSepa
     End Enum
     'Mode de facturation : Prorata cheptel Bovins ou forfaitaire
     Public Enum ModeFacturation

@@ -235,14 +235,17 @@ Namespace Objets
                 Throw New ArgumentNullException("elt")
             End If
 
+            ' The count is read before the base add: read after it, an unset count would already
+            ' see the new HT and count elt twice. Pieces and UBE are added only when elt has a
+            ' non-zero HT.
+            Dim nbPiecesAvant As Integer = NombrePieces
+
             ' Appléer la base
             MyBase.Add(elt)
 
-            ' The base add runs first, so NombrePieces here reads the already updated HT. Pieces
-            ' and UBE are added only when elt has a non-zero HT.
             If elt.HasValue Then
                 ' Ajout du nombre de pièces
-                _NbPieces = NombrePieces + elt.NombrePieces
+                _NbPieces = nbPiecesAvant + elt.NombrePieces
 
                 ' Total de l'Ube 
                 TotalUbe += elt.TotalUbe
@@ -259,13 +262,16 @@ Namespace Objets
                 Throw New ArgumentNullException("elt")
             End If
 
+            ' As in Add, the count is read before the base changes HT.
+            Dim nbPiecesAvant As Integer = NombrePieces
+
             ' Appléer la base
             MyBase.Subtract(elt)
 
             ' A count that drops below zero is read back by NombrePieces as the unset marker.
             If elt.HasValue Then
                 ' Ajout du nombre de pièces
-                _NbPieces = NombrePieces - elt.NombrePieces
+                _NbPieces = nbPiecesAvant - elt.NombrePieces
 
                 ' Total de l'Ube 
                 TotalUbe -= elt.TotalUbe

@@ -363,7 +363,7 @@ Namespace Objets
       Dim col As TarifArticleCollection = NewInstance
 
       ' On recherche les tarifs "Forfaits CIE"
-      For Each item In colTarifs
+      For Each item As TarifArticle In colTarifs
         If item.IsForfaitCIE Then
           col.Add(item)
         End If

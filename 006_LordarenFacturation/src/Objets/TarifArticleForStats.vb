@@ -596,7 +596,7 @@ Namespace Objets
         Throw New ArgumentNullException("queryResult")
       End If
 
-      For Each item In queryResult
+      For Each item As Article In queryResult
         Dim stats As New TarifArticleForStats(item)
 
         With stats
@@ -618,7 +618,7 @@ Namespace Objets
         Throw New ArgumentNullException("queryResult")
       End If
 
-      For Each item In queryResult
+      For Each item As Facture In queryResult
         With item
           ' Only ActiveItems of each invoice are counted. Lines from different invoices with the
           ' same key are merged into one entry, and their distinct parent codes are kept.

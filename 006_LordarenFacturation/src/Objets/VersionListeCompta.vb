@@ -308,7 +308,7 @@ Namespace Objets
             End If
             dRow.BeginEdit()
             dRow("CdTypeCotisation") = typeCotis.IdTypeCotisation
-            dRow("CdOrganisme") = typeCotis.Organisme.Id
+            dRow("CdOrganisme") = typeCotis.Organisme.IdOrganisme
             dRow.EndEdit()
         End Sub
 

@@ -166,7 +166,7 @@ Namespace Objets
             typeTiersCpt = CType(dRow.Item("TypeTiers"), TypeTiersEnum)
             ' The holder number is kept only for account-type tiers that have one, and it is
             ' trimmed. All other rows get an identifier without a holder.
-            If typeTiersCpt = TypeTiersEnum.Compte And Not dRow.IsNull("NumDetenteur") Then
+            If typeTiersCpt = TypeTiersEnum.Cheptel And Not dRow.IsNull("NumDetenteur") Then
                 _NumeroTiers = New IdentifiantTiers(dRow.Item("NumeroTiers").ToString(), typeTiersCpt, dRow.Item("NumDetenteur").ToString().Trim())
             Else
                 _NumeroTiers = New IdentifiantTiers(dRow.Item("NumeroTiers").ToString(), typeTiersCpt)
@@ -551,7 +551,7 @@ Namespace Objets
                     Return Nothing
                 ElseIf Not _NumeroTiers.IsValid Then
                     Return Nothing
-                ElseIf _NumeroTiers.TypeTiers = TypeTiersEnum.Compte Then
+                ElseIf _NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
                     Dim ti As Tiers = Lordaren.InterServices.Objets.Tiers.LoadTiers(_NumeroTiers, _DtValeur)
                     ' This is a fallback chain for accounts. First the tiers is loaded as of the
                     ' value date. If none is found, or if the one found has a different holder
@@ -631,8 +631,8 @@ Namespace Objets
                 ' An order takes priority over a contribution supplement. Each read of Commande or
                 ' ComplementCotisation loads the entity again, so one call can load the same
                 ' entity twice.
-                If Me.Commande IsNot Nothing Then Return Me.Commande.ModeleBonCommande
-                If Me.ComplementCotisation IsNot Nothing Then Return Me.ComplementCotisation.ModeleBonCotisation
+                If Me.Commande IsNot Nothing Then Return TryCast(Me.Commande.ModeleBonCommande, IBonPublipostage)
+                If Me.ComplementCotisation IsNot Nothing Then Return TryCast(Me.ComplementCotisation.ModeleBonCotisation, IBonPublipostage)
                 '
                 Return Nothing
             End Get

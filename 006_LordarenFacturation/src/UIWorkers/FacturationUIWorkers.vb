@@ -286,7 +286,7 @@ Namespace UIWorkers
         ''' </summary>
         Public ReadOnly Property TypeTiersDefaut() As Lordaren.InterServices.Objets.TypeTiersEnum Implements Lordaren.Core.UI.IHistoriqueEditionsUIWorker.TypeTiersDefaut
             Get
-                Return Lordaren.InterServices.Objets.TypeTiersEnum.Producteur
+                Return Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel
             End Get
         End Property
 
@@ -362,7 +362,7 @@ Namespace UIWorkers
         ''' </summary>
         Public ReadOnly Property TypeTiersDefaut() As Lordaren.InterServices.Objets.TypeTiersEnum Implements Lordaren.Core.UI.IHistoriqueEditionsUIWorker.TypeTiersDefaut
             Get
-                Return Lordaren.InterServices.Objets.TypeTiersEnum.Producteur
+                Return Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel
             End Get
         End Property
         Public ReadOnly Property AllowedTiers() As Lordaren.InterServices.Objets.TiersFilterMode Implements Lordaren.Core.UI.IHistoriqueEditionsUIWorker.AllowedTiers

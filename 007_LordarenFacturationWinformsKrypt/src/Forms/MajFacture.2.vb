@@ -472,7 +472,7 @@ Partial Public NotInheritable Class MajFacture
     Private Sub MajAffiche_Destinataire()
         If Not _Facture Is Nothing Then
             ' The holder control applies only to Detenteur third parties.
-            Me.ctlDetenteur.Visible = _Facture.NumeroTiers.TypeTiers = Lordaren.InterServices.Objets.TypeTiersEnum.Detenteur
+            Me.ctlDetenteur.Visible = _Facture.NumeroTiers.TypeTiers = Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel
 
             ' Address fields are locked on read-only invoices and on contribution complements. The
             ' reload button follows the same rule.

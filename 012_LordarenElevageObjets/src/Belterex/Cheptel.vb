@@ -15,6 +15,9 @@ Public Class Cheptel
     Inherits Lordaren.InterServices.Objets.Tiers
     Implements GallaTor.Objets.Core.ICopyable(Of Cheptel)
 
+    ''' <summary>Country code of the French herds.</summary>
+    Public Const CodePays_FR As String = "FR"
+
     Private _PaysDetenteurActuel As String
     Private _Loaded_AdresseSite As Boolean
     Private _AdresseSite As AdresseSite

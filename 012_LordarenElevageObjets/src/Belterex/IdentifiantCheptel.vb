@@ -41,7 +41,7 @@ Namespace Belterex
         Private Sub New(ByVal paysCheptel As String, ByVal numeroCheptel As String, ByVal numeroDetenteur As String)
             ' Every herd identifier built through this constructor gets the type
             ' Cheptels_Service_Elevage.
-            MyBase.New(paysCheptel, numeroCheptel, TypeTiersEnum.Cheptels_Service_Elevage, numeroDetenteur)
+            MyBase.New(paysCheptel, numeroCheptel, TypeTiersEnum.Cheptel, numeroDetenteur)
         End Sub
 
         ''' <summary>

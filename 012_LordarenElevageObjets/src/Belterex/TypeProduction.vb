@@ -12,5 +12,6 @@ Namespace Belterex
         BL = Viande
         BIM = Mixte
         Aucune = NonDefini
+        Lait = Laitier
     End Enum
 End Namespace

@@ -234,7 +234,7 @@ Public NotInheritable Class TiersDetenteurSelector
 
       If _BaseTiers Is Nothing Then
         _ColDetenteurs = TiersCollection.NewInstance()
-      ElseIf _BaseTiers.NumeroTiers.TypeTiers = TypeTiersEnum.Ancien Then
+      ElseIf _BaseTiers.NumeroTiers.TypeTiers = TypeTiersEnum.CheptelAncienFormat Then
         Dim colDetenteur = TiersCollection.LoadNumTiers(_BaseTiers.NumeroTiers)
         _ColDetenteurs = TiersCollection.NewInstance(colDetenteur.OrderByDescending(Function(ti) ti.DateDebutActivite))
       Else
@@ -287,7 +287,7 @@ Public NotInheritable Class TiersDetenteurSelector
 
       ' A default selection is passed only for Ancien numbers, and it is the base party itself.
       ' Otherwise the combo's own default applies.
-      Dim defaultValue = If(_BaseTiers Is Nothing OrElse _BaseTiers.NumeroTiers.TypeTiers <> TypeTiersEnum.Ancien, Nothing, _BaseTiers)
+      Dim defaultValue = If(_BaseTiers Is Nothing OrElse _BaseTiers.NumeroTiers.TypeTiers <> TypeTiersEnum.CheptelAncienFormat, Nothing, _BaseTiers)
 
       If defaultValue Is Nothing Then
         cmbDetenteur.Initialize(values)

@@ -152,7 +152,7 @@ Public NotInheritable Class TiersSelector
         _PropNumTiersEnabled = True
         _PropMaxLength = 12
         ' Starting from Inconnu makes the first SelectTypeTiers call to a real type go through.
-        _TypeSelectedTiers = TypeTiersEnum.Inconnu
+        _TypeSelectedTiers = TypeTiersEnum.None
 
         ' La hauteur de ce contrôle doit toujours être = à la hauteur de la zone de saisie
         Height = txtNumTiers.Height
@@ -169,7 +169,7 @@ Public NotInheritable Class TiersSelector
 
         ' Type de tiers par défaut
         If _User Is Nothing Then
-            SelectTypeTiers(TypeTiersEnum.Inconnu)
+            SelectTypeTiers(TypeTiersEnum.None)
         Else
             SelectTypeTiers(_User.DefaultTiersType)
         End If
@@ -177,7 +177,7 @@ Public NotInheritable Class TiersSelector
         ' On informe les choix de menu contextuel de ce qu'ils représentent
         cmnuChoixCheptel.Tag = TypeTiersEnum.Cheptel
         ' ContextMenu_CheckedChanged reads these Tags to know which type was picked.
-        cmnuChoixEntrepriseAgricole.Tag = TypeTiersEnum.EntrepriseAgricole
+        cmnuChoixEntrepriseAgricole.Tag = TypeTiersEnum.EntrepriseBellemex
 
         ' RaZ complet du contrôle
         Reset()
@@ -349,14 +349,14 @@ Public NotInheritable Class TiersSelector
         Get
 
             Select Case _TypeSelectedTiers
-                Case TypeTiersEnum.EntrepriseAgricole
+                Case TypeTiersEnum.EntrepriseBellemex
                     Dim TestLong As Long
                     If Long.TryParse(txtNumTiers.Text, TestLong) Then
                         ' A number of zeros, e.g. "000", parses to 0 and counts as incomplete.
                         Return TestLong > 0
                     End If
                     Return False
-                Case TypeTiersEnum.Inconnu
+                Case TypeTiersEnum.None
                     Return True
                 Case TypeTiersEnum.Cheptel, TypeTiersEnum.CheptelAncienFormat
                     ' A herd number is complete only at exactly CurrentMaxLength characters.
@@ -582,11 +582,11 @@ Public NotInheritable Class TiersSelector
             _TypeSelectedTiers = eType
         Else
             ' Type non supporté, or le type actuel est déjà non supporté donc rien à modifier
-            If _PossibleTiersList.Contains(_TypeSelectedTiers) OrElse _TypeSelectedTiers = TypeTiersEnum.Inconnu Then
+            If _PossibleTiersList.Contains(_TypeSelectedTiers) OrElse _TypeSelectedTiers = TypeTiersEnum.None Then
                 Exit Sub
             End If
             ' Type non supporté, et le type actuel est supporté : on fait un RaZ
-            _TypeSelectedTiers = TypeTiersEnum.Inconnu
+            _TypeSelectedTiers = TypeTiersEnum.None
         End If
 
         ' Que l'on change, ou que l'on fasse un Reset complet, faut virer le text entré à la main du TextBox
@@ -637,11 +637,11 @@ Public NotInheritable Class TiersSelector
                     cmnuChoixCheptel.Checked = True
                     _MaxLength = IdentifiantTiers.GiveLongueurNumeroDefaut(TypeTiersEnum.Cheptel)
 
-                Case TypeTiersEnum.EntrepriseAgricole
+                Case TypeTiersEnum.EntrepriseBellemex
                     cmnuChoixEntrepriseAgricole.Checked = True
-                    _MaxLength = IdentifiantTiers.GiveLongueurNumeroDefaut(TypeTiersEnum.EntrepriseAgricole)
+                    _MaxLength = IdentifiantTiers.GiveLongueurNumeroDefaut(TypeTiersEnum.EntrepriseBellemex)
 
-                Case TypeTiersEnum.CheptelAncienFormat, TypeTiersEnum.Inconnu
+                Case TypeTiersEnum.CheptelAncienFormat, TypeTiersEnum.None
                     cmnuChoixCheptel.Checked = False
                     cmnuChoixEntrepriseAgricole.Checked = False
                     _MaxLength = _PropMaxLength
@@ -655,7 +655,7 @@ Public NotInheritable Class TiersSelector
         txtNumTiers.MaxLength = _MaxLength
 
         Select Case _TypeSelectedTiers
-            Case TypeTiersEnum.EntrepriseAgricole
+            Case TypeTiersEnum.EntrepriseBellemex
                 BoolCheck = False
                 txtEnteteNumero.Enabled = BoolCheck
                 txtEnteteNumero.Visible = True
@@ -667,7 +667,7 @@ Public NotInheritable Class TiersSelector
                 txtEnteteNumero.Visible = True
                 lblEnteteNumero.Visible = BoolCheck
                 txtNumTiers.Enabled = _PropNumTiersEnabled
-            Case TypeTiersEnum.Inconnu
+            Case TypeTiersEnum.None
                 BoolCheck = False
                 txtEnteteNumero.Enabled = BoolCheck
                 txtEnteteNumero.Visible = BoolCheck
@@ -692,7 +692,7 @@ Public NotInheritable Class TiersSelector
         dbbChoixTypeTiers.Enabled = _
             (_PossibleTiersList IsNot Nothing AndAlso _PossibleTiersList.Count > 1 AndAlso
              Not DesignMode AndAlso
-             (txtEnteteNumero.Enabled Or txtNumTiers.Enabled Or _TypeSelectedTiers = TypeTiersEnum.Inconnu))
+             (txtEnteteNumero.Enabled Or txtNumTiers.Enabled Or _TypeSelectedTiers = TypeTiersEnum.None))
 
     End Sub
 
@@ -712,21 +712,21 @@ Public NotInheritable Class TiersSelector
             Case TiersFilterMode.Cheptel
                 _PossibleTiersList.Add(TypeTiersEnum.Cheptel)
             Case TiersFilterMode.EntreprisesAgricoles
-                _PossibleTiersList.Add(TypeTiersEnum.EntrepriseAgricole)
+                _PossibleTiersList.Add(TypeTiersEnum.EntrepriseBellemex)
             Case TiersFilterMode.EntreprisesAgricolesEtCheptel
                 _PossibleTiersList.Add(TypeTiersEnum.Cheptel)
-                _PossibleTiersList.Add(TypeTiersEnum.EntrepriseAgricole)
+                _PossibleTiersList.Add(TypeTiersEnum.EntrepriseBellemex)
             ' All yields the same two types as EntreprisesAgricolesEtCheptel.
             Case TiersFilterMode.All
                 _PossibleTiersList.Add(TypeTiersEnum.Cheptel)
-                _PossibleTiersList.Add(TypeTiersEnum.EntrepriseAgricole)
+                _PossibleTiersList.Add(TypeTiersEnum.EntrepriseBellemex)
             Case TiersFilterMode.None
                 ' On ne fait rien ;-)
         End Select
 
         ' Affectation de la visibilité des choix du chp
         cmnuChoixCheptel.Visible = _PossibleTiersList.Contains(TypeTiersEnum.Cheptel)
-        cmnuChoixEntrepriseAgricole.Visible = _PossibleTiersList.Contains(TypeTiersEnum.EntrepriseAgricole)
+        cmnuChoixEntrepriseAgricole.Visible = _PossibleTiersList.Contains(TypeTiersEnum.EntrepriseBellemex)
 
         ' Dans le cas ou la liste des tiers autorisés fait que NONE est séléctionné dans le liste, il faut le changer !
         If Not _PossibleTiersList.Contains(_TypeSelectedTiers) Then
@@ -737,7 +737,7 @@ Public NotInheritable Class TiersSelector
             ElseIf _PossibleTiersList.Count > 0 Then
                 SelectTypeTiers(_PossibleTiersList.Item(0))
             Else
-                SelectTypeTiers(TypeTiersEnum.Inconnu)
+                SelectTypeTiers(TypeTiersEnum.None)
             End If
 
         Else

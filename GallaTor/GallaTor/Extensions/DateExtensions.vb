@@ -9,6 +9,14 @@ Namespace GallaTor.Extensions
 	Public Module DateExtensions
 
 		''' <summary>
+		''' True when the date carries a time of day (other than midnight).
+		''' </summary>
+		<Extension>
+		Public Function HasTime(ByVal value As Date) As Boolean
+			Return value.TimeOfDay <> TimeSpan.Zero
+		End Function
+
+		''' <summary>
 		''' A duration as "hh:mm:ss", preceded by the days when there are any ("2j 03:04:05").
 		''' </summary>
 		<Extension>

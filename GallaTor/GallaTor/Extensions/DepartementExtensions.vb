@@ -25,6 +25,14 @@ Namespace GallaTor.Extensions
 			End Select
 		End Function
 
+		''' <summary>
+		''' The number of a department written with two digits at least ("67", "05").
+		''' </summary>
+		<Extension>
+		Public Function ToNumberString(ByVal dept As Departement) As String
+			Return CInt(dept).ToString("00", Globalization.CultureInfo.InvariantCulture)
+		End Function
+
 	End Module
 
 End Namespace

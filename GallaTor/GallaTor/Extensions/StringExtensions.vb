@@ -44,6 +44,47 @@ Namespace GallaTor.Extensions
 			Return value.Substring(0, length)
 		End Function
 
+		''' <summary>
+		''' The first characters of the text, at most the given length (see ToLimitedString).
+		''' </summary>
+		<Extension>
+		Public Function Left(ByVal value As String, ByVal length As Integer) As String
+			Return value.ToLimitedString(length)
+		End Function
+
+		''' <summary>
+		''' The last characters of the text, at most the given length: "An_2015".Right(4) gives "2015".
+		''' </summary>
+		<Extension>
+		Public Function Right(ByVal value As String, ByVal length As Integer) As String
+			If value Is Nothing OrElse value.Length <= length Then Return value
+			Return value.Substring(value.Length - length)
+		End Function
+
+		''' <summary>
+		''' The text as a Word field shows it over several lines: each line break becomes Word's
+		''' paragraph mark (a carriage return alone).
+		''' </summary>
+		<Extension>
+		Public Function ToPrintString(ByVal value As String) As String
+			If value Is Nothing Then Return String.Empty
+			Return value.Replace(ControlChars.CrLf, ControlChars.Cr).Replace(ControlChars.Lf, ControlChars.Cr)
+		End Function
+
+		''' <summary>
+		''' The date the text holds (current culture, or yyyyMMdd, ddMMyyyy, ddMMyy), Date.MinValue
+		''' when it holds none.
+		''' </summary>
+		<Extension>
+		Public Function ToDateOrDefault(ByVal value As String) As Date
+			Dim result As Date
+			If String.IsNullOrWhiteSpace(value) Then Return Date.MinValue
+			Dim text As String = value.Trim()
+			If Date.TryParse(text, CultureInfo.CurrentCulture, DateTimeStyles.None, result) Then Return result
+			If Date.TryParseExact(text, New String() {"yyyyMMdd", "ddMMyyyy", "ddMMyy"}, CultureInfo.InvariantCulture, DateTimeStyles.None, result) Then Return result
+			Return Date.MinValue
+		End Function
+
 	End Module
 
 End Namespace

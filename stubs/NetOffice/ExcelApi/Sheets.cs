@@ -91,6 +91,9 @@ namespace NetOffice.ExcelApi
         /// <summary>All the sheet's cells; Cells(row, column) gives one.</summary>
         public Range Cells { get { return new ExcelApi.Range(this, 1, 1, ExcelApi.Range.MaxRows, ExcelApi.Range.MaxColumns, RangeCount.Cells); } }
 
+        /// <summary>All the sheet's columns; Columns("A:A") gives some by address.</summary>
+        public Range Columns { get { return new ExcelApi.Range(this, 1, 1, ExcelApi.Range.MaxRows, ExcelApi.Range.MaxColumns, RangeCount.Columns); } }
+
         /// <summary>A range by address ("B3", "B3:D5", "A:A") or by its two corner ranges.</summary>
         public Range Range(object cell1, object cell2 = null)
         {

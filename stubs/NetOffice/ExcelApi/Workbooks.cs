@@ -63,6 +63,9 @@ namespace NetOffice.ExcelApi
             LastFileFormat = fileFormat;
         }
 
+        /// <summary>Saves where the workbook was last saved to, or else opened from (recorded in SavedAs).</summary>
+        public void Save() { _savedAs.Add(_savedAs.Count > 0 ? _savedAs[_savedAs.Count - 1] : OpenedFrom); }
+
         public void Close(object SaveChanges = null) { Closed = true; }
     }
 }

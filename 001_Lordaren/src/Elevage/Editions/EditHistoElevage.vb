@@ -274,7 +274,7 @@ Namespace Elevage.Editions
 
             ' The link is reset before filling. A row with null ExtLinkID or ExtLinkType then
             ' yields id 0 with no link type, instead of keeping a link from an earlier fill.
-            Me.ExternalLink = New EditLinkedObjectElevage(0, Interservices.Objets.LinkedObject.NoLink)
+            Me.ExternalLink = New EditLinkedObjectElevage(0, LinkedObject.NoLink)
 
             MyBase.FillEntityFromDataRow(dRow, rowPosition)
 
@@ -286,10 +286,10 @@ Namespace Elevage.Editions
             If (Not dRow.IsNull("CdEdition")) Then _CodeModele = CInt(dRow("CdEdition"))
             If (Not dRow.IsNull("TypeEdition")) Then _TypeEdition = CType(CInt(dRow("TypeEdition")), GallaTor.Objets.Editions.ModeEdition)
             If (Not dRow.IsNull("ExtLinkID")) Then Me.ExternalLink.Id = CInt(dRow("ExtLinkID"))
-            If (Not dRow.IsNull("ExtLinkType")) Then Me.ExternalLink.TypeObjet = CType(CInt(dRow("ExtLinkType")), Interservices.Objets.LinkedObject)
+            If (Not dRow.IsNull("ExtLinkType")) Then Me.ExternalLink.TypeObjet = CType(CInt(dRow("ExtLinkType")), LinkedObject)
             If (Not dRow.IsNull("TypeTiers")) Then _TypeTiers = CType(CInt(dRow("TypeTiers")), TypeTiersEnum)
             If (Not dRow.IsNull("CdAnnee")) Then _Annee = New Annee(dRow("CdAnnee").ToString)
-            If (Not dRow.IsNull("CdOrganisme")) Then _CodeOrganisme = dRow("CdOrganisme").ToString
+            If (Not dRow.IsNull("CdOrganisme")) Then MyBase.CodeOrganisme = dRow("CdOrganisme").ToString
             ' The recipient is resolved again on next access, from the code and type just read.
             _Loaded_Tiers = False
 

@@ -131,7 +131,7 @@ Namespace Elevage.Editions
             If Me.DataState = GallaTor.Objets.Core.DataState.Nouveau Then Return True
             'Rang est le dernier de la liste
             If Not (Me.EstDernierRang) Then
-                UI.Core.UserMessage.MessageCritical(Me.WarnTitleSuppressionImpossible, "La suppression de cette édition est impossible car elle n'est pas la dernière en date.")
+                GallaTor.UI.Core.UserMessage.MessageCritical(Me.WarnTitleSuppressionImpossible, "La suppression de cette édition est impossible car elle n'est pas la dernière en date.")
                 Return False
             End If
 

@@ -31,12 +31,12 @@ Namespace Elevage.UIWorkers
         ''' <summary>
         ''' Obtient l'objet d'édition des bilans de boucles électroniques.
         ''' </summary>
-        ''' <returns>Un objet <see cref="BasePublipostage(Of T)"/> des bilans de boucles électroniques.</returns>
-        Public ReadOnly Property Publipostage As BasePublipostage(Of BilanBoucBovinElec) Implements IBilanBoucBovinElecUIWorker.Publipostage
+        ''' <returns>Un objet <see cref="BaseOfficeInteropPublipostage(Of T)"/> des bilans de boucles électroniques.</returns>
+        Public ReadOnly Property Publipostage As BaseOfficeInteropPublipostage(Of BilanBoucBovinElec) Implements IBilanBoucBovinElecUIWorker.Publipostage
             Get
                 ' DirectCast throws InvalidCastException if the type given to the constructor
                 ' loaded a publipostage of another element type.
-                Return DirectCast(Me.InternalPublipostage, BasePublipostage(Of BilanBoucBovinElec))
+                Return DirectCast(Me.InternalPublipostage, BaseOfficeInteropPublipostage(Of BilanBoucBovinElec))
             End Get
         End Property
 

@@ -74,7 +74,7 @@ Namespace Elevage.UIWorkers
             If an Is Nothing Or orga Is Nothing Then Return Nothing
             ' Only the first of the four Boolean flags is True here. The one-off, reminder and
             ' reply workers each set a different one, so each screen gets its own template list.
-            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.Publipostages.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, True, False, False, False)
+            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, True, False, False, False)
             ' A missing catalogue result also gives Nothing rather than an empty collection.
             If colEditions Is Nothing Then Return Nothing
             ' Templates with ShowInList False are dropped, and the rest are sorted by Titre for

@@ -97,7 +97,7 @@ Namespace Elevage.UIWorkers
             ' gives Nothing, so callers must test which one they received.
             If an Is Nothing Or orga Is Nothing Then Return GetType(Editions.ElevageModeleEdition)
             ' Only the second of the four flags is True, which selects the one-off template list.
-            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.Publipostages.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, False, True, False, False)
+            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, False, True, False, False)
             If colEditions Is Nothing Then Return GetType(Editions.ElevageModeleEdition)
             Dim q = From ed In colEditions Where ed.ShowInList Order By ed.Titre Select ed
             ' An empty filtered list gives an empty collection, not the Type returned above.

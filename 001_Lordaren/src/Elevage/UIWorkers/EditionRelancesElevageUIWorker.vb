@@ -52,7 +52,7 @@ Namespace Elevage.UIWorkers
             ' collection, so callers must test which one they received.
             If an Is Nothing Or orga Is Nothing Then Return GetType(Editions.ElevageModeleEdition)
             ' Only the third of the four flags is True, which selects the reminder template list.
-            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.Publipostages.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, False, False, True, False)
+            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, False, False, True, False)
             ' A missing catalogue result also gives the Type rather than a collection.
             If colEditions Is Nothing Then Return GetType(Editions.ElevageModeleEdition)
             Dim q = From ed In colEditions Where ed.ShowInList Order By ed.Titre Select ed

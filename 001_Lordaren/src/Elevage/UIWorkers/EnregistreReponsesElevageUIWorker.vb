@@ -53,7 +53,7 @@ Namespace Elevage.UIWorkers
             If an Is Nothing Or orga Is Nothing Then Return GetType(Editions.ElevageModeleEdition)
             ' Only the fourth of the four flags is True, which selects the list of templates whose
             ' replies are recorded.
-            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.Publipostages.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, False, False, False, True)
+            Dim colEditions As Editions.ElevageModeleEditionCollection = Editions.ElevageEditionsCatalogue.NewInstance.GetEditions(an, orga.IdOrganisme, False, False, False, True)
             If colEditions Is Nothing Then Return GetType(Editions.ElevageModeleEdition)
             Dim q = From ed In colEditions Where ed.ShowInList Order By ed.Titre Select ed
             ' An empty filtered list gives an empty collection, not the Type.

@@ -12,7 +12,7 @@ Namespace Elevage.UIWorkers
     Public Interface IBilanBoucBovinElecUIWorker
 
 #Region " Propriétés "
-        ReadOnly Property Publipostage() As BasePublipostage(Of BilanBoucBovinElec)
+        ReadOnly Property Publipostage() As BaseOfficeInteropPublipostage(Of BilanBoucBovinElec)
 
 #End Region
 

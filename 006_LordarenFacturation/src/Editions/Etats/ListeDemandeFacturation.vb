@@ -466,7 +466,7 @@ Namespace Editions.Etats
 				DrawLine(Pens.Black, 0, yPos + 6, e.MarginBounds.Width, yPos + 6)
 				DrawLine(Pens.Black, 0, yPos + 7, e.MarginBounds.Width, yPos + 7)
 
-				If fact.Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Personne Then
+				If fact.Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
 					DrawString("N° E.D.E : ", fontArial10, Brushes.Black, New RectangleF(10, yPos + 4, 85, _HLigne), TxtAlignMiddleRight)
 					DrawString(fact.Tiers.FormattedNumeroTiers, fontArial10G, Brushes.Black, New RectangleF(95, yPos + 4, 125, _HLigne), TxtAlignMiddleLeft)
 				End If

@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports GallaTor.Extensions
 Imports GallaTor.Objets.Editions
 Imports GallaTor.Objets.References
+Imports Microsoft.Data.SqlClient
 
 Namespace Editions.Publipostages
 
@@ -29,16 +30,18 @@ Namespace Editions.Publipostages
         ''' Commandes qui remplacent la table des types d'édition de la facturation par les modèles
         ''' du catalogue (la contrainte de l'historique est suspendue le temps du remplacement).
         ''' </summary>
-        Public ReadOnly Property UpdateEditionsCommands As Collection(Of String)
+        Public ReadOnly Property UpdateEditionsCommands As Collection(Of SqlCommand)
             Get
-                Dim l As New Collection(Of String)
-                l.Add("ALTER TABLE dbo.FAC_EDI_HISTO NOCHECK CONSTRAINT [FAC_EDI_HISTO_fk2];")
-                l.Add("DELETE FROM dbo.FAC_EDI_TYPEEDITION;")
+                Dim l As New Collection(Of SqlCommand)
+                l.Add(New SqlCommand("ALTER TABLE dbo.FAC_EDI_HISTO NOCHECK CONSTRAINT [FAC_EDI_HISTO_fk2];"))
+                l.Add(New SqlCommand("DELETE FROM dbo.FAC_EDI_TYPEEDITION;"))
                 For Each ed In MyBase.Dictionary.Values
-                    ' Les apostrophes des titres sont doublées ; le code est écrit en culture invariante.
-                    l.Add(StringExtensions.ToFormatInvariant("INSERT INTO dbo.FAC_EDI_TYPEEDITION (IdEdition, Libelle) VALUES ({0}, '{1}');", New Object() {ed.CodeModele, ed.Titre.Replace("'", "''")}))
+                    Dim insert As New SqlCommand("INSERT INTO dbo.FAC_EDI_TYPEEDITION (IdEdition, Libelle) VALUES (@IdEdition, @Libelle);")
+                    insert.Parameters.AddWithValue("@IdEdition", ed.CodeModele)
+                    insert.Parameters.AddWithValue("@Libelle", ed.Titre)
+                    l.Add(insert)
                 Next
-                l.Add("ALTER TABLE dbo.FAC_EDI_HISTO CHECK CONSTRAINT [FAC_EDI_HISTO_fk2];")
+                l.Add(New SqlCommand("ALTER TABLE dbo.FAC_EDI_HISTO CHECK CONSTRAINT [FAC_EDI_HISTO_fk2];"))
                 Return l
             End Get
         End Property

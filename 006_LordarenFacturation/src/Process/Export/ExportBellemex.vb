@@ -443,10 +443,10 @@ Namespace Process.Export
 
             ' Fields 4 and 5 are exclusive: a collectivity fills 4 and a person fills 5, with
             ' spaces removed. Any other tiers type leaves both empty.
-            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Collectivite Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted) '4
+            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.EntrepriseBellemex Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted) '4
             s.Append(";") '4bis
 
-            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Personne Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted.Replace(" ", "")) '5
+            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted.Replace(" ", "")) '5
             s.Append(";") '5BIS
 
             s.Append(";")  '6
@@ -601,10 +601,10 @@ Namespace Process.Export
             End Select
             s.Append(";") '3
 
-            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Collectivite Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted) '4
+            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.EntrepriseBellemex Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted) '4
             s.Append(";") '4bis
 
-            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Personne Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted.Replace(" ", "")) '5
+            If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then s.Append(tiers.NumeroTiers.IdentifiantTiersFormatted.Replace(" ", "")) '5
             s.Append(";") '5BIS
 
             s.Append(";")  '6

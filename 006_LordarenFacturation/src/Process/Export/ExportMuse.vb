@@ -173,7 +173,7 @@ Namespace Process.Export
                         GallaTor.UI.Core.UserMessage.MessageWarning("Validation des tiers", msg)
                         cpt += 1
                     Else
-                        If enterpriseOct.NumeroTiers.TypeTiers = TypeTiersEnum.P Then
+                        If enterpriseOct.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
 
                             ' A type P holder must appear exactly once in Bellemex. A count of 0 or
                             ' more than 1 rejects the invoice.
@@ -981,7 +981,7 @@ erreur:
             Dim addressCc As String() = Nothing
             ' In test mode, or on the SIE site, the mail goes only to the designer address and
             ' never to the accounting department.
-            If GallaTor.Config.ApplicationContext.ModeTest Or util.ContexteExecution.Site = SiteExecProg.SIE Then
+            If GallaTor.Config.ApplicationContext.ModeTest Or util.ContexteExecution.Site = SiteExecProg.Home Then
                 addressTo = util.ContexteExecution.MailConcepteur
             Else
                 ' COMPTA_DEST_MAIL is a ';'-separated list of addresses. The first one becomes the
@@ -1073,7 +1073,7 @@ erreur:
 
                 ' The first field holds the tiers number only for type P tiers. The 8-character
                 ' field further on always carries it.
-                If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.P Then
+                If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
                     sLigne.Append(tiers.NumeroTiers.Numero.ToLimitedString(9, " "c))
                 Else
                     sLigne.Append(" "c, 9)

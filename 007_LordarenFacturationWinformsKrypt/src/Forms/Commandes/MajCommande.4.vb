@@ -572,7 +572,7 @@ Namespace Forms.Commandes
             If _Mode = ModeMajObjet.Creation Then ctlDetenteur.SelectDetenteurActif(_Commande.DateValeur)
 
             ' Afficher si nécessaire le détenteur
-            ctlDetenteur.Visible = _Commande.NumeroTiers.TypeTiers = TypeTiersEnum.Producteur
+            ctlDetenteur.Visible = _Commande.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel
 
         End Sub
 

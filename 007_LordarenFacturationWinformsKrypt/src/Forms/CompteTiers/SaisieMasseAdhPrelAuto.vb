@@ -202,7 +202,7 @@ Friend Class SaisieMasseAdhPrelAuto
 
             ' For a person, every tiers record sharing that number is offered, most recent
             ' activity first. Otherwise only the holder itself is offered.
-            If detenteur.NumeroTiers.TypeTiers = TypeTiersEnum.Personne Then
+            If detenteur.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
                 ' Chargement des tiers
                 Dim listeDetenteurs = From t As Tiers In TiersCollection.LoadNumTiers(detenteur.NumeroTiers)
                                 Select t

@@ -106,10 +106,10 @@ Namespace GallaTor.Winforms.Krypton.Forms
             End Set
         End Property
 
-        ''' <summary>The user the program runs for (the thread's principal).</summary>
-        Public ReadOnly Property CurrentUser As BaseUser
+        ''' <summary>The user the program runs for (the thread's principal), a Windows-session user.</summary>
+        Public ReadOnly Property CurrentUser As WinUser
             Get
-                Return TryCast(Thread.CurrentPrincipal, BaseUser)
+                Return TryCast(Thread.CurrentPrincipal, WinUser)
             End Get
         End Property
 

@@ -18,6 +18,7 @@ Namespace GallaTor.Objets.Core
         Modifie = 2
         Modifié = 2
         ModificationObjet = 2
+        Sauvegarde = 2
         Suppression = 3
         Delete = 3
         Supprime = 3

@@ -125,6 +125,72 @@ Namespace GallaTor.Objets.Core
             End Try
         End Function
 
+        ''' <summary>
+        ''' Remplit la collection avec des entités déjà construites, dans leur ordre, comme une mise à
+        ''' jour de synchronisation ; chacune passe par <see cref="ProcessLoadingElement"/> et
+        ''' <see cref="CheckElementLoading"/>.
+        ''' </summary>
+        Public Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal elements As IEnumerable(Of T))
+            Fill(bClearCollectionBefore, False, elements)
+        End Sub
+
+        Public Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal bAutoValidateOnElementLoading As Boolean, ByVal elements As IEnumerable(Of T))
+            If elements Is Nothing Then Throw New ArgumentNullException("elements")
+            Dim list As List(Of T) = elements.ToList()
+            Dim blockId As Guid = Guid.NewGuid()
+            OnBeginLoadData(New BeginLoadDataEventArgs(list.Count, blockId))
+            Dim raiseEvents As Boolean = RaiseListChangedEvents
+            BeginMajSync()
+            Try
+                RaiseListChangedEvents = False
+                If bClearCollectionBefore Then Clear()
+                _IsAutoValidateOnElementLoading = bAutoValidateOnElementLoading
+                For position As Integer = 0 To list.Count - 1
+                    Dim element As T = ProcessLoadingElement(list(position))
+                    If CheckElementLoading(element) Then Add(element)
+                    OnDataLoading(New DataLoadingEventArgs(position + 1, list.Count, blockId))
+                Next
+                RaiseListChangedEvents = raiseEvents
+                If raiseEvents Then ResetBindings()
+            Finally
+                _IsAutoValidateOnElementLoading = False
+                RaiseListChangedEvents = raiseEvents
+                EndMajSync()
+            End Try
+            OnEndLoadData(New EndLoadDataEventArgs(blockId))
+        End Sub
+
+        ''' <summary>
+        ''' Ajoute un élément d'un chargement fait pas à pas : <paramref name="position"/> (à partir de
+        ''' 0) sur <paramref name="total"/>, dans le bloc <paramref name="blockId"/>. Le début du bloc
+        ''' est notifié à la position 0, sa fin à la dernière.
+        ''' </summary>
+        Public Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal element As T, ByVal position As Integer, ByVal total As Integer, ByVal blockId As Guid)
+            If bClearCollectionBefore Then Clear()
+            If position = 0 Then OnBeginLoadData(New BeginLoadDataEventArgs(total, blockId))
+            BeginMajSync()
+            Try
+                Dim processed As T = ProcessLoadingElement(element)
+                If CheckElementLoading(processed) Then Add(processed)
+            Finally
+                EndMajSync()
+            End Try
+            OnDataLoading(New DataLoadingEventArgs(position + 1, total, blockId))
+            If position + 1 >= total Then OnEndLoadData(New EndLoadDataEventArgs(blockId))
+        End Sub
+
+        Protected Sub OnBeginLoadData(ByVal e As BeginLoadDataEventArgs)
+            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.BeginLoadData, e))
+        End Sub
+
+        Protected Sub OnDataLoading(ByVal e As DataLoadingEventArgs)
+            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.DataLoading, e))
+        End Sub
+
+        Protected Sub OnEndLoadData(ByVal e As EndLoadDataEventArgs)
+            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.EndLoadData, e))
+        End Sub
+
         Protected Overridable Sub OnDataProcessingEventOccured(ByVal e As DataProcessingEventArgs)
             RaiseEvent DataProcessingEventOccured(Me, e)
         End Sub
@@ -139,6 +205,24 @@ Namespace GallaTor.Objets.Core
             If handler Is Nothing Then Return
             If col IsNot Nothing Then AddHandler col.DataProcessingEventOccured, handler
             DataProcessingEventsConnector.Connect(worker, handler)
+        End Sub
+
+        ''' <summary>Relie <paramref name="handler"/> au chargement de <paramref name="col"/> seulement.</summary>
+        Protected Shared Sub ConnectDataProcessingEvents(ByVal col As BaseDataEntityCollection(Of T), ByVal handler As EventHandler(Of DataProcessingEventArgs))
+            ConnectDataProcessingEvents(col, Nothing, handler)
+        End Sub
+
+        Protected Shared Sub DisconnectDataProcessingEvents(ByVal col As BaseDataEntityCollection(Of T), ByVal handler As EventHandler(Of DataProcessingEventArgs))
+            DisconnectDataProcessingEvents(col, Nothing, handler)
+        End Sub
+
+        ''' <summary>Relie <paramref name="handler"/> aux exécutions de requête de <paramref name="worker"/> seulement.</summary>
+        Protected Shared Sub ConnectDataProcessingEvents(ByVal worker As DBWorker, ByVal handler As EventHandler(Of DataProcessingEventArgs))
+            ConnectDataProcessingEvents(Nothing, worker, handler)
+        End Sub
+
+        Protected Shared Sub DisconnectDataProcessingEvents(ByVal worker As DBWorker, ByVal handler As EventHandler(Of DataProcessingEventArgs))
+            DisconnectDataProcessingEvents(Nothing, worker, handler)
         End Sub
 
         ''' <summary>

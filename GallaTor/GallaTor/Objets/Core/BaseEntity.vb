@@ -58,6 +58,41 @@ Namespace GallaTor.Objets.Core
         End Sub
 #End Region
 
+#Region " Sélection et marque "
+        ' Etat d'affichage, non sérialisé : une copie n'est ni sélectionnée ni marquée.
+        <NonSerialized()>
+        Private _Selected As Boolean
+        <NonSerialized()>
+        Private _Tag As Object
+
+        ''' <summary>
+        ''' Vrai quand l'utilisateur a choisi l'élément dans une liste (sans effet sur l'état par
+        ''' rapport à la base).
+        ''' </summary>
+        Public Property Selected As Boolean
+            Get
+                Return _Selected
+            End Get
+            Set(ByVal value As Boolean)
+                If _Selected = value Then Return
+                _Selected = value
+                RaisePropertyChangedSilently("Selected")
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Donnée libre que le code appelant associe à l'instance (non sérialisée).
+        ''' </summary>
+        Public Property Tag As Object
+            Get
+                Return _Tag
+            End Get
+            Set(ByVal value As Object)
+                _Tag = value
+            End Set
+        End Property
+#End Region
+
 #Region " Identité métier "
         ''' <summary>
         ''' Identité de l'instance sous forme de texte (clé métier).
@@ -88,6 +123,7 @@ Namespace GallaTor.Objets.Core
             If propertyNames Is Nothing Then Return
             For Each name As String In propertyNames
                 RaiseEvent PropertyChanging(Me, New PropertyChangingEventArgs(name))
+                AfterPropertyChanging(name)
             Next
         End Sub
 
@@ -98,7 +134,22 @@ Namespace GallaTor.Objets.Core
             If propertyNames Is Nothing Then Return
             For Each name As String In propertyNames
                 RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
+                AfterPropertyChanged(name)
             Next
+        End Sub
+
+        ''' <summary>
+        ''' Appelée après l'annonce PropertyChanging de chaque propriété : une classe dérivée y
+        ''' annonce les propriétés qui en dépendent.
+        ''' </summary>
+        Protected Overridable Sub AfterPropertyChanging(ByVal propName As String)
+        End Sub
+
+        ''' <summary>
+        ''' Appelée après l'annonce PropertyChanged de chaque propriété (pendant de
+        ''' <see cref="AfterPropertyChanging"/>).
+        ''' </summary>
+        Protected Overridable Sub AfterPropertyChanged(ByVal propName As String)
         End Sub
 
         ''' <summary>

@@ -35,6 +35,51 @@ Namespace GallaTor.Objets.Core
             Return -1
         End Function
 
+        ' Donnée libre associée à la collection (non sérialisée).
+        <NonSerialized()>
+        Private _Tag As Object
+
+        Public Property Tag As Object
+            Get
+                Return _Tag
+            End Get
+            Set(ByVal value As Object)
+                _Tag = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Les éléments sélectionnés (<see cref="BaseEntity.Selected"/>), dans l'ordre de la
+        ''' collection (une nouvelle liste à chaque lecture).
+        ''' </summary>
+        Public ReadOnly Property SelectedItems As List(Of T)
+            Get
+                Return Items.Where(Function(item) item IsNot Nothing AndAlso item.Selected).ToList()
+            End Get
+        End Property
+
+        Public Sub SelectAll()
+            For Each item As T In Items
+                If item IsNot Nothing Then item.Selected = True
+            Next
+        End Sub
+
+        Public Sub SelectNone()
+            For Each item As T In Items
+                If item IsNot Nothing Then item.Selected = False
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Ajoute les éléments de <paramref name="collection"/>, dans leur ordre.
+        ''' </summary>
+        Public Sub AddRange(ByVal collection As IEnumerable(Of T))
+            If collection Is Nothing Then Throw New ArgumentNullException("collection")
+            For Each item As T In collection.ToList()
+                Add(item)
+            Next
+        End Sub
+
     End Class
 
 End Namespace

@@ -13,7 +13,25 @@ Namespace GallaTor.Objets.Core
     <Serializable()>
     Public MustInherit Class BaseGenericCollection(Of T)
         Inherits BindingList(Of T)
-        Implements ISerializable, IDeserializationCallback
+        Implements ISerializable, IDeserializationCallback, INotifyPropertyChanged, INotifyPropertyChanging
+
+        ''' <summary>Changement d'une propriété de la collection (totaux, états calculés...).</summary>
+        Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
+        Public Event PropertyChanging As PropertyChangingEventHandler Implements INotifyPropertyChanging.PropertyChanging
+
+        Protected Overridable Sub OnPropertyChanging(ByVal ParamArray propertyNames() As String)
+            If propertyNames Is Nothing Then Return
+            For Each name As String In propertyNames
+                RaiseEvent PropertyChanging(Me, New PropertyChangingEventArgs(name))
+            Next
+        End Sub
+
+        Protected Overridable Sub OnPropertyChanged(ByVal ParamArray propertyNames() As String)
+            If propertyNames Is Nothing Then Return
+            For Each name As String In propertyNames
+                RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
+            Next
+        End Sub
 
         Private Const ItemsKey As String = "Items"
         Private Const OwnedDataKey As String = "OwnedData"
@@ -135,9 +153,21 @@ Namespace GallaTor.Objets.Core
         End Sub
 
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            If LectureSeule Then Throw New NotSupportedException("La collection est en lecture seule.")
             MyBase.InsertItem(index, item)
             AfterInsertItem(index, item)
         End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            If LectureSeule Then Throw New NotSupportedException("La collection est en lecture seule.")
+            MyBase.RemoveItem(index)
+        End Sub
+
+        ''' <summary>
+        ''' Vrai pour refuser l'ajout et le retrait d'éléments (le propriétaire de la collection
+        ''' le lève le temps de ses propres modifications). Non sérialisé.
+        ''' </summary>
+        Public Property LectureSeule As Boolean
 #End Region
 
 #Region " Synchronisation "
@@ -163,7 +193,7 @@ Namespace GallaTor.Objets.Core
         ''' jeton renvoyé. Un verrou déjà posé renvoie Guid.Empty : seul le premier jeton lève le
         ''' verrou.
         ''' </summary>
-        Protected Function LockListChangedEvent() As Guid
+        Public Function LockListChangedEvent() As Guid
             If _ListChangedLock <> Guid.Empty Then Return Guid.Empty
             _ListChangedLock = Guid.NewGuid()
             _ListChangedRaiseBeforeLock = RaiseListChangedEvents
@@ -171,7 +201,7 @@ Namespace GallaTor.Objets.Core
             Return _ListChangedLock
         End Function
 
-        Protected Sub UnlockListChangedEvent(ByVal lockId As Guid)
+        Public Sub UnlockListChangedEvent(ByVal lockId As Guid)
             If lockId = Guid.Empty OrElse lockId <> _ListChangedLock Then Return
             _ListChangedLock = Guid.Empty
             RaiseListChangedEvents = _ListChangedRaiseBeforeLock

@@ -68,10 +68,27 @@ Namespace GallaTor.Objets.Core
             End Get
         End Property
 
+        ' Faux : retirer un élément l'oublie sans le supprimer (non sérialisé, vrai par défaut).
+        <NonSerialized()>
+        Private _KeepOnListRemove As Boolean
+
+        ''' <summary>
+        ''' Vrai (par défaut) : retirer un élément déjà enregistré le marque pour suppression. Faux :
+        ''' il est seulement retiré de la liste.
+        ''' </summary>
+        Public Property DeleteOnListRemove As Boolean
+            Get
+                Return Not _KeepOnListRemove
+            End Get
+            Set(ByVal value As Boolean)
+                _KeepOnListRemove = Not value
+            End Set
+        End Property
+
         Protected Overrides Sub RemoveItem(ByVal index As Integer)
             Dim item As T = Items(index)
             MyBase.RemoveItem(index)
-            If item Is Nothing OrElse IsProcessingMajSync Then Return
+            If item Is Nothing OrElse IsProcessingMajSync OrElse _KeepOnListRemove Then Return
             item.MarkAsDeleted()
             If item.IsDirty AndAlso Not _DeletedItems.Contains(item) Then _DeletedItems.Add(item)
         End Sub

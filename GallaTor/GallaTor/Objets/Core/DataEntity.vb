@@ -20,6 +20,7 @@ Namespace GallaTor.Objets.Core
         Private _RowPosition As Integer
         Private _IsAllowedAffichage As Boolean
         Private _IsDataLoading As Boolean
+        Private _IsDataReloading As Boolean
 #End Region
 
 #Region " Constructeurs "
@@ -114,6 +115,15 @@ Namespace GallaTor.Objets.Core
         End Property
 
         ''' <summary>
+        ''' Vrai pendant le remplissage fait par <see cref="Reload"/> (l'entité était déjà chargée).
+        ''' </summary>
+        Public ReadOnly Property IsDataReloading As Boolean
+            Get
+                Return _IsDataReloading
+            End Get
+        End Property
+
+        ''' <summary>
         ''' Position de la ligne d'origine dans sa table (-1 pour une entité créée en mémoire).
         ''' </summary>
         Public ReadOnly Property RowPosition As Integer
@@ -133,6 +143,30 @@ Namespace GallaTor.Objets.Core
         ''' <summary>
         ''' Change l'état et le notifie sans marquer les parents modifiés.
         ''' </summary>
+        ' Etat gardé par LockDateStateValue jusqu'à UnlockDataStateValue (non sérialisé).
+        <NonSerialized()>
+        Private _DataStateLock As Guid
+        <NonSerialized()>
+        Private _DataStateBeforeLock As DataState
+
+        ''' <summary>
+        ''' Retient l'état courant ; <see cref="UnlockDataStateValue"/> avec le jeton rendu le
+        ''' rétablit, quels que soient les changements notifiés entre-temps. Un verrou déjà posé rend
+        ''' Guid.Empty : seul le premier jeton rétablit l'état.
+        ''' </summary>
+        Public Function LockDateStateValue() As Guid
+            If _DataStateLock <> Guid.Empty Then Return Guid.Empty
+            _DataStateLock = Guid.NewGuid()
+            _DataStateBeforeLock = _DataState
+            Return _DataStateLock
+        End Function
+
+        Public Sub UnlockDataStateValue(ByVal lockId As Guid)
+            If lockId = Guid.Empty OrElse lockId <> _DataStateLock Then Return
+            _DataStateLock = Guid.Empty
+            SetDataState(_DataStateBeforeLock)
+        End Sub
+
         Protected Friend Sub SetDataState(ByVal state As DataState)
             If _DataState = state Then Return
             Dim previous As DataState = _DataState
@@ -161,6 +195,15 @@ Namespace GallaTor.Objets.Core
         Protected Sub SetObjectDatabasePrimaryKeyValue(ByVal value As Object)
             _DatabasePrimaryKeyValue = value
         End Sub
+
+        ''' <summary>
+        ''' Change la clé ; avec <paramref name="keepDataState"/> à False, une entité inchangée passe
+        ''' à l'état Modified (la clé est à enregistrer).
+        ''' </summary>
+        Protected Sub SetObjectDatabasePrimaryKeyValue(ByVal value As Object, ByVal keepDataState As Boolean)
+            _DatabasePrimaryKeyValue = value
+            If Not keepDataState AndAlso _DataState = DataState.Unchanged Then SetDataState(DataState.Modified)
+        End Sub
 #End Region
 
 #Region " Chargement "
@@ -181,7 +224,12 @@ Namespace GallaTor.Objets.Core
         Public Overridable Function Reload() As Boolean
             Dim dRow As DataRow = ReloadDataRow
             If dRow Is Nothing Then Return False
-            LoadFromDataRow(dRow, _RowPosition)
+            _IsDataReloading = True
+            Try
+                LoadFromDataRow(dRow, _RowPosition)
+            Finally
+                _IsDataReloading = False
+            End Try
             SetDataState(DataState.Unchanged)
             RaisePropertyChangedSilently(String.Empty)
             Return True
@@ -195,6 +243,11 @@ Namespace GallaTor.Objets.Core
             Finally
                 _IsDataLoading = False
             End Try
+        End Sub
+
+        Protected Sub ThrowNoDataLoadSupportException()
+            Throw New NotSupportedException(String.Format(Globalization.CultureInfo.CurrentCulture,
+                                                          "Le chargement depuis la base de données n'est pas géré pour l'entité <{0}>.", TypeEntiteMetier))
         End Sub
 
         Protected Sub ThrowNoReloadSupportException()

@@ -10,11 +10,20 @@ Namespace GallaTor.Objets.Core
         NoChanges = 0
         Pristine = 0
         None = 0
+        Unmodified = 0
+        Existing = 0
         ''' <summary>Nouvelle entité, pas encore insérée.</summary>
         Added = 1
         AddedPending = 1
         Create = 1
         Insert = 1
+        Inserting = 1
+        Creating = 1
+        Creation = 1
+        Adding = 1
+        [New] = 1
+        EstNouveau = 1
+        Nouveau = 1
         NewEntity = 1
         ''' <summary>Entité existante modifiée depuis son chargement.</summary>
         Modified = 2
@@ -25,6 +34,11 @@ Namespace GallaTor.Objets.Core
         Delete = 3
         ToBeDeleted = 3
         ToDelete = 3
+        Supprimee = 3
+        Supprime = 3
+        SuppressionEffectuee = 3
+        Removed = 3
+        DbDeleted = 3
         DeletedNotSaved = 3
     End Enum
 

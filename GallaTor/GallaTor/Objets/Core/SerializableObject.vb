@@ -84,6 +84,11 @@ Namespace GallaTor.Objets.Core
         ''' Copie profonde : l'état sérialisé de l'instance est relu par le constructeur de
         ''' désérialisation d'une nouvelle instance du même type.
         ''' </summary>
+        ''' <summary>Copie profonde typée (voir <see cref="CopyCore()"/>).</summary>
+        Protected Function CopyCore(Of T As SerializableObject)() As T
+            Return DirectCast(CopyCore(), T)
+        End Function
+
         Protected Overridable Function CopyCore() As SerializableObject
             Dim context As New StreamingContext(StreamingContextStates.Clone)
             Dim info As New SerializationInfo(Me.GetType(), New FormatterConverter())

@@ -160,6 +160,26 @@ Namespace GallaTor.Objets.Core
             End Get
         End Property
 
+        ' Lecture seule demandée par le code appelant (non sérialisée).
+        <NonSerialized()>
+        Private _IsReadOnly As Boolean
+
+        ''' <summary>
+        ''' Vrai quand l'entité est à présenter en lecture seule (les écrans n'en permettent plus la
+        ''' saisie), quels que soient les droits de l'utilisateur.
+        ''' </summary>
+        Public ReadOnly Property IsReadOnly As Boolean
+            Get
+                Return _IsReadOnly
+            End Get
+        End Property
+
+        Protected Sub SetReadOnly(ByVal value As Boolean)
+            If _IsReadOnly = value Then Return
+            _IsReadOnly = value
+            OnPropertyChangedWithKeepDatastate("IsReadOnly")
+        End Sub
+
         Protected Sub SetIsAllowedAjout(ByVal value As Boolean)
             If _IsAllowedAjout = value Then Return
             _IsAllowedAjout = value
@@ -210,6 +230,44 @@ Namespace GallaTor.Objets.Core
         ''' état.
         ''' </summary>
         Public Overridable Function SaveToDatabase() As Boolean Implements IEntitySaveSupport.SaveToDatabase
+            Dim wasSaving As Boolean = _IsDataSaving
+            _IsDataSaving = True
+            Try
+                Return SaveEntityToDatabase()
+            Finally
+                _IsDataSaving = wasSaving
+            End Try
+        End Function
+
+        ' Vrai pendant SaveToDatabase (non sérialisé).
+        <NonSerialized()>
+        Private _IsDataSaving As Boolean
+
+        ''' <summary>Vrai pendant l'enregistrement de l'entité.</summary>
+        Public ReadOnly Property IsDataSaving As Boolean
+            Get
+                Return _IsDataSaving
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Vérifie, pendant la validation, que l'utilisateur a le droit de faire l'enregistrement en
+        ''' attente (ajout, modification ou suppression) ; sinon il est prévenu et False est rendu.
+        ''' </summary>
+        Protected Function CheckAutorisationWhileValidation() As Boolean
+            Select Case DataState
+                Case DataState.Added
+                    Return CheckRight(_IsAllowedAjout, "l'ajout")
+                Case DataState.Modified
+                    Return CheckRight(_IsAllowedModification, "la modification")
+                Case DataState.Deleted
+                    Return CheckRight(_IsAllowedSuppression, "la suppression")
+                Case Else
+                    Return True
+            End Select
+        End Function
+
+        Private Function SaveEntityToDatabase() As Boolean
             Select Case DataState
                 Case DataState.Added
                     If Not CheckRight(_IsAllowedAjout, "l'ajout") Then Return False
@@ -303,6 +361,28 @@ Namespace GallaTor.Objets.Core
         ''' <summary>
         ''' Exécute une commande de mise à jour par <see cref="UpdateDataWorker"/>.
         ''' </summary>
+        ' Transaction ouverte par BeginTransaction sur UpdateDataWorker (non sérialisée).
+        <NonSerialized()>
+        Private _TransactionId As Guid
+
+        ''' <summary>
+        ''' Ouvre une transaction sur <see cref="UpdateDataWorker"/> : les enregistrements faits par ce
+        ''' worker jusqu'à <see cref="CommitTransaction"/> ou <see cref="RollbackTransaction"/> en font partie.
+        ''' </summary>
+        Protected Sub BeginTransaction()
+            _TransactionId = UpdateDataWorker.BeginTransaction()
+        End Sub
+
+        Protected Sub CommitTransaction()
+            UpdateDataWorker.CommitTransaction(_TransactionId)
+            _TransactionId = Guid.Empty
+        End Sub
+
+        Protected Sub RollbackTransaction()
+            UpdateDataWorker.RollbackTransaction(_TransactionId)
+            _TransactionId = Guid.Empty
+        End Sub
+
         Protected Function ExecuteNonQuery(ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray parameters() As DbParameter) As QueryResult
             Return UpdateDataWorker.ExecuteNonQuery(commandType, commandText, parameters)
         End Function

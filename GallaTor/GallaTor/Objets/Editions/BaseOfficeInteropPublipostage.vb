@@ -195,7 +195,7 @@ Namespace GallaTor.Objets.Editions
 
         Public ReadOnly Property NombreTotalSelectionne As Integer Implements IBasePublipostage.NombreTotalSelectionne
             Get
-                Return _Items.NombreSelectionne
+                Return _Items.SelectedItems.Count
             End Get
         End Property
 
@@ -207,7 +207,7 @@ Namespace GallaTor.Objets.Editions
 
         Public ReadOnly Property NombreTotalRelanceSelectionne As Integer Implements IBasePublipostage.NombreTotalRelanceSelectionne
             Get
-                Return _RelanceItems.NombreSelectionne
+                Return _RelanceItems.SelectedItems.Count
             End Get
         End Property
 
@@ -264,8 +264,8 @@ Namespace GallaTor.Objets.Editions
         Protected Sub InternalAjouterElement(ByVal entity As TEntity)
             If Not CheckElementValidity(entity) Then Return
             _ModeElements = ModeEdition.Ponctuelle
+            entity.Selected = True
             _Items.Add(entity)
-            _Items.SetSelected(entity, True)
             ParentCompteElements()
         End Sub
 
@@ -297,8 +297,8 @@ Namespace GallaTor.Objets.Editions
 
         Protected Sub InternalAjouterElementRelance(ByVal edit As BaseEditHisto)
             If edit Is Nothing OrElse _RelanceItems.Contains(edit) Then Return
+            edit.Selected = True
             _RelanceItems.Add(edit)
-            _RelanceItems.SetSelected(edit, True)
             ParentCompteElements()
         End Sub
 
@@ -400,7 +400,7 @@ Namespace GallaTor.Objets.Editions
                                 If Not SaveEdition(groupe.CreerEditionInitiale(entity, _ModeElements, avecSuiviReponse)) Then Return False
                                 PrintDocuments(groupe, entity, ModeEditionDocument.Edition1, Nothing, application)
                             Next
-                            _Items.SetSelected(entity, False)
+                            entity.Selected = False
                             Return True
                         End Function, entities, ePrinter)
         End Sub

@@ -115,9 +115,18 @@ Namespace GallaTor.Objets.References
         Haut_Rhin = _68
         DEPT_HAUT_RHIN = _68
         cd68Haut_Rhin = _68
+        cd67Bas_Rhin = _67
+        Bas = _67
+        Haut = _68
+        En67Bas = _67
+        Dept68 = _68
+        En68Haut = _68
+        Vienne = _86
         ''' <summary>Both Alsace departments, 67 and 68, taken together.</summary>
         Quarelia = 6768
         DEPT_META_67_68 = Quarelia
+        Dept6 = Quarelia
+        GUILDE_OVIN = Quarelia
         ''' <summary>Every department (no filter on the department).</summary>
         SpecialAll = 999
         ToutDepart = SpecialAll

@@ -67,6 +67,16 @@ Namespace GallaTor.UI.Core
             ParentStatusClearInfo()
         End Sub
 
+        ''' <summary>Asks the screen to show the model again.</summary>
+        Protected Sub RefreshUI()
+            ParentRefresh()
+        End Sub
+
+        ''' <summary>Asks the screen to put its status bar back to its initial state.</summary>
+        Protected Sub ResetAllStatusInfo()
+            ParentResetAllStatusInfo()
+        End Sub
+
         ''' <summary>Asks the screen to count the elements shown (see OnUICompteElements).</summary>
         Protected Sub CompteElements()
             ParentCompteElements()

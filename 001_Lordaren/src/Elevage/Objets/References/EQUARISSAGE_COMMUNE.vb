@@ -352,10 +352,10 @@ Namespace Elevage.Objets.References
             Dim prmCdInsee As New SqlParameter("@CodeInsee", SqlDbType.Char, 5)
             Dim dw As EdeDataWorker = EdeDataWorker.NewInstance()
 
-            prmid.Value = FillParameter(com.IdCommune)
-            prmDtDebut.Value = FillParameter(com.DateDebut)
-            prmDtFin.Value = FillParameter(com.DateFin)
-            prmCdInsee.Value = FillParameter(com.CodeInsee)
+            prmid.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.IdCommune)
+            prmDtDebut.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.DateDebut)
+            prmDtFin.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.DateFin)
+            prmCdInsee.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.CodeInsee)
 
             ' The procedure receives the commune id, its INSEE code and both dates, and its scalar
             ' result is read as a count.
@@ -379,9 +379,9 @@ Namespace Elevage.Objets.References
             Dim prmDtFin As New SqlParameter("@DtFin", SqlDbType.DateTime)
             Dim dw As EdeDataWorker = EdeDataWorker.NewInstance()
 
-            prmcdEtab.Value = FillParameter(com.CodeEtablissementEquarissage)
-            prmDtDebut.Value = FillParameter(com.DateDebut)
-            prmDtFin.Value = FillParameter(com.DateFin)
+            prmcdEtab.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.CodeEtablissementEquarissage)
+            prmDtDebut.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.DateDebut)
+            prmDtFin.Value = GallaTor.Data.SqlServer.SqlServerWorker.FillParameter(com.DateFin)
 
             ' Only the plant code and the dates are sent; the commune itself plays no part in this
             ' check.

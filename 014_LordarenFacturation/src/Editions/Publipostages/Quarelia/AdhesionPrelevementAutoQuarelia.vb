@@ -59,7 +59,7 @@ Namespace Editions.Publipostages.Quarelia
 
 			' Only producers can receive an enrolment letter. Other third parties are refused by
 			' returning False, and the base check runs only for producers.
-			If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Producteur Then
+			If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Cheptel Then
 
 				Return False
 
@@ -121,7 +121,7 @@ Namespace Editions.Publipostages.Quarelia
 				Throw New ArgumentNullException("entity")
 			End If
 
-			If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Producteur Then
+			If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Cheptel Then
 
 				Return False
 

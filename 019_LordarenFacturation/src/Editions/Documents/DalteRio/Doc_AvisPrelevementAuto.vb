@@ -81,7 +81,7 @@ Namespace Editions.Documents.DalteRio
             Dim facturee As GallaTor.Objets.Core.IAdresse
             'Init des vars
             str_cheptel_reference = facture.Tiers.FormattedNumeroTiers
-            If facture.Tiers.NumeroTiers.TypeTiers = Lordaren.InterServices.Objets.TypeTiersEnum.Personne Then
+            If facture.Tiers.NumeroTiers.TypeTiers = Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel Then
                 ' TryCast gives Nothing when the Tiers is not a Cheptel, which also falls back to
                 ' the invoice address.
                 cheptel = TryCast(facture.Tiers, Cheptel)

@@ -9,5 +9,7 @@ Namespace Lordaren.InterServices.Objets
 
 		''' <summary>Fichier Muse 30.</summary>
 		TiersFiche30
+		' The name the MUSE export uses for the current (fiche 30) layout.
+		MuseClassique = TiersFiche30
 	End Enum
 End Namespace

@@ -8,6 +8,9 @@ Namespace Lordaren.InterServices.Objets
 		''' <summary>Sélection uniquement les tiers de type cheptel.</summary>
 		OnlyCheptel = TypeTiersEnum.Cheptel
 		Cheptel = OnlyCheptel
+		' The name the invoicing history screen uses for the herd holders.
+		TiersSurPeriode = OnlyCheptel
+		TiersIsCheptelOnly = OnlyCheptel
 
 		''' <summary>Sélection uniquement les tiers de type Bellemex.</summary>
 		OnlyBellemex = TypeTiersEnum.EntrepriseBellemex

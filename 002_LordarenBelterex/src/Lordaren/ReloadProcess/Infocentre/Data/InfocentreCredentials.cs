@@ -1,4 +1,3 @@
-using GallaTor.TypeExtensions;
 using GallaTor.Logging; // Nécessaire pour l'attribut [HideInLog]
 
 namespace Lordaren.ReloadProcess.Infocentre.Data;

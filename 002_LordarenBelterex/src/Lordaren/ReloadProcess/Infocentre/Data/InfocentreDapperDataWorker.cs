@@ -1,6 +1,5 @@
 using GallaTor.Data.Sybase;
 using GallaTor.Data.SqlServer;
-using GallaTor.ExceptionExtensions;
 using GallaTor.Logging;
 using System;
 using Dapper;

@@ -389,7 +389,7 @@ Partial Public NotInheritable Class MajCotisation
             Dim isEditingAllowed As Boolean = (Not _Cotisation.CotisationValidee) Or _ModeSpecial
 
             ' Détenteur
-            ctlDetenteur.Visible = (_Cotisation.NumeroTiers.TypeTiers = TypeTiersEnum.Detenteur)
+            ctlDetenteur.Visible = (_Cotisation.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel)
             ctlDetenteur.ListeEnabled = isEditingAllowed
 
             ' Adresse

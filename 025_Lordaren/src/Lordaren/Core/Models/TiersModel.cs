@@ -1,0 +1,6 @@
+namespace Lordaren.Core.Models;
+
+/// <summary>Ligne de la table des tiers (dbo.TIERS).</summary>
+public class TiersModel : BaseTiersModel
+{
+}
