@@ -20,6 +20,11 @@ public abstract class DapperDBWorker : IDisposable
 	private ILogger _logger;
 	private LogLevel _sqlLogLevel = LogLevel.Debug;
 
+	static DapperDBWorker()
+	{
+		SqlMapper.AddTypeHandler(new DateOnlyTypeHandler());
+	}
+
 	protected DapperDBWorker(string connectionString, string databaseName, string schema, IServiceProvider serviceProvider)
 	{
 		DatabaseName = databaseName;

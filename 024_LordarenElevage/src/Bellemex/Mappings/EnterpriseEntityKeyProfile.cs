@@ -11,7 +11,7 @@ namespace Lordaren.Elevage.Bellemex.Mappings
         /// <summary>
         /// Initialise une nouvelle instance de la classe <see cref="EnterpriseEntityKeyProfile"/>.
         /// </summary>
-        public EnterpriseEntityKeyProfile() : base(ProfileMode.Require) {
+        public EnterpriseEntityKeyProfile() : base(ProfileMode.Bidirectional) {
         }
 
         /// <summary>

@@ -11,7 +11,7 @@ namespace Lordaren.Elevage.Bellemex.Mappings
         /// <summary>
         /// Initialise une nouvelle instance de la classe <see cref="LieuGeographiqueEntityKeyProfile"/>.
         /// </summary>
-        public LieuGeographiqueEntityKeyProfile() : base(ProfileMode.Require) {
+        public LieuGeographiqueEntityKeyProfile() : base(ProfileMode.Bidirectional) {
         }
 
         /// <summary>

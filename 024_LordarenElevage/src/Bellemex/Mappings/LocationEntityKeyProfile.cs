@@ -11,7 +11,7 @@ namespace Lordaren.Elevage.Bellemex.Mappings
         /// <summary>
         /// Initialise une nouvelle instance de la classe <see cref="LocationEntityKeyProfile"/>.
         /// </summary>
-        public LocationEntityKeyProfile() : base(ProfileMode.Require) {
+        public LocationEntityKeyProfile() : base(ProfileMode.Bidirectional) {
         }
 
         /// <summary>

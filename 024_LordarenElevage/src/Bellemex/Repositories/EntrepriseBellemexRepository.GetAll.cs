@@ -1,4 +1,3 @@
-using GallaTor.Data.Enums;
 using GallaTor.Data.Repositories;
 using GallaTor.Extensions;
 using Lordaren.Elevage.Bellemex;

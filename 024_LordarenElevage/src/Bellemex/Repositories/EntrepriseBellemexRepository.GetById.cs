@@ -1,5 +1,4 @@
 using GallaTor.Extensions;
-using GallaTor.Data.Enums;
 using GallaTor.Data.Repositories;
 using Lordaren.Elevage.Bellemex.Entities;
 using Lordaren.Elevage.Bellemex.Models;

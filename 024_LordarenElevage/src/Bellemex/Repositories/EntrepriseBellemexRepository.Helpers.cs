@@ -47,10 +47,10 @@ namespace Lordaren.Elevage.Bellemex.Repositories
             IAdresseBellemexRepository aor = this.ServiceProvider.GetRequiredService<IAdresseBellemexRepository>();
             // The four statements are concatenated into one batch, and their order here must match
             // the read order below.
-            string sql = aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.ENTREPRISE, BellemexAdresseType.JURIDIQUE);
-            sql += aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.ENTREPRISE, BellemexAdresseType.CORRESPONDANCE);
-            sql += aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.ENTREPRISE, BellemexAdresseType.FACTURATION);
-            sql += aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.ENTREPRISE, BellemexAdresseType.LIVRAISON);
+            string sql = aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.Entreprise, BellemexAdresseType.Juridique);
+            sql += aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.Entreprise, BellemexAdresseType.Correspondance);
+            sql += aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.Entreprise, BellemexAdresseType.Facturation);
+            sql += aor.BuildSqlById(nameof(EntrepriseBellemexId.EntId), BellemexTableType.Entreprise, BellemexAdresseType.Livraison);
 
             // Each ReadSingleOrDefault consumes the next result set in batch order; it yields null
             // when an address type is absent and throws if a set has more than one row.

@@ -4,7 +4,6 @@ using GallaTor.Domain.Repositories;
 using GallaTor.Extensions;
 using Lordaren.Core.Data;
 using Lordaren.Core.Models;
-using Lordaren.Data.Repositories;
 using Lordaren.Elevage.Bellemex.Entities;
 using Lordaren.Elevage.Bellemex.Models;
 using Lordaren.Elevage.Bellemex.StrongIds;
@@ -150,13 +149,13 @@ namespace Lordaren.Elevage.Bellemex.Repositories
                   // each is expected to return at most one row, since ReadSingleOrDefault yields
                   // null on an empty set and throws on more than one row.
                   string sql = adresseRepository.BuildSqlById("EntId",
-                         BellemexTableType.ENTREPRISE, BellemexAdresseType.ADRESSE_JURIDIQUE);
+                         BellemexTableType.Entreprise, BellemexAdresseType.Juridique);
                   sql += adresseRepository.BuildSqlById("EntId",
-                         BellemexTableType.ENTREPRISE, BellemexAdresseType.ADRESSE_CORRESPONDANCE);
+                         BellemexTableType.Entreprise, BellemexAdresseType.Correspondance);
                   sql += adresseRepository.BuildSqlById("EntId",
-                         BellemexTableType.ENTREPRISE, BellemexAdresseType.ADRESSE_FACTURATION);
+                         BellemexTableType.Entreprise, BellemexAdresseType.Facturation);
                   sql += adresseRepository.BuildSqlById("EntId",
-                         BellemexTableType.ENTREPRISE, BellemexAdresseType.ADRESSE_LIVRAISON);
+                         BellemexTableType.Entreprise, BellemexAdresseType.Livraison);
 
                   var adresses = await DB
                      .QueryMultipleAsync(multi =>

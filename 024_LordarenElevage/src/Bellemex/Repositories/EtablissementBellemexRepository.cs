@@ -4,7 +4,6 @@ using GallaTor.Extensions;
 using Dapper;
 using System.Linq.Expressions;
 using Lordaren.Core.Data;
-using GallaTor.ComponentModel;
 using Lordaren.Elevage.Bellemex.StrongIds;
 using Microsoft.Extensions.DependencyInjection;
 using Lordaren.Elevage.Bellemex.Entities;

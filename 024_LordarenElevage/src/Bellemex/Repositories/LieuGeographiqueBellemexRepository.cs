@@ -3,7 +3,6 @@ using GallaTor.Data.Repositories;
 using GallaTor.Extensions;
 using Lordaren.Belterex.StrongIds;
 using Lordaren.Core.Data;
-using Lordaren.Elevage.Domain.Bellemex.Repositories;
 using Lordaren.Elevage.Bellemex.Entities;
 using Lordaren.Elevage.Bellemex.Models;
 using Lordaren.Elevage.Bellemex.StrongIds;

@@ -11,12 +11,12 @@ namespace Lordaren.Elevage.Ipg.Mappings;
 public sealed class AnoChepBellemexEntityKeyProfile : MappingProfile<AnoChepBellemexEntityKey, AnoChepBellemexId>
 {
     public AnoChepBellemexEntityKeyProfile()
-        : base(global::GallaTor.Mapping.ProfileMode.Manual)
+        : base(global::GallaTor.Mapping.ProfileMode.Bidirectional)
     {
     }
 
     protected override AnoChepBellemexId? ProcessMap(IMapper mapper, AnoChepBellemexEntityKey src) =>
-        new(new TiersId(src.Cheptel, Core.TypologieTiers.Exploitant, src.CodeEntBellemex, string.Empty), src.Synchro);
+        new(new TiersId(src.Cheptel, Lordaren.Core.TypologieTiers.Cheptel, src.CodeEntBellemex, string.Empty), src.Synchro);
 
     protected override AnoChepBellemexEntityKey? ProcessMapBack(IMapper mapper, AnoChepBellemexId src) =>
         new()

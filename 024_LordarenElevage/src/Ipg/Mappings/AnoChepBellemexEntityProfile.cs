@@ -1,5 +1,4 @@
 using GallaTor.Mapping;
-using Lordaren.Elevage.Ipg.DataModels;
 using Lordaren.Elevage.Ipg.Entities;
 
 namespace Lordaren.Elevage.Ipg.Mappings;
@@ -10,7 +9,7 @@ namespace Lordaren.Elevage.Ipg.Mappings;
 public sealed class AnoChepBellemexEntityProfile : MappingProfile<AnoChepBellemexEntity, AnoChepBellemex>
 {
     public AnoChepBellemexEntityProfile()
-        : base(global::GallaTor.Mapping.ProfileMode.Converter)
+        : base(global::GallaTor.Mapping.ProfileMode.Reverse)
     {
     }
 

@@ -13,7 +13,7 @@ public sealed class AnoChepBellemexModelKeyProfile : MappingProfile<AnoChepBelle
 {
     /// <inheritdoc cref="MappingProfile{TSource, TDestination}(ProfileMode)"/>
     public AnoChepBellemexModelKeyProfile()
-        : base(ProfileMode.BIDIRECTIONAL)
+        : base(ProfileMode.Bidirectional)
     { }
 
     /// <inheritdoc cref="MappingProfile{TSource, TDestination}.InternalMap(TSource)"/>

@@ -12,7 +12,7 @@ public sealed class AnoChepBellemexModelProfile : MappingProfile<AnoChepBellemex
 {
     /// <inheritdoc cref="MappingProfile{TSource, TDestination}(ProfileMode)"/>
     public AnoChepBellemexModelProfile()
-        : base(ProfileMode.UNIDIRECTIONAL_BACK)
+        : base(ProfileMode.Reverse)
     { }
 
     /// <inheritdoc cref="MappingProfile{TSource, TDestination}.InternalMapBack(TDestination)"/>

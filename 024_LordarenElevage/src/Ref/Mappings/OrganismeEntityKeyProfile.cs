@@ -11,7 +11,7 @@ namespace Lordaren.Elevage.Ref.Mappings
         /// <summary>
         /// Initialise une nouvelle instance de la classe <see cref="OrganismeEntityKeyProfile"/>.
         /// </summary>
-        public OrganismeEntityKeyProfile() : base(ProfileMode.Require) {
+        public OrganismeEntityKeyProfile() : base(ProfileMode.Bidirectional) {
         }
 
         /// <summary>

@@ -3,7 +3,6 @@ namespace Lordaren.Elevage.Ref.Repositories
     using GallaTor.Data;
     using GallaTor.Data.Repositories;
     using GallaTor.Domain.DataModels;
-    using GallaTor.Domain.Entities.Attributes;
     using GallaTor.Domain.Repositories;
     using GallaTor.Extensions;
     using Lordaren.Core.Data;

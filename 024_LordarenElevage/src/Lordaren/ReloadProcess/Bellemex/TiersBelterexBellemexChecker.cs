@@ -74,7 +74,7 @@ public sealed class TiersBelterexBellemexChecker
             // Associations are only required to be linked through the company code. An association
             // with an active company passes every check, because the holder, identifier and site
             // checks below apply only to other record types.
-            if (ent == null && ti.TypeTiers == TypologieTiers.Association)
+            if (ent == null && ti.TypeTiers == TypologieTiers.EntrepriseBellemex)
             {
                 res.Result = TiersBellemexCheckResultType.TiersSansCodeBellemex;
                 res.UserMessage = "Le tiers <{0} - {1}> n'est pas rattaché à la Base BELLEMEX via son code entreprise <{2}>.".ToFormatInvariant(ti.FormattedNumeroTiersInsecable, tEntity.Denomination, tEntity.CodeBellemex);
@@ -88,7 +88,7 @@ public sealed class TiersBelterexBellemexChecker
             }
             else
             {
-                if (ti.TypeTiers != TypologieTiers.Association)
+                if (ti.TypeTiers != TypologieTiers.EntrepriseBellemex)
                 {
                     // A non-association record reaches this point with either an active company or
                     // no company at all. An empty code or a missing company is reported as an

@@ -11,7 +11,7 @@ namespace Lordaren.ReloadProcess.Bellemex.Mappings
         /// <summary>
         /// Initialise une nouvelle instance de la classe <see cref="SuiviMajBellemexEntityKeyProfile"/>.
         /// </summary>
-        public SuiviMajBellemexEntityKeyProfile() : base(ProfileMode.Require) {
+        public SuiviMajBellemexEntityKeyProfile() : base(ProfileMode.Bidirectional) {
         }
 
         /// <summary>

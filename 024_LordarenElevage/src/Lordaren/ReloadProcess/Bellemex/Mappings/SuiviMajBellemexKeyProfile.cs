@@ -9,7 +9,7 @@ namespace Lordaren.ReloadProcess.Bellemex.Mappings;
 public sealed class SuiviMajBellemexKeyProfile : MappingProfile<SuiviMajBellemexModelKey, SuiviMajBellemexId>
 {
     public SuiviMajBellemexKeyProfile()
-        : base(ProfileMode.ReadAndSaveMode)
+        : base(ProfileMode.Bidirectional)
     {
     }
 

@@ -10,7 +10,7 @@ public sealed class SuiviMajBellemexModelProfile : MappingProfile<SuiviMajBellem
     /// throws.
     /// </summary>
     public SuiviMajBellemexModelProfile()
-        : base(ProfileMode.SaveMode)
+        : base(ProfileMode.Reverse)
     {
     }
 

@@ -26,7 +26,7 @@ public class SuiviMajBellemexRepository(IRepositoryServicesAggregate services) :
         // Single quotes in the table name are doubled so the SQL literal stays closed; the mode
         // enum is written as its integer value.
         string strSql = $@"EXEC {BuildDbObjectName("bellemex.sp_Sync_SUIVI_MAJ")}
-                          @TableName='{suivi.TableName.Id?.Replace("'", "''")}', 
+                          @TableName='{suivi.Id.Id?.Replace("'", "''")}', 
                           @DtDernierTraitement='{suivi.DateDernierTraitement.ToString(dtFormat)}', 
                           @ModeDernierTraitement={(int)suivi.ModeDernierTraitement}, 
                           @NbEnrTraites={suivi.NbEnrTraites};";

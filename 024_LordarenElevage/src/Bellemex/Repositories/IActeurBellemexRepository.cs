@@ -1,0 +1,6 @@
+namespace Lordaren.Elevage.Bellemex.Repositories;
+
+/// <summary>Accès aux acteurs BELLEMEX.</summary>
+public interface IActeurBellemexRepository
+{
+}
