@@ -259,6 +259,19 @@ Namespace Editions
             End Get
         End Property
 
+        ''' <summary>Le premier envoi (rang le plus bas) du document, Nothing s'il n'en a aucun.</summary>
+        Public ReadOnly Property SuiviInitial As EditHistoSuiviFact
+            Get
+                Return GetSuivi(0)
+            End Get
+        End Property
+
+        ''' <summary>L'envoi de position <paramref name="index"/> (à partir de 0) dans l'ordre des rangs, Nothing s'il n'existe pas.</summary>
+        Public Function GetSuivi(ByVal index As Integer) As EditHistoSuiviFact
+            If Suivis Is Nothing OrElse index < 0 Then Return Nothing
+            Return Suivis.OrderBy(Function(s) s.Rang).ElementAtOrDefault(index)
+        End Function
+
         ''' <summary>Les vues de chaque envoi du document (une par rang), sans changer son état.</summary>
         Public ReadOnly Property EditHistoViewCollection As EditHistoViewFactCollection
             Get

@@ -13,7 +13,6 @@ Partial Public NotInheritable Class MajFacture
     Inherits GallaTor.Winforms.Krypton.Forms.BaseForm
 
     Implements CompteTiers.IMajFactureForm
-    Public Event FactureUpdated As EventHandler(Of Objets.FactureUpdatedEventArgs) Implements CompteTiers.IMajFactureForm.FactureUpdated
 
 #Region " Windows Form Designer generated code "
 
@@ -74,23 +73,7 @@ Partial Public NotInheritable Class MajFacture
 
 #Region " Constantes "
 
-    ''' <summary>
-    ''' Values start at 1 and serve as list insertion index, ImageList1 index and panel Tag, so
-    ''' renumbering or reordering changes all three.
-    ''' </summary>
-    Public Enum ListItemType
-        SuiviFacture = 1
-        Destinataire
-        DetailArticle
-        Editions
-        SuiviPaiement
-        Diminution
-    End Enum
-
-    Private Structure ItemInfo
-        Public Type As ListItemType
-        Public Description As String
-    End Structure
+    ' ListItemType and ItemInfo stand in MajFacture.3.vb.
 
 #End Region
 
@@ -259,8 +242,7 @@ Partial Public NotInheritable Class MajFacture
                 itItem.Type = eType
                 itItem.Description = description
                 NewItem.ShortText = shortText
-                ' The image index is the enum value (1 to 6), so ImageList1 needs at least seven
-                ' images.
+                ' The image index is the enum value (0 to 5), one image of ImageList1 each.
                 NewItem.Image = ImageList1.Images(eType)
                 NewItem.Tag = itItem
                 ' The enum value is both the test and the insertion index. While fewer items exist

@@ -14,6 +14,7 @@ namespace GallaTor.Data;
 /// </summary>
 public abstract class DapperDBWorker : IDisposable
 {
+	private readonly string _connectionString;
 	private readonly DbConnection _connection;
 	private readonly List<Guid> _transactionIds = new List<Guid>();
 	private DbTransaction _transaction;
@@ -30,6 +31,7 @@ public abstract class DapperDBWorker : IDisposable
 		DatabaseName = databaseName;
 		Schema = schema;
 		ServiceProvider = serviceProvider;
+		_connectionString = connectionString;
 		_connection = CreateConnection(connectionString);
 		_logger = serviceProvider?.GetService<ILoggerFactory>()?.CreateLogger(GetType());
 		FillCommandsAfterDbCreated();
@@ -74,7 +76,7 @@ public abstract class DapperDBWorker : IDisposable
 	{
 		try
 		{
-			using DbConnection connection = CreateConnection(_connection.ConnectionString);
+			using DbConnection connection = CreateConnection(_connectionString);
 			connection.Open();
 			return null;
 		}

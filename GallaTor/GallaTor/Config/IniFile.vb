@@ -53,6 +53,28 @@ Namespace GallaTor.Config
 			Save()
 		End Sub
 
+		''' <summary>The value of the key, defaultValue when it is missing.</summary>
+		Public Function GetString(ByVal section As String, ByVal key As String, ByVal defaultValue As String) As String
+			Dim value As String = GetValue(section, key)
+			Return If(value, defaultValue)
+		End Function
+
+		Public Sub SetString(ByVal section As String, ByVal key As String, ByVal value As String)
+			GetSection(section)(key) = If(value, String.Empty)
+			Save()
+		End Sub
+
+		''' <summary>The value of the key as a whole number, defaultValue when it is missing or no number.</summary>
+		Public Function GetInteger(ByVal section As String, ByVal key As String, ByVal defaultValue As Integer) As Integer
+			Dim result As Integer
+			If Integer.TryParse(GetValue(section, key), Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, result) Then Return result
+			Return defaultValue
+		End Function
+
+		Public Sub SetInteger(ByVal section As String, ByVal key As String, ByVal value As Integer)
+			SetString(section, key, value.ToString(Globalization.CultureInfo.InvariantCulture))
+		End Sub
+
 		Private Function GetValue(ByVal section As String, ByVal key As String) As String
 			Dim keys As Dictionary(Of String, String) = Nothing
 			Dim value As String = Nothing

@@ -119,6 +119,23 @@ Namespace GallaTor.Extensions
 		End Function
 
 		''' <summary>
+		''' The number in Roman numerals, so 14 gives "XIV"; empty for zero or less.
+		''' </summary>
+		<Extension>
+		Public Function ToChiffresRomains(ByVal value As Integer) As String
+			Dim valeurs() As Integer = {1000, 900, 500, 400, 100, 90, 50, 40, 10, 9, 5, 4, 1}
+			Dim chiffres() As String = {"M", "CM", "D", "CD", "C", "XC", "L", "XL", "X", "IX", "V", "IV", "I"}
+			Dim result As New Text.StringBuilder()
+			For i As Integer = 0 To valeurs.Length - 1
+				Do While value >= valeurs(i)
+					result.Append(chiffres(i))
+					value -= valeurs(i)
+				Loop
+			Next
+			Return result.ToString()
+		End Function
+
+		''' <summary>
 		''' The amount as shown to the user: current culture with its currency symbol and the given
 		''' count of decimals (2 by default), so 1234.5 gives "1 234,50 €" in French.
 		''' </summary>

@@ -85,6 +85,16 @@ Namespace GallaTor.Extensions
 			Return Date.MinValue
 		End Function
 
+		''' <summary>
+		''' Each word with a capital first letter and the rest lowercase (current culture), so "EARL DU
+		''' RIED" gives "Earl Du Ried".
+		''' </summary>
+		<Extension>
+		Public Function ToTitleCase(ByVal value As String) As String
+			If value Is Nothing Then Return Nothing
+			Return CultureInfo.CurrentCulture.TextInfo.ToTitleCase(value.ToLower(CultureInfo.CurrentCulture))
+		End Function
+
 	End Module
 
 End Namespace

@@ -364,6 +364,14 @@ Namespace Elevage.Editions
             End Get
         End Property
 
+        ''' <summary>Le dernier envoi (rang le plus élevé) du document, Nothing s'il n'en a aucun.</summary>
+        Public ReadOnly Property DernierSuivi As EditHistoSuiviElevage
+            Get
+                If Suivis Is Nothing Then Return Nothing
+                Return Suivis.OrderBy(Function(s) s.Rang).LastOrDefault()
+            End Get
+        End Property
+
         ''' <summary>Charge la collection des suivis de l'objet.</summary>
         Protected Overrides Sub LoadRelatedSuivis()
             ' Guards against re-entry while loading, and against replacing a collection that is

@@ -50,11 +50,6 @@ Namespace Forms.Commandes
 
 #Region "Events"
 
-        ''' <summary>
-        ''' Evènement déclenché lorsque l'objet est sauvegardé
-        ''' </summary>
-        Public Event CommandeUpdated As EventHandler(Of CommandeUpdatedEventArgs) Implements IMajCommandeForm.CommandeUpdated
-
         Private Sub OnCommandeUpdated(ByVal e As CommandeUpdatedEventArgs)
             RaiseEvent CommandeUpdated(Me, e)
         End Sub

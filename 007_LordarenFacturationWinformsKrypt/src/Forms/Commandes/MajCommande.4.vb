@@ -34,12 +34,7 @@ Namespace Forms.Commandes
             LoadForModif = 3
         End Enum
 
-        ' Consts utilisés sur la création des contróles
-        Private Const _L_TxtNb As Int32 = 46
-        Private Const _L_LblPU As Int32 = 76
-        Private Const _L_LblEgal As Int32 = 14
-        Private Const _L_LblTot As Int32 = 85
-        Private Const _L_LblDet As Int32 = 80
+        ' Consts utilisés sur la création des contróles : dans MajCommande.vb
 
 #End Region
 

@@ -108,7 +108,7 @@ Namespace Editions.Publipostages
             _DicBovins = New HashSet(Of Int32)
         End Sub
 
-        Public Sub AjouterElement(ByVal entity As BovinPresente)
+        Public Sub AjouterElement(ByVal entity As BovinPresente) Implements IEditionPonctuelle(Of BovinPresente).AjouterElement
             If entity Is Nothing Then
                 Exit Sub
             End If
@@ -121,7 +121,7 @@ Namespace Editions.Publipostages
             _DicBovins.Add(entity.IdBovin)
         End Sub
 
-        Public Sub SupprimerElement(ByVal entity As BovinPresente)
+        Public Sub SupprimerElement(ByVal entity As BovinPresente) Implements IEditionPonctuelle(Of BovinPresente).SupprimerElement
             If entity Is Nothing Then
                 Exit Sub
             End If
@@ -143,7 +143,7 @@ Namespace Editions.Publipostages
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overridable ReadOnly Property Active() As Boolean Implements IEditionPonctuelle(Of BovinPresente).Active
+        Public Overridable ReadOnly Property Active() As Boolean
             Get
                 Return True
             End Get
@@ -152,7 +152,7 @@ Namespace Editions.Publipostages
         ''' <summary>
         ''' A plain flag with no change notification.
         ''' </summary>
-        Public Property Selected() As Boolean Implements IEditionPonctuelle(Of BovinPresente).Selected
+        Public Property Selected() As Boolean
             Get
                 Return _Selected
             End Get

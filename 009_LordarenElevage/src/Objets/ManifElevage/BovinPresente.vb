@@ -256,7 +256,7 @@ Namespace Objets.ManifElevage
 		Protected Overrides Function DependanceUpdateAfterAdding() As Boolean
 			'Alertes
 			For Each al In Me.Alertes
-				If al.DataState <> Core.DataState.Unchanged Then
+				If al.DataState <> GallaTor.Objets.Core.DataState.Unchanged Then
 					al.CodeBovin = Me.IdBovin
 					If al.SaveToDatabase = False Then
 						Return False
@@ -289,7 +289,7 @@ Namespace Objets.ManifElevage
 		Protected Overrides Function DependanceUpdateBeforeDeleting() As Boolean
 			'mise àjour de ses filles alertes
 			For Each item In Me.Alertes
-				If item.DataState <> Core.DataState.Unchanged AndAlso item.Delete() = False Then
+				If item.DataState <> GallaTor.Objets.Core.DataState.Unchanged AndAlso item.Delete() = False Then
 					Return False
 				End If
 			Next
@@ -430,7 +430,7 @@ Namespace Objets.ManifElevage
 				End If
 			End If
 
-			If Me._Sexe = Sexe.aucun Then
+			If Me._Sexe = Sexe.NonDefini Then
 				UserMessage.MessageCritical(Me.WarnTitleSaisieIncomplete, "Le sexe du bovin est obligatoire.")
 				e.Validated = False
 
@@ -500,7 +500,7 @@ Namespace Objets.ManifElevage
 			End Get
 		End Property
 
-		<SortType(Core.SortType.Number)>
+		<SortType(SortType.Number)>
 		Public ReadOnly Property NumeroSection As String
 			Get
 				Return If(Me._Section IsNot Nothing, Me._Section.NumOrdre.ToNumberInvariantString, String.Empty)
@@ -513,7 +513,7 @@ Namespace Objets.ManifElevage
 			End Get
 		End Property
 
-		<SortType(Core.SortType.Number)>
+		<SortType(SortType.Number)>
 		Public Property NumeroOrdre As String
 			Get
 				Return Me._NumOrdre
@@ -644,7 +644,7 @@ Namespace Objets.ManifElevage
 						Return "F"
 					Case Belterex.Sexe.male
 						Return "M"
-					Case Belterex.Sexe.aucun
+					Case Belterex.Sexe.NonDefini
 						Return String.Empty
 					Case Else
 						Return String.Empty
@@ -926,7 +926,7 @@ Namespace Objets.ManifElevage
 				If Me.DateNaissance = Date.MinValue Then
 					Return False
 
-				ElseIf Me.Sexe = Sexe.aucun Then
+				ElseIf Me.Sexe = Sexe.NonDefini Then
 					Return False
 
 				ElseIf String.IsNullOrEmpty(Me.NumeroTravail) Then
@@ -1271,7 +1271,7 @@ Namespace Objets.ManifElevage
 		''' <summary>
 		''' Renvoie l'icone en fonction de la présence/absence d'alertes.
 		''' </summary>
-		<SortType(Core.SortType.Number, "NombreAlertes")>
+		<SortType(SortType.Number, "NombreAlertes")>
 		Public ReadOnly Property AlerteIcon As Icon
 			Get
 				Return If(Me.HasAlertesActives, My.Resources.DangerJaune, My.Resources.IconeVide)
@@ -1348,7 +1348,7 @@ Namespace Objets.ManifElevage
 			If sect Is Nothing Then
 				Return False
 
-			ElseIf (sect.Sexe <> Sexe.aucun) AndAlso (Me.Sexe <> sect.Sexe) Then
+			ElseIf (sect.Sexe <> Sexe.NonDefini) AndAlso (Me.Sexe <> sect.Sexe) Then
 				Return False
 			End If
 

@@ -249,11 +249,11 @@ Namespace Objets.ManifElevage
 
             Select Case bov.Sexe
 
-                Case Sexe.Feminin
+                Case Sexe.Femelle
 
                     Select Case typeProd
 
-                        Case TypeProduction.Laitiere
+                        Case TypeProduction.Laitier
 
                             If (bov.DateDernierVelage = Nothing) Then
 
@@ -353,14 +353,14 @@ Namespace Objets.ManifElevage
 
                             End If
 
-                        Case TypeProduction.AllaitanteMixte
+                        Case TypeProduction.Viande, TypeProduction.Mixte
 
                             ' Suckler or mixed-breed females carry no milk performance. They are
                             ' "GA" before a first calving and "VA" after it.
                             bov.CodeCategorie = If(bov.DateDernierVelage = Nothing, "GA", "VA")
                             bov.TypePerformanceLaitiere = "XX"
 
-                        Case TypeProduction.NonProductrice, TypeProduction.Inconnue
+                        Case TypeProduction.NonDefini
 
                             bov.CodeCategorie = "IN"
                             bov.TypePerformanceLaitiere = "XX"
@@ -372,13 +372,13 @@ Namespace Objets.ManifElevage
 
                     End Select
 
-                Case Sexe.Masculin
+                Case Sexe.Mâle
 
                     ' For males and other sexes, TypePerformanceLaitiere is not set here, so it
                     ' keeps any value it already had.
                     bov.CodeCategorie = "MA"
 
-                Case Sexe.Indetermine
+                Case Sexe.NonDefini
 
                     bov.CodeCategorie = "IN"
 

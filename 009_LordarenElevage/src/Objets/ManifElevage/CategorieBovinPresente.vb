@@ -308,8 +308,8 @@ Namespace Objets.ManifElevage
             ' On récupère les catégories
             Dim catColl As RefEdeDiversCollection =
                 If(avecToutesCategories,
-                   RefEdeDiversCollection.Load(_CODE_REFERENCE, handler),
-                   RefEdeDiversCollection.LoadExclude(_CODE_REFERENCE, _CODE_TOUTES_CATEGORIES))
+                   RefEdeDiversCollection.Load(CategorieBovinPresente._CODE_REFERENCE, handler),
+                   RefEdeDiversCollection.LoadExclude(CategorieBovinPresente._CODE_REFERENCE, CategorieBovinPresente._CODE_TOUTES_CATEGORIES))
 
             ' On remplit la collection
             If catColl Is Nothing Then

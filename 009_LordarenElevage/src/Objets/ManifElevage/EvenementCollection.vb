@@ -57,7 +57,7 @@ Namespace Objets.ManifElevage
         ''' Méthode Factory pour l'obtention d'instances de la classe
         ''' </summary>
         ''' <returns>une nouvelle collection d'entités</returns>
-        Public Shared Function NewInstance() As EvenementCollection
+        Public Overloads Shared Function NewInstance() As EvenementCollection
 
             Return New EvenementCollection
 

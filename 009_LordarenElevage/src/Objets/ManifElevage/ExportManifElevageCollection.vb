@@ -57,7 +57,7 @@ Namespace Objets.ManifElevage
         ''' Méthode Factory pour l'obtention d'instances de la classe
         ''' </summary>
         ''' <returns>une nouvelle collection d'entités</returns>
-        Public Shared Function NewInstance() As ExportManifElevageCollection
+        Public Overloads Shared Function NewInstance() As ExportManifElevageCollection
 
             ' The lock makes concurrent first calls build the list only once. Every caller then
             ' receives the same collection object.

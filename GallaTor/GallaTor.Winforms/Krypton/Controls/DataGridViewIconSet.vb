@@ -5,6 +5,12 @@ Namespace GallaTor.Winforms.Krypton.Controls
 
         Private ReadOnly _Images As New Dictionary(Of Integer, Image)
 
+        ''' <summary>A set holding the basic icons (Ok, Warning); derived sets add their own.</summary>
+        Public Sub New()
+            AddIcon(GallaTor.UI.Core.BasicIcons.Ok, SystemIcons.Information)
+            AddIcon(GallaTor.UI.Core.BasicIcons.Warning, SystemIcons.Warning)
+        End Sub
+
         Protected Sub AddImage(ByVal code As Integer, ByVal image As Image)
             _Images(code) = image
         End Sub

@@ -80,6 +80,19 @@ Namespace GallaTor.Objets.Core
             Next
         End Sub
 
+        ''' <summary>
+        ''' Déplace <paramref name="item"/> d'une place vers le début (Up) ou la fin (Down) de la
+        ''' collection ; rien au bord de la collection ni pour un élément absent.
+        ''' </summary>
+        Public Overridable Sub MoveItem(ByVal item As T, ByVal direction As CollectionItemMovingDirection)
+            Dim index As Integer = IndexOf(item)
+            If index < 0 Then Return
+            Dim cible As Integer = If(direction = CollectionItemMovingDirection.Up, index - 1, index + 1)
+            If cible < 0 OrElse cible >= Count Then Return
+            Me(index) = Me(cible)
+            Me(cible) = item
+        End Sub
+
     End Class
 
 End Namespace

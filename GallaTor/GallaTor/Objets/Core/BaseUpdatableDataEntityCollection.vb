@@ -94,6 +94,23 @@ Namespace GallaTor.Objets.Core
         End Sub
 
         ''' <summary>
+        ''' Les éléments retirés de la collection dont la suppression attend l'enregistrement.
+        ''' </summary>
+        Public ReadOnly Property RemovedItems As IList(Of T)
+            Get
+                Return _DeletedItems.AsReadOnly()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Un élément retiré puis remis dans la collection n'attend plus sa suppression.
+        ''' </summary>
+        Protected Overrides Sub AfterInsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.AfterInsertItem(index, item)
+            _DeletedItems.Remove(item)
+        End Sub
+
+        ''' <summary>
         ''' Vider la collection oublie ses éléments sans les supprimer.
         ''' </summary>
         Protected Overrides Sub ClearItems()
@@ -128,14 +145,40 @@ Namespace GallaTor.Objets.Core
             End Try
         End Function
 
+        ''' <summary>Raised after each element is saved, with what its saving did.</summary>
+        Public Event DataSaved As EventHandler(Of UpdatableDataEntityEventArgs)
+
+        ''' <summary>Raised when the saving of an element fails (the saving then stops).</summary>
+        Public Event DataSaveError As EventHandler(Of UpdatableDataEntityEventArgs)
+
         Private Function SaveItems() As Boolean
             For Each item As T In _DeletedItems.ToArray()
-                If Not item.SaveToDatabase() Then Return False
+                If Not SaveItem(item) Then Return False
                 _DeletedItems.Remove(item)
             Next
             For Each item As T In Items.ToArray()
-                If item IsNot Nothing AndAlso item.IsDirty AndAlso Not item.SaveToDatabase() Then Return False
+                If item IsNot Nothing AndAlso item.IsDirty AndAlso Not SaveItem(item) Then Return False
             Next
+            Return True
+        End Function
+
+        Private Function SaveItem(ByVal item As T) As Boolean
+            Dim action As SaveAction
+            Select Case item.DataState
+                Case DataState.Added
+                    action = SaveAction.Insert
+                Case DataState.Modified
+                    action = SaveAction.Update
+                Case DataState.Deleted
+                    action = If(item.IsDirty, SaveAction.Delete, SaveAction.NoAction)
+                Case Else
+                    action = SaveAction.NoAction
+            End Select
+            If Not item.SaveToDatabase() Then
+                RaiseEvent DataSaveError(Me, New UpdatableDataEntityEventArgs(item, action))
+                Return False
+            End If
+            RaiseEvent DataSaved(Me, New UpdatableDataEntityEventArgs(item, action))
             Return True
         End Function
 #End Region

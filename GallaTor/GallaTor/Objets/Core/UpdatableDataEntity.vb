@@ -132,6 +132,16 @@ Namespace GallaTor.Objets.Core
         End Sub
 
         ''' <summary>
+        ''' Annule la suppression de l'entité marquée supprimée : elle sera de nouveau insérée si sa
+        ''' ligne n'existe pas (ou plus) en base, mise à jour sinon.
+        ''' </summary>
+        Public Sub Undelete()
+            If DataState <> DataState.Deleted Then Return
+            SetDataState(If(_IsDeletedFromDatabase, DataState.Added, DataState.Modified))
+            _IsDeletedFromDatabase = False
+        End Sub
+
+        ''' <summary>
         ''' Indique si un évènement de liste vient d'une mise à jour qui ne doit pas marquer le
         ''' parent modifié (chargement, enregistrement, notification WithKeepDatastate d'un élément).
         ''' </summary>

@@ -155,6 +155,16 @@ Namespace GallaTor.Objets.Editions
             Return Me.GetType().GetInterfaces().Any(Function(i) i.IsGenericType AndAlso i.GetGenericTypeDefinition() Is definition)
         End Function
 
+        ''' <summary>
+        ''' Whether the user chooses the options of a printing (the screen's options dialog) before it
+        ''' starts (no by default).
+        ''' </summary>
+        Protected Overridable ReadOnly Property AllowChooseDocuments As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
         ''' <summary>Whether Word is shown (one session per entity) while the documents are written.</summary>
         Protected Overridable ReadOnly Property OpenExternalApplicationOnEachElement As Boolean
             Get
@@ -266,6 +276,12 @@ Namespace GallaTor.Objets.Editions
             _ModeElements = ModeEdition.Ponctuelle
             entity.Selected = True
             _Items.Add(entity)
+            ParentCompteElements()
+        End Sub
+
+        ''' <summary>Empties the list of the entities to print.</summary>
+        Public Sub ClearItems()
+            _Items.Clear()
             ParentCompteElements()
         End Sub
 
@@ -393,7 +409,12 @@ Namespace GallaTor.Objets.Editions
         Public Sub Print(ByVal avecSuiviReponse As Boolean, ByVal choosePrinter As Boolean, ByVal ePrinter As ChoosePrinterEventArgs) Implements IBasePublipostage.Print
             Dim entities As List(Of TEntity) = _Items.SelectedItems
             If entities.Count = 0 Then Return
-            If Not PreparePrinter(choosePrinter, ePrinter, entities.Count) Then Return
+            If AllowChooseDocuments Then
+                Dim options As New ChooseOptionsEventArgs()
+                ParentChooseOptions(options)
+                If options.Cancel Then Return
+            End If
+            If Not PreparePrinter(choosePrinter, ePrinter, entities.Count, ModeEditionDocument.Edition1) Then Return
             RunPrinting(entities.Count,
                         Function(entity As TEntity, application As WordApplication)
                             For Each groupe In LoadGroupes(ModeEditionDocument.Edition1)
@@ -413,7 +434,7 @@ Namespace GallaTor.Objets.Editions
             Dim edits As List(Of BaseEditHisto) = _RelanceItems.SelectedItems
             If edits.Count = 0 Then Return
             Dim ePrinter As ChoosePrinterEventArgs = Nothing
-            If Not PreparePrinter(True, ePrinter, edits.Count) Then Return
+            If Not PreparePrinter(True, ePrinter, edits.Count, ModeEditionDocument.Edition2) Then Return
             RunPrinting(edits.Count,
                         Function(edit As BaseEditHisto, application As WordApplication)
                             Dim entity As TEntity = LoadEntity(edit)
@@ -434,8 +455,8 @@ Namespace GallaTor.Objets.Editions
             Dim entity As TEntity = LoadEntity(view.InternalEditHisto)
             If entity Is Nothing Then Return
             Dim ePrinter As ChoosePrinterEventArgs = Nothing
-            If Not PreparePrinter(True, ePrinter, 1) Then Return
             Dim mode As ModeEditionDocument = If(view.Rang = 0, ModeEditionDocument.Reedition1, ModeEditionDocument.Reedition2)
+            If Not PreparePrinter(True, ePrinter, 1, mode) Then Return
             RunPrinting(1,
                         Function(e As TEntity, application As WordApplication)
                             For Each groupe In LoadGroupes(mode)
@@ -445,9 +466,50 @@ Namespace GallaTor.Objets.Editions
                         End Function, New List(Of TEntity) From {entity}, ePrinter)
         End Sub
 
+        ''' <summary>Name (without extension) of the file the documents of <paramref name="item"/> are saved in.</summary>
+        Protected Overridable Function SaveFileName(ByVal item As TEntity) As String
+            Return item.IdentiteEntiteMetier
+        End Function
+
+        ''' <summary>Extension of the Word file the documents of <paramref name="item"/> are saved in.</summary>
+        Protected Overridable Function SaveFileWordExtension(ByVal item As TEntity) As String
+            Return "docx"
+        End Function
+
+        ''' <summary>
+        ''' Writes the Word documents for each selected entity and saves them in
+        ''' <paramref name="folder"/> (SaveFileName.SaveFileWordExtension) instead of printing them;
+        ''' nothing is recorded in the history. The entities saved are unselected.
+        ''' </summary>
+        Public Sub SaveAsWordFile(ByVal folder As IO.DirectoryInfo)
+            If folder Is Nothing Then Throw New ArgumentNullException("folder")
+            Dim entities As List(Of TEntity) = _Items.SelectedItems
+            If entities.Count = 0 Then Return
+            RunPrinting(entities.Count,
+                        Function(entity As TEntity, application As WordApplication)
+                            Dim fichier As String = IO.Path.Combine(folder.FullName, SaveFileName(entity) & "." & SaveFileWordExtension(entity))
+                            For Each groupe In LoadGroupes(ModeEditionDocument.Editer_fichier)
+                                For Each word In groupe.Documents.OfType(Of BaseWordInteropDocument(Of TEntity))()
+                                    If word.LoadDocument(application, ModeEditionDocument.Editer_fichier) AndAlso
+                                       Not word.WriteData(entity, ModeEditionDocument.Editer_fichier, Nothing).Cancel Then word.Document.SaveAs(fichier)
+                                Next
+                            Next
+                            entity.Selected = False
+                            Return True
+                        End Function, entities, Nothing)
+        End Sub
+
+        ''' <summary>
+        ''' Tells the user what the printing of <paramref name="mode"/> needs (a duplex printer …)
+        ''' just before the printer is asked; nothing by default.
+        ''' </summary>
+        Protected Overridable Sub PromptUserBeforePrinterChoice(ByVal mode As ModeEditionDocument)
+        End Sub
+
         ''' <summary>Asks the printer unless one is given; False when the user cancels.</summary>
-        Private Function PreparePrinter(ByVal choosePrinter As Boolean, ByRef ePrinter As ChoosePrinterEventArgs, ByVal nombre As Integer) As Boolean
+        Private Function PreparePrinter(ByVal choosePrinter As Boolean, ByRef ePrinter As ChoosePrinterEventArgs, ByVal nombre As Integer, ByVal mode As ModeEditionDocument) As Boolean
             If ePrinter Is Nothing AndAlso choosePrinter Then
+                PromptUserBeforePrinterChoice(mode)
                 ePrinter = New ChoosePrinterEventArgs()
                 ParentChoosePrinter(ePrinter)
             End If

@@ -32,6 +32,20 @@ namespace Lordaren.ReloadProcess.Infocentre {
 		}
 		
 		/// <summary>
+		///   Remplace la propriété CurrentUICulture du thread actuel pour toutes
+		///   les recherches de ressources à l'aide de cette classe de ressource fortement typée.
+		/// </summary>
+		[global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+		internal static global::System.Globalization.CultureInfo Culture {
+			get {
+				return resourceCulture;
+			}
+			set {
+				resourceCulture = value;
+			}
+		}
+		
+		/// <summary>
 		///   Recherche une chaîne localisée semblable à Le type de table de statistiques &apos;{0}&apos; n&apos;est pas pris en charge.
 		/// </summary>
 		internal static string InfocentreLoader_GetUpdateStatSql_InvalidOperationException {

@@ -31,7 +31,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Liste des données extraites.
         ''' </summary>
-        Public ReadOnly Property Data As Object Implements Interfaces.IDataExtractor.Data
+        Public ReadOnly Property Data As Object Implements ICommandeExtractor.Data
             Get
                 Return _Elements
             End Get
@@ -40,7 +40,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Nombre de données sélectionnées pour la facturation.
         ''' </summary>
-        Public ReadOnly Property NombreSelectionne As Integer Implements Interfaces.IDataExtractor.NombreSelectionne
+        Public ReadOnly Property NombreSelectionne As Integer Implements ICommandeExtractor.NombreSelectionne
             Get
                 ' Counts only ticked herds, which are the ones GenerateCommandes turns into
                 ' orders.
@@ -51,7 +51,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Nombre total de données extraites.
         ''' </summary>
-        Public ReadOnly Property NombreTotal As Integer Implements Interfaces.IDataExtractor.NombreTotal
+        Public ReadOnly Property NombreTotal As Integer Implements ICommandeExtractor.NombreTotal
             Get
                 ' Drops as orders are generated, because generated herds are removed from the
                 ' list.
@@ -62,7 +62,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Retourne les informations d'affichage des données.
         ''' </summary>
-        Public Function FieldsInfo(an As Objets.References.Annee, periode As String) As DataFieldInfoCollection Implements Interfaces.IDataExtractor.FieldsInfo
+        Public Function FieldsInfo(an As Annee, periode As String) As DataFieldInfoCollection Implements ICommandeExtractor.FieldsInfo
             Dim c As New DataFieldInfoCollection
 
             c.Add("*", 20, "Selected", False, True, FieldSortMode.NoSort, FieldVisualType.CheckBox)
@@ -81,7 +81,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Utilisation du panel d'information de la catégorie pour cheptel.
         ''' </summary>
-        Public ReadOnly Property UseCategorieCheptelPanel As Boolean Implements Interfaces.ICommandeExtractor.UseCategorieCheptelPanel
+        Public ReadOnly Property UseCategorieCheptelPanel As Boolean Implements ICommandeExtractor.UseCategorieCheptelPanel
             Get
                 Return True
             End Get
@@ -90,7 +90,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Utilisation du panel des erreurs.
         ''' </summary>
-        Public ReadOnly Property ShowErrorsPanel As Boolean Implements Interfaces.ICommandeExtractor.ShowErrorsPanel
+        Public ReadOnly Property ShowErrorsPanel As Boolean Implements ICommandeExtractor.ShowErrorsPanel
             Get
                 Return False
             End Get
@@ -99,7 +99,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Type de la facturation (Mensuelle, annuelle ou trimestrielle)
         ''' </summary>
-        Public ReadOnly Property PeriodeFacturation As Objets.TypePeriodeFacturation Implements Interfaces.ICommandeExtractor.PeriodeFacturation
+        Public ReadOnly Property PeriodeFacturation As Objets.TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
             Get
                 Return TypePeriodeFacturation.Annuelle
             End Get
@@ -110,7 +110,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Récupére l'organisme concerné par cette facturation.
         ''' </summary>
-        Public Shadows ReadOnly Property Organisme As InterServices.Objets.Organisme Implements Interfaces.ICommandeExtractor.Organisme
+        Public Shadows ReadOnly Property Organisme As InterServices.Objets.Organisme Implements ICommandeExtractor.Organisme
             Get
                 Return MyBase.InternalOrganisme
             End Get
@@ -119,7 +119,7 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Récupére la prestation concernée par cette facturation.
         ''' </summary>
-        Public Shadows ReadOnly Property Prestation As Objets.Prestation Implements Interfaces.ICommandeExtractor.Prestation
+        Public Shadows ReadOnly Property Prestation As Objets.Prestation Implements ICommandeExtractor.Prestation
             Get
                 Return MyBase.InternalPrestation
             End Get
@@ -128,33 +128,33 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Retourne les annéees disponibles pour l'extraction.
         ''' </summary>
-        Public Shadows ReadOnly Property Annees As Objets.References.AnneeCollection Implements Interfaces.ICommandeExtractor.Annees
+        Public Shadows ReadOnly Property Annees As AnneeCollection Implements ICommandeExtractor.Annees
             Get
                 ' Only 2009 is offered as a billing year.
-                Return Objets.References.Annee.GetAnnees(2009, 2009)
+                Return Annee.GetAnnees(2009, 2009)
             End Get
         End Property
 
         ''' <summary>
         ''' Selectionne toutes les données extraites.
         ''' </summary>
-        Public Sub SelectAll() Implements Interfaces.IDataExtractor.SelectAll
+        Public Sub SelectAll() Implements ICommandeExtractor.SelectAll
             _Elements.SelectAll()
         End Sub
 
         ''' <summary>
         ''' Déselectionne toutes les données extraites.
         ''' </summary>
-        Public Sub SelectNone() Implements Interfaces.IDataExtractor.SelectNone
+        Public Sub SelectNone() Implements ICommandeExtractor.SelectNone
             _Elements.SelectNone()
         End Sub
 
         ''' <summary>
         ''' Procède à l'extraction des données en fonction des critères.
         ''' </summary>
-        Public Overloads Sub Rechercher(an As Objets.References.Annee, mois As String,
-                                        departement As Objets.References.Departement, nbMax As Integer,
-                                        adhHcp As Boolean, adhCpl As Boolean, adhCpv As Boolean, adhCplv As Boolean)
+        Public Overloads Sub Rechercher(an As Annee, mois As String,
+                                        departement As Departement, nbMax As Integer,
+                                        adhHcp As Boolean, adhCpl As Boolean, adhCpv As Boolean, adhCplv As Boolean) Implements ICommandeExtractor.Rechercher
             ' The missing-service check comes before the year check, so a null year throws only
             ' when a service is set.
             If (Me.InternalPrestation Is Nothing) Then Return
@@ -170,14 +170,14 @@ Namespace Process.Extractions.Quarelia
         ''' <summary>
         ''' Supprime les données extraites.
         ''' </summary>
-        Public Sub ClearData() Implements Interfaces.IDataExtractor.ClearData
+        Public Sub ClearData() Implements ICommandeExtractor.ClearData
             _Elements.Clear()
         End Sub
 
         ''' <summary>
         ''' Génére les commandes à partir des données extraites.
         ''' </summary>
-        Public Sub GenerateCommandes(an As Objets.References.Annee, mois As String) Implements Interfaces.ICommandeExtractor.GenerateCommandes
+        Public Sub GenerateCommandes(an As Annee, mois As String) Implements ICommandeExtractor.GenerateCommandes
             ' Without an organism, a service or a year, nothing is generated and no error is
             ' raised.
             If (Me.InternalOrganisme Is Nothing) OrElse (Me.InternalPrestation Is Nothing) _

@@ -9,7 +9,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
   ''' <summary>Groupe documents Facturation Avis de prélèvement automatique</summary> 
   Friend MustInherit Class GrpBaseAvisPrelevementAuto
-    Inherits GroupeDocuments.DalteRio.GrpBaseFacture
+    Inherits GrpBaseFacture
 
     ''' <summary>
     ''' Every variant holds one Doc_AvisPrelevementAuto with one copy. Subclasses only supply the
@@ -61,7 +61,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
     Public NotOverridable Overrides ReadOnly Property TypeDocument() As Editions.TypeDocEdit
       Get
-        Return Editions.TypeDocEdit.DocVide
+        Return Editions.TypeDocEdit.AvisPrelevement
       End Get
     End Property
   End Class

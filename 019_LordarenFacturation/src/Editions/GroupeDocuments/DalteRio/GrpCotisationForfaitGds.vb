@@ -49,7 +49,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Appel_De_Cotisations
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -121,7 +121,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Appel_De_Cotisations
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 

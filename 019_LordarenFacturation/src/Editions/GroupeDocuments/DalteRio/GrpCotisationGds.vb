@@ -75,7 +75,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Appel_De_Cotisations
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -170,7 +170,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Appel_De_Cotisations
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 

@@ -69,7 +69,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Appel_De_Cotisations
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -166,7 +166,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Appel_De_Cotisations
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 

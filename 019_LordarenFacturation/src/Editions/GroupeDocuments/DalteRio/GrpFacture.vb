@@ -32,7 +32,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Divers
+                Return TypeDocEdit.RenvoiCheque
             End Get
         End Property
 
@@ -98,7 +98,7 @@ Namespace Editions.GroupeDocuments.DalteRio
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
                 ' Typed Etat, whereas the cheque letter is typed Divers.
-                Return TypeDocEdit.Etat
+                Return TypeDocEdit.DetailTitre
             End Get
         End Property
 

@@ -32,7 +32,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.Bon_De_Commande_Porc
+                Return TypeDocEdit.BonCommandeFabricant
             End Get
         End Property
 

@@ -14,7 +14,7 @@ Namespace Editions.GroupeDocuments.DalteRio
   ''' Groupe documents Facturation Reçu
   ''' </summary>
   Friend MustInherit Class GrpBaseRecu
-    Inherits GroupeDocuments.DalteRio.GrpBaseFacture
+    Inherits GrpBaseFacture
 
 #Region "Constructeur"
 
@@ -83,7 +83,7 @@ Namespace Editions.GroupeDocuments.DalteRio
   ''' Groupe documents Facturation Cotisation Bovins Forfait
   ''' </summary>
   Friend NotInheritable Class GrpCotisationForfaitEde
-    Inherits GroupeDocuments.DalteRio.GrpBaseCotisation
+    Inherits GrpBaseCotisation
 
 #Region "Constructeur"
 
@@ -117,7 +117,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
     Public Overrides ReadOnly Property TypeDocument() As Editions.TypeDocEdit
       Get
-        Return Editions.TypeDocEdit.Cotisation
+        Return Editions.TypeDocEdit.AppelCotisationBovin
       End Get
     End Property
 

@@ -117,7 +117,7 @@ Namespace Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.DocFact
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -272,7 +272,7 @@ Namespace Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.DocFact
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 

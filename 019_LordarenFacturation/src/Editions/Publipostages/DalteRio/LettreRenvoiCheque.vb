@@ -52,11 +52,7 @@ Public NotInheritable Class LettreRenvoiCheque
         Me.InternalSupprimerElement(entity)
     End Sub
 
-    ''' <summary>
-    ''' This has no Implements clause, unlike the reply search below, so it is only reachable
-    ''' through this class.
-    ''' </summary>
-    Public Sub EnregistreReponse(ByVal codeReponse As String)
+    Public Sub EnregistreReponse(ByVal codeReponse As String) Implements GallaTor.Objets.Editions.ISuiviReponse.EnregistreReponse
         Me.InternalEnregistreReponse(codeReponse)
     End Sub
 

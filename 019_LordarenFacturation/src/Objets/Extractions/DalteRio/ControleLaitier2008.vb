@@ -174,7 +174,7 @@ Public NotInheritable Class ControleLaitier2008
 
         ' Derived from the three measurement fields read above rather than read from the row, so
         ' those fields must be filled first.
-        Me._TypeContrat = DictionarySpecialized.TypeProtocolePeseeCLDictionary.GetTypeContratCL(Me._ResponsableMesure, Me._NbTraiteObserve, Me._FrequencePassage, False)
+        Me._TypeContrat = Elevage.Objets.Belterex.DictionarySpecialized.TypeProtocolePeseeCLDictionary.GetTypeContratCL(Me._ResponsableMesure, Me._NbTraiteObserve, Me._FrequencePassage, False)
     End Sub
 
     Public Overrides ReadOnly Property IdentiteEntiteMetier() As String

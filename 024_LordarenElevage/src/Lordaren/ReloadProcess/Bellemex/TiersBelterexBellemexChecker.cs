@@ -71,7 +71,7 @@ public sealed class TiersBelterexBellemexChecker
                 res.Entreprise = ent;
             }
 
-            // Associations are only required to be linked through the company code. An association
+            // BELLEMEX enterprises are only required to be linked through the company code. One
             // with an active company passes every check, because the holder, identifier and site
             // checks below apply only to other record types.
             if (ent == null && ti.TypeTiers == TypologieTiers.EntrepriseBellemex)
@@ -90,7 +90,7 @@ public sealed class TiersBelterexBellemexChecker
             {
                 if (ti.TypeTiers != TypologieTiers.EntrepriseBellemex)
                 {
-                    // A non-association record reaches this point with either an active company or
+                    // A record of another type reaches this point with either an active company or
                     // no company at all. An empty code or a missing company is reported as an
                     // unlinked holder number, not as a missing company code.
                     if (string.IsNullOrEmpty(tEntity.CodeBellemex) || ent == null)

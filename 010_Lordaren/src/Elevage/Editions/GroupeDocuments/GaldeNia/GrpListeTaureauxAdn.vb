@@ -33,7 +33,7 @@ Namespace Elevage.Editions.GroupeDocuments.GaldeNia
 
 		Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
 			Get
-				Return TypeDocEdit.Liste
+				Return TypeDocEdit.DiversBovin
 			End Get
 		End Property
 

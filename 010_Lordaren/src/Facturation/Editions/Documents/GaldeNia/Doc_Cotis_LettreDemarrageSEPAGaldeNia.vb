@@ -55,9 +55,9 @@ Namespace Facturation.Editions.Documents.GaldeNia
             Dim strNumeroCheptel As String = objFacture.Tiers.FormattedNumeroTiers
             Dim objCheptel As Elevage.Objets.Belterex.Cheptel = Nothing
 
-            ' Only a PM tiers is looked at as a Cheptel. Any other type, or a failed cast, keeps
+            ' Only a herd tiers is looked at as a Cheptel. Any other type, or a failed cast, keeps
             ' the invoice's own address.
-            If objFacture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.PM Then objCheptel = TryCast(objFacture.Tiers, Elevage.Objets.Belterex.Cheptel)
+            If objFacture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then objCheptel = TryCast(objFacture.Tiers, Elevage.Objets.Belterex.Cheptel)
 
             Dim adrTiers As GallaTor.Objets.Core.IAdresse
             If objCheptel Is Nothing Then

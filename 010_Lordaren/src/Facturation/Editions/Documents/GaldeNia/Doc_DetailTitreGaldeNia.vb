@@ -42,11 +42,11 @@ Namespace Facturation.Editions.Documents.GaldeNia
             Dim objPrestation As Prestation = objFacture.Prestation
             Dim strNumeroCheptel As String = objFacture.Tiers.FormattedNumeroTiers
 
-            Dim objCheptel As Belterex.Cheptel = Nothing
+            Dim objCheptel As Elevage.Objets.Belterex.Cheptel = Nothing
 
-            ' Only a PM tiers is looked at as a Cheptel. Any other type, or a failed cast, keeps
+            ' Only a herd tiers is looked at as a Cheptel. Any other type, or a failed cast, keeps
             ' the invoice's own address.
-            If objFacture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.PM Then objCheptel = TryCast(objFacture.Tiers, Elevage.Objets.Belterex.Cheptel)
+            If objFacture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then objCheptel = TryCast(objFacture.Tiers, Elevage.Objets.Belterex.Cheptel)
 
             Dim adrDestinataire As GallaTor.Objets.Core.IAdresse
             If objCheptel Is Nothing Then

@@ -9,8 +9,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 #Region " Tiers "
 
     ''' <summary>
-    ''' SEPA direct debit mandate for a herd keeper. It is only filled for tiers of the chamber of
-    ''' agriculture type.
+    ''' SEPA direct debit mandate for a herd keeper. It is only filled for tiers of the herd type.
     ''' </summary>
     Friend Class Doc_MandatPrelevementSepaGaldeNia_Tiers
         Inherits LordarenWordDocument(Of InterServices.Objets.Tiers)
@@ -64,7 +63,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
             Dim cheptel = tiers.FormattedNumeroTiers
             ' Other tiers types are cancelled, yet OnDocumentBeginWriteData still marks the event
             ' handled after this returns.
-            If tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.ChambreAgriculture Then
+            If tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
                 With e.Document
                     .FormFieldSetValue("Cheptel", cheptel)
                     ' The holder number is printed with a "FR " prefix.

@@ -1108,7 +1108,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
         ''' </summary>
         Public ReadOnly Property LibelleTypeProtocoleCalcule() As String
             Get
-                Dim dicPres As New DictionarySpecialized.TypeProtocolePeseeCLDictionary
+                Dim dicPres As New Elevage.Objets.Belterex.DictionarySpecialized.TypeProtocolePeseeCLDictionary
                 If Not dicPres.ContainsKey(_TypeProtocolePeseeCalcule) Then
                     Return "## ERROR ##"
                 End If
@@ -1149,7 +1149,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
         End Property
         Public ReadOnly Property LibelleTypeConseilCalcule() As String
             Get
-                Dim dicCons As New DictionarySpecialized.TypeConseilCLDictionary
+                Dim dicCons As New Elevage.Objets.Belterex.DictionarySpecialized.TypeConseilCLDictionary
                 If Not dicCons.ContainsKey(_TypeConseilCalcule) Then
                     Return "## ERROR ##"
                 End If
@@ -1555,7 +1555,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             CheckReductionConseil(_DtFinPeriode)
 
             ' Location préleveur robot
-            _LocationPreleveurRobotCalcule = DictionarySpecialized.TypeProtocolePeseeCLDictionary.EstProtocoleRobot(_TypeProtocolePeseeFacture) AndAlso Not _ExemptLocationPreleveurRobot
+            _LocationPreleveurRobotCalcule = Elevage.Objets.Belterex.DictionarySpecialized.TypeProtocolePeseeCLDictionary.EstProtocoleRobot(_TypeProtocolePeseeFacture) AndAlso Not _ExemptLocationPreleveurRobot
             _LocationPreleveurRobot = _LocationPreleveurRobotCalcule
             ' Reads _LocationPreleveurRobotCalcule, so it must come after the line above.
             _NbLocationPreleveurRobot = NombreLocationPreleveurRobotCalcule
@@ -1587,7 +1587,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End If
             Dim typePrest As TypageProtocolePeseeCL = pass.TypeProtocole
             Dim anneePass As New Annee(pass.DateControle)
-            Dim dicTpli As New DictionarySpecialized.TypeProtocolePeseeCLDictionary(anneePass)
+            Dim dicTpli As New Elevage.Objets.Belterex.DictionarySpecialized.TypeProtocolePeseeCLDictionary(anneePass)
 
             Select Case anneePass
                 Case Is <= 2008
@@ -1608,7 +1608,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End If
             Dim anneeP As New Annee(dtFinPeriode)
 
-            Dim dic As New DictionarySpecialized.TypeConseilCLDictionary(anneeP)
+            Dim dic As New Elevage.Objets.Belterex.DictionarySpecialized.TypeConseilCLDictionary(anneeP)
             Select Case anneeP
                 Case Is <= 2010
                     Return True
@@ -1872,7 +1872,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                     If _IsEmpty Then
                         Return String.Empty
                     Else
-                        Dim dicProt As New DictionarySpecialized.TypeProtocolePeseeCLDictionary
+                        Dim dicProt As New Elevage.Objets.Belterex.DictionarySpecialized.TypeProtocolePeseeCLDictionary
                         If dicProt.ContainsKey(_TypeProtocole) Then
                             Return dicProt.Item(_TypeProtocole)
                         Else

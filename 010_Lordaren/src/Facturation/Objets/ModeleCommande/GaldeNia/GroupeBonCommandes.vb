@@ -15,8 +15,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
 		''' <summary>
 		''' Wraps each generic order read from the template in the sheep/goat-specific order type.
 		''' </summary>
-		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As Objets.BonCommande) As Objets.BonCommande
-			Return New Objets.ModeleCommande.BonIpgOvinsCaprinsGaldeNia(bon)
+		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As BonCommande) As BonCommande
+			Return New BonIpgOvinsCaprinsGaldeNia(bon)
 		End Function
 #End Region
 	End Class
@@ -27,8 +27,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
 		End Sub
 #End Region
 #Region "Méthodes"
-		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As Objets.BonCommande) As Objets.BonCommande
-			Return New Objets.ModeleCommande.BonIpgPorcinsGaldeNia(bon)
+		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As BonCommande) As BonCommande
+			Return New BonIpgPorcinsGaldeNia(bon)
 		End Function
 #End Region
 	End Class
@@ -43,8 +43,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
 		End Sub
 #End Region
 #Region "Méthodes"
-		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As Objets.BonCommande) As Objets.BonCommande
-			Return New Objets.ModeleCommande.BonIpgPorcinsGaldeNia(bon)
+		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As BonCommande) As BonCommande
+			Return New BonIpgPorcinsGaldeNia(bon)
 		End Function
 #End Region
 	End Class
@@ -55,8 +55,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
 		End Sub
 #End Region
 #Region "Méthodes"
-		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As Objets.BonCommande) As Objets.BonCommande
-			Return New Objets.ModeleCommande.BonIpgSangliersGaldeNia(bon)
+		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As BonCommande) As BonCommande
+			Return New BonIpgSangliersGaldeNia(bon)
 		End Function
 #End Region
 	End Class
@@ -70,8 +70,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
 		End Sub
 #End Region
 #Region "Méthodes"
-		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As Objets.BonCommande) As Objets.BonCommande
-			Return New Objets.ModeleCommande.BonIpgSangliersGaldeNia(bon)
+		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As BonCommande) As BonCommande
+			Return New BonIpgSangliersGaldeNia(bon)
 		End Function
 #End Region
 	End Class
@@ -85,8 +85,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
 		End Sub
 #End Region
 #Region "Méthodes"
-		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As Objets.BonCommande) As Objets.BonCommande
-			Return New Objets.ModeleCommande.BonPlanningPorcherieGaldeNia(bon)
+		Protected Overrides Function TransformBonMoreSpecific(ByVal bon As BonCommande) As BonCommande
+			Return New BonPlanningPorcherieGaldeNia(bon)
 		End Function
 #End Region
 	End Class

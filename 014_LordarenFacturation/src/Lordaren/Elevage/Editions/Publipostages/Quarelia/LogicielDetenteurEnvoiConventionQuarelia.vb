@@ -9,7 +9,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
 
 	''' <summary>Envoi de convention Quarelia.</summary>
     Public NotInheritable Class LogicielDetenteurEnvoiConventionQuarelia
-        Inherits ElevageBaseArchivePublipostage(Of Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Constructeurs"
 

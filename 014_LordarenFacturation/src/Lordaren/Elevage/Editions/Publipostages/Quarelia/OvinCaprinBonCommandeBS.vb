@@ -11,7 +11,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
 
 	''' <summary>Bon de commande Ovins/Caprins en Quarelia.</summary>
     Public NotInheritable Class OvinCaprinBonCommandeBS
-        Inherits ElevageBaseArchivePublipostage(Of Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Constructeurs"
 

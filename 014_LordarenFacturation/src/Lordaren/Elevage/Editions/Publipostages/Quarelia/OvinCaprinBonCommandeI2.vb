@@ -11,7 +11,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
 
 	''' <summary>Bon de commande Ovins/Caprins (2ème repère) en Quarelia.</summary>
     Public NotInheritable Class OvinCaprinBonCommandeI2
-        Inherits ElevageBaseArchivePublipostage(Of Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Constructeurs"
 

@@ -10,7 +10,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
 
 	''' <summary>Attribution de l'indicatif de marquage porcin en Quarelia.</summary>
     Public NotInheritable Class PorcinAttributionMarquageQuarelia
-        Inherits ElevageBaseArchivePublipostage(Of Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Constructeurs"
 

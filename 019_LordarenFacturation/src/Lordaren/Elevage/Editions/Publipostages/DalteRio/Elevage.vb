@@ -8,7 +8,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande PT envoyé aux éleveurs ovins/caprins.
     ''' </summary>
     Public NotInheritable Class OvinCaprinBonCommandePT
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -54,7 +54,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.CommandeMateriel
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 
@@ -81,7 +81,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande PT envoyé aux éleveurs ovins/caprins (avant 01/07/2008).
     ''' </summary>
     Public NotInheritable Class OvinCaprinBonCommandePTAvant2008
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -123,7 +123,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.CommandeMateriel
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 
@@ -149,7 +149,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente une attribution d'indicatifs pour le marquage porcin.
     ''' </summary>
     Public NotInheritable Class PorcinAttributionMarquage
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -189,7 +189,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
             Get
                 ' All letters in this file use Autre. Only order forms use a CommandeMateriel
                 ' type.
-                Return TypeDocEdit.Autre
+                Return TypeDocEdit.DiversPorcin
             End Get
         End Property
 
@@ -216,7 +216,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande pour la fourniture de matériel pour les éleveurs porcins.
     ''' </summary>
     Public NotInheritable Class PorcinBonCommandeEleveur
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -254,7 +254,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
             Get
                 ' This is the only class here typed CommandeMaterielPorcin. All ovine/caprine
                 ' order forms use CommandeMateriel.
-                Return TypeDocEdit.CommandeMaterielPorcin
+                Return TypeDocEdit.BonCommandePorcin
             End Get
         End Property
 
@@ -279,7 +279,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente une lettre d'information sur la réforme de l'élevage porcin en 2005.
     ''' </summary>
     Public NotInheritable Class PorcinLettreInformationReforme2005
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -315,7 +315,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.Autre
+                Return TypeDocEdit.DiversPorcin
             End Get
         End Property
 
@@ -340,7 +340,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente une lettre Recensement de l'élevage porcin
     ''' </summary>
     Public NotInheritable Class PorcinRecensement
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -376,7 +376,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.Autre
+                Return TypeDocEdit.DiversPorcin
             End Get
         End Property
 
@@ -405,7 +405,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande envoyé aux nouveaux eleveurs ovins/caprins.
     ''' </summary>
     Public NotInheritable Class OvinCaprinBonCommandeNV
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -443,7 +443,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.CommandeMateriel
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 
@@ -467,7 +467,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande envoyé aux eleveurs ovins/caprins de chèvres naines et moutons d'ouessant.
     ''' </summary>
     Public NotInheritable Class OvinCaprinBonCommandeNA
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -505,7 +505,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.CommandeMateriel
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 
@@ -531,7 +531,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande envoyé aux eleveurs ovins/caprins de chèvres naines et moutons d'ouessant (avant 01/07/2008).
     ''' </summary>
     Public NotInheritable Class OvinCaprinBonCommandeNAAvant2008
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -569,7 +569,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.CommandeMateriel
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 
@@ -595,7 +595,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
     ''' Représente un bon de commande TipTag envoyé aux éleveurs ovins/caprins.
     ''' </summary>
     Public NotInheritable Class OvinCaprinBonCommandeTipTag
-        Inherits Editions.ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
+        Inherits ElevageBaseArchivePublipostage(Of Objets.Belterex.Cheptel)
 
 #Region "Instanciation"
 
@@ -632,7 +632,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.CommandeMateriel
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 
