@@ -1,6 +1,8 @@
 Imports GallaTor.Config
 Imports Lordaren.Progs.Objets.Security
 
+' The MajIC starts set ServerInformation.RedirectedHost for the whole process: not run beside them.
+<Collection("MajIC")>
 Public Class ContexteExecutionBuilderTests
 
     <Theory>

@@ -467,7 +467,7 @@ Namespace Controls
 				' computed and saved are the ones displayed.
 				_Bordereau.Reload()
 
-				Dim ev = New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Creer)
+				Dim ev = New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Creation)
 				OnBordereauUpdated(ev)
 				' Only on creation is the bordereau read back from the event args, so a handler
 				' may replace the instance the control goes on with.
@@ -495,7 +495,7 @@ Namespace Controls
 
 			' MajCtl afterwards updates the buttons from the new validation state.
 			_Bordereau.OterValidationBordereau()
-			OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modifier))
+			OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modification))
 
 			ParentResetAllStatusInfo()
 			ParentCursorSetDefaut()
@@ -514,7 +514,7 @@ Namespace Controls
 								"Validation du bordereau {0} en cours ...".ToFormatInvariant(_Bordereau.LibelleNumeroBordereauComplet))
 
 			_Bordereau.ValiderBordereau()
-			OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modifier))
+			OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modification))
 
 			ParentResetAllStatusInfo()
 			ParentCursorSetDefaut()
@@ -538,7 +538,7 @@ Namespace Controls
 			' raised only on a successful save.
 			If _Bordereau.DataState = DataState.Deleted Then
 				If _Bordereau.SaveToDatabase Then
-					OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Supprimer))
+					OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Suppression))
 				End If
 
 				Reset()
@@ -627,7 +627,7 @@ Namespace Controls
 
 						' Raised after every successful export, whether or not a transmission date
 						' was stored.
-						OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modifier))
+						OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modification))
 					End If
 				End If
 			End If

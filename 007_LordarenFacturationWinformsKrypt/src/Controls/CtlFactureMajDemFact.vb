@@ -538,7 +538,7 @@ Public NotInheritable Class CtlFactureMajDemFact
     ''' Listeners receive the request before Reset clears it.
     ''' </summary>
     Private Sub Btn_Effacer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Effacer.Click
-        RaiseEvent DemandeFacturationUpdated(Me, New DemandeFacturationUpdatedEventArgs(Me._DemFact, GallaTor.Objets.Core.ActionRealiseSurObjet.Reset))
+        RaiseEvent DemandeFacturationUpdated(Me, New DemandeFacturationUpdatedEventArgs(Me._DemFact, GallaTor.Objets.Core.ActionRealiseSurObjet.Abandon))
         Me.Reset()
     End Sub
 

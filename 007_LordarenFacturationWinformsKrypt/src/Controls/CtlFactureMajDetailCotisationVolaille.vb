@@ -167,7 +167,7 @@ Public NotInheritable Class CtlFactureMajDetailCotisationVolaille
 
             If Not _Detail.Validate Then Exit Sub
 
-            OnDetailCotisationVolailleUpdated(New DetailCotisationVolailleUpdatedEventArgs(_Detail, ActionRealiseSurObjet.Modif))
+            OnDetailCotisationVolailleUpdated(New DetailCotisationVolailleUpdatedEventArgs(_Detail, ActionRealiseSurObjet.Modification))
         End If
         Reset()
     End Sub
@@ -179,7 +179,7 @@ Public NotInheritable Class CtlFactureMajDetailCotisationVolaille
             ' When Delete fails, the entry stays loaded and the host is not told.
             If Not _Detail.Delete() Then Exit Sub
 
-            OnDetailCotisationVolailleUpdated(New DetailCotisationVolailleUpdatedEventArgs(_Detail, ActionRealiseSurObjet.Suppr))
+            OnDetailCotisationVolailleUpdated(New DetailCotisationVolailleUpdatedEventArgs(_Detail, ActionRealiseSurObjet.Suppression))
         End If
         Reset()
     End Sub

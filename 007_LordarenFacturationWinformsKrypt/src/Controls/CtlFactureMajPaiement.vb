@@ -293,7 +293,7 @@ Friend NotInheritable Class CtlFactureMajPaiement
         If Me._Paiement.Validate() Then
             ' The event is raised before Reset, so handlers still see this control in its editing
             ' state. The Paiement in the args stays usable after Reset.
-            Me.OnPaiementUpdated(New PaiementUpdatedEventArgs(Me._Paiement, ActionRealiseSurObjet.Ajoute))
+            Me.OnPaiementUpdated(New PaiementUpdatedEventArgs(Me._Paiement, ActionRealiseSurObjet.Creation))
             Reset()
 
         End If

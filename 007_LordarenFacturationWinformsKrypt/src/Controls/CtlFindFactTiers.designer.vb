@@ -86,7 +86,7 @@ Partial Class CtlFindFactTiers
         '
         Me.ctlOrganisme.Comptabilite = Nothing
         Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Context
+        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrganisme.Location = New System.Drawing.Point(131, 29)
         Me.ctlOrganisme.Name = "ctlOrganisme"
         Me.ctlOrganisme.Organisme = Nothing

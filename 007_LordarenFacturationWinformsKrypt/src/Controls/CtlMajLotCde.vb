@@ -190,7 +190,7 @@ Public NotInheritable Class CtlMajLotCde
         ' Uniquement avertir que tout est annulé pour fermer le contrôle
 
         OnLotCdeUpdated(New LotCdeUpdatedEventArgs(Nothing,
-                                                   ActionRealiseSurObjet.Annulation, allowClosing))
+                                                   ActionRealiseSurObjet.Abandon, allowClosing))
 
     End Sub
 
@@ -254,7 +254,7 @@ Public NotInheritable Class CtlMajLotCde
         Using etat As Facturation.Winforms.Krypton.Forms.Editions.PrintEtatLotCommandes =
                   New Facturation.Winforms.Krypton.Forms.Editions.PrintEtatLotCommandes(_Lot,
                                                                                         "Facturation - Commandes - Impression d'un lot",
-                                                                                        Global.Lordaren.Facturation.Editions.Etats.TriListe.Numero)
+                                                                                        Global.Lordaren.Facturation.Editions.Etats.TriListe.NumPieceComptable)
             ' The dialog is modal, so the caller's Reset only runs once printing is closed.
             etat.ShowDialog(Global.GallaTor.Winforms.Core.InitialFormPosition.CenterParent, Me.ParentForm)
         End Using
@@ -310,7 +310,7 @@ Public NotInheritable Class CtlMajLotCde
         ' Créer sans fermer pour permettre une mise à jour dans l'objet _Lot
         Call Creer(False)
         ' Si un enregistrement créé, on imprime
-        If _Lot.DataState <> DataState.Errors Then
+        If _Lot.DataState <> DataState.Added Then
             ' Si la sauvegarde s'est bien passée
             _Lot.Reload() ' Récupérer l'ID affecté
             ' Et on imprime...

@@ -343,7 +343,7 @@ Partial Public NotInheritable Class MajFacture
             ' edits stay in place.
             If _Facture.SaveToDatabase() Then
                 Reload()
-                OnFactureUpdated(New Objets.FactureUpdatedEventArgs(_Facture, ActionRealiseSurObjet.Enregistre))
+                OnFactureUpdated(New Objets.FactureUpdatedEventArgs(_Facture, ActionRealiseSurObjet.Modification))
             End If
         End If
     End Sub

@@ -1549,7 +1549,7 @@ Partial Class MajFacture
         Me.ctlDetenteur.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Opaque
         Me.ctlDetenteur.BaseTiers = Nothing
         Me.ctlDetenteur.DataBindings.Add(New System.Windows.Forms.Binding("SelectedTiers", Me.dBindFacture, "Tiers", True))
-        Me.ctlDetenteur.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.NumTiersTextBoxReadOnly_LibelleNomTiersDestinataireReadOnly_AffichageAdresseAvecRecupAuto_ListeJamaisVisible
+        Me.ctlDetenteur.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.Complet
         Me.ctlDetenteur.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ctlDetenteur.ListeEnabled = False
         Me.ctlDetenteur.Location = New System.Drawing.Point(14, 32)

@@ -39,5 +39,19 @@ Namespace Belterex
       Forfait30H
       Forfait35H
       Forfait40H
+
+      ''' <summary>
+      ''' Types without advice to bill (advice count 0) that the milk-recording extractions of
+      ''' FenbeLor and Quarelia test: advice not renewed, individual membership, technical support,
+      ''' data handed over to the database, no advice (with or without sampling follow-up), advice
+      ''' at the DATT without OIT.
+      ''' </summary>
+      AbsenceReconduction
+      AdhIndiv
+      Appui
+      RemiseDonneesBdd
+      AbsenceConseil
+      AbsenceConseilSuiviPrelStockage
+      ConseilAuDattSansOIT
    End Enum
 End Namespace

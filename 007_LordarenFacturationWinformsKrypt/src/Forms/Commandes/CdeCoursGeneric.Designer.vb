@@ -110,7 +110,7 @@ Namespace Forms.Commandes
       Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Control
       Me.ctlOrganisme.Comptabilite = Nothing
       Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.CoueryOrOnCycleProductif
+      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
       Me.ctlOrganisme.Location = New System.Drawing.Point(7, 33)
       Me.ctlOrganisme.Name = "ctlOrganisme"
       Me.ctlOrganisme.Organisme = Nothing

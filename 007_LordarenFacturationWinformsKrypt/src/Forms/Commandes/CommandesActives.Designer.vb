@@ -436,7 +436,7 @@ Partial Public NotInheritable Class CommandesActives
         ctlOrganisme.Comptabilite = Nothing
         ctlOrganisme.Font = New Font("Arial", 8.25F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
         ctlOrganisme.ListeEnabled = False
-        ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Prestataires
+        ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         ctlOrganisme.Location = New Point(6, 33)
         ctlOrganisme.MinimumSize = New Size(103, 20)
         ctlOrganisme.Name = "ctlOrganisme"

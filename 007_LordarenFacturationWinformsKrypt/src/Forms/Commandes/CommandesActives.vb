@@ -248,7 +248,7 @@ Partial Public NotInheritable Class CommandesActives
       c.Annee = ctlAnnee.Annee
       c.Organisme = ctlOrganisme.Organisme
 
-      Using f As New PrintEtatLotCommandes(c, "Facturation - Commandes - Impression des commandes en cours", TriListe.Genealogique)
+      Using f As New PrintEtatLotCommandes(c, "Facturation - Commandes - Impression des commandes en cours", TriListe.NumTiers)
          f.ShowDialog(InitialFormPosition.CenterOnOwner, Me)
       End Using
    End Sub
@@ -317,8 +317,8 @@ Partial Public NotInheritable Class CommandesActives
 
    Private Sub CommandeUpdated(ByVal sender As Object, ByVal e As CommandeUpdatedEventArgs)
       If _Commandes Is Nothing OrElse e.CurrentCommande Is Nothing Then Exit Sub
-      ' The index is only used by Update. An Add appends a reloaded order, and Remove, Delete and
-      ' UnDelete change nothing in the list.
+      ' The index is only used by Update. An Add appends a reloaded order, and Suppression, Delete and
+      ' Abandon change nothing in the list.
       Dim i As Integer = _Commandes.FindObjectIndexByGuid(e.CurrentCommande.ObjectId)
       Select Case e.Action
          Case ActionRealiseSurObjet.Add
@@ -328,9 +328,9 @@ Partial Public NotInheritable Class CommandesActives
          Case ActionRealiseSurObjet.Update
             If i = -1 Then Exit Sub
             _Commandes.Item(i).Reload()
-         Case ActionRealiseSurObjet.Remove
+         Case ActionRealiseSurObjet.Suppression
          Case ActionRealiseSurObjet.Delete
-         Case ActionRealiseSurObjet.UnDelete
+         Case ActionRealiseSurObjet.Abandon
       End Select
       ' Any update clears the whole selection.
       _Commandes.SelectNone()

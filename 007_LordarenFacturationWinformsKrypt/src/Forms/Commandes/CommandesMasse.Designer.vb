@@ -239,7 +239,7 @@ Partial Class CommandesMasse
         Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Solid
         Me.ctlOrganisme.Comptabilite = Nothing
         Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.AllOrganismes
+        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.ToutOrganisme
         Me.ctlOrganisme.Location = New System.Drawing.Point(6, 33)
         Me.ctlOrganisme.Name = "ctlOrganisme"
         Me.ctlOrganisme.Organisme = Nothing
@@ -621,7 +621,7 @@ Partial Class CommandesMasse
         '
         'ctlTiers
         '
-        Me.ctlTiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.AllTiers
+        Me.ctlTiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.All
         Me.ctlTiers.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ctlTiers.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Solid
         Me.ctlTiers.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

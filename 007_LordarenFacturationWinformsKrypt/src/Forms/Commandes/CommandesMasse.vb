@@ -123,7 +123,7 @@ Public NotInheritable Class CommandesMasse
 
             Me.ResetActions()
 
-            Dim impTiers As ImportTiersCollection = ImportTiersCollection.Load(Me.ctlOpenFile.Fichier.FullName, Me.txtNomFeuille.Text, TypeTiersEnum.Client, AddressOf Me.HandleBaseFormEvents)
+            Dim impTiers As ImportTiersCollection = ImportTiersCollection.Load(Me.ctlOpenFile.Fichier.FullName, Me.txtNomFeuille.Text, TypeTiersEnum.Cheptel, AddressOf Me.HandleBaseFormEvents)
             If impTiers Is Nothing Then
                 UserMessage.MessageCritical("Importation d'une liste de tiers", "L'importation n'a pas pu être réalisée suite à une erreur." & Environment.NewLine & "RAPPEL : Le fichier Excel doit contenir la liste des tiers dans la première colonne à partir de la première ligne.")
             Else

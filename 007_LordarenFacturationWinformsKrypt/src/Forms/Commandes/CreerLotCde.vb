@@ -42,10 +42,10 @@ Public Class CreerLotCde
     End Sub
 
     Private Sub Ctl_MajLotCde_LotCdeUpdated(ByVal sender As Object, ByVal e As LotCdeUpdatedEventArgs) Handles Ctl_MajLotCde.LotCdeUpdated
-        If e.Action = GallaTor.Objets.Core.ActionRealiseSurObjet.Valid Then
+        If e.Action = GallaTor.Objets.Core.ActionRealiseSurObjet.Validation Then
             Close()
         Else
-            ' Orders are attached only when the control reports a creation. A Valid action closes
+            ' Orders are attached only when the control reports a creation. A Validation action closes
             ' above without attaching them, and a null collection skips this step.
             If _Commandes IsNot Nothing AndAlso e.CurrentLotCde IsNot Nothing AndAlso e.Action = GallaTor.Objets.Core.ActionRealiseSurObjet.Creation Then
                 For Each comm As Commande In _Commandes

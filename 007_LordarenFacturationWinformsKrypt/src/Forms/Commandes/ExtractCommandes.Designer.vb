@@ -395,7 +395,7 @@ Partial Class ExtractCommandes
 		Me.ctlOrganisme.Comptabilite = Nothing
 		Me.ctlOrganisme.Enabled = False
 		Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-		Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.CompleteCampagne
+		Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
 		Me.ctlOrganisme.Location = New System.Drawing.Point(7, 33)
 		Me.ctlOrganisme.Name = "ctlOrganisme"
 		Me.ctlOrganisme.Organisme = Nothing
@@ -433,7 +433,7 @@ Partial Class ExtractCommandes
 		Me.ctlPeriode.Periode = Nothing
 		Me.ctlPeriode.Size = New System.Drawing.Size(181, 20)
 		Me.ctlPeriode.TabIndex = 10
-		Me.ctlPeriode.TypePeriode = Lordaren.Facturation.Objets.TypePeriodeFacturation.NonDefini
+		Me.ctlPeriode.TypePeriode = Lordaren.Facturation.Objets.TypePeriodeFacturation.NoPeriode
 		'
 		'dBindErrors
 		'

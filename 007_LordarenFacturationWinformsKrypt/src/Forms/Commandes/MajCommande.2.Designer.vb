@@ -63,7 +63,6 @@ Partial Class MajCommande
     Private WithEvents txtDtAnnulation As LabeledDateSelector
     Private WithEvents Ck_Annule As KryptonCheckBox
     Private WithEvents txtNumRemiseExceptionnelle As LabeledDecimalTextBox
-    Private WithEvents _Commande As Global.Lordaren.Facturation.Objets.Commande
 
 End Class
 End Namespace

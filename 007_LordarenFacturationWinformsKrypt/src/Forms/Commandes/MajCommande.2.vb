@@ -243,9 +243,9 @@ Namespace Forms.Commandes
 
         Private Sub btn_Reinitialiser_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_Reinitialiser.Click
             If _Commande IsNot Nothing Then
-                ' Listeners receive Recree before the edits are discarded. Nothing is raised when
+                ' Listeners receive Abandon before the edits are discarded. Nothing is raised when
                 ' no commande is loaded.
-                OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Recree))
+                OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Abandon))
             End If
 
             Reset()
@@ -298,7 +298,7 @@ Namespace Forms.Commandes
             DisconnectBaseFormEvents(bonEditable.Publipostage)
             bonEditable.ResetPublipostage()
 
-            OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.MiseAJour))
+            OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Modification))
 
             ' The reload brings in the edition records created by the print, and the reset then
             ' rebuilds the form from that reloaded state.
@@ -342,7 +342,7 @@ Namespace Forms.Commandes
             DisconnectBaseFormEvents(bonEditable.Publipostage)
             bonEditable.ResetPublipostage()
 
-            OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.MiseAJour))
+            OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Modification))
 
             GotoModifMode()
             Reset()
@@ -382,7 +382,7 @@ Namespace Forms.Commandes
             DisconnectBaseFormEvents(bonEditable.Publipostage)
             bonEditable.ResetPublipostage()
 
-            OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.MiseAJour))
+            OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Modification))
 
             GotoModifMode()
             Reset()
@@ -633,7 +633,7 @@ Namespace Forms.Commandes
                 If _Mode = ModeMajObjet.Ajout Then
                     OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Creation))
                 Else
-                    OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.MiseAJour))
+                    OnCommandeUpdated(New CommandeUpdatedEventArgs(_Commande, ActionRealiseSurObjet.Modification))
                 End If
 
                 Select Case action

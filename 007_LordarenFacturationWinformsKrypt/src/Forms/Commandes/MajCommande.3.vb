@@ -245,7 +245,7 @@ Partial Public NotInheritable Class MajCommande
         Me.Btn_ImprimerCdeFabricant.Text = If(_Commande.DateEditionBonFabricant <> Nothing, "Réimprimer le bon de commande fabricant", "Imprimer le bon de commande fabricant")
 
         ' The holder selector only applies to distribution accounts.
-        ctlDetenteur.Visible = (_Commande.NumeroTiers IsNot Nothing AndAlso _Commande.NumeroTiers.TypeTiers = TypeTiersEnum.Repartition)
+        ctlDetenteur.Visible = (_Commande.NumeroTiers IsNot Nothing AndAlso _Commande.NumeroTiers.TypeTiers = TypeTiersEnum.EntrepriseBellemex)
         ctlDetenteur.ListeEnabled = Not SaisieValide
         ctlPeriode.ListeEnabled = Not SaisieValide
         txtSecteurCL.TextEnabled = Not SaisieValide
@@ -273,7 +273,7 @@ Partial Public NotInheritable Class MajCommande
             hgr_CommandeFabricant.Visible = False
             txtSecteurCL.Visible = False
             ' Resetting the period type keeps a previous template's period from remaining active.
-            ctlPeriode.TypePeriode = TypePeriodeFacturation.Aucune
+            ctlPeriode.TypePeriode = TypePeriodeFacturation.NoPeriode
             ctlPeriode.Visible = False
             LblDateRealisationPrestation.Visible = False
             txtNumRemiseExceptionnelle.Visible = False
@@ -282,7 +282,7 @@ Partial Public NotInheritable Class MajCommande
             If (ctlPeriode.DataBindings.Count = 0) Then
                 ctlPeriode.DataBindings.Add(New System.Windows.Forms.Binding("Periode", dBindCommande, "MoisCL", True))
             End If
-            ctlPeriode.Visible = _Bon.TypePeriode <> TypePeriodeFacturation.Aucune
+            ctlPeriode.Visible = _Bon.TypePeriode <> TypePeriodeFacturation.NoPeriode
             ' TypePeriode is set before Periode so the value is interpreted with the template's
             ' period type.
             ctlPeriode.TypePeriode = _Bon.TypePeriode

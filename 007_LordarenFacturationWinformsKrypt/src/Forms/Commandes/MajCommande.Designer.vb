@@ -416,7 +416,7 @@ Partial Public NotInheritable Class MajCommande
         ctlDetenteur.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.ContentBorder
         ctlDetenteur.BaseTiers = Nothing
         ctlDetenteur.DataBindings.Add(New Binding("SelectedTiers", dBindCommande, "Tiers", True))
-        ctlDetenteur.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.NumeroTiersObligatoire
+        ctlDetenteur.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.NumeroNom
         ctlDetenteur.Font = New Font("Arial", 8.25F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
         ctlDetenteur.Location = New Point(126, 3)
         ctlDetenteur.Name = "ctlDetenteur"
@@ -443,7 +443,7 @@ Partial Public NotInheritable Class MajCommande
         ' 
         ' SelectTiers
         ' 
-        SelectTiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.Both
+        SelectTiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.CheptelOrBellemex
         SelectTiers.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.ContentBorder
         SelectTiers.DataBindings.Add(New Binding("NumeroTiers", dBindCommande, "NumeroTiers", True))
         SelectTiers.Font = New Font("Arial", 8.25F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
@@ -616,7 +616,7 @@ Partial Public NotInheritable Class MajCommande
         ctlPeriode.Periode = Nothing
         ctlPeriode.Size = New Size(268, 18)
         ctlPeriode.TabIndex = 4
-        ctlPeriode.TypePeriode = Facturation.Objets.TypePeriodeFacturation.Echeance
+        ctlPeriode.TypePeriode = Facturation.Objets.TypePeriodeFacturation.NoPeriode
         ' 
         ' ctlOrganisme
         ' 
@@ -625,7 +625,7 @@ Partial Public NotInheritable Class MajCommande
         ctlOrganisme.DataBindings.Add(New Binding("Organisme", dBindCommande, "Organisme", True, DataSourceUpdateMode.OnPropertyChanged))
         ctlOrganisme.Enabled = False
         ctlOrganisme.Font = New Font("Arial", 8.25F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
-        ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Compta
+        ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         ctlOrganisme.Location = New Point(74, 3)
         ctlOrganisme.Name = "ctlOrganisme"
         ctlOrganisme.Organisme = Nothing

@@ -205,7 +205,7 @@ Namespace Forms.Compta
                         Case ActionRealiseSurObjet.CreationObjet
                             EssayerAjoutFactureAttente(fact)
 
-                        Case ActionRealiseSurObjet.MiseAjourObjet
+                        Case ActionRealiseSurObjet.Modification
                             ' An updated order whose invoice is not in the pending list is
                             ' ignored.
                             If index = -1 Then Exit Sub

@@ -137,12 +137,12 @@ Public NotInheritable Class EncaisBordereaux
             Dim ind As Integer = Me._Bordereaux.FindObjectIndexByGuid(e.CurrentBordereau.ObjectId)
             If ind <> -1 Then
                 Select Case e.Action
-                    Case ActionRealiseSurObjet.Modifiee
+                    Case ActionRealiseSurObjet.Modification
                         ' The edited slip replaces the list entry at the same index, keeping the
                         ' sort order.
                         Me._Bordereaux(ind) = e.CurrentBordereau
 
-                    Case ActionRealiseSurObjet.Supprimee
+                    Case ActionRealiseSurObjet.Suppression
 
                 End Select
 

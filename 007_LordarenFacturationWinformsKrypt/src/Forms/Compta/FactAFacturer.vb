@@ -85,7 +85,7 @@ Namespace Forms.Compta
                     ' abs. tiers
                 Else
                     Dim tiers = fact.Tiers.NumeroTiers
-                    If tiers.TypeTiers = TypeTiersEnum.Exploitant Or tiers.TypeTiers = TypeTiersEnum.GrandCompte Then
+                    If tiers.TypeTiers = TypeTiersEnum.Cheptel Or tiers.TypeTiers = TypeTiersEnum.CheptelOSVosgienne Then
                         If Not six.ContainsKey(tiers.NumeroDetenteur) Then six.Add(tiers.NumeroDetenteur, 0)
                         six(tiers.NumeroDetenteur) += 1
                     Else

@@ -190,9 +190,9 @@ Partial Public NotInheritable Class GestLotsPaiements
 		'ctlOrganisme
 		'
 		Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.NoBackground
-		Me.ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.CodeAndName
+		Me.ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleLong
 		Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-		Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.[Public]
+		Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
 		Me.ctlOrganisme.Location = New System.Drawing.Point(7, 33)
 		Me.ctlOrganisme.Name = "ctlOrganisme"
 		Me.ctlOrganisme.Organisme = Nothing

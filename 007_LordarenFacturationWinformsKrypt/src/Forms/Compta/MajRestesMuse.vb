@@ -219,7 +219,7 @@ Public NotInheritable Class MajRestesMuse
 
                 ' Only titles marked Present and not recent take part. NettoyerRestes runs before
                 ' any reste is integrated into the title.
-                If tmu.IndicateurSynchroMuse = IndicateurSynchroTitreMuse.Present AndAlso Not tmu.TitreRecent Then
+                If tmu.IndicateurSynchroMuse = IndicateurSynchroTitreMuse.SynchroOk AndAlso Not tmu.TitreRecent Then
                     tmu.NettoyerRestes()
 
                     If ProbMultiTiers Then
@@ -395,7 +395,7 @@ Public NotInheritable Class MajRestesMuse
             ' On lance une détermination d'action sur les titres traités en utilisant les codes Factures listées non ouf les factures !..
             For Each TitreDb As TitreMuse In db.Values
                 TitreDb.DeterminerAction()
-                If TitreDb.CodeAction <> ActionTitreMuse.Aucune Then
+                If TitreDb.CodeAction <> ActionTitreMuse.RienFaire Then
                     colAction.Add(TitreDb)
                 End If
             Next
@@ -459,14 +459,14 @@ Public NotInheritable Class MajRestesMuse
                     'Enregistrement de l'action de mise à jour uniquement sur MUSE
                     If TitrMuse.SaveToDatabase Then
                         For Each FacturePaye As FacturePaiementMuse In TitrMuse.Factures
-                            If TitrMuse.CodeAction = ActionTitreMuse.MettreAjourPaye Then
+                            If TitrMuse.CodeAction = ActionTitreMuse.MettrePaye Then
                                 NbFacturesPayees += 1
                                 If LignesPayeParTiers.ContainsKey(FacturePaye.NumeroTiersComplet) Then
                                     LignesPayeParTiers(FacturePaye.NumeroTiersComplet) &= BuildHTMLRow(TitrMuse, FacturePaye, HtmlRowStyle.Paye)
                                 Else
                                     LignesPayeParTiers.Add(FacturePaye.NumeroTiersComplet, BuildHTMLRow(TitrMuse, FacturePaye, HtmlRowStyle.Paye))
                                 End If
-                            ElseIf TitrMuse.CodeAction = ActionTitreMuse.MettreAjourImpaye Or TitrMuse.CodeAction = ActionTitreMuse.MettreAjourImpayeRadie Then
+                            ElseIf TitrMuse.CodeAction = ActionTitreMuse.MettreImpaye Or TitrMuse.CodeAction = ActionTitreMuse.MajEtatRecouvrement Then
                                 Dim StyleARetenir As HtmlRowStyle
                                 ' On multi-invoice titles, invoices whose organisme is ATM are
                                 ' still listed in the unpaid table, marked Ignore, but are not

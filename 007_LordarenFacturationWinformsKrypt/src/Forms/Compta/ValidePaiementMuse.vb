@@ -150,7 +150,7 @@ Public NotInheritable Class ValidePaiementMuse
         Dim sortCol As New StringComboItemCollection
         With sortCol
             .Add(New StringComboItem("1", "Tri par numéro de tiers", TriListe.NumTiers))
-            .Add(New StringComboItem("2", "Tri par numéro de titre", TriListe.NumTitre))
+            .Add(New StringComboItem("2", "Tri par numéro de titre", TriListe.NumPieceComptable))
         End With
         Dim sortBy As StringComboItemCollection = sortCol
 

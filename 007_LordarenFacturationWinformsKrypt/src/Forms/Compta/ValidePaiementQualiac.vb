@@ -170,8 +170,8 @@ Public NotInheritable Class ValidePaiementQualiac
         If Me._ValidFactures IsNot Nothing Then
             ' Choix du type de tri (remis 7/11/2022)
             Dim oCombo As New GallaTor.UI.Specialized.StringComboItemCollection
-            oCombo.Add(New GallaTor.UI.Specialized.StringComboItem("1", "Tri par numéro de tiers", Etats.TriListe.Tiers))
-            oCombo.Add(New GallaTor.UI.Specialized.StringComboItem("2", "Tri par numéro de titre", Etats.TriListe.Titre))
+            oCombo.Add(New GallaTor.UI.Specialized.StringComboItem("1", "Tri par numéro de tiers", Etats.TriListe.NumTiers))
+            oCombo.Add(New GallaTor.UI.Specialized.StringComboItem("2", "Tri par numéro de titre", Etats.TriListe.NumPieceComptable))
         End If
 
     End Sub

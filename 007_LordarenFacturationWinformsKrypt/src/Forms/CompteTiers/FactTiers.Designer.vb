@@ -703,7 +703,7 @@ Partial Class FactTiers
       '
       'ctlFindTiers
       '
-      Me.ctlFindTiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.SelectedOrEleveurElevage
+      Me.ctlFindTiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.CheptelOrBellemex
       Me.ctlFindTiers.AutoLoadTiers = False
       Me.ctlFindTiers.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Transparent
       Me.ctlFindTiers.Location = New System.Drawing.Point(3, 33)
@@ -812,7 +812,7 @@ Partial Class FactTiers
       Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Transparent
       Me.ctlOrganisme.Comptabilite = Nothing
       Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.AllOrganisme
+      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.ToutOrganisme
       Me.ctlOrganisme.Location = New System.Drawing.Point(3, 24)
       Me.ctlOrganisme.Name = "ctlOrganisme"
       Me.ctlOrganisme.Organisme = Nothing

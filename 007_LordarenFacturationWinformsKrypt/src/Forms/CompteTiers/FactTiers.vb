@@ -125,7 +125,7 @@ Public NotInheritable Class FactTiers
       dBindFactures.DataSource = _Factures
 
 
-      lblNumTiers.Visible = ctlFindTiers.Tiers IsNot Nothing AndAlso ctlFindTiers.Tiers.NumeroTiers IsNot Nothing AndAlso ctlFindTiers.Tiers.NumeroTiers.TypeTiers <> TypeTiersEnum.Organisme
+      lblNumTiers.Visible = ctlFindTiers.Tiers IsNot Nothing AndAlso ctlFindTiers.Tiers.NumeroTiers IsNot Nothing AndAlso ctlFindTiers.Tiers.NumeroTiers.TypeTiers <> TypeTiersEnum.None
 
       ' OnCompteElements reads _EstFlague, so it has to be set before CompteElements runs.
       _EstFlague = ctlFindTiers.Tiers.InfoCheptel IsNot Nothing AndAlso ctlFindTiers.Tiers.InfoCheptel.EstFlaguePasseport
@@ -195,26 +195,26 @@ Public NotInheritable Class FactTiers
          Exit Sub
       End If
       Dim fact = CType(dGrid_Factures.Rows(e.RowIndex).DataBoundItem, VisuFacture)
-      ' For Transfere, NonTransfere/Annulee, Impayee and Payee the selection colour is the back
-      ' colour less 50 on each channel, e.g. 255,192,203 becomes 205,142,153. Payee and Impayee
+      ' For TransfertDette, Gratuit/Annule, Impaye and Paye the selection colour is the back
+      ' colour less 50 on each channel, e.g. 255,192,203 becomes 205,142,153. Paye and Impaye
       ' use the PaleGreen and Pink of the totals table. NonDefini keeps the grid default.
       Select Case fact.Etat
-         Case EtatFacture.Transfere
+         Case EtatFacture.TransfertDette
             e.CellStyle.BackColor = Color.FromArgb(255, 228, 196)
             e.CellStyle.SelectionBackColor = Color.FromArgb(205, 178, 146)
-         Case EtatFacture.NonTransfere, EtatFacture.Annulee
+         Case EtatFacture.Gratuit, EtatFacture.Annule
             e.CellStyle.BackColor = Color.FromArgb(220, 220, 220)
             e.CellStyle.SelectionBackColor = Color.FromArgb(170, 170, 170)
-         Case EtatFacture.Impayee
+         Case EtatFacture.Impaye
             e.CellStyle.BackColor = Color.FromArgb(255, 192, 203)
             e.CellStyle.SelectionBackColor = Color.FromArgb(205, 142, 153)
-         Case EtatFacture.Payee
+         Case EtatFacture.Paye
             e.CellStyle.BackColor = Color.FromArgb(152, 251, 152)
             e.CellStyle.SelectionBackColor = Color.FromArgb(102, 201, 102)
-         Case EtatFacture.PayAttente
+         Case EtatFacture.Transmis
             e.CellStyle.BackColor = Color.FromArgb(234, 212, 255)
             e.CellStyle.SelectionBackColor = Color.FromArgb(211, 162, 255)
-         Case EtatFacture.EnAttente
+         Case EtatFacture.Attente
             e.CellStyle.BackColor = Color.FromArgb(255, 210, 51)
             e.CellStyle.SelectionBackColor = Color.FromArgb(255, 160, 0)
          Case EtatFacture.NonDefini
@@ -272,7 +272,7 @@ Public NotInheritable Class FactTiers
             co.Add(organisme)
             organimesCollection.Add(organisme.IdOrganisme, organisme.LibelleLong, co)
          Next
-         Using fPrintEtatFactureImpayeTiers As New PrintEtatFactureImpayeTiers(_Factures, ctlFindTiers.Tiers, organimesCollection, "Impression d'une liste d'impayés d'un tiers", ModeleListeFactureImpaye.JapColoree)
+         Using fPrintEtatFactureImpayeTiers As New PrintEtatFactureImpayeTiers(_Factures, ctlFindTiers.Tiers, organimesCollection, "Impression d'une liste d'impayés d'un tiers", ModeleListeFactureImpaye.Standard)
             fPrintEtatFactureImpayeTiers.ShowDialog(InitialFormPosition.CenterOnParent, Me)
          End Using
          ResetAllStatusInfo()
@@ -293,7 +293,7 @@ Public NotInheritable Class FactTiers
          organisme1Collection.Add(Organisme.GetOrganisme("EDE67"))
          organimesCollection.Add("X_ELE", "Elevage uniquement (CAIA + CARA + CRA + CA67)", organisme1Collection)
          ' The flag passeports report offers only the élevage group.
-         Using fPrintEtatFactureImpayeTiers As New PrintEtatFactureImpayeTiers(_Factures, ctlFindTiers.Tiers, organimesCollection, "Impression d'une liste d'impayés d'un tiers", ModeleListeFactureImpaye.FlagPasseports)
+         Using fPrintEtatFactureImpayeTiers As New PrintEtatFactureImpayeTiers(_Factures, ctlFindTiers.Tiers, organimesCollection, "Impression d'une liste d'impayés d'un tiers", ModeleListeFactureImpaye.BloquePasseportIpg)
             fPrintEtatFactureImpayeTiers.ShowDialog(InitialFormPosition.CenterOnParent, Me)
          End Using
          ResetAllStatusInfo()

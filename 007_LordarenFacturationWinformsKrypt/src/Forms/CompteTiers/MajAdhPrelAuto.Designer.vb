@@ -160,7 +160,7 @@ Partial Public NotInheritable Class MajAdhPrelAuto
         Me.cmbDetenteur.BaseTiers = Nothing
         Me.cmbDetenteur.DataBindings.Add(New System.Windows.Forms.Binding("BaseTiers", Me.dBindAdhPrelAuto, "Tiers", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.cmbDetenteur.DataBindings.Add(New System.Windows.Forms.Binding("SelectedNumeroTiers", Me.dBindAdhPrelAuto, "NumeroTiers", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
-        Me.cmbDetenteur.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.TiersActifsSIRET
+        Me.cmbDetenteur.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.NumeroNom
         Me.cmbDetenteur.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmbDetenteur.ListeEnabled = False
         Me.cmbDetenteur.Location = New System.Drawing.Point(8, 31)

@@ -102,7 +102,7 @@ Public NotInheritable Class MajAdhPrelAuto
 
         Me.Reload()
 
-        Me.OnAdhesionPrelAutoUpdated(New AdhesionPrelAutoUpdatedEventArgs(_AdhPrelAuto, ActionRealiseSurObjet.AnnulationSaisie))
+        Me.OnAdhesionPrelAutoUpdated(New AdhesionPrelAutoUpdatedEventArgs(_AdhPrelAuto, ActionRealiseSurObjet.Abandon))
 
         Me.CursorSetDefaut()
     End Sub
@@ -217,7 +217,7 @@ Public NotInheritable Class MajAdhPrelAuto
 
         ' For an Exploitant, every tiers sharing the number can be chosen, most recent activity
         ' first. Otherwise only the current tiers is offered.
-        If _CurrentTiers.NumeroTiers.TypeTiers = Lordaren.InterServices.Objets.TypeTiersEnum.Exploitant Then
+        If _CurrentTiers.NumeroTiers.TypeTiers = Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel Then
             Dim colTiers As Lordaren.InterServices.Objets.TiersCollection = InterServices.Objets.TiersCollection.LoadNumTiers(_CurrentTiers.NumeroTiers)
             Dim tempCol As IEnumerable(Of Lordaren.InterServices.Objets.Tiers) = From ti As Lordaren.InterServices.Objets.Tiers In colTiers Select ti
             Dim tempColOrd = From ti As Lordaren.InterServices.Objets.Tiers In tempCol Order By ti.DateDebutActivite Descending Select ti

@@ -408,7 +408,7 @@ Partial Class TiersAdhPrelAuto
       Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.TransparentFacturation
       Me.ctlOrganisme.Comptabilite = Nothing
       Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.TouteSaufMere
+      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.ToutOrganismeSaufExterne
       Me.ctlOrganisme.Location = New System.Drawing.Point(3, 6)
       Me.ctlOrganisme.Name = "ctlOrganisme"
       Me.ctlOrganisme.Organisme = Nothing
@@ -426,7 +426,7 @@ Partial Class TiersAdhPrelAuto
       '
       'CtlTiers_Tiers
       '
-      Me.CtlTiers_Tiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.ExadhPrelAuto
+      Me.CtlTiers_Tiers.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.CheptelOrBellemex
       Me.CtlTiers_Tiers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
       Me.CtlTiers_Tiers.AutoLoadTiers = False

@@ -161,10 +161,10 @@ Public NotInheritable Class TiersAdhPrelAuto
     Dim index As Integer = _ColAdhPrelAuto.FindObjectIndexByGuid(e.CurrentAdhesionPrelAuto.ObjectId)
     ' An add is ignored if the ObjectId is already listed, so no duplicate row appears. A
     ' modification is ignored if the ObjectId is not listed.
-    If (e.Action = ActionRealiseSurObjet.AjoutElement) Then
+    If (e.Action = ActionRealiseSurObjet.Creation) Then
       If (index <> -1) Then Exit Sub
       _ColAdhPrelAuto.Add(e.CurrentAdhesionPrelAuto)
-    ElseIf (e.Action = ActionRealiseSurObjet.ModificationElement) Then
+    ElseIf (e.Action = ActionRealiseSurObjet.Modification) Then
       If (index = -1) Then Exit Sub
       _ColAdhPrelAuto(index) = e.CurrentAdhesionPrelAuto
     End If

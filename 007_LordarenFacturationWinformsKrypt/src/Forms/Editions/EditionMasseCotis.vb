@@ -33,12 +33,12 @@ Namespace Forms.Editions
             ' The radio buttons share one panel, so at most one is checked. If none is, mode keeps
             ' the enum's default value.
             Dim mode As ModeRechercheMasse
-            If radTous.Checked Then mode = ModeRechercheMasse.Toutes
-            If radTousPrelOK.Checked Then mode = ModeRechercheMasse.ToutesPrel
-            If radFacture.Checked Then mode = ModeRechercheMasse.FactureSansAM
-            If radPrelevement_TitreNonTeste.Checked Then mode = ModeRechercheMasse.PrlvNonImp
-            If radPrelevement_TitreRealise.Checked Then mode = ModeRechercheMasse.PrlvExecute
-            If radPrelevement_TitreNonRealise.Checked Then mode = ModeRechercheMasse.PrlvNonExecute
+            If radTous.Checked Then mode = ModeRechercheMasse.Tous
+            If radTousPrelOK.Checked Then mode = ModeRechercheMasse.FactureAndPrelTitre
+            If radFacture.Checked Then mode = ModeRechercheMasse.Facture
+            If radPrelevement_TitreNonTeste.Checked Then mode = ModeRechercheMasse.Prelevement
+            If radPrelevement_TitreRealise.Checked Then mode = ModeRechercheMasse.PrelTitre
+            If radPrelevement_TitreNonRealise.Checked Then mode = ModeRechercheMasse.PrelSansTitre
             ' Base-form events stay wired to the mail merge only for the duration of the search,
             ' until the disconnect below.
             ConnectBaseFormEvents(UIWorker.Publipostage)

@@ -28,8 +28,8 @@ Namespace Forms.Editions
     ''' </summary>
     Protected Overrides Function InitializeEtat() As BaseEtat
       Dim retirerCumulExerciceCourant As Boolean = True
-      ' The current-year cumulative total is removed for every mode except PourChambres.
-      If _Mode = ModeleListeFactureImpaye.PourChambres Then retirerCumulExerciceCourant = False
+      ' The current-year cumulative total is removed for every mode except NonDefini.
+      If _Mode = ModeleListeFactureImpaye.NonDefini Then retirerCumulExerciceCourant = False
       ' The organisme is read from the combo when the report is built, so the user's last choice
       ' applies.
       Return (New ListeFactureImpayeTiers(_Entity, GiveComboCurrentModel(Of OrganismeCollection), _Mode, Imprimante, NombreCopies, retirerCumulExerciceCourant))

@@ -47,8 +47,8 @@ Namespace Forms.Editions
     ''' </summary>
     Protected Overrides Function InitializeEtat() As BaseEtat
       Dim retirerCumulExerciceCourant As Boolean = True
-      ' Same rule as the group list: only PourChambres keeps the current-year cumulative total.
-      If _Mode = ModeleListeFactureImpaye.PourChambres Then retirerCumulExerciceCourant = False
+      ' Same rule as the group list: only NonDefini keeps the current-year cumulative total.
+      If _Mode = ModeleListeFactureImpaye.NonDefini Then retirerCumulExerciceCourant = False
       ' _Tiers may be Nothing and is passed on unchanged.
       Return (New ListeFactureImpayeTiers(_Entity, _Tiers, GiveComboCurrentModel(Of OrganismeCollection), _Mode, Imprimante, NombreCopies, retirerCumulExerciceCourant))
     End Function

@@ -29,13 +29,13 @@ Namespace Forms.Maintenance
             Dim db As Lordaren.InterServices.Data.InterServicesDataWorker = Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance()
 
             Dim dt As DataTable = Nothing
-            Dim r As UI.UserMessageResponse
+            Dim r As GallaTor.UI.Core.UserMessageResponse
             Dim countTotal As Integer = 0
             Dim countProcessed As Integer = 0
             Dim countUpdated As Integer = 0
 
-            r = UI.UserMessage.MessageQuestion(UI.MessageQuestionType.YesNo, "QUESTION", msg)
-            If r = UI.UserMessageResponse.Yes Then
+            r = GallaTor.UI.Core.UserMessage.MessageQuestion(GallaTor.UI.Core.MessageQuestionType.YesNo, "QUESTION", msg)
+            If r = GallaTor.UI.Core.UserMessageResponse.Yes Then
 
                 dt = db.GetDataTable(AddressOf Me.HandleBaseFormEvents, CommandType.Text, sqlFactures)
                 countTotal = dt.Rows.Count
@@ -50,7 +50,7 @@ Namespace Forms.Maintenance
                     Dim idFacture As Integer = CInt(rw("IdFacture"))
                     Dim o As Objets.Facture = Objets.Facture.Load(idFacture)
 
-                    Me.StatusSetInfo(UI.FormIcons.Processing, "Traitement de la facture {0}", idFacture)
+                    Me.StatusSetInfo(GallaTor.UI.Core.FormIcons.Processing, "Traitement de la facture {0}", idFacture)
                     Me.ProgressBarSetValue(countProcessed)
 
                     o.RecalculTotaux()
@@ -75,7 +75,7 @@ Namespace Forms.Maintenance
 Errorend:
                 Me.StatusClearInfo()
                 Me.ProgressBarReset()
-                UI.UserMessage.MessageCritical("Fin de traitement", "Une erreur s'est produite dans le traitement.")
+                GallaTor.UI.Core.UserMessage.MessageCritical("Fin de traitement", "Une erreur s'est produite dans le traitement.")
 
             End If
         End Sub
@@ -108,14 +108,14 @@ Errorend:
                     ' loads read the database state.
                     Objets.TypeCotisation.ResetDictionary()
                     Me.CursorSetDefaut()
-                    UI.UserMessage.MessageInformation("TRAITEMENT TERMINE AVEC SUCCES", "Le traitement s'est terminé avec succès.")
+                    GallaTor.UI.Core.UserMessage.MessageInformation("TRAITEMENT TERMINE AVEC SUCCES", "Le traitement s'est terminé avec succès.")
                 Else
                     db.RollbackTransaction(idt)
                     Objets.TypeCotisation.ResetDictionary()
                     Me.StatusClearInfo()
                     Me.ProgressBarReset()
                     Me.CursorSetDefaut()
-                    UI.UserMessage.MessageCritical("TRAITEMENT TERMINE EN ERREUR", "Une erreur s'est produite pendant le traitement ce qui a entrainé l'annulation de ce traitement.")
+                    GallaTor.UI.Core.UserMessage.MessageCritical("TRAITEMENT TERMINE EN ERREUR", "Une erreur s'est produite pendant le traitement ce qui a entrainé l'annulation de ce traitement.")
                 End If
             End Using
 
@@ -142,7 +142,7 @@ Errorend:
                     Return Objets.Prestation.GetPrestation(typeCot.Organisme, codePrest)
 
                 Case Else
-                    UI.UserMessage.MessageCritical("Espèce non reconnue !", "L'espèce '{0}' n'est pas reconnue.", typeCot.CodeEspece)
+                    GallaTor.UI.Core.UserMessage.MessageCritical("Espèce non reconnue !", "L'espèce '{0}' n'est pas reconnue.", typeCot.CodeEspece)
                     Return Nothing
             End Select
         End Function
@@ -162,7 +162,7 @@ Errorend:
             ' transaction instead of rolling back.
             Dim verifieTraitementDejaEffectue As Boolean = db.GetDataTable(CommandType.Text, "SELECT DtTermine FROM dbo.FAC_MAINTENANCE WHERE ((TypeOperation='SPLIT_CIE') AND (IdEntite={0}))".ToFormatInvariant(typeCot.IdTypeCotisation)).Rows.Count > 0
             If verifieTraitementDejaEffectue Then
-                UI.UserMessage.MessageWarning("Type de cotisation déjà traité", "Le type de cotisation n°{0} a déjà été traité et sera ignoré lors de ce traitement.", typeCot.IdTypeCotisation)
+                GallaTor.UI.Core.UserMessage.MessageWarning("Type de cotisation déjà traité", "Le type de cotisation n°{0} a déjà été traité et sera ignoré lors de ce traitement.", typeCot.IdTypeCotisation)
                 Return True
             End If
 
@@ -170,7 +170,7 @@ Errorend:
             ' effects.
             Dim prestCie As Objets.Prestation = Traitement24_GetPrestationCIE(typeCot)
             If prestCie Is Nothing Then
-                UI.UserMessage.MessageCritical("Prestation CIE non trouvée !", "La prestation CIE pour l'espèce '{0}' n'est pas définie.", typeCot.CodeEspece)
+                GallaTor.UI.Core.UserMessage.MessageCritical("Prestation CIE non trouvée !", "La prestation CIE pour l'espèce '{0}' n'est pas définie.", typeCot.CodeEspece)
                 Return False
             End If
 
@@ -191,7 +191,7 @@ Errorend:
             Dim s2 As Object = db.ExecuteScalar(CommandType.Text, "SELECT MAX(IdGroupe) FROM dbo.FAC_LIAISON_COTISATION")
             If Not s2 Is DBNull.Value Then s1 = CInt(s2)
 
-            Me.StatusSetInfo(UI.FormIcons.Processing, "{0} - Création de la nouvelle cotisation CIE", typeCot.Libelle)
+            Me.StatusSetInfo(GallaTor.UI.Core.FormIcons.Processing, "{0} - Création de la nouvelle cotisation CIE", typeCot.Libelle)
             ' The new type copies the selection settings of the source but points to the CIE
             ' prestation and gets a " (CIE)" suffix.
             Dim newTypeCot As New Objets.TypeCotisation With {
@@ -225,7 +225,7 @@ Errorend:
             ' Saved before the loop because every new cotisation is built on this type.
             If Not newTypeCot.SaveToDatabase Then Return False
 
-            Me.StatusSetInfo(UI.FormIcons.Import, "{0} - Chargement des cotisations", typeCot.Libelle)
+            Me.StatusSetInfo(GallaTor.UI.Core.FormIcons.Import, "{0} - Chargement des cotisations", typeCot.Libelle)
 
             Dim cotisations As Objets.CotisationCollection = Objets.CotisationCollection.Load(typeCot, False)
 
@@ -240,7 +240,7 @@ Errorend:
                 s1 += 1
 
                 Me.ProgressBarSetValue(s3)
-                Me.StatusSetInfo(UI.FormIcons.Processing, "{0} - Traitement de la cotisation n°{1}", typeCot.Libelle, cot.IdComplementCotisation)
+                Me.StatusSetInfo(GallaTor.UI.Core.FormIcons.Processing, "{0} - Traitement de la cotisation n°{1}", typeCot.Libelle, cot.IdComplementCotisation)
 
                 Dim newCot As New Objets.Cotisation(newTypeCot) With {
                     .DateValeur = cot.DateValeur,
@@ -422,7 +422,7 @@ Errorend:
 
                 s3 += 1
                 Me.ProgressBarSetValue(s3)
-                Me.StatusSetInfo(UI.FormIcons.Processing, "{0} - Actualisation de la demande de facturation n°{1}", typeCot.Libelle, codeDmd)
+                Me.StatusSetInfo(GallaTor.UI.Core.FormIcons.Processing, "{0} - Actualisation de la demande de facturation n°{1}", typeCot.Libelle, codeDmd)
 
                 Dim dmd As Objets.DemandeFacturation = Objets.DemandeFacturation.Load(codeDmd)
                 dmd.RecalculateBilan()
@@ -431,7 +431,7 @@ Errorend:
             Next
 
             Me.ProgressBarReset()
-            Me.StatusSetInfo(UI.FormIcons.Processing, "{0} - Finalisation", typeCot.Libelle)
+            Me.StatusSetInfo(GallaTor.UI.Core.FormIcons.Processing, "{0} - Finalisation", typeCot.Libelle)
 
             ' Article deletions queued during the copy run here, after nothing else needs them.
             Do While queueQuery.Count > 0
@@ -470,13 +470,13 @@ Errorend:
                 Dim idt As Guid = db.BeginTransaction()
                 Dim s1 As Boolean
 
-                If UI.UserMessage.MessageQuestion(UI.MessageQuestionType.YesNo, "Cotisation bovine", "Voulez-vous traiter la cotisation bovine ?") = UI.UserMessageResponse.Yes Then
+                If GallaTor.UI.Core.UserMessage.MessageQuestion(GallaTor.UI.Core.MessageQuestionType.YesNo, "Cotisation bovine", "Voulez-vous traiter la cotisation bovine ?") = GallaTor.UI.Core.UserMessageResponse.Yes Then
                     Dim typeCotBov As Objets.TypeCotisation = Objets.TypeCotisation.Load(New GallaTor.Objets.References.Annee(2025), "BO", org.IdOrganisme, CType(1042, GallaTor.Objets.References.Departement), "COBO")
                     s1 = Traitement25_SplitCotisation(db, org, typeCotBov)
                     If Not s1 Then GoTo Errorend
                 End If
 
-                If UI.UserMessage.MessageQuestion(UI.MessageQuestionType.YesNo, "Cotisation ovine/caprine", "Voulez-vous traiter la cotisation ovine/caprine ?") = UI.UserMessageResponse.Yes Then
+                If GallaTor.UI.Core.UserMessage.MessageQuestion(GallaTor.UI.Core.MessageQuestionType.YesNo, "Cotisation ovine/caprine", "Voulez-vous traiter la cotisation ovine/caprine ?") = GallaTor.UI.Core.UserMessageResponse.Yes Then
                     Dim typeCotOc As Objets.TypeCotisation = Objets.TypeCotisation.Load(New GallaTor.Objets.References.Annee(2025), "OC", org.IdOrganisme, CType(1042, GallaTor.Objets.References.Departement), "COOC")
                     s1 = Traitement25_SplitCotisation(db, org, typeCotOc)
                     If Not s1 Then GoTo Errorend
@@ -485,7 +485,7 @@ Errorend:
                 db.CommitTransaction(idt)
                 Objets.TypeCotisation.ResetDictionary()
                 Me.CursorSetDefaut()
-                UI.UserMessage.MessageInformation("TRAITEMENT TERMINE AVEC SUCCES", "Le traitement s'est terminé avec succès.")
+                GallaTor.UI.Core.UserMessage.MessageInformation("TRAITEMENT TERMINE AVEC SUCCES", "Le traitement s'est terminé avec succès.")
                 Exit Sub
 Errorend:
                 db.RollbackTransaction(idt)
@@ -493,7 +493,7 @@ Errorend:
                 Me.StatusClearInfo()
                 Me.ProgressBarReset()
                 Me.CursorSetDefaut()
-                UI.UserMessage.MessageCritical("TRAITEMENT TERMINE EN ERREUR", "Une erreur s'est produite pendant le traitement ce qui a entrainé l'annulation de ce traitement.")
+                GallaTor.UI.Core.UserMessage.MessageCritical("TRAITEMENT TERMINE EN ERREUR", "Une erreur s'est produite pendant le traitement ce qui a entrainé l'annulation de ce traitement.")
 
             End Using
 
@@ -518,7 +518,7 @@ Errorend:
                     Return Objets.Prestation.GetPrestation(typeCot.Organisme, codePrest)
 
                 Case Else
-                    UI.UserMessage.MessageCritical("Espèce non reconnue !", "L'espèce '{0}' n'est pas reconnue.", typeCot.CodeEspece)
+                    GallaTor.UI.Core.UserMessage.MessageCritical("Espèce non reconnue !", "L'espèce '{0}' n'est pas reconnue.", typeCot.CodeEspece)
                     Return Nothing
             End Select
         End Function

@@ -73,9 +73,9 @@ Partial Class FactRecalculStatut
     '
     Me.ctl_Organisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.ContainerArea
     Me.ctl_Organisme.Comptabilite = Nothing
-    Me.ctl_Organisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.Selector
+    Me.ctl_Organisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleCourt
     Me.ctl_Organisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-    Me.ctl_Organisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.PrestationActive
+    Me.ctl_Organisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
     Me.ctl_Organisme.Location = New System.Drawing.Point(175, 30)
     Me.ctl_Organisme.Name = "ctl_Organisme"
     Me.ctl_Organisme.Organisme = Nothing

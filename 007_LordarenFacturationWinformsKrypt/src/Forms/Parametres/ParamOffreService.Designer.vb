@@ -140,9 +140,9 @@ Partial Public NotInheritable Class ParamOffreService
         '
         Me.ctlOrg_Organisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Color
         Me.ctlOrg_Organisme.Comptabilite = Nothing
-        Me.ctlOrg_Organisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.RSFamille
+        Me.ctlOrg_Organisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleLong
         Me.ctlOrg_Organisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrg_Organisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.NoneSearchPanel
+        Me.ctlOrg_Organisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrg_Organisme.Location = New System.Drawing.Point(9, 33)
         Me.ctlOrg_Organisme.Name = "ctlOrg_Organisme"
         Me.ctlOrg_Organisme.Organisme = Nothing

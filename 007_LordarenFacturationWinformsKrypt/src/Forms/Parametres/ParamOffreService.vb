@@ -172,7 +172,7 @@ Public NotInheritable Class ParamOffreService
             Me.Btn_Effacer.Enabled = True
             ' Ajouter is enabled only for a new offer and Modifier only for an existing one, so
             ' the mode must be set before this method is called.
-            Me.Btn_Ajouter.Enabled = (Me._Mode = ModeMajObjet.[New])
+            Me.Btn_Ajouter.Enabled = (Me._Mode = ModeMajObjet.Creation)
             Me.Btn_Modifier.Enabled = (Me._Mode = ModeMajObjet.Edit)
             ' An offer that is in use can never be deleted, only edited in its description.
             Me.Btn_Supprimer.Enabled = (Me._Mode = ModeMajObjet.Edit) And Not isUtilise
@@ -196,7 +196,7 @@ Public NotInheritable Class ParamOffreService
         Dim newOffre As New OffreService() With {.Organisme = Me.ctlOrg_Organisme.Organisme, .TypeContrat = "TR"}
         Me.dBind_ModifOffreService.DataSource = newOffre
 
-        Me._Mode = ModeMajObjet.[New]
+        Me._Mode = ModeMajObjet.Creation
 
         Me.MajBoutons_OffreService()
     End Sub

@@ -498,9 +498,9 @@ Partial Class ParamTarif
         '
         Me.ctlOrg_Organisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Default
         Me.ctlOrg_Organisme.Comptabilite = Nothing
-        Me.ctlOrg_Organisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.Simple
+        Me.ctlOrg_Organisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleCourt
         Me.ctlOrg_Organisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrg_Organisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Custom
+        Me.ctlOrg_Organisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrg_Organisme.Location = New System.Drawing.Point(9, 33)
         Me.ctlOrg_Organisme.Name = "ctlOrg_Organisme"
         Me.ctlOrg_Organisme.Organisme = Nothing

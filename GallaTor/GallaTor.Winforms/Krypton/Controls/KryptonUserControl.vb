@@ -25,6 +25,33 @@ Namespace GallaTor.Winforms.Krypton.Controls
             End Get
         End Property
 
+#Region " Demandes à la fenêtre "
+
+        ''' <summary>The application form hosting the control, Nothing elsewhere (the requests below then do nothing).</summary>
+        Private ReadOnly Property ParentBaseForm As Forms.BaseForm
+            Get
+                Return TryCast(FindForm(), Forms.BaseForm)
+            End Get
+        End Property
+
+        Protected Sub ParentCursorSetHourglass()
+            If ParentBaseForm IsNot Nothing Then ParentBaseForm.CursorSetHourglass()
+        End Sub
+
+        Protected Sub ParentCursorSetDefaut()
+            If ParentBaseForm IsNot Nothing Then ParentBaseForm.CursorSetDefaut()
+        End Sub
+
+        Protected Sub ParentStatusSetInfo(ByVal icon As GallaTor.UI.Core.FormIcons, ByVal text As String, ByVal ParamArray args() As Object)
+            If ParentBaseForm IsNot Nothing Then ParentBaseForm.StatusSetInfo(icon, text, args)
+        End Sub
+
+        Protected Sub ParentResetAllStatusInfo()
+            If ParentBaseForm IsNot Nothing Then ParentBaseForm.ResetAllStatusInfo()
+        End Sub
+
+#End Region
+
         Public Overridable Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 

@@ -431,11 +431,11 @@ Namespace GallaTor.Data.SqlServer
 		''' son réglage de langue (sans apostrophes : l'appelant les ajoute).
 		''' </summary>
 		Protected Function FormatSqlDate(ByVal value As DateTime) As String
-			Return value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+			Return SqlServerWorker.FormatSqlDate(value)
 		End Function
 
 		Protected Function FormatSqlDate(ByVal year As Integer, ByVal month As Integer, ByVal day As Integer) As String
-			Return Me.FormatSqlDate(New DateTime(year, month, day))
+			Return SqlServerWorker.FormatSqlDate(year, month, day)
 		End Function
 
 		Protected Function FormatSqlDate(ByVal year As Integer, ByVal month As Integer, ByVal day As Integer, ByVal hour As Integer, ByVal minute As Integer, ByVal second As Integer) As String

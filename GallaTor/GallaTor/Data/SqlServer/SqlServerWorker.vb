@@ -109,6 +109,21 @@ Namespace GallaTor.Data.SqlServer
 #End Region
 
 
+#Region " Shared - Dates "
+		''' <summary>
+		''' Date au format "yyyyMMdd HH:mm:ss", lu de la même façon par SQL Server quel que soit
+		''' son réglage de langue (sans apostrophes : l'appelant les ajoute).
+		''' </summary>
+		Public Shared Function FormatSqlDate(ByVal value As DateTime) As String
+			Return value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+		End Function
+
+		Public Shared Function FormatSqlDate(ByVal year As Integer, ByVal month As Integer, ByVal day As Integer) As String
+			Return FormatSqlDate(New DateTime(year, month, day))
+		End Function
+#End Region
+
+
 #Region " Shared - Parameters "
 		''' <summary>
 		''' Valeur d'un paramètre SQL Server : Nothing devient DBNull.

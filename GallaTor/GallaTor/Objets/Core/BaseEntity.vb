@@ -17,6 +17,9 @@ Namespace GallaTor.Objets.Core
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
         Public Event PropertyChanging As PropertyChangingEventHandler Implements INotifyPropertyChanging.PropertyChanging
 
+        ''' <summary>Levé quand <see cref="Selected"/> change.</summary>
+        Public Event SelectedChanged As EventHandler
+
         ' Vrai pendant une notification qui ne modifie pas l'état de l'entité (chargement,
         ' synchronisation). Les collections s'en servent pour marquer leurs propres évènements.
         Private _IsNotifyingSilently As Boolean
@@ -46,6 +49,15 @@ Namespace GallaTor.Objets.Core
                 Return _ObjectId
             End Get
         End Property
+
+        ''' <summary>
+        ''' Donne à l'instance l'identifiant <paramref name="objectId"/> (celui de l'élément qu'elle
+        ''' remplace dans une liste) et la renvoie.
+        ''' </summary>
+        Public Function ReplaceObjectId(ByVal objectId As Guid) As BaseEntity
+            _ObjectId = objectId.ToString()
+            Return Me
+        End Function
 
         Protected Overrides Sub InternalSerializeOwnedData(ByVal writer As GallaTor.FastSerializer.SerializationWriter, ByVal context As Object)
             MyBase.InternalSerializeOwnedData(writer, context)
@@ -77,6 +89,7 @@ Namespace GallaTor.Objets.Core
                 If _Selected = value Then Return
                 _Selected = value
                 RaisePropertyChangedSilently("Selected")
+                RaiseEvent SelectedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -110,6 +123,23 @@ Namespace GallaTor.Objets.Core
 #End Region
 
 #Region " Notifications "
+        ' Vrai quand les notifications de changement sont coupées (non sérialisé, faux par défaut).
+        <NonSerialized()>
+        Private _PropertyChangeEventsMuted As Boolean
+
+        ''' <summary>
+        ''' Faux coupe les évènements PropertyChanging et PropertyChanged (pendant un rechargement,
+        ''' par exemple) ; vrai par défaut.
+        ''' </summary>
+        Public Property RaisePropertyChangeEvents As Boolean
+            Get
+                Return Not _PropertyChangeEventsMuted
+            End Get
+            Set(ByVal value As Boolean)
+                _PropertyChangeEventsMuted = Not value
+            End Set
+        End Property
+
         Friend ReadOnly Property IsNotifyingSilently As Boolean
             Get
                 Return _IsNotifyingSilently
@@ -120,7 +150,7 @@ Namespace GallaTor.Objets.Core
         ''' Lève PropertyChanging pour chaque nom donné, dans l'ordre.
         ''' </summary>
         Protected Overridable Sub OnPropertyChanging(ByVal ParamArray propertyNames() As String)
-            If propertyNames Is Nothing Then Return
+            If propertyNames Is Nothing OrElse _PropertyChangeEventsMuted Then Return
             For Each name As String In propertyNames
                 RaiseEvent PropertyChanging(Me, New PropertyChangingEventArgs(name))
                 AfterPropertyChanging(name)
@@ -131,7 +161,7 @@ Namespace GallaTor.Objets.Core
         ''' Lève PropertyChanged pour chaque nom donné, dans l'ordre.
         ''' </summary>
         Protected Overridable Sub OnPropertyChanged(ByVal ParamArray propertyNames() As String)
-            If propertyNames Is Nothing Then Return
+            If propertyNames Is Nothing OrElse _PropertyChangeEventsMuted Then Return
             For Each name As String In propertyNames
                 RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
                 AfterPropertyChanged(name)
@@ -160,7 +190,7 @@ Namespace GallaTor.Objets.Core
             Dim previous As Boolean = _IsNotifyingSilently
             _IsNotifyingSilently = True
             Try
-                If propertyNames Is Nothing Then Return
+                If propertyNames Is Nothing OrElse _PropertyChangeEventsMuted Then Return
                 For Each name As String In propertyNames
                     RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
                 Next

@@ -58,6 +58,13 @@ Namespace GallaTor.Objets.Core
             End Get
         End Property
 
+        ''' <summary>Le nombre d'éléments sélectionnés.</summary>
+        Public ReadOnly Property NombreTotalSelectionne As Integer
+            Get
+                Return Items.Where(Function(item) item IsNot Nothing AndAlso item.Selected).Count()
+            End Get
+        End Property
+
         Public Sub SelectAll()
             For Each item As T In Items
                 If item IsNot Nothing Then item.Selected = True

@@ -30,6 +30,8 @@ Namespace GallaTor.Objets.Editions
         Private _IsPrinting As Boolean
         Private _IsExecutingQuery As Boolean
         Private _IsDataLoading As Boolean
+        Private _NombreElementProcessed As Integer
+        Private _NombreElementPrinted As Integer
 
 #End Region
 
@@ -52,6 +54,8 @@ Namespace GallaTor.Objets.Editions
         Public Event BeginLoadData As EventHandler(Of BeginLoadDataEventArgs) Implements IDataLoading.BeginLoadData
         Public Event DataLoading As EventHandler(Of DataLoadingEventArgs) Implements IDataLoading.DataLoading
         Public Event EndLoadData As EventHandler(Of EndLoadDataEventArgs) Implements IDataLoading.EndLoadData
+        ''' <summary>Raised for each entity whose documents were printed (or saved).</summary>
+        Public Event RecordPrinted As EventHandler(Of EntityEventArgs(Of TEntity))
 
         ''' <summary>
         ''' Relays the progress of a loading made for the publipostage (to be given to the loaders:
@@ -200,6 +204,20 @@ Namespace GallaTor.Objets.Editions
         Public ReadOnly Property NombreTotal As Integer Implements IBasePublipostage.NombreTotal
             Get
                 Return _Items.Count
+            End Get
+        End Property
+
+        ''' <summary>Elements the last printing (or saving) went through, the one it stopped on included.</summary>
+        Public ReadOnly Property NombreElementProcessed As Integer
+            Get
+                Return _NombreElementProcessed
+            End Get
+        End Property
+
+        ''' <summary>Elements the last printing (or saving) printed (or saved).</summary>
+        Public ReadOnly Property NombreElementPrinted As Integer
+            Get
+                Return _NombreElementPrinted
             End Get
         End Property
 
@@ -482,6 +500,14 @@ Namespace GallaTor.Objets.Editions
         ''' nothing is recorded in the history. The entities saved are unselected.
         ''' </summary>
         Public Sub SaveAsWordFile(ByVal folder As IO.DirectoryInfo)
+            SaveAsWordFile(folder, False, False)
+        End Sub
+
+        ''' <summary>
+        ''' As <see cref="SaveAsWordFile(IO.DirectoryInfo)"/>; with <paramref name="avecHistorique"/> each
+        ''' document saved is recorded in the history as a printing is (with or without waiting for an answer).
+        ''' </summary>
+        Public Sub SaveAsWordFile(ByVal folder As IO.DirectoryInfo, ByVal avecHistorique As Boolean, ByVal avecSuiviReponse As Boolean)
             If folder Is Nothing Then Throw New ArgumentNullException("folder")
             Dim entities As List(Of TEntity) = _Items.SelectedItems
             If entities.Count = 0 Then Return
@@ -489,6 +515,7 @@ Namespace GallaTor.Objets.Editions
                         Function(entity As TEntity, application As WordApplication)
                             Dim fichier As String = IO.Path.Combine(folder.FullName, SaveFileName(entity) & "." & SaveFileWordExtension(entity))
                             For Each groupe In LoadGroupes(ModeEditionDocument.Editer_fichier)
+                                If avecHistorique AndAlso Not SaveEdition(groupe.CreerEditionInitiale(entity, _ModeElements, avecSuiviReponse)) Then Return False
                                 For Each word In groupe.Documents.OfType(Of BaseWordInteropDocument(Of TEntity))()
                                     If word.LoadDocument(application, ModeEditionDocument.Editer_fichier) AndAlso
                                        Not word.WriteData(entity, ModeEditionDocument.Editer_fichier, Nothing).Cancel Then word.Document.SaveAs(fichier)
@@ -528,9 +555,12 @@ Namespace GallaTor.Objets.Editions
             ParentCursorSetHourglass()
             ParentProgressBarInitialize(total)
             Dim application As WordApplication = Nothing
+            _NombreElementProcessed = 0
+            _NombreElementPrinted = 0
             Try
                 Dim position As Integer = 0
                 For Each element As TElement In elements
+                    _NombreElementProcessed += 1
                     If application Is Nothing OrElse OpenExternalApplicationOnEachElement Then
                         If application IsNot Nothing Then application.Dispose()
                         application = WordApplication.NewInstance()
@@ -538,6 +568,9 @@ Namespace GallaTor.Objets.Editions
                     End If
                     If Not printElement(element, application) Then Exit For
                     position += 1
+                    _NombreElementPrinted += 1
+                    Dim entity As TEntity = TryCast(element, TEntity)
+                    If entity IsNot Nothing Then RaiseEvent RecordPrinted(Me, New EntityEventArgs(Of TEntity)(entity))
                     If ePrinter IsNot Nothing Then ePrinter.ElementImprime()
                     ParentProgressBarSetValue(position)
                 Next

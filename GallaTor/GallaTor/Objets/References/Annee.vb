@@ -148,6 +148,31 @@ Namespace GallaTor.Objets.References
             Return New Date(_Annee, mois, Date.DaysInMonth(_Annee, mois))
         End Function
 
+        ''' <summary>
+        ''' First day of the billing period <paramref name="periode"/> of this year: a month "01" to
+        ''' "12", or two months "B1" (January-February) to "B6" (November-December).
+        ''' </summary>
+        Public Function DonnePremierJourPeriode(ByVal periode As String) As Date
+            Return New Date(_Annee, PremierMoisPeriode(periode), 1)
+        End Function
+
+        ''' <summary>Last day of the billing period <paramref name="periode"/> ("01" to "12", "B1" to "B6") of this year.</summary>
+        Public Function DonneDernierJourPeriode(ByVal periode As String) As Date
+            Dim mois As Integer = PremierMoisPeriode(periode)
+            If periode.StartsWith("B", StringComparison.OrdinalIgnoreCase) Then mois += 1
+            Return DonneDernierJourPeriode(mois)
+        End Function
+
+        Private Shared Function PremierMoisPeriode(ByVal periode As String) As Integer
+            Dim n As Integer
+            If periode IsNot Nothing AndAlso periode.StartsWith("B", StringComparison.OrdinalIgnoreCase) Then
+                If Integer.TryParse(periode.Substring(1), n) AndAlso n >= 1 AndAlso n <= 6 Then Return 2 * n - 1
+            ElseIf Integer.TryParse(periode, n) AndAlso n >= 1 AndAlso n <= 12 Then
+                Return n
+            End If
+            Throw New ArgumentOutOfRangeException("periode", periode, "La période doit être un mois (01 à 12) ou un bimestre (B1 à B6).")
+        End Function
+
         Public Overrides Function ToString() As String
             If _Annee = 0 Then Return "(Toutes)"
             Return Notation4Chiffres

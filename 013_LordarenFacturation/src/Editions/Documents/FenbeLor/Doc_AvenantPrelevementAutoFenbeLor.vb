@@ -82,7 +82,7 @@ Friend NotInheritable Class Doc_AvenantPrelevementAutoFenbeLor
 
       ' Only breeders get this document. For any other third-party type the document is cancelled
       ' and nothing is written.
-      If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Eleveur Then
+      If tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
          With e.Document
             ' Num tiers.
             .FormFieldSetValue("Cheptel", numtiers)

@@ -87,7 +87,7 @@ Namespace Editions.Documents.FenbeLor
 
       Dim numCompte = fact.Tiers.FormattedNumeroTiers
       Dim cheptel As Elevage.Objets.Belterex.Cheptel = Nothing
-      If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.E Then
+      If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
         cheptel = TryCast(fact.Tiers, Elevage.Objets.Belterex.Cheptel)
       End If
 
@@ -265,7 +265,7 @@ Namespace Editions.Documents.FenbeLor
 
       Dim numCompte = fact.Tiers.FormattedNumeroTiers
       Dim cheptel As Elevage.Objets.Belterex.Cheptel = Nothing
-      If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.E Then
+      If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
         cheptel = TryCast(fact.Tiers, Elevage.Objets.Belterex.Cheptel)
       End If
 

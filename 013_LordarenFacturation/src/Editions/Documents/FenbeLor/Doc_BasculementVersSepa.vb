@@ -68,7 +68,7 @@ Namespace Editions.Documents.FenbeLor
             Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, Facturation.Objets.BaseFacture), PrelevementAuto.AdresseCourrier)
 
             If Sepa IsNot Nothing Then
-                If Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.LettreInformation Then
+                If Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.ReprisePrelNational Then
                     ' This cut-off mirrors the one in Doc_Cotis_LettreDemarrageSEPA. A
                     ' LettreInformation debit valued on or before it gets this letter, and a later
                     ' value date goes to the start letter instead.
@@ -173,7 +173,7 @@ Namespace Editions.Documents.FenbeLor
             If Sepa IsNot Nothing Then
                 ' For a LettreInformation initialisation this is the complement of the switch
                 ' letter's test. Before the cut-off, only a Mandat initialisation qualifies here.
-                If Facture.DateValeur > New Date(2014, 12, 31) OrElse Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.Mandat Then
+                If Facture.DateValeur > New Date(2014, 12, 31) OrElse Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.MandatSepa Then
 
                     ' Debits after the first get no letter. The edition date follows the same rule
                     ' as the switch letter.

@@ -72,7 +72,7 @@ Namespace Editions.Documents.FenbeLor
             If sepa Is Nothing Then
                 e.Cancel = True
                 ' Traitement des conditions pour la facture
-            ElseIf sepa.TypeInitialisationSepa <> TypeInitSepa.MigrationEncours Then
+            ElseIf sepa.TypeInitialisationSepa <> TypeInitSepa.ReprisePrelNational Then
                 e.Cancel = True
             ElseIf factureCourante.DateValeur > DateTime.ParseExact("20141231", "yyyyMMdd", Nothing) Then
                 e.Cancel = True

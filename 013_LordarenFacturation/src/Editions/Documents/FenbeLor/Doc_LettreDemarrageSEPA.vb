@@ -67,7 +67,7 @@ Namespace Editions.Documents.FenbeLor
 
 
             ' Controle des conditions de la facture
-            If sepa Is Nothing OrElse (factureCourante.DateValeur <= DateTime.ParseExact("20141231", "yyyyMMdd", Nothing) AndAlso sepa.TypeInitialisationSepa <> TypeInitSepa.NouveauMandat) OrElse sepa.IsFirst = False Then
+            If sepa Is Nothing OrElse (factureCourante.DateValeur <= DateTime.ParseExact("20141231", "yyyyMMdd", Nothing) AndAlso sepa.TypeInitialisationSepa <> TypeInitSepa.MandatSepa) OrElse sepa.IsFirst = False Then
                 ' Up to the cut-off, only new mandates get this letter, because migrated ones
                 ' receive the switch letter instead. After the cut-off, every first debit with
                 ' SEPA data gets it.

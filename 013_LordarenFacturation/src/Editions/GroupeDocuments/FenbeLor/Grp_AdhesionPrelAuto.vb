@@ -43,7 +43,7 @@ Namespace Editions.GroupeDocuments.FenbeLor
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.Tiers
+                Return TypeDocEdit.GestionPrelAuto
             End Get
         End Property
 

@@ -56,7 +56,7 @@ Namespace Editions.GroupeDocuments.FenbeLor
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
                 ' This type is shared by all debit notice groups.
-                Return TypeDocEdit.PrelevementAuto
+                Return TypeDocEdit.AvisPrelevement
             End Get
         End Property
     End Class

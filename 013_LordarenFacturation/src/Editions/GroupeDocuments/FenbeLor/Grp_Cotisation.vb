@@ -58,7 +58,7 @@ Namespace Editions.GroupeDocuments.FenbeLor
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.AppelCotisation
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -129,7 +129,7 @@ Namespace Editions.GroupeDocuments.FenbeLor
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.AppelCotisation
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 

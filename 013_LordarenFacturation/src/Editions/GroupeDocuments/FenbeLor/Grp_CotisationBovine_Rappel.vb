@@ -62,7 +62,7 @@ Friend NotInheritable Class Grp_CotisationBovine_Rappel
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.LettreCotisationBov
+            Return TypeDocEdit.AppelCotisationBovin
         End Get
     End Property
 

@@ -56,7 +56,7 @@ Friend NotInheritable Class Grp_CotisationOvineCaprine
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.LettreCotisationOvCap
+            Return TypeDocEdit.AppelCotisationOC
         End Get
     End Property
 

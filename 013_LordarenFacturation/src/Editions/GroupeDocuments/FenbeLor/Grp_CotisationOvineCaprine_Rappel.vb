@@ -55,7 +55,7 @@ Friend NotInheritable Class Grp_CotisationOvineCaprine_Rappel
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.LettreCotisationOvCap
+            Return TypeDocEdit.AppelCotisationOC
         End Get
     End Property
 

@@ -69,7 +69,7 @@ Friend MustInherit Class Grp_Cotisation_BaseAvisPrelevementAuto
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.AvisPrelevementAuto
+            Return TypeDocEdit.AvisPrelevement
         End Get
     End Property
 

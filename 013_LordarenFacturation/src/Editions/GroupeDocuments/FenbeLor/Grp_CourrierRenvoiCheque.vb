@@ -39,7 +39,7 @@ Friend NotInheritable Class Grp_CourrierRenvoiCheque
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.CourrierRenvoiCheque
+            Return TypeDocEdit.RenvoiCheque
         End Get
     End Property
 

@@ -43,7 +43,7 @@ Friend NotInheritable Class Grp_PorcinBonCommandeChevillot
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.BonCommande
+            Return TypeDocEdit.BonCommandeFabricant
         End Get
     End Property
 

@@ -51,7 +51,7 @@ Public NotInheritable Class AdhesionPrelevementAutoFenbeLor
         If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
         ' Only third parties of type Eleveur can receive the enrolment mailing.
-        If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Eleveur Then Return False
+        If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Cheptel Then Return False
 
         Return MyBase.CheckElementValidity(entity)
     End Function

@@ -59,7 +59,7 @@ Public NotInheritable Class AvenantPrelevementAutoFenbeLor
         If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
         ' Only enrolments whose third party is of type Eleveur qualify for an amendment mailing.
-        If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Eleveur Then Return False
+        If entity.NumeroTiers.TypeTiers <> TypeTiersEnum.Cheptel Then Return False
 
         Return MyBase.CheckElementValidity(entity)
     End Function

@@ -720,7 +720,7 @@ Namespace Editions.Publipostages.FenbeLor
 
         Public Overrides ReadOnly Property TypeDocument As Editions.TypeDocEdit
             Get
-                Return Editions.TypeDocEdit.Bovine
+                Return Editions.TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -904,7 +904,7 @@ Namespace Editions.Publipostages.FenbeLor
 
         Public Overrides ReadOnly Property TypeDocument As Editions.TypeDocEdit
             Get
-                Return Editions.TypeDocEdit.Bovine
+                Return Editions.TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 
@@ -1055,7 +1055,7 @@ Namespace Editions.Publipostages.FenbeLor
 
         Public Overrides ReadOnly Property TypeDocument As Editions.TypeDocEdit
             Get
-                Return Editions.TypeDocEdit.OviCaprins
+                Return Editions.TypeDocEdit.AppelCotisationOC
             End Get
         End Property
 

@@ -188,7 +188,7 @@ Namespace Objets.Extractions.FenbeLor
             ' NonDefini so that staff must choose. Error 41 reports this in FAM mode. Each single
             ' list is billed as calculated.
             If fam_P And fam_M Then
-                _SubventionFamCalcule = TypeSubventionFam.Majoree
+                _SubventionFamCalcule = TypeSubventionFam.PlaineMontagne
                 _SubventionFAMFacture = TypeSubventionFam.NonDefini
             ElseIf fam_P And Not fam_M Then
                 _SubventionFamCalcule = TypeSubventionFam.Plaine
@@ -197,8 +197,8 @@ Namespace Objets.Extractions.FenbeLor
                 _SubventionFamCalcule = TypeSubventionFam.Montagne
                 _SubventionFAMFacture = TypeSubventionFam.Montagne
             Else
-                _SubventionFamCalcule = TypeSubventionFam.Aucune
-                _SubventionFAMFacture = TypeSubventionFam.Aucune
+                _SubventionFamCalcule = TypeSubventionFam.Aucun
+                _SubventionFAMFacture = TypeSubventionFam.Aucun
             End If
 
             ' à la fin, on charge explicitement les passages et les contrôles pour cet élevage sur la période
@@ -631,7 +631,7 @@ Namespace Objets.Extractions.FenbeLor
             If _FacturationSpeciale Then
 
                 ' si l'élevage figure dans les deux listes de subvention (plaine et montagne : INTERDIT)
-                If _SubventionFamCalcule = TypeSubventionFam.Majoree Then
+                If _SubventionFamCalcule = TypeSubventionFam.PlaineMontagne Then
                     ' In FAM mode, a herd on both lists cannot be billed automatically.
                     _Errors.Add(41, "Impossible de déterminer la subvention France Agrimer à appliquer pour cet élevage car il est présent dans les 2 listes 'Plaine' et 'Montagne'.")
                 End If
@@ -649,7 +649,7 @@ Namespace Objets.Extractions.FenbeLor
                 End If
 
                 ' impossible savoir si on doit faire une subvention Montagne & plaine ou non
-                If (_ConseilNonValide Or (_TypeConseilCalcule = TypageConseilCL.NonDefini)) And (SubventionFamCalcule = TypeSubventionFam.Majoree) Then
+                If (_ConseilNonValide Or (_TypeConseilCalcule = TypageConseilCL.NonDefini)) And (SubventionFamCalcule = TypeSubventionFam.PlaineMontagne) Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Plaine' et 'Montagne', mais il ne reçoit aucun conseil ou le type de conseil n'est pas valide.")
                 End If
 
@@ -666,7 +666,7 @@ Namespace Objets.Extractions.FenbeLor
                 End If
 
                 ' cas où élevage déclaré en montagne et plaine, mais la quantité de conseil différent de "1"
-                If (_NbConseilCalcule <> 1) And (SubventionFamCalcule = TypeSubventionFam.Majoree) Then
+                If (_NbConseilCalcule <> 1) And (SubventionFamCalcule = TypeSubventionFam.PlaineMontagne) Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Plaine' et 'Montagne', mais la quantité de conseil facturée n'est pas égale à '1'.")
                 End If
 
@@ -2119,7 +2119,7 @@ Namespace Objets.Extractions.FenbeLor
             CheckReductionConseil(_DtFinPeriode)
 
             ' Le cheptel fait-il l'objet d'une location du préleveur automatique ?
-            _LocationPreleveurRobotCalcule = ((_TypeProtocoleFacture = TypageProtocolePeseeCL.PiertriqSecPrecisCollectif) Or (_TypeProtocoleFacture = TypageProtocolePeseeCL.PiertriqSecPrecisIndividuel) Or (_TypeProtocoleFacture = Lordaren.Elevage.Objets.Belterex.TypageProtocolePeseeCL.BallmannDid) Or (_TypeProtocoleFacture = Lordaren.Elevage.Objets.Belterex.TypageProtocolePeseeCL.BallmannRfid) Or (_TypeProtocoleFacture = Lordaren.Elevage.Objets.Belterex.TypageProtocolePeseeCL.RobotAutomatique) Or (_TypeProtocoleFacture = TypageProtocolePeseeCL.GhostMineraleForage)) AndAlso (Not _ExemptLocationPreleveurRobot)
+            _LocationPreleveurRobotCalcule = ((_TypeProtocoleFacture = TypageProtocolePeseeCL.AR11) Or (_TypeProtocoleFacture = TypageProtocolePeseeCL.AR12) Or (_TypeProtocoleFacture = Lordaren.Elevage.Objets.Belterex.TypageProtocolePeseeCL.BR11) Or (_TypeProtocoleFacture = Lordaren.Elevage.Objets.Belterex.TypageProtocolePeseeCL.BR12) Or (_TypeProtocoleFacture = Lordaren.Elevage.Objets.Belterex.TypageProtocolePeseeCL.AR9) Or (_TypeProtocoleFacture = TypageProtocolePeseeCL.BR9)) AndAlso (Not _ExemptLocationPreleveurRobot)
             ' Rental applies only to the listed sampler protocols, and it is tested on the billed
             ' protocol. A mixed or invalid protocol is billed as NonDefini and so gives no rental.
             ' The rental count assigned next reads _LocationPreleveurRobotCalcule, so that flag

@@ -94,7 +94,7 @@ Namespace Process.Extractions.FenbeLor
 
 		ReadOnly Property PeriodeFacturation() As TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
 			Get
-				Return TypePeriodeFacturation.Bimestriel
+				Return TypePeriodeFacturation.Bimensuel
 			End Get
 		End Property
 
@@ -278,10 +278,10 @@ Namespace Process.Extractions.FenbeLor
 			Dim oSubventionsFam As New TypeSubventionFamComboItemCollection
 			' "?" stands for the undefined state, so an unset subsidy is visible in the grid.
 			' Generating orders skips lines left in that state on the special bimester.
-			oSubventionsFam.Add(TypeSubventionFam.EtatNonDefini, "?")
-			oSubventionsFam.Add(TypeSubventionFam.ElevagePlaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.ElevagePlaine))
-			oSubventionsFam.Add(TypeSubventionFam.ElevageMontagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.ElevageMontagne))
-			oSubventionsFam.Add(TypeSubventionFam.DemandeSubventionDejaDemandee, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.DemandeSubventionDejaDemandee))
+			oSubventionsFam.Add(TypeSubventionFam.NonDefini, "?")
+			oSubventionsFam.Add(TypeSubventionFam.Aucun, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Aucun))
+			oSubventionsFam.Add(TypeSubventionFam.Plaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Plaine))
+			oSubventionsFam.Add(TypeSubventionFam.Montagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Montagne))
 
 			Dim bEstFacturationSpeciale As Boolean = EstFacturationSpeciale(New Annee(2014), periode)
 
@@ -336,10 +336,10 @@ Namespace Process.Extractions.FenbeLor
 			Next
 
 			Dim oSubventionsFam As New TypeSubventionFamComboItemCollection
-			oSubventionsFam.Add(TypeSubventionFam.EtatNonDefini, "?")
-			oSubventionsFam.Add(TypeSubventionFam.ElevagePlaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.ElevagePlaine))
-			oSubventionsFam.Add(TypeSubventionFam.ElevageMontagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.ElevageMontagne))
-			oSubventionsFam.Add(TypeSubventionFam.DemandeSubventionDejaDemandee, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.DemandeSubventionDejaDemandee))
+			oSubventionsFam.Add(TypeSubventionFam.NonDefini, "?")
+			oSubventionsFam.Add(TypeSubventionFam.Aucun, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Aucun))
+			oSubventionsFam.Add(TypeSubventionFam.Plaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Plaine))
+			oSubventionsFam.Add(TypeSubventionFam.Montagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Montagne))
 
 			Dim bEstFacturationSpeciale As Boolean = EstFacturationSpeciale(New Annee(2014), periode)
 
@@ -422,7 +422,7 @@ Namespace Process.Extractions.FenbeLor
 						' must also either be marked "without weighing", or have a defined
 						' weighing protocol and a non-zero billed cow count. With And, every
 						' operand is evaluated, not short-circuited.
-						If elt.Selected And (((Not elt.SansPesee And elt.NombreVachesFacturees <> Decimal.Zero And elt.TypeProtocoleFacture <> TypageProtocolePeseeCL.EtatNonDefini) Or elt.SansPesee) And elt.TypeConseilFacture <> TypageConseilCL.EtatNonDefini) Then
+						If elt.Selected And (((Not elt.SansPesee And elt.NombreVachesFacturees <> Decimal.Zero And elt.TypeProtocoleFacture <> TypageProtocolePeseeCL.NonDefini) Or elt.SansPesee) And elt.TypeConseilFacture <> TypageConseilCL.NonDefini) Then
 							Dim c As New Commande
 
 							' Tiers must hold a Cheptel. Otherwise TryCast returns Nothing and
@@ -468,30 +468,30 @@ Namespace Process.Extractions.FenbeLor
 							' AR4_11, BR4_11 and BR9 are the robot protocols. Only they set
 							' IsRobot, and IsRobot is the only way a sampler rental article gets
 							' billed.
-							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A4_11 Then
+							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A11 Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_A4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AR4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AR11 Then
 								IsRobot = True
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_AR4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A5_9 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A9 Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_A5_9")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AT_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AT11 Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_AT_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.B4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.B11 Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_B4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR11 Then
 								IsRobot = True
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BR4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ_11_C Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ11Compteur Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_CZ_11_C")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ_11_L Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ11Lacto Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_CZ_11_L")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AZ4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AZ11Lacto Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_AZ4_11")
 							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR9 Then
 								IsRobot = True
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BR9")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ11Lacto Then
 								a2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BZ11")
 							ElseIf elt.SansPesee = False Then
 								'Type de protocole non géré
@@ -504,23 +504,23 @@ Namespace Process.Extractions.FenbeLor
 							' These three advisory types carry no charge. a3 gets no tariff, so
 							' the check before adding it leaves it off the order. An advisory type
 							' not listed here skips the farm.
-							If (elt.TypeConseilFacture = TypageConseilCL.ADHERENT_ELITE_SANS_COTISATION_BELTEREX Or elt.TypeConseilFacture = TypageConseilCL.ADHERENT_DE_STANDARD_SIMPLIFIE_SANS_TARIF_DE_BASE Or elt.TypeConseilFacture = TypageConseilCL.AUTRES_ADHESIONS_SANS_COTISATION_BELTEREX) Then
+							If (elt.TypeConseilFacture = TypageConseilCL.Aucun11 Or elt.TypeConseilFacture = TypageConseilCL.Aucun5 Or elt.TypeConseilFacture = TypageConseilCL.Aucun9) Then
 								a3.Selected = False
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.ADHERENT_ELITE_AVEC_COTISATION_BELTEREX Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Elite11 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELI_11")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.ADHERENT_ELITE_AVEC_COTISATION_BELTEREX_2009 Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Elite9 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELI_9")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.ADHERENT_PRO_AVEC_COTISATION_BASE_BELTEREX Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Pro11 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_11")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.ADHERENT_PROPRE_AVEC_COTISATION_BASE_BELTEREX_2009 Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Pro9 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_9")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.ADHERENT_PROPRE_AVEC_COTISATION_BASE_CUMA Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Pro5 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_5")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.AUTRES_ADHESIONS_AVEC_COTISATION_BELTEREX Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Simp11 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_SIMP_11")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.AUTRES_ADHESIONS_AVEC_COTISATION_BELTEREX_2009 Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Simp9 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_SIMP_9")
-							ElseIf elt.TypeConseilFacture = TypageConseilCL.AUTRES_ADHESIONS_AVEC_COTISATION_CUMA Then
+							ElseIf elt.TypeConseilFacture = TypageConseilCL.Simp5 Then
 								a3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_SIMP_5")
 							Else
 								Continue For
@@ -604,7 +604,7 @@ Namespace Process.Extractions.FenbeLor
 					Else
 						Dim elt As ControleLaitierFenbeLor = _Elements(index)
 
-						If elt.Selected And (((Not elt.SansPesee And elt.NombreVachesFacturees <> Decimal.Zero And elt.TypeProtocoleFacture <> TypageProtocolePeseeCL.EtatNonDefini) Or elt.SansPesee) And elt.TypeConseilFacture <> TypageConseilCL.EtatNonDefini) Then
+						If elt.Selected And (((Not elt.SansPesee And elt.NombreVachesFacturees <> Decimal.Zero And elt.TypeProtocoleFacture <> TypageProtocolePeseeCL.NonDefini) Or elt.SansPesee) And elt.TypeConseilFacture <> TypageConseilCL.NonDefini) Then
 							Dim c As New Commande
 
 							Dim oCheptel As Cheptel = TryCast(elt.Tiers, Cheptel)
@@ -641,32 +641,32 @@ Namespace Process.Extractions.FenbeLor
 
 							Dim IsRobot As Boolean = False
 
-							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A4_11 Then
+							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A11 Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_A4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AR4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AR11 Then
 								IsRobot = True
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_AR4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A5_9 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A9 Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_A5_9")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AT_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AT11 Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_AT_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.B4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.B11 Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_B4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR11 Then
 								IsRobot = True
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BR4_11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ_11_C Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ11Compteur Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_CZ_11_C")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ_11_L Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ11Lacto Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_CZ_11_L")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AZ4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AZ11Lacto Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_AZ4_11")
 							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR9 Then
 								IsRobot = True
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BR9")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ11Lacto Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BZ11")
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ9 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ9Lacto Then
 								a2014_2.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "VP_BZ9")
 							ElseIf elt.SansPesee = False Then
 								'Type de protocole non géré
@@ -689,7 +689,7 @@ Namespace Process.Extractions.FenbeLor
 							' From 2014 on, the detailed advisory type is first reduced to its
 							' simplified group, and pricing branches on that group.
 							Select Case TypeConseilCLDictionary.GiveTypeAdhesionSimplifiee(elt.TypeConseilFacture)
-								Case TypageConseilCL.AUTRES_ADHESIONS_SIMPLIFIEES
+								Case TypageConseilCL.Elite
 									' On the special bimester, the subsidy state chosen in the
 									' grid picks the articles. ElevagePlaine keeps the normal
 									' advisory article. The other two subsidy states use a
@@ -699,7 +699,7 @@ Namespace Process.Extractions.FenbeLor
 									If bEstFacturationSpeciale Then
 										Select Case elt.SubventionFamFacture
 
-											Case TypeSubventionFam.ElevagePlaine
+											Case TypeSubventionFam.Aucun
 												' For a plain-area subsidy, any positive advisory
 												' count is billed on the normal article. The
 												' subsidised article needs a count of exactly 1.
@@ -709,7 +709,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.ElevageMontagne
+											Case TypeSubventionFam.Plaine
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELI_FA1")
 													a2014_3Complement.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "AIDE_FAM_P")
@@ -720,7 +720,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.DemandeSubventionDejaDemandee
+											Case TypeSubventionFam.Montagne
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELI_FA3")
 													a2014_3Complement.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "AIDE_FAM_M")
@@ -744,18 +744,18 @@ Namespace Process.Extractions.FenbeLor
 										End If
 									End If
 
-								Case TypageConseilCL.AUTRES_ADHESIONS_SANS_COTISATION_BELTEREX_2014_SIMPLE
+								Case TypageConseilCL.Pro
 									If bEstFacturationSpeciale Then
 										Select Case elt.SubventionFamFacture
 
-											Case TypeSubventionFam.ElevagePlaine
+											Case TypeSubventionFam.Aucun
 												If elt.NombreConseilFacture > 0 Then
 													a2014_3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO")
 												Else
 													Continue For
 												End If
 
-											Case TypeSubventionFam.ElevageMontagne
+											Case TypeSubventionFam.Plaine
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_FA1")
 													a2014_3Complement.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "AIDE_FAM_P")
@@ -764,7 +764,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.DemandeSubventionDejaDemandee
+											Case TypeSubventionFam.Montagne
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_FA3")
 													a2014_3Complement.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "AIDE_FAM_M")
@@ -787,18 +787,18 @@ Namespace Process.Extractions.FenbeLor
 
 									End If
 
-								Case TypageConseilCL.AUTRES_ADHESIONS_SANS_COTISATION_BELTEREX_2014_PREMIUM
+								Case TypageConseilCL.Mini
 									If bEstFacturationSpeciale Then
 										Select Case elt.SubventionFamFacture
 
-											Case TypeSubventionFam.ElevagePlaine
+											Case TypeSubventionFam.Aucun
 												If elt.NombreConseilFacture > 0 Then
 													a2014_3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_STANDAR")
 												Else
 													Continue For
 												End If
 
-											Case TypeSubventionFam.ElevageMontagne
+											Case TypeSubventionFam.Plaine
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_STD_FA1")
 													a2014_3Complement.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "AIDE_FAM_P")
@@ -807,7 +807,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.DemandeSubventionDejaDemandee
+											Case TypeSubventionFam.Montagne
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_STD_FA3")
 													a2014_3Complement.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "AIDE_FAM_M")
@@ -830,13 +830,13 @@ Namespace Process.Extractions.FenbeLor
 
 									End If
 
-								Case TypageConseilCL.AUTRES_CONSEILS_NON_CALCULES_2014 '1/2 cotisations
+								Case TypageConseilCL.Aucun '1/2 cotisations
 									' On the special bimester, a half-fee line is billed only when
 									' its subsidy state is ElevagePlaine. Outside that bimester it
 									' is always billed. The advisory article is unselected and
 									' gets no tariff, so only the base fee, cows and any rental
 									' article are ordered.
-									If bEstFacturationSpeciale = True AndAlso elt.SubventionFamFacture <> TypeSubventionFam.ElevagePlaine Then
+									If bEstFacturationSpeciale = True AndAlso elt.SubventionFamFacture <> TypeSubventionFam.Aucun Then
 										Continue For
 									Else
 										a2014_3.Selected = False
@@ -935,7 +935,7 @@ Namespace Process.Extractions.FenbeLor
 					Else
 						Dim elt As ControleLaitierFenbeLor = _Elements(index)
 
-						If elt.Selected And (((Not elt.SansPesee And elt.NombreVachesFacturees <> Decimal.Zero And elt.TypeProtocoleFacture <> TypageProtocolePeseeCL.EtatNonDefini) Or elt.SansPesee) And elt.TypeConseilFacture <> TypageConseilCL.EtatNonDefini) Then
+						If elt.Selected And (((Not elt.SansPesee And elt.NombreVachesFacturees <> Decimal.Zero And elt.TypeProtocoleFacture <> TypageProtocolePeseeCL.NonDefini) Or elt.SansPesee) And elt.TypeConseilFacture <> TypageConseilCL.NonDefini) Then
 							Dim c As New Commande
 
 							Dim oCheptel As Cheptel = TryCast(elt.Tiers, Cheptel)
@@ -973,32 +973,32 @@ Namespace Process.Extractions.FenbeLor
 
 							Dim IsRobot As Boolean = False
 
-							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A4_11 Then
+							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A11 Then
 								a2014_2.Tag = "VP_A4_11"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AR4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AR11 Then
 								IsRobot = True
 								a2014_2.Tag = "VP_AR4_11"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A5_9 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A9 Then
 								a2014_2.Tag = "VP_A5_9"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AT_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AT11 Then
 								a2014_2.Tag = "VP_AT_11"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.B4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.B11 Then
 								a2014_2.Tag = "VP_B4_11"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR11 Then
 								IsRobot = True
 								a2014_2.Tag = "VP_BR4_11"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ_11_C Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ11Compteur Then
 								a2014_2.Tag = "VP_CZ_11_C"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ_11_L Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.CZ11Lacto Then
 								a2014_2.Tag = "VP_CZ_11_L"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AZ4_11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.AZ11Lacto Then
 								a2014_2.Tag = "VP_AZ4_11"
 							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BR9 Then
 								IsRobot = True
 								a2014_2.Tag = "VP_BR9"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ11 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ11Lacto Then
 								a2014_2.Tag = "VP_BZ11"
-							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ9 Then
+							ElseIf elt.TypeProtocoleFacture = TypageProtocolePeseeCL.BZ9Lacto Then
 								a2014_2.Tag = "VP_BZ9"
 							ElseIf elt.SansPesee = False Then
 								'Type de protocole non géré
@@ -1023,11 +1023,11 @@ Namespace Process.Extractions.FenbeLor
 							a2014_3Complement.NombreElement = 1
 
 							Select Case TypeConseilCLDictionary.GiveTypeAdhesionSimplifiee(elt.TypeConseilFacture)
-								Case TypageConseilCL.AUTRES_ADHESIONS_SIMPLIFIEES
+								Case TypageConseilCL.Elite
 									If bEstFacturationSpeciale Then
 										Select Case elt.SubventionFamFacture
 
-											Case TypeSubventionFam.ElevagePlaine
+											Case TypeSubventionFam.Aucun
 												If elt.NombreConseilFacture > 0 Then
 													a2014_3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELITE")
 													a2014_3.Tag = "CO_ELITE"
@@ -1035,7 +1035,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.ElevageMontagne
+											Case TypeSubventionFam.Plaine
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELI_FA1")
 													a2014_3fam.Tag = "CO_ELI_FA1"
@@ -1046,7 +1046,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.DemandeSubventionDejaDemandee
+											Case TypeSubventionFam.Montagne
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_ELI_FA3")
 													a2014_3fam.Tag = "CO_ELI_FA3"
@@ -1070,11 +1070,11 @@ Namespace Process.Extractions.FenbeLor
 										End If
 									End If
 
-								Case TypageConseilCL.AUTRES_ADHESIONS_SANS_COTISATION_BELTEREX_2014_SIMPLE
+								Case TypageConseilCL.Pro
 									If bEstFacturationSpeciale Then
 										Select Case elt.SubventionFamFacture
 
-											Case TypeSubventionFam.ElevagePlaine
+											Case TypeSubventionFam.Aucun
 												If elt.NombreConseilFacture > 0 Then
 													a2014_3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO")
 													a2014_3.Tag = "CO_PRO"
@@ -1082,7 +1082,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.ElevageMontagne
+											Case TypeSubventionFam.Plaine
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_FA1")
 													a2014_3fam.Tag = "CO_PRO_FA1"
@@ -1093,7 +1093,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.DemandeSubventionDejaDemandee
+											Case TypeSubventionFam.Montagne
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_PRO_FA3")
 													a2014_3fam.Tag = "CO_PRO_FA3"
@@ -1118,11 +1118,11 @@ Namespace Process.Extractions.FenbeLor
 										End If
 									End If
 
-								Case TypageConseilCL.AUTRES_ADHESIONS_SANS_COTISATION_BELTEREX_2014_PREMIUM
+								Case TypageConseilCL.Mini
 									If bEstFacturationSpeciale Then
 										Select Case elt.SubventionFamFacture
 
-											Case TypeSubventionFam.ElevagePlaine
+											Case TypeSubventionFam.Aucun
 												If elt.NombreConseilFacture > 0 Then
 													a2014_3.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_MINI")
 													a2014_3.Tag = "CO_MINI"
@@ -1130,7 +1130,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.ElevageMontagne
+											Case TypeSubventionFam.Plaine
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_STD_FA1")
 													a2014_3fam.Tag = "CO_STD_FA1"
@@ -1141,7 +1141,7 @@ Namespace Process.Extractions.FenbeLor
 													Continue For
 												End If
 
-											Case TypeSubventionFam.DemandeSubventionDejaDemandee
+											Case TypeSubventionFam.Montagne
 												If elt.NombreConseilFacture = 1 Then
 													a2014_3fam.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "CO_STD_FA3")
 													a2014_3fam.Tag = "CO_STD_FA3"
@@ -1167,8 +1167,8 @@ Namespace Process.Extractions.FenbeLor
 									End If
 
 								' As in 2014, a half-fee line gets no advisory article.
-								Case TypageConseilCL.AUTRES_CONSEILS_NON_CALCULES_2014 '1/2 cotisations (pas de remise famille et complément pour une 1/2 cotisation)
-									If bEstFacturationSpeciale = True AndAlso elt.SubventionFamFacture <> TypeSubventionFam.ElevagePlaine Then
+								Case TypageConseilCL.Aucun '1/2 cotisations (pas de remise famille et complément pour une 1/2 cotisation)
+									If bEstFacturationSpeciale = True AndAlso elt.SubventionFamFacture <> TypeSubventionFam.Aucun Then
 										Continue For
 									Else
 										a2014_3.Selected = False
@@ -1216,7 +1216,7 @@ Namespace Process.Extractions.FenbeLor
 								' other case bills the plain advisory article, which is checked
 								' instead.
 								If bEstFacturationSpeciale Then
-									If elt.SubventionFamFacture = TypeSubventionFam.DemandeSubventionDejaDemandee Or elt.SubventionFamFacture = TypeSubventionFam.ElevageMontagne Then
+									If elt.SubventionFamFacture = TypeSubventionFam.Montagne Or elt.SubventionFamFacture = TypeSubventionFam.Plaine Then
 										If a2014_3fam IsNot Nothing AndAlso (a2014_3fam.NombreElement > Decimal.Zero And a2014_3fam.TarifArticle Is Nothing) Then
 											UserMessage.MessageCritical("Tarif non trouvé !", "Le tarif '{0}' n'a pas pu être initialisé correctement.", a2014_3fam.Tag)
 											Continue For

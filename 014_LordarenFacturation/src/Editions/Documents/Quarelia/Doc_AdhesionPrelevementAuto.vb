@@ -69,7 +69,7 @@ Namespace Editions.Documents.Quarelia
 
          ' Only livestock farmers get a form. Any other Tiers type is cancelled and nothing is
          ' written.
-         If tiersCourant.NumeroTiers.TypeTiers = TypeTiersEnum.TypeTiers_Eleveur Then
+         If tiersCourant.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then
             With e.Document
 
                ' TABLEAU COURRIER

@@ -161,7 +161,7 @@ Namespace Editions.Documents.Quarelia
                             ' A new edition becomes the next reminder, one rank above the last
                             ' recorded one. CByte throws OverflowException if that would exceed
                             ' 255.
-                            rang = CByte(DirectCast(fac.EditionAppelCotisation, BaseEditHisto).DernierSuivi.Rang + 1)
+                            rang = CByte(fac.EditionAppelCotisation.DernierSuivi.Rang + 1)
                         End If
                     End If
 

@@ -50,7 +50,7 @@ Namespace Editions.Documents.Quarelia
         Private Shared Sub Write(ByVal e As DocumentWriteDataEventArgs(Of Cotisation, WordDocument))
             Dim cotis = e.DataEntity
             Dim fact = cotis.Facture
-            If fact.Tiers.NumeroTiers.TypeTiers <> InterServices.Objets.TypeTiersEnum.ExploitationAgricole Then
+            If fact.Tiers.NumeroTiers.TypeTiers <> InterServices.Objets.TypeTiersEnum.Cheptel Then
                 ' Ce document n'est pas adapté pour la facture refacturée à une OP.
                 e.Cancel = True
                 Return

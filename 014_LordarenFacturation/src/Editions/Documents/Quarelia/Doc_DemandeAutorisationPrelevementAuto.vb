@@ -56,7 +56,7 @@ Namespace Editions.Documents.Quarelia
             Dim numTiers As String = tiersDoc.FormattedNumeroTiers
             ' The farm check applies to the chosen tiers. With the switch on, the current tiers'
             ' type decides whether the form prints.
-            If tiersDoc.NumeroTiers.TypeTiers <> InterServices.Objets.TypeTiersEnum.ExploitationAgricole Then
+            If tiersDoc.NumeroTiers.TypeTiers <> InterServices.Objets.TypeTiersEnum.Cheptel Then
                 ' Adhésion au PrélAuto demandée pour un tiers OP, pas Chambre.
                 ' Donc ma personne ne sais pas gérer cette spécificité.
                 e.Cancel = True
@@ -123,7 +123,7 @@ Namespace Editions.Documents.Quarelia
             Dim tiersDoc = e.DataEntity
             Dim numTiers As String = tiersDoc.FormattedNumeroTiers
             ' Non-farm tiers cancel the form, as in the adhesion-based variant.
-            If tiersDoc.NumeroTiers.TypeTiers <> InterServices.Objets.TypeTiersEnum.ExploitationAgricole Then
+            If tiersDoc.NumeroTiers.TypeTiers <> InterServices.Objets.TypeTiersEnum.Cheptel Then
                 ' Adhésion au PrélAuto demandée pour un tiers OP, pas Chambre.
                 ' Donc ma personne ne sais pas gérer cette spécificité.
                 ' --------------------------------------------------------------------------------

@@ -51,7 +51,7 @@ Namespace Editions.Documents.Quarelia
             Dim numTiers As String = fact.Tiers.FormattedNumeroTiers
             ' Only farm tiers are tried as Cheptel. If the cast gives Nothing, the invoice's own
             ' address is used as the mail address.
-            If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.ExploitationAgricole Then tiersChamage = TryCast(fact.Tiers, Cheptel)
+            If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then tiersChamage = TryCast(fact.Tiers, Cheptel)
 
             adresseCourrier = If(tiersChamage Is Nothing, CType(fact, GallaTor.Objets.Core.IAdresse), tiersChamage.AdresseCourrier)
             ' Called before any amount, VAT group or total is read below.

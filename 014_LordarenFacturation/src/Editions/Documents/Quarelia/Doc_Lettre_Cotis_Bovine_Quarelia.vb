@@ -167,17 +167,17 @@ Namespace Editions.Documents.Quarelia
 			' when the UBE data could not be loaded. Years outside 2009–2013 leave Handled as the
 			' base call set it.
 			Select Case Me._Annee
-				Case References.Annee.Y2009
+				Case 2009
 					Write2009(e)
 					e.Handled = True
-				Case References.Annee.Y2010
+				Case 2010
 					Write2010(e)
 					e.Handled = True
-				Case References.Annee.Y2011
+				Case 2011
 					e.Handled = Write2011(e)
-				Case References.Annee.Y2012
+				Case 2012
 					e.Handled = Write2012(e)
-				Case References.Annee.Y2013
+				Case 2013
 					e.Handled = Write2013(e)
 			End Select
 		End Sub

@@ -158,7 +158,7 @@ Namespace Editions.Documents.Quarelia
 
 			' Department 67 invoices use model 1 and all others use model 2. An invoice reaching
 			' the wrong model is cancelled, so each invoice is printed by only one of the two.
-			If cotis.NumeroTiers.ToDepartement = Departement.D67 Then
+			If cotis.NumeroTiers.ToDepartement = Departement.DalteRio Then
 				If _NumModele = 1 Then
 					' ok
 				Else

@@ -53,7 +53,7 @@ Namespace Editions.Documents.Quarelia
             numTiers = Fact.Tiers.FormattedNumeroTiers
             ' Only breeding tiers are cast to Cheptel. Any other tiers, or a failed cast, uses the
             ' invoice's own address.
-            If Fact.Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Elevage Then cheptelTiers = TryCast(Fact.Tiers, Cheptel)
+            If Fact.Tiers.NumeroTiers.TypeTiers = TypeTiersEnum.Cheptel Then cheptelTiers = TryCast(Fact.Tiers, Cheptel)
 
             If cheptelTiers Is Nothing Then
                 adr = Fact

@@ -36,7 +36,7 @@ Namespace Editions.GroupeDocuments.GdsQuarelia
             Get
                 ' This type and the model code are the only values that differ from the bovine
                 ' call.
-                Return TypeDocEdit.AppelCotisationOvinCaprin
+                Return TypeDocEdit.AppelCotisationOC
             End Get
         End Property
 

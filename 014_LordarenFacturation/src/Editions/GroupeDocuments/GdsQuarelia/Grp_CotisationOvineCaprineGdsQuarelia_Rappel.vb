@@ -36,7 +36,7 @@ Namespace Editions.GroupeDocuments.GdsQuarelia
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
                 ' The ovine/caprine type, the same as the first call.
-                Return TypeDocEdit.AppelCotisationOvinCaprin
+                Return TypeDocEdit.AppelCotisationOC
             End Get
         End Property
 

@@ -31,7 +31,7 @@ Namespace Editions.GroupeDocuments.GdsQuarelia
             Get
                 ' Typed Courrier, not a contribution call, even though it belongs to the GdsQuarelia
                 ' organisation.
-                Return TypeDocEdit.Courrier
+                Return TypeDocEdit.RenvoiCheque
             End Get
         End Property
 

@@ -70,7 +70,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.AvisEcheance
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 

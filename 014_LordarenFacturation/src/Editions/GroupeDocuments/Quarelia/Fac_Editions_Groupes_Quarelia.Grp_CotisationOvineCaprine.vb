@@ -131,7 +131,7 @@ Namespace Editions.GroupeDocuments.Quarelia
             Get
                 ' Sheep/goat groups report Identification, where the bovine groups report
                 ' AvisEcheance.
-                Return TypeDocEdit.Identification
+                Return TypeDocEdit.AppelCotisationOC
             End Get
         End Property
 

@@ -64,7 +64,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.Identification
+                Return TypeDocEdit.AppelCotisationOC
             End Get
         End Property
 

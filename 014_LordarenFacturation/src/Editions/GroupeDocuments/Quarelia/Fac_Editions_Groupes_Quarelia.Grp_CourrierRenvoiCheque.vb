@@ -42,7 +42,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.Courrier
+                Return TypeDocEdit.RenvoiCheque
             End Get
         End Property
 

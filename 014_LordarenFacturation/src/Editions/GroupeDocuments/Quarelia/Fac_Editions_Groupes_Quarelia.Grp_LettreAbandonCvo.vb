@@ -48,7 +48,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.LettreInfoCvo
+                Return TypeDocEdit.LettreAbandonCvo
             End Get
         End Property
 

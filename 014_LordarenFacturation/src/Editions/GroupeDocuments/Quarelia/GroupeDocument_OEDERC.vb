@@ -46,7 +46,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 		End Property
 		Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
 			Get
-				Return TypeDocEdit.AvisPrelevementAuto
+				Return TypeDocEdit.AvisPrelevement
 			End Get
 		End Property
 

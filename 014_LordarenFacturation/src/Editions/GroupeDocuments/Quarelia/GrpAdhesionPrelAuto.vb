@@ -40,7 +40,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 		End Property
 		Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
 			Get
-				Return TypeDocEdit.PrelevementAuto_Mandat
+				Return TypeDocEdit.GestionPrelAuto
 			End Get
 		End Property
 		Public Overrides ReadOnly Property Annees() As AnneeCollection
@@ -108,7 +108,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 			Get
 				' This is the same mandate type as the enrolment group, and only CodeModele tells
 				' the two apart.
-				Return TypeDocEdit.PrelevementAuto_Mandat
+				Return TypeDocEdit.GestionPrelAuto
 			End Get
 		End Property
 		Public Overrides ReadOnly Property Annees() As AnneeCollection

@@ -130,7 +130,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
 		Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
 			Get
-				Return TypeDocEdit.AppelCotisation
+				Return TypeDocEdit.AppelCotisationBovin
 			End Get
 		End Property
 

@@ -31,7 +31,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.BonCommande
+                Return TypeDocEdit.BonCommandeFabricant
             End Get
         End Property
 

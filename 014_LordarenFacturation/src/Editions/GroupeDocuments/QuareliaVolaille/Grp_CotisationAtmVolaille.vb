@@ -70,7 +70,7 @@ Friend NotInheritable Class Grp_CotisationAtmVolaille
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.AppelCotisation
+            Return TypeDocEdit.AppelCotisationVolaille
         End Get
     End Property
 

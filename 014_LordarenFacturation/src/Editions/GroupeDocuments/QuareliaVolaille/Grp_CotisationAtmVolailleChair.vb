@@ -38,7 +38,7 @@ Friend NotInheritable Class Grp_CotisationAtmVolailleChair
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.AppelCotisation
+            Return TypeDocEdit.AppelCotisationVolaille
         End Get
     End Property
 

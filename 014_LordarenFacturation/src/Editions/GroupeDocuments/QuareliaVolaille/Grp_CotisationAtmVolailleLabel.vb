@@ -35,7 +35,7 @@ Friend NotInheritable Class Grp_CotisationAtmVolailleLabel
 
     Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
         Get
-            Return TypeDocEdit.AppelCotisation
+            Return TypeDocEdit.AppelCotisationVolaille
         End Get
     End Property
 

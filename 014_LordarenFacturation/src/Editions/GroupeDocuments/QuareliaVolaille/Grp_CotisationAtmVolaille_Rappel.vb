@@ -35,7 +35,7 @@ Namespace Editions.GroupeDocuments.QuareliaVolaille
 		End Property
 		Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
 			Get
-				Return TypeDocEdit.RappelCotisation
+				Return TypeDocEdit.AppelCotisationVolaille
 			End Get
 		End Property
 		Public Overrides ReadOnly Property Annees() As AnneeCollection

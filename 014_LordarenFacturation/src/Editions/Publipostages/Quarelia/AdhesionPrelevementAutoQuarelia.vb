@@ -1009,7 +1009,7 @@ Namespace Editions.Publipostages.Quarelia
 
 		Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
 			Get
-				Return TypeDocEdit.Cotisation
+				Return TypeDocEdit.AppelCotisationBovin
 			End Get
 		End Property
 

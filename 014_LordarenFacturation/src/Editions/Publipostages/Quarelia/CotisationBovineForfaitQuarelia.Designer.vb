@@ -101,7 +101,7 @@ Namespace Editions.Publipostages.Quarelia
         End Property
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.MasseCotBov
+                Return TypeDocEdit.AppelCotisationBovin
             End Get
         End Property
 #End Region

@@ -110,7 +110,7 @@ Namespace Editions.Publipostages.Quarelia
         End Property
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.MasseCotOvCaprin
+                Return TypeDocEdit.AppelCotisationOC
             End Get
         End Property
 #End Region

@@ -108,7 +108,7 @@ Namespace Editions.Publipostages.QuareliaVolaille
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                Return TypeDocEdit.CotisationVolaille
+                Return TypeDocEdit.AppelCotisationVolaille
             End Get
         End Property
 

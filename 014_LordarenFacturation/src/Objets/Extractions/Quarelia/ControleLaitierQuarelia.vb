@@ -401,11 +401,11 @@ Namespace Objets.Extractions.Quarelia
         _Errors.Add(24, "Il y a au moins un contrôle sans vaches présentes dans la période.")
       If _ProtocoleNonValide Then _
         _Errors.Add(25, "Il y a au moins un contrôle dont le type de protocole n'est pas conforme avec la carte de service en vigueur au moment du passage.")
-      If _TypeConseilCalcule = TypageConseilCL.Inconnu Then _
+      If _TypeConseilCalcule = TypageConseilCL.NonDefini Then _
         _Errors.Add(31, "Le type de conseil <{0}> n'est pas reconnu.", _UL.LibelleTypeAdhesion)
       ' Error 32 is not raised when the advisory type is unknown, since error 31 covers that. It
       ' is also skipped when the observed-milking code is "T".
-      If Not _UL.NombrePassage = _UL.ConseilNombrePassages And Not _TypeConseilCalcule = TypageConseilCL.Inconnu AndAlso Not _UL.CodeNombreTraiteObserve = "T" Then _
+      If Not _UL.NombrePassage = _UL.ConseilNombrePassages And Not _TypeConseilCalcule = TypageConseilCL.NonDefini AndAlso Not _UL.CodeNombreTraiteObserve = "T" Then _
         _Errors.Add(32, "Le nombre de passages ({0}) prévu dans le conseil <{1}> est différent du nombre de passages ({2}) prévu dans le protocole de pesée <{3}> (Les protocoles alternés (T) sont ignorés dans ce test).", _UL.ConseilNombrePassages.ToNumberString(), _UL.LibelleTypeAdhesion, _UL.NombrePassage.ToNumberString(), Me.LibelleTypeProtocoleCalcule)
       If _ConseilNonValide Then _
         _Errors.Add(33, "Le type de conseil enregistré au niveau de l'UL ({0}) n'est pas conforme avec la carte de service en vigueur cette année.", _UL.LibelleTypeAdhesion)
@@ -1061,12 +1061,12 @@ Namespace Objets.Extractions.Quarelia
       ' is lost each time Calculer runs, that is after any change on a visit.
       _NbVachesFacturees = _NbVachesMoyenne
 
-      Dim protocole As TypageProtocolePeseeCL = TypageProtocolePeseeCL.Inconnu
+      Dim protocole As TypageProtocolePeseeCL = TypageProtocolePeseeCL.NonDefini
       _ContratAvecZeroVP = False
       _ProtocoleNonValide = False
       If _Controle1.IsEmpty And _Controle2.IsEmpty And _Controle3.IsEmpty Then
         _ContratDifferents = False
-        protocole = TypageProtocolePeseeCL.Inconnu
+        protocole = TypageProtocolePeseeCL.NonDefini
       Else
         _ContratDifferents = False
         ' The first non-empty visit sets the protocol. A later visit with another protocol marks
@@ -1074,7 +1074,7 @@ Namespace Objets.Extractions.Quarelia
         ' is simply replaced.
         If Not _Controle1.IsEmpty Then
           If protocole <> _Controle1.TypeProtocole Then
-            If protocole <> TypageProtocolePeseeCL.Inconnu Then
+            If protocole <> TypageProtocolePeseeCL.NonDefini Then
               _ContratDifferents = True
             End If
             protocole = _Controle1.TypeProtocole
@@ -1088,7 +1088,7 @@ Namespace Objets.Extractions.Quarelia
         End If
         If Not _Controle2.IsEmpty Then
           If protocole <> _Controle2.TypeProtocole Then
-            If protocole <> TypageProtocolePeseeCL.Inconnu Then
+            If protocole <> TypageProtocolePeseeCL.NonDefini Then
               _ContratDifferents = True
             End If
             protocole = _Controle2.TypeProtocole
@@ -1102,7 +1102,7 @@ Namespace Objets.Extractions.Quarelia
         End If
         If Not _Controle3.IsEmpty Then
           If protocole <> _Controle3.TypeProtocole Then
-            If protocole <> TypageProtocolePeseeCL.Inconnu Then
+            If protocole <> TypageProtocolePeseeCL.NonDefini Then
               _ContratDifferents = True
             End If
             protocole = _Controle3.TypeProtocole
@@ -1117,10 +1117,10 @@ Namespace Objets.Extractions.Quarelia
       End If
 
       ' Visits with differing protocols give Inconnu rather than picking one of them.
-      _TypeProtocoleCalcule = If(_ContratDifferents, TypageProtocolePeseeCL.Inconnu, protocole)
+      _TypeProtocoleCalcule = If(_ContratDifferents, TypageProtocolePeseeCL.NonDefini, protocole)
       ' A protocol that is not valid for the visit year is billed as Inconnu, even when all visits
       ' agree on it.
-      _TypeProtocoleFacture = If(_ProtocoleNonValide, TypageProtocolePeseeCL.Inconnu, _TypeProtocoleCalcule)
+      _TypeProtocoleFacture = If(_ProtocoleNonValide, TypageProtocolePeseeCL.NonDefini, _TypeProtocoleCalcule)
 
       _NbCotBase = Me.NombreCotisationBaseCalcule()
 
@@ -1129,22 +1129,22 @@ Namespace Objets.Extractions.Quarelia
       _ConseilNonValide = False
       ' An unknown advisory type and the three no-advice types count 0 advisory units; every other
       ' type counts 1.
-      _NbConseilCalcule = If(_TypeConseilCalcule = TypageConseilCL.Inconnu Or _TypeConseilCalcule = TypageConseilCL.AbsenceConseil Or _TypeConseilCalcule = TypageConseilCL.AbsenceConseilSuiviPrelStockage Or _TypeConseilCalcule = TypageConseilCL.ConseilAuDattSansOIT, 0D, 1D)
+      _NbConseilCalcule = If(_TypeConseilCalcule = TypageConseilCL.NonDefini Or _TypeConseilCalcule = TypageConseilCL.AbsenceConseil Or _TypeConseilCalcule = TypageConseilCL.AbsenceConseilSuiviPrelStockage Or _TypeConseilCalcule = TypageConseilCL.ConseilAuDattSansOIT, 0D, 1D)
       _NbConseilFacture = _NbConseilCalcule
       ' Validity is checked against the advisory list of the year the period ends.
       If ConseilIsValid(_UL, _DtFinPeriode) = False Then
         _ConseilNonValide = True
       End If
-      _TypeConseilFacture = If(_ConseilNonValide, TypageConseilCL.Inconnu, _TypeConseilCalcule)
+      _TypeConseilFacture = If(_ConseilNonValide, TypageConseilCL.NonDefini, _TypeConseilCalcule)
       CheckReductionConseil(_DtFinPeriode)
 
       ' Location Préleveur Robot
-      _LocationPreleveurRobotCalcule = _TypeProtocoleFacture = TypageProtocolePeseeCL.PesageContinuAvecEchServiceDeconnecte Or _
-                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.PesageContinuAvecEchServiceConnecte Or _
-                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.PesageContinuSimpleHebdoAvecAgentServiceDeconnecte Or _
-                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.PesageContinuHebdoAvecAgentServiceConnecte Or _
-                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.PesageDirectAvecDecompteEchServiceDeconnecte Or _
-                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.PesageContinuAvecAgentServiceConnecte_Sans_Echan_X_2 AndAlso Not _ExemptLocationPreleveurRobot
+      _LocationPreleveurRobotCalcule = _TypeProtocoleFacture = TypageProtocolePeseeCL.AR11 Or _
+                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.AR12 Or _
+                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.BR11 Or _
+                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.BR12 Or _
+                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.AR9 Or _
+                                    _TypeProtocoleFacture = TypageProtocolePeseeCL.BR9 AndAlso Not _ExemptLocationPreleveurRobot
       ' The editable rental flag is reset to the computed one here, discarding any manual choice
       ' made since the last calculation.
       _LocationPreleveurRobot = _LocationPreleveurRobotCalcule
@@ -1169,7 +1169,7 @@ Namespace Objets.Extractions.Quarelia
 
     Private Shared Function ProtocoleIsValid(pass As PassageCL) As Boolean
       ' An unknown protocol is not reported as invalid here.
-      If pass.TypeProtocole = TypageProtocolePeseeCL.Inconnu Then Return True
+      If pass.TypeProtocole = TypageProtocolePeseeCL.NonDefini Then Return True
       Dim protValue As TypageProtocolePeseeCL = pass.TypeProtocole
       Dim anneeControle As New Annee(pass.DateControle)
       Dim dico As New TypeProtocolePeseeCLDictionary(anneeControle)
@@ -1180,7 +1180,7 @@ Namespace Objets.Extractions.Quarelia
     End Function
 
     Private Shared Function ConseilIsValid(ul As UniteLaitiere, dtFinPeriode As Date) As Boolean
-      If ul.TypeAdhesion = TypageConseilCL.Inconnu Then Return True
+      If ul.TypeAdhesion = TypageConseilCL.NonDefini Then Return True
       Dim conseilValue As TypageConseilCL = ul.TypeAdhesion
       Dim anneeFin As New Annee(dtFinPeriode)
       Dim dico As New TypeConseilCLDictionary(anneeFin)
@@ -1279,7 +1279,7 @@ Namespace Objets.Extractions.Quarelia
 
 #Region " Variables "
       Private _DtControle As Date
-      Private _TypeProtocole As TypageProtocolePeseeCL = TypageProtocolePeseeCL.Inconnu
+      Private _TypeProtocole As TypageProtocolePeseeCL = TypageProtocolePeseeCL.NonDefini
       Private _IsEmpty As Boolean
       Private _NbVP As Integer
       Private _DtDebPeriode As Date
@@ -1315,7 +1315,7 @@ Namespace Objets.Extractions.Quarelia
         ' The protocol is that of the contract in force on the visit date; no contract on that
         ' date gives Inconnu.
         Dim contrat As ContratPeseeCL = ContratPeseeCL.Load(reflet.NumeroCheptel, reflet.DateControle)
-        _TypeProtocole = If(contrat Is Nothing, TypageProtocolePeseeCL.Inconnu, contrat.TypeProtocolePeseeCL)
+        _TypeProtocole = If(contrat Is Nothing, TypageProtocolePeseeCL.NonDefini, contrat.TypeProtocolePeseeCL)
         _NbVP = reflet.NombreVachesPresentes
         MajEmpty()
       End Sub
@@ -1471,7 +1471,7 @@ Namespace Objets.Extractions.Quarelia
       Private Sub LoadContratFromDate()
         Dim typeContrat As TypageProtocolePeseeCL
         If _DtControle = Nothing Then
-          typeContrat = TypageProtocolePeseeCL.Inconnu
+          typeContrat = TypageProtocolePeseeCL.NonDefini
         Else
           ' Both bounds are inclusive: a visit on the first or last day of the period is kept.
           If _DtControle < _DtDebPeriode Or _DtControle > _DtFinPeriode Then
@@ -1479,7 +1479,7 @@ Namespace Objets.Extractions.Quarelia
             Return
           End If
           Dim contrat As ContratPeseeCL = ContratPeseeCL.Load(_NumeroCheptel, _DtControle)
-          typeContrat = If(contrat Is Nothing, TypageProtocolePeseeCL.Inconnu, contrat.TypeProtocolePeseeCL)
+          typeContrat = If(contrat Is Nothing, TypageProtocolePeseeCL.NonDefini, contrat.TypeProtocolePeseeCL)
         End If
         If Not Object.Equals(_TypeProtocole, typeContrat) Then
           Me.OnPropertyChanging("TypeProtocole", "LibelleTypeProtocole")

@@ -125,7 +125,7 @@ Namespace Process.Extractions.Quarelia
 
         Public ReadOnly Property PeriodeFacturation() As CFO.TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
             Get
-                Return CFO.TypePeriodeFacturation.Month
+                Return CFO.TypePeriodeFacturation.Mensuel
             End Get
         End Property
 
@@ -628,7 +628,7 @@ Namespace Process.Extractions.Quarelia
                     ' split by the herd number's department: HautRhin takes the _H code and any
                     ' other department the _B code. VP_A4_12 and VP_AR4_12 share VP_A4_12. Only
                     ' VP_BR4_11 and VP_BR4_12 allow sampler rental in 2009.
-                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A4_11 Then
+                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A11 Then
 
                         If CType(controleLaitier.NumeroCheptel, Lordaren.InterServices.Objets.IdentifiantTiers).ToDepartement() = CBO.Departement.HautRhin Then
                             articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11_H")
@@ -636,40 +636,40 @@ Namespace Process.Extractions.Quarelia
                             articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11_B")
                         End If
 
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A4_12 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A12 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_12")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR11 Then
                         If CType(controleLaitier.NumeroCheptel, Lordaren.InterServices.Objets.IdentifiantTiers).ToDepartement() = CBO.Departement.HautRhin Then
                             articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11_H")
                         Else
                             articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11_B")
                         End If
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR4_12 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR12 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_12")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A5_9 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A9 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A5_9")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AT_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AT11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AT_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AT_12 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AT12 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AT_12")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_B4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.B11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_B4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_B4_12 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.B12 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_B4_12")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR11 Then
                         ' Robot protocols are the only ones that can carry a sampler-rental line.
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR4_12 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR12 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR4_12")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_C Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Compteur Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ_11_C")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_12_C Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ12Compteur Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ_12_C")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_L Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ_11_L")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_12_L Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ12Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ_12_L")
                     Else
                         ' A billed protocol with no tariff branch for 2009 skips the row, so it is
@@ -816,7 +816,7 @@ Namespace Process.Extractions.Quarelia
                     ' 2010 is the only year that splits VP_A4_11 by department and bills each
                     ' protocol twice: a VP_ line and a CO_ line, both for the billed cow count.
                     ' Robot protocols allowing rental are VP_AR4_11, VP_BR4_11 and VP_AR5_11.
-                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A4_11 Then
+                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A11 Then
                         If CType(controleLaitier.NumeroCheptel, Lordaren.InterServices.Objets.IdentifiantTiers).ToDepartement() = CBO.Departement.HautRhin Then
                             articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11_H")
                             articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_A4_11_H")
@@ -825,29 +825,29 @@ Namespace Process.Extractions.Quarelia
                             articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_A4_11_B")
                         End If
 
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR11 Then
                         ' In 2010 VP_AR4_11 has its own tariff codes and allows sampler rental.
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AR4_11")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_AR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A5_9 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A9 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A5_9")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_A5_9")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AT_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AT11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AT_11")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_AT_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_B4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.B11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_B4_11")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_B4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR4_11")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_BR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_C Or typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_L Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Compteur Or typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Lacto Then
                         ' Both CZ_11 variants share one tariff pair in 2010.
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ4_11")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_CZ4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR5_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR9 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AR5_11")
                         articleBaseCO.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_AR5_11")
@@ -972,23 +972,23 @@ Namespace Process.Extractions.Quarelia
                     ' In 2011 protocol tariffs no longer depend on the department. Both CZ_11
                     ' variants share VP_CZ4_11, and VP_AR4_11, VP_BR4_11 and VP_AR5_11 allow
                     ' sampler rental.
-                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A4_11 Then
+                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A5_9 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A9 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A5_9")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AT_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AT11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AT_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_B4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.B11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_B4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_C Or typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_L Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Compteur Or typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR5_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR9 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AR5_11")
                     ElseIf controleLaitier.SansPesee = False Then
@@ -1006,38 +1006,38 @@ Namespace Process.Extractions.Quarelia
                     Dim typeConseilFacture As CEOA.TypageConseilCL = controleLaitier.TypeConseilFacture
                     ' These three advice types load no tariff, so the add step below, which needs
                     ' TarifArticle to be set, leaves the advice line out of the order.
-                    If typeConseilFacture = CEOA.TypageConseilCL.EL_11A Or typeConseilFacture = CEOA.TypageConseilCL.EL_11P Or typeConseilFacture = CEOA.TypageConseilCL.EL_9A Then
+                    If typeConseilFacture = CEOA.TypageConseilCL.Aucun11 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun5 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun9 Then
                         ' Pas d'article conseil à facturer.
                         articleConseil.Selected = False
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.EL_11IN Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ElitePlus11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_11P")
                         ' With the reduction flag, a second line with the same advice count is
                         ' priced from the matching R code and added next to the full-price line.
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_11PR")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.EL_9P Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ElitePlus9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_9P")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_9PR")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ELI_11 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Elite11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_11")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_11R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ELI_9 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Elite9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_9")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_9R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_11A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_9A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9")
                         If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_5A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5")
                         If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_11 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp11 Then
                         ' The simple advice types have no reduction variant.
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_11")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_9 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_9")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_5 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_5")
                     Else
                         ' An advice type with no branch for this year skips the row. It stays in
@@ -1172,21 +1172,21 @@ Namespace Process.Extractions.Quarelia
                     Dim typeProtocolefacture As CEOA.TypageProtocolePeseeCL = controleLaitier.TypeProtocoleFacture
                     ' The 2012 protocol table matches 2011 except that VP_AR5_11 has no branch: a
                     ' weighed row billed under it is skipped.
-                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A4_11 Then
+                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A5_9 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A9 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A5_9")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AT_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AT11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AT_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_B4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.B11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_B4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_C Or typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_L Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Compteur Or typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ4_11")
                     ElseIf controleLaitier.SansPesee = False Then
                         ' A weighed row with a protocol that has no branch for 2012 is skipped.
@@ -1203,35 +1203,35 @@ Namespace Process.Extractions.Quarelia
                     Dim typeConseilFacture As CEOA.TypageConseilCL = controleLaitier.TypeConseilFacture
                     ' Advice pricing for 2012 follows the 2011 rules, including the optional
                     ' reduction line.
-                    If typeConseilFacture = CEOA.TypageConseilCL.EL_11A Or typeConseilFacture = CEOA.TypageConseilCL.EL_11P Or typeConseilFacture = CEOA.TypageConseilCL.EL_9A Then
+                    If typeConseilFacture = CEOA.TypageConseilCL.Aucun11 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun5 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun9 Then
                         ' Pas d'article conseil à facturer.
                         articleConseil.Selected = False
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.EL_11IN Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ElitePlus11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_11P")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_11PR")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.EL_9P Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ElitePlus9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_9P")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_EL_9PR")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ELI_11 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Elite11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_11")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_11R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ELI_9 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Elite9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_9")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_9R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_11A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11")
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_9A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9")
                         If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_5A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5")
                         If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5R")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_11 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_11")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_9 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_9")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_5 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_5")
                     Else
                         Continue For 'NEXT - Bizarre!
@@ -1355,32 +1355,32 @@ Namespace Process.Extractions.Quarelia
                     ' The 2013 table prices the two CZ_11 variants separately and adds VP_AZ4_11,
                     ' VP_BR9 and VP_BZ11. VP_BR9 joins the protocols that allow sampler rental,
                     ' and VP_AR5_11 has no branch.
-                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A4_11 Then
+                    If typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_A5_9 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.A9 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_A5_9")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AT_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AT11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AT_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_B4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.B11 Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_B4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR11 Then
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_C Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Compteur Then
                         ' The two CZ_11 variants are priced from separate tariff codes in 2013.
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ_11_C")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_CZ_11_L Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.CZ11Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_CZ_11_L")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_AZ4_11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.AZ11Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_AZ4_11")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BR9 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BR9 Then
                         ' VP_BR9 allows sampler rental.
                         locationRobotAutorisee = True
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BR9")
-                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.VP_BZ11 Then
+                    ElseIf typeProtocolefacture = CEOA.TypageProtocolePeseeCL.BZ11Lacto Then
                         articleBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "VP_BZ11")
                     ElseIf controleLaitier.SansPesee = False Then
                         ' A weighed row with a protocol that has no branch for 2013 is skipped; a
@@ -1396,24 +1396,24 @@ Namespace Process.Extractions.Quarelia
                     ' EL_11IN and EL_9P have no branch in 2013, so rows billed with them fall to
                     ' the Else and are skipped.
                     Dim typeConseilFacture As CEOA.TypageConseilCL = controleLaitier.TypeConseilFacture
-                    If typeConseilFacture = CEOA.TypageConseilCL.EL_11A Or typeConseilFacture = CEOA.TypageConseilCL.EL_11P Or typeConseilFacture = CEOA.TypageConseilCL.EL_9A Then
+                    If typeConseilFacture = CEOA.TypageConseilCL.Aucun11 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun5 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun9 Then
                         ' Pas d'article conseil à facturer.
                         articleConseil.Selected = False
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ELI_11 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Elite11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_11")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.ELI_9 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Elite9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_ELI_9")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_11A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_9A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.PRO_5A Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_11 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_11")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_9 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_9")
-                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.S_5 Then
+                    ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_5")
                     Else
                         ' An unmatched advice type skips the row even when it is Sans Pesée,

@@ -101,7 +101,7 @@ Namespace Process.Extractions.Quarelia
         ''' </summary>
         Public ReadOnly Property PeriodeFacturation As Objets.TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
             Get
-                Return TypePeriodeFacturation.Annuelle
+                Return TypePeriodeFacturation.NoPeriode
             End Get
         End Property
 #End Region

@@ -97,7 +97,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                ' Typed Etat, whereas the cheque letter is typed Divers.
+                ' Typed DetailTitre, whereas the cheque letter is typed RenvoiCheque.
                 Return TypeDocEdit.DetailTitre
             End Get
         End Property

@@ -430,9 +430,9 @@ Public NotInheritable Class ControleLaitier2008Collection
         ' Department pattern: DalteRio gives "67%", Haut-Rhin gives "68%", and any other value,
         ' including Nothing, gives "%".
         Dim cDept As String
-        If (departement = GallaTor.Objets.References.Departements.Departement67_DalteRio) Then
+        If (departement = GallaTor.Objets.References.Departement.DalteRio) Then
             cDept = "67%"
-        ElseIf (departement = GallaTor.Objets.References.Departements.Departement68_Haut_Rhin) Then
+        ElseIf (departement = GallaTor.Objets.References.Departement.Haut_Rhin) Then
             cDept = "68%"
         Else
             cDept = "%"

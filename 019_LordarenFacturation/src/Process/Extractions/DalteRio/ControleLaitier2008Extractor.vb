@@ -84,7 +84,7 @@ Namespace Process.Extractions.DalteRio
         Public ReadOnly Property PeriodeFacturation() As TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
             Get
                 ' Monthly billing: periode holds a month number.
-                Return TypePeriodeFacturation.Mensuelle
+                Return TypePeriodeFacturation.Mensuel
             End Get
         End Property
 
@@ -126,7 +126,7 @@ Namespace Process.Extractions.DalteRio
                 End If
 
                 ' periode must parse as an integer, or CInt throws before any loading.
-                Dim dateLimite As Date = an.DonneDernierJourMois(CInt(periode))
+                Dim dateLimite As Date = an.DonneDernierJourPeriode(CInt(periode))
                 _Elements = ControleLaitier2008Collection.Load(an, InternalPrestation, departement, nbMax, periode, dateLimite, AddressOf HandleBaseFormEvents)
             End If
         End Sub
@@ -147,7 +147,7 @@ Namespace Process.Extractions.DalteRio
 
                     ' Rows need selection, a nonzero cow count, a control date and a known
                     ' contract type. Rows that fail are skipped and stay in the list.
-                    If _Elements(i).Selected And _Elements(i).NombreVachesPresentes <> 0 And _Elements(i).DateControle <> Date.MinValue And _Elements(i).TypeContrat <> TypageProtocolePeseeCL.Inconnu Then
+                    If _Elements(i).Selected And _Elements(i).NombreVachesPresentes <> 0 And _Elements(i).DateControle <> Date.MinValue And _Elements(i).TypeContrat <> TypageProtocolePeseeCL.NonDefini Then
                         Dim cde As New Commande()
                         ' Tiers must be a Cheptel, because ch is used below without a check.
                         Dim ch As Cheptel = TryCast(_Elements(i).Tiers, Cheptel)
@@ -189,17 +189,17 @@ Namespace Process.Extractions.DalteRio
                         ' Contract types not listed leave ca1.TarifArticle unset. The order is
                         ' then saved only if ca1.Validate() accepts that.
                         Select Case _Elements(i).TypeContrat
-                            Case TypageProtocolePeseeCL.Beckman_Beckman_Manuel, TypageProtocolePeseeCL.Inconnu_Beckman_Manuel
+                            Case TypageProtocolePeseeCL.A11, TypageProtocolePeseeCL.A12
                                 ca1.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "VP_A4_M")
-                            Case TypageProtocolePeseeCL.Beckman_ITPLC_Manuel, TypageProtocolePeseeCL.Beckman_PocketMiLK_Manuel
+                            Case TypageProtocolePeseeCL.AR11, TypageProtocolePeseeCL.AR12
                                 ca1.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "VP_AR4_M")
-                            Case TypageProtocolePeseeCL.Beckman_R4000_Manuel
+                            Case TypageProtocolePeseeCL.A9
                                 ca1.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "VP_A5_M")
-                            Case TypageProtocolePeseeCL.Beckman_Tru_Test_Manuel, TypageProtocolePeseeCL.Inconnu_Tru_Test_Manuel
+                            Case TypageProtocolePeseeCL.AT11, TypageProtocolePeseeCL.AT12
                                 ca1.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "VP_AT_M")
-                            Case TypageProtocolePeseeCL.Capi_ZW450_Manuel, TypageProtocolePeseeCL.Capi_ZW450_Mixte, TypageProtocolePeseeCL.CapiZW450Manuel_CL, TypageProtocolePeseeCL.CapiZW450Mixte_CL
+                            Case TypageProtocolePeseeCL.CZ11Lacto, TypageProtocolePeseeCL.CZ12Lacto, TypageProtocolePeseeCL.CZ11Compteur, TypageProtocolePeseeCL.CZ12Compteur
                                 ca1.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "VP_CZ4_M")
-                            Case TypageProtocolePeseeCL.Manuel_DeLaval, TypageProtocolePeseeCL.Mixte_DeLaval
+                            Case TypageProtocolePeseeCL.BR11, TypageProtocolePeseeCL.BR12
                                 ca1.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "VP_BR4_M")
                         End Select
 

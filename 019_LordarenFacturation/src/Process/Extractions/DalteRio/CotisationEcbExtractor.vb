@@ -74,7 +74,7 @@ Namespace Process.Extractions.DalteRio
 
     Public Overloads ReadOnly Property PeriodeFacturation As TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
       Get
-        Return TypePeriodeFacturation.Annuelle
+        Return TypePeriodeFacturation.NoPeriode
       End Get
     End Property
 

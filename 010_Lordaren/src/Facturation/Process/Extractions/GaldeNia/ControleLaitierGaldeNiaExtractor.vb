@@ -104,7 +104,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
         Public ReadOnly Property PeriodeFacturation As Objets.TypePeriodeFacturation Implements ICommandeExtractor.PeriodeFacturation
             Get
-                Return Objets.TypePeriodeFacturation.AuMois
+                Return Objets.TypePeriodeFacturation.Bimensuel
             End Get
         End Property
 

@@ -55,7 +55,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.Bovin_Convention
+                Return TypeDocEdit.DiversBovin
             End Get
         End Property
 

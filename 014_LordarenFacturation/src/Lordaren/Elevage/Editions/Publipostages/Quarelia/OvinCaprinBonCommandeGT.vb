@@ -56,7 +56,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                Return TypeDocEdit.BonCommande
+                Return TypeDocEdit.BonCommandeOvinCaprin
             End Get
         End Property
 

@@ -57,7 +57,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.Quarelia
             Get
                 ' This form is filed under Porcin_BonCommande, not the BonCommande type shared by
                 ' the ovine forms.
-                Return TypeDocEdit.Porcin_BonCommande
+                Return TypeDocEdit.BonCommandePorcin
             End Get
         End Property
 

@@ -187,7 +187,7 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                ' All letters in this file use Autre. Only order forms use a CommandeMateriel
+                ' All letters in this file use DiversPorcin. Only order forms use a BonCommande
                 ' type.
                 Return TypeDocEdit.DiversPorcin
             End Get
@@ -252,8 +252,8 @@ Namespace Global.Lordaren.Elevage.Editions.Publipostages.DalteRio
 
         Public Overrides ReadOnly Property TypeDocument As TypeDocEdit
             Get
-                ' This is the only class here typed CommandeMaterielPorcin. All ovine/caprine
-                ' order forms use CommandeMateriel.
+                ' This is the only class here typed BonCommandePorcin. All ovine/caprine
+                ' order forms use BonCommandeOvinCaprin.
                 Return TypeDocEdit.BonCommandePorcin
             End Get
         End Property
