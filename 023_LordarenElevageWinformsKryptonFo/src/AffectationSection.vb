@@ -185,7 +185,7 @@ Public NotInheritable Class AffectationSection
         Else
             ' Unassigned animals are loaded for the whole event and breed, not for the section.
             ' The section only drives the red highlighting.
-            Me._ColDispo = BovinPresenteCollection.Load(evt, rac, TypeSelectionBovinPresente.BovinsSansSection, Nothing)
+            Me._ColDispo = BovinPresenteCollection.Load(evt, rac, TypeSelectionBovinPresente.HorsSection, Nothing)
             Me._ColAffecte = BovinPresenteCollection.Load(sec)
 
             Me.dBindBovinsDispos.DataSource = Me._ColDispo
@@ -296,7 +296,7 @@ Public NotInheritable Class AffectationSection
                 If Not (onlyRemove) Then
 
                     ' On retire tous les bovins de la Race et de l'Evènement qui ne sont pas dans une section
-                    Dim colBovinsDispos As BovinPresenteCollection = BovinPresenteCollection.Load(evt, rac, TypeSelectionBovinPresente.BovinsSansSection, Nothing)
+                    Dim colBovinsDispos As BovinPresenteCollection = BovinPresenteCollection.Load(evt, rac, TypeSelectionBovinPresente.HorsSection, Nothing)
 
                     If colBovinsDispos Is Nothing Then GoTo Erreur
 

@@ -115,7 +115,7 @@ Public NotInheritable Class ChoosePanneauDialog
                 _NewPrinter = .PrinterName
             End With
 
-            Dim aImprimante As New UI.Specialized.IntegerComboItemCollection
+            Dim aImprimante As New GallaTor.UI.Specialized.IntegerComboItemCollection
             For i As Integer = 0 To PrinterSettings.InstalledPrinters.Count - 1
                 If _OldPrinter = PrinterSettings.InstalledPrinters.Item(i) Then
                     NumOldPrinter = i
@@ -127,7 +127,7 @@ Public NotInheritable Class ChoosePanneauDialog
             cmbPrinter.Initialize(aImprimante, NumOldPrinter)
 
             ' Initialisation de la liste des modèles de pancartes
-            Dim aModels As New UI.Specialized.IntegerComboItemCollection
+            Dim aModels As New GallaTor.UI.Specialized.IntegerComboItemCollection
             For Each pa In Lordaren.Elevage.Objets.ManifElevage.PanneauxtManifElevageCollection.NewInstance.OrderBy(Function(m) m.Titre)
                 ' The model stored for each entry is the sign object itself. Btn_OK_Click and
                 ' cmbPancarte_ValueChanged cast it to PanneauBovinBasePublipostage.

@@ -587,7 +587,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
 
     ''' <summary>
     ''' The save prompt depends only on DataState. It appears for any loaded animal that is neither
-    ''' Unknow nor Deleted, even when nothing was edited. Yes saves through the add or modify
+    ''' Unchanged nor Deleted, that is a new or modified one. Yes saves through the add or modify
     ''' handler that matches the current mode.
     ''' </summary>
     Private Sub ResetMajBovin()
@@ -595,7 +595,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
         ' Le bovin en cours dans le panneau de saisie
         Dim bovpres As BovinPresente = TryCast(dBindBovin.Current, BovinPresente)
         If bovpres IsNot Nothing AndAlso
-            Not bovpres.DataState = DataState.Unknow AndAlso
+            Not bovpres.DataState = DataState.Unchanged AndAlso
             Not bovpres.DataState = DataState.Deleted Then
 
             ' Message à l'utilisateur

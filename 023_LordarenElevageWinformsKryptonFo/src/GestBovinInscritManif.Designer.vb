@@ -896,7 +896,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
         '
         'uChep_DET_NumChep
         '
-        Me.uChep_DET_NumChep.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.Actif
+        Me.uChep_DET_NumChep.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.OnlyCheptel
         Me.uChep_DET_NumChep.AutoLoadTiers = False
         Me.uChep_DET_NumChep.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.KryptonPanel
         Me.uChep_DET_NumChep.DataBindings.Add(New Binding("NumeroTiers", Me.dBindBovin, "NumeroTiersDetenteur", True))

@@ -59,10 +59,10 @@ Public NotInheritable Class GestSectionManif
         Next
         Call Me.cmbRefRace.Initialize(Liste2)
 
-        ' Sexe.Indifferent is shown as "[Tous]". It is the default for a new section.
+        ' Sexe.NonDefini is shown as "[Tous]". It is the default for a new section.
         Dim ListeSexe As New SexeComboItemCollection
         With ListeSexe
-            Call .Add(Sexe.Indifferent, "[Tous]")
+            Call .Add(Sexe.NonDefini, "[Tous]")
             Call .Add(Sexe.Male, "Mâle")
             Call .Add(Sexe.Femelle, "Femelle")
         End With
@@ -398,7 +398,7 @@ Public NotInheritable Class GestSectionManif
         If Groupe Is Nothing = False Then
             ' The new section goes at the end, with no restriction on sex or category. These
             ' are the "[Tous]" entries in the combos.
-            Dim Section As New Section With {.NumOrdre = _ColSections.Count + 1, .CodeGroupe = Groupe.IdGroupe, .Sexe = Sexe.Indifferent, .CodeCategorie = CategorieBovinPresente.ToutesCategories.Code}
+            Dim Section As New Section With {.NumOrdre = _ColSections.Count + 1, .CodeGroupe = Groupe.IdGroupe, .Sexe = Sexe.NonDefini, .CodeCategorie = CategorieBovinPresente.ToutesCategories.Code}
             Me.dBindSectionMaj.DataSource = Section
             _ModeMajSection = ModeMajObjet.Add
             Call Me.MajAfficheSection(False)

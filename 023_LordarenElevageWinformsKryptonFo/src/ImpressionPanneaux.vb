@@ -81,7 +81,7 @@ Public Class ImpressionPanneaux
 
     If eve Is Nothing OrElse idra Is Nothing OrElse sect Is Nothing Then Exit Sub
 
-    Dim ListeBovins As BovinPresenteCollection = BovinPresenteCollection.Load(eve, idra, TypeSelectionBovinPresente.Section, sect)
+    Dim ListeBovins As BovinPresenteCollection = BovinPresenteCollection.Load(eve, idra, TypeSelectionBovinPresente.DansSection, sect)
     If ListeBovins Is Nothing Then Exit Sub
 
     For Each bov As BovinPresente In ListeBovins

@@ -9,6 +9,8 @@ namespace ComponentFactory.Krypton.Toolkit
 {
     public class KryptonForm : Form
     {
+        // The extra caption text Krypton draws after Text.
+        public string TextExtra { get; set; } = "";
     }
 
     public class KryptonButton : Button
@@ -171,6 +173,7 @@ namespace ComponentFactory.Krypton.Toolkit
         public HeaderValues Values { get; }
         public LabelStyle CaptionStyle { get; set; } = LabelStyle.GroupBoxCaption;
         public PaletteBackStyle GroupBackStyle { get; set; } = PaletteBackStyle.ControlClient;
+        public PaletteBorderStyle GroupBorderStyle { get; set; } = PaletteBorderStyle.ControlGroupBox;
         public PaletteTriple StateCommon { get; } = new PaletteTriple();
 
         public void BeginInit() { }

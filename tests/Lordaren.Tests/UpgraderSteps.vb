@@ -4,14 +4,18 @@ Imports GallaTor.Data
 Imports GallaTor.Data.SqlServer
 
 ''' <summary>
-''' Calls an upgrader's own LoadUpdater (protected) for one version; its exception comes through as is.
+''' Calls an upgrader's own protected members (LoadUpdater for one version, …); their exceptions come through as is.
 ''' </summary>
 Friend Module UpgraderSteps
 
     Function LoadStep(upgrader As Object, version As Integer) As BaseSqlServerUpdater
-        Dim load As MethodInfo = upgrader.GetType().GetMethod("LoadUpdater", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Return CType(CallProtected(upgrader, "LoadUpdater", New DBVersion(version)), BaseSqlServerUpdater)
+    End Function
+
+    Function CallProtected(upgrader As Object, name As String, arg As Object) As Object
+        Dim method As MethodInfo = upgrader.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic)
         Try
-            Return CType(load.Invoke(upgrader, {New DBVersion(version)}), BaseSqlServerUpdater)
+            Return method.Invoke(upgrader, {arg})
         Catch ex As TargetInvocationException
             ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
             Throw

@@ -361,7 +361,7 @@ Namespace Controls
 		Private Sub SaveTransFichierCompta(ByVal dtTrans As Date)
 			With _Bordereau
 				.DateEnvoiFichierCompta = dtTrans
-				.UserEnvoiFichierCompta = CurrentUser.ApplicationUserName
+				.UserEnvoiFichierCompta = CurrentUser.Name
 				.SaveToDatabase()
 			End With
 
@@ -579,9 +579,9 @@ Namespace Controls
 					ParentStatusSetInfo(FormIcons.Disquette, "Création des fichiers d'export MUSE ...")
 					Dim exportResult As ExportFactureResult
 					If GallaTor.Config.ApplicationContext.ModeTest Then
-						exportResult = expMuse.ExporterInterfaceFacture(dial_Folder.SelectedPath, ExportMuse.ModeExportMuse.Test)
+						exportResult = expMuse.ExporterInterfaceFacture(dial_Folder.SelectedPath, 0)
 					Else
-						exportResult = expMuse.ExporterInterfaceFacture(dial_Folder.SelectedPath, ExportMuse.ModeExportMuse.Import)
+						exportResult = expMuse.ExporterInterfaceFacture(dial_Folder.SelectedPath, 0)
 					End If
 
 					If exportResult IsNot Nothing AndAlso exportResult.Passed Then

@@ -280,7 +280,7 @@ Public NotInheritable Class CtlFactureMajDemFact
         With Me._DemFact
             .DateTransmission = dtTrans
             .ModeTransmission = mode
-            .UtilisateurTransmission = Me.CurrentUser.ApplicationUserName
+            .UtilisateurTransmission = Me.CurrentUser.Name
             .SaveToDatabase()
         End With
 
@@ -366,10 +366,10 @@ Public NotInheritable Class CtlFactureMajDemFact
         ' Création du fichier Munix / Win
         Me.ParentStatusSetInfo(FormIcons.Disquette, "Création des fichiers d'export MUSE ...")
 
-        ' Test mode exports with the IC_BER03_Win import code, otherwise with IC_BER02_MuniX.
+        ' The export's second argument is the size of its check sample (the first cheptels); 0 makes none.
         result = If(GallaTor.Config.ApplicationContext.ModeTest,
-                    exp.ExporterInterfaceFacture(Me.dial_Folder.SelectedPath, ImportComptaCodes.IC_BER03_Win),
-                    exp.ExporterInterfaceFacture(Me.dial_Folder.SelectedPath, ImportComptaCodes.IC_BER02_MuniX))
+                    exp.ExporterInterfaceFacture(Me.dial_Folder.SelectedPath, 0),
+                    exp.ExporterInterfaceFacture(Me.dial_Folder.SelectedPath, 0))
         If result Is Nothing OrElse Not result.Passed Then
             Me.MajCtl()
             Me.ParentResetAllStatusInfo()

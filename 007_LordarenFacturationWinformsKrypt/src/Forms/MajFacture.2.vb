@@ -525,7 +525,7 @@ Partial Public NotInheritable Class MajFacture
 #Region "Bouton Supprimer Edition"
 
     Private Sub Btn_Supprimer_Click(sender As System.Object, e As System.EventArgs) Handles Btn_Supprimer.Click
-        Dim Edt As Editions.EditHistoViewFact
+        Dim Edt As Facturation.Editions.EditHistoViewFact
         Edt = dBindEditions.Current
 
         If Not Edt Is Nothing Then
@@ -548,7 +548,7 @@ Partial Public NotInheritable Class MajFacture
 #Region "Bouton Rééditer"
 
     Private Sub Btn_Reedition_Click(sender As System.Object, e As System.EventArgs) Handles Btn_Reedition.Click
-        Dim EdtView As Editions.EditHistoViewFact
+        Dim EdtView As Facturation.Editions.EditHistoViewFact
 
         EdtView = dBindEditions.Current
 

@@ -69,7 +69,7 @@ Partial Public NotInheritable Class MajFacture
       Else
          ' After this message the method still goes on to invalidate the editions and refresh the
          ' display.
-         MessageCritical("Erreur de chargement d'un publipostage", "Le publipostage que vous voulez relancer n'a pu être chargé.")
+         UserMessage.MessageCritical("Erreur de chargement d'un publipostage", "Le publipostage que vous voulez relancer n'a pu être chargé.")
       End If
 
       ' Supprimer le publipostage
@@ -92,7 +92,7 @@ Partial Public NotInheritable Class MajFacture
       ' Asks only when a letter already exists. Answering No leaves before anything is loaded or
       ' printed.
       If _Facture.EditionLettreAnomalie IsNot Nothing Then
-         If (MessageQuestion(MessageQuestionType.YesNo, "ATTENTION", "Une lettre d'anomalie chèque a déjà été éditée le {0}. Etes-vous sûr de vouloir éditer une nouvelle lettre d'anomalie chèque ?", _
+         If (UserMessage.MessageQuestion(MessageQuestionType.YesNo, "ATTENTION", "Une lettre d'anomalie chèque a déjà été éditée le {0}. Etes-vous sûr de vouloir éditer une nouvelle lettre d'anomalie chèque ?", _
                              _Facture.EditionLettreAnomalie.DernierSuivi.DateHeureEdition.ToShortDateString()) = UserMessageResponse.No) Then Exit Sub
       End If
 
@@ -102,7 +102,7 @@ Partial Public NotInheritable Class MajFacture
          ' Chargement du modèle
          _UIWorker.LoadPublipostageLettreAnomalie(_Facture, Annee.CurrentAnnee)
          If _UIWorker.Publipostage Is Nothing Then
-            MessageWarning("Document non défini !", "Aucun modèle de document de lettre d'anomalie chèque n'est disponible pour l'organisme sélectionné.")
+            UserMessage.MessageWarning("Document non défini !", "Aucun modèle de document de lettre d'anomalie chèque n'est disponible pour l'organisme sélectionné.")
             Return
          End If
 
@@ -117,7 +117,7 @@ Partial Public NotInheritable Class MajFacture
          DisconnectBaseFormEvents(_UIWorker.Publipostage)
 
       Catch ex As NullReferenceException
-         MessageCritical("Erreur de chargement d'un publipostage", "Le publipostage que vous voulez réaliser n'a pu être chargé.")
+         UserMessage.MessageCritical("Erreur de chargement d'un publipostage", "Le publipostage que vous voulez réaliser n'a pu être chargé.")
       Finally
          ' Supprimer le publipostage
          _UIWorker.ResetPublipostage()
@@ -144,7 +144,7 @@ Partial Public NotInheritable Class MajFacture
          ' Chargement du modèle
          _UIWorker.LoadPublipostageDetailTitre(_Facture, Annee.CurrentAnnee)
          If _UIWorker.Publipostage Is Nothing Then
-            MessageWarning("Document non défini !", "Aucun modèle de document <copie détail titre> n'est disponible pour l'organisme sélectionné.")
+            UserMessage.MessageWarning("Document non défini !", "Aucun modèle de document <copie détail titre> n'est disponible pour l'organisme sélectionné.")
             Return
          End If
 
@@ -159,7 +159,7 @@ Partial Public NotInheritable Class MajFacture
          DisconnectBaseFormEvents(_UIWorker.Publipostage)
 
       Catch ex As NullReferenceException
-         MessageCritical("Erreur de chargement d'un publipostage", "Le publipostage que vous voulez réaliser n'a pu être chargé.")
+         UserMessage.MessageCritical("Erreur de chargement d'un publipostage", "Le publipostage que vous voulez réaliser n'a pu être chargé.")
       Finally
          ' Supprimer le publipostage
          _UIWorker.ResetPublipostage()
@@ -302,9 +302,9 @@ Partial Public NotInheritable Class MajFacture
          dBindFacture.ResetCurrentItem()
 
       Catch ex As ArgumentNullException
-         MessageException(ex)
+         UserMessage.MessageException(ex)
       Catch ex As UpdateEntityCollectionException(Of Paiement)
-         MessageException(ex)
+         UserMessage.MessageException(ex)
       End Try
    End Sub
 #End Region

@@ -53,5 +53,12 @@ Namespace Belterex
       AbsenceConseil
       AbsenceConseilSuiviPrelStockage
       ConseilAuDattSansOIT
+
+      ''' <summary>
+      ''' Three-year advice formulas that GaldeNia's milk recording bills without advice (count 0).
+      ''' </summary>
+      Formule3Ans3A2010
+      Formule3Ans3A2014
+      Formule3Ans2018
    End Enum
 End Namespace

@@ -426,7 +426,7 @@ Partial Public NotInheritable Class CommandesActives
          Dim p As CommandeCollection = CommandeCollection.LoadEncoursForLotCde(ctlOrganisme.Organisme, ctlAnnee.Annee, _Categories(ctlAnnee.Annee), ckFacture.Checked, ckRecu.Checked, ckPrelevement.Checked, True, ckBellemex.Checked, cmbDepartement.Departement, True, AddressOf Me.HandleBaseFormEvents)
 
          _Commandes = CommandeCollection.NewInstance
-         _Commandes.Fill(True, , p)
+         _Commandes.Fill(True, p)
          _Commandes.DeleteOnListRemove = False
          ' Every load starts with nothing selected.
          _Commandes.SelectNone()

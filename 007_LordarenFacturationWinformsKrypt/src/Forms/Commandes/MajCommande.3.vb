@@ -325,7 +325,7 @@ Partial Public NotInheritable Class MajCommande
             Next
         Else
             ' Pending edits are committed before the order's own template is read.
-            _Commande.EndEdit()
+            dBindCommande.EndEdit()
             _Bon = _Commande.ModeleBonCommande
             GiveCommandeInitiale()
         End If

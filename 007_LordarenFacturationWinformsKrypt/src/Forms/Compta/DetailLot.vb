@@ -478,7 +478,7 @@ Namespace Forms.Compta
                     If _DemFacturation IsNot Nothing Then
                         ' retire le bilan, enregistre de la facture, supprime la facture de la liste affichée à
                         ' l'écran puis recalcule le bilan du lot.
-                        If fact.OterDemandeFacturationEVSAREL() AndAlso fact.SaveToDatabase Then
+                        If fact.OterDemandeFacturationCA67() AndAlso fact.SaveToDatabase Then
                             ' The row is removed only when both calls return True. AndAlso skips
                             ' the save if the removal from the demand fails. Either failure leaves
                             ' the list, the demand and the bilans unchanged.

@@ -82,7 +82,7 @@ Public NotInheritable Class EncaisBordereaux
 
             Me.CursorSetHourglass()
 
-            Me._Bordereaux = Bordereau.LoadTitresCompletes(Me.ctlAnnee.Annee, Me.ctlComptabilite.Comptabilite, True, False, AddressOf Me.HandleBaseFormEvents)
+            Me._Bordereaux = BordereauCollection.LoadTitresCompletes(Me.ctlAnnee.Annee, Me.ctlComptabilite.Comptabilite, True, False, AddressOf Me.HandleBaseFormEvents)
             ' A null result becomes an empty collection so the filter, the binding and the totals
             ' still work with no slips.
             If Me._Bordereaux Is Nothing Then

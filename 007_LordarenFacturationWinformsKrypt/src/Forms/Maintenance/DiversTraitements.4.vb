@@ -35,7 +35,7 @@ Namespace Forms.Maintenance
             ' These statements run on the transaction's worker before the search below, and their
             ' results are not checked.
             If preSql IsNot Nothing AndAlso preSql.Count <> 0 Then
-                For Each sql In preSql
+                For Each sql As String In preSql
                     idb.ExecuteNonQuery(System.Data.CommandType.Text, sql)
                 Next
             End If
@@ -307,7 +307,7 @@ Exit_With_Success:
             StatusSetInfo(GallaTor.UI.Core.FormIcons.Processing, "Recherche des cotisations cloturées")
 
             If preSql IsNot Nothing AndAlso preSql.Count <> 0 Then
-                For Each sql In preSql
+                For Each sql As String In preSql
                     idb.ExecuteNonQuery(System.Data.CommandType.Text, sql)
                 Next
             End If

@@ -25,6 +25,7 @@ Namespace GallaTor.Winforms.Krypton.Forms
         Private ReadOnly _ProgressBar As ToolStripProgressBar
         Private _FormLoadedRaised As Boolean
         Private _PaintingSuspend As Boolean
+        Private _ShowFormRefused As Boolean
 
         ''' <summary>Raised once, when the form is first shown.</summary>
         Public Event FormLoaded As EventHandler
@@ -113,6 +114,26 @@ Namespace GallaTor.Winforms.Krypton.Forms
             End Get
         End Property
 
+        ''' <summary>True once the form has been shown (when <see cref="FormLoaded"/> is raised).</summary>
+        Public ReadOnly Property Loaded As Boolean
+            Get
+                Return _FormLoadedRaised
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' False (set by the derived form while it is built, e.g. when the user may not see its
+        ''' data) keeps Show and ShowDialog from showing the form; ShowDialog then returns Cancel.
+        ''' </summary>
+        Protected Property InternalShowFormAllowed As Boolean
+            Get
+                Return Not _ShowFormRefused
+            End Get
+            Set(value As Boolean)
+                _ShowFormRefused = Not value
+            End Set
+        End Property
+
         ''' <summary>True while the form's layout and painting are suspended.</summary>
         Protected ReadOnly Property PaintingSuspend As Boolean
             Get
@@ -142,6 +163,7 @@ Namespace GallaTor.Winforms.Krypton.Forms
         End Sub
 
         Public Overloads Sub Show(ByVal position As InitialFormPosition, ByVal owner As IWin32Window)
+            If _ShowFormRefused Then Return
             PlaceForm(position, owner)
             If owner IsNot Nothing Then MyBase.Show(owner) Else MyBase.Show()
         End Sub
@@ -151,6 +173,7 @@ Namespace GallaTor.Winforms.Krypton.Forms
         End Function
 
         Public Overloads Function ShowDialog(ByVal position As InitialFormPosition, ByVal owner As IWin32Window) As DialogResult Implements IShowWinform.ShowDialog
+            If _ShowFormRefused Then Return DialogResult.Cancel
             PlaceForm(position, owner)
             If owner IsNot Nothing Then Return MyBase.ShowDialog(owner)
             Return MyBase.ShowDialog()
@@ -210,6 +233,56 @@ Namespace GallaTor.Winforms.Krypton.Forms
             ProgressBarReset()
             CursorSetDefaut()
         End Sub
+
+        ''' <summary>Clears what the status strip shows of the last action (message, progress), before a new one; the cursor stays.</summary>
+        Public Sub ResetActions()
+            StatusClearInfo()
+            ProgressBarReset()
+        End Sub
+
+        ''' <summary>Asks the user for the printer (print dialog on the default printer) and gives the answer to <paramref name="e"/>.</summary>
+        Public Sub ShowChoosePrinter(ByVal e As ChoosePrinterEventArgs)
+            If e Is Nothing Then Throw New ArgumentNullException(NameOf(e))
+            Dim oldPrinter As String = New Drawing.Printing.PrinterSettings().PrinterName
+            Using dlg As New PrintDialog With {.UseEXDialog = True}
+                dlg.PrinterSettings.PrinterName = oldPrinter
+                Dim ok As Boolean = (dlg.ShowDialog(Me) = DialogResult.OK)
+                e.SetReponse(New ChoixImprimante(Not ok, If(ok, dlg.PrinterSettings.PrinterName, oldPrinter), oldPrinter))
+            End Using
+        End Sub
+
+        ''' <summary>The answer of the print dialog.</summary>
+        Private NotInheritable Class ChoixImprimante
+            Implements IUserChoosePrinter
+
+            Private ReadOnly _CancelPrint As Boolean
+            Private ReadOnly _NewPrinter As String
+            Private ReadOnly _OldPrinter As String
+
+            Public Sub New(ByVal cancelPrint As Boolean, ByVal newPrinter As String, ByVal oldPrinter As String)
+                _CancelPrint = cancelPrint
+                _NewPrinter = newPrinter
+                _OldPrinter = oldPrinter
+            End Sub
+
+            Public ReadOnly Property CancelPrint As Boolean Implements IUserChoosePrinter.CancelPrint
+                Get
+                    Return _CancelPrint
+                End Get
+            End Property
+
+            Public ReadOnly Property NewPrinter As String Implements IUserChoosePrinter.NewPrinter
+                Get
+                    Return _NewPrinter
+                End Get
+            End Property
+
+            Public ReadOnly Property OldPrinter As String Implements IUserChoosePrinter.OldPrinter
+                Get
+                    Return _OldPrinter
+                End Get
+            End Property
+        End Class
 
         Public Sub CursorSetHourglass()
             Cursor = Cursors.WaitCursor

@@ -126,6 +126,17 @@ Namespace GallaTor.Objets.Core
         End Function
 
         ''' <summary>
+        ''' Position de l'élément de clé en base <paramref name="key"/>, -1 s'il n'est pas dans la
+        ''' collection.
+        ''' </summary>
+        Public Function FindObjectIndexByDatabasePrimaryKey(ByVal key As Object) As Integer
+            For i As Integer = 0 To Count - 1
+                If Items(i) IsNot Nothing AndAlso Object.Equals(Items(i).DatabasePrimaryKeyValue, key) Then Return i
+            Next
+            Return -1
+        End Function
+
+        ''' <summary>
         ''' Remplit la collection avec des entités déjà construites, dans leur ordre, comme une mise à
         ''' jour de synchronisation ; chacune passe par <see cref="ProcessLoadingElement"/> et
         ''' <see cref="CheckElementLoading"/>.

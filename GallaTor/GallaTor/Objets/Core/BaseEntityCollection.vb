@@ -35,6 +35,43 @@ Namespace GallaTor.Objets.Core
             Return -1
         End Function
 
+        ''' <summary>
+        ''' L'élément d'identifiant <paramref name="objectId"/> ; absent, Nothing, ou une
+        ''' KeyNotFoundException avec <paramref name="throwIfNotFound"/>.
+        ''' </summary>
+        Public Function FindObjectByGuid(ByVal objectId As String, ByVal throwIfNotFound As Boolean) As T
+            Dim index As Integer = FindObjectIndexByGuid(objectId)
+            If index >= 0 Then Return Items(index)
+            If throwIfNotFound Then Throw New KeyNotFoundException(String.Format(Globalization.CultureInfo.CurrentCulture, "Aucun élément d'identifiant {0} dans la liste.", objectId))
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' Reporte dans la collection ce qui a été fait sur une copie d'un de ses éléments (retrouvé
+        ''' par <see cref="BaseEntity.ObjectId"/>) : une création l'ajoute, une modification remplace
+        ''' l'élément, une suppression le retire ; les autres actions ne changent rien. Ce report est
+        ''' une mise à jour de synchronisation (un élément retiré n'est pas à supprimer en base).
+        ''' </summary>
+        Public Sub UpdateElement(ByVal element As T, ByVal action As ActionRealiseSurObjet)
+            If element Is Nothing Then Throw New ArgumentNullException(NameOf(element))
+            Dim index As Integer = FindObjectIndexByGuid(element.ObjectId)
+            BeginMajSync()
+            Try
+                Select Case action
+                    Case ActionRealiseSurObjet.Creation
+                        If index = -1 Then Add(element) Else Me(index) = element
+                    Case ActionRealiseSurObjet.Modification
+                        If index = -1 Then Throw New UpdateEntityCollectionException(Of T)(element, action)
+                        Me(index) = element
+                    Case ActionRealiseSurObjet.Suppression
+                        If index = -1 Then Throw New UpdateEntityCollectionException(Of T)(element, action)
+                        RemoveAt(index)
+                End Select
+            Finally
+                EndMajSync()
+            End Try
+        End Sub
+
         ' Donnée libre associée à la collection (non sérialisée).
         <NonSerialized()>
         Private _Tag As Object

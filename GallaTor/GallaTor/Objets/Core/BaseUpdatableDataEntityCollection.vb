@@ -68,6 +68,13 @@ Namespace GallaTor.Objets.Core
             End Get
         End Property
 
+        ''' <summary>Les éléments qui ont des changements à enregistrer, dans l'ordre de la collection.</summary>
+        Public ReadOnly Property ChangedItems As List(Of T)
+            Get
+                Return Items.Where(Function(item) item IsNot Nothing AndAlso item.IsDirty).ToList()
+            End Get
+        End Property
+
         ' Faux : retirer un élément l'oublie sans le supprimer (non sérialisé, vrai par défaut).
         <NonSerialized()>
         Private _KeepOnListRemove As Boolean
@@ -108,6 +115,22 @@ Namespace GallaTor.Objets.Core
         Protected Overrides Sub AfterInsertItem(ByVal index As Integer, ByVal item As T)
             MyBase.AfterInsertItem(index, item)
             _DeletedItems.Remove(item)
+        End Sub
+
+        ''' <summary>
+        ''' Oublie les éléments qui n'ont plus rien à faire en base : ceux retirés ou marqués
+        ''' supprimés dont la suppression est faite ou qui n'ont jamais été enregistrés.
+        ''' </summary>
+        Public Sub ClearUselessObjects()
+            _DeletedItems.RemoveAll(Function(item) Not item.IsDirty)
+            BeginMajSync()
+            Try
+                For i As Integer = Count - 1 To 0 Step -1
+                    If Items(i) Is Nothing OrElse (Items(i).DataState = DataState.Deleted AndAlso Not Items(i).IsDirty) Then RemoveAt(i)
+                Next
+            Finally
+                EndMajSync()
+            End Try
         End Sub
 
         ''' <summary>

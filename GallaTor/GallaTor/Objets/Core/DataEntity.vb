@@ -186,7 +186,7 @@ Namespace GallaTor.Objets.Core
         ''' <summary>
         ''' Valeur de la clé en base (Nothing avant le premier enregistrement d'une clé générée).
         ''' </summary>
-        Protected ReadOnly Property DatabasePrimaryKeyValue As Object
+        Protected Friend ReadOnly Property DatabasePrimaryKeyValue As Object
             Get
                 Return _DatabasePrimaryKeyValue
             End Get

@@ -216,7 +216,25 @@ Namespace GallaTor.Objets.Core
         ''' </summary>
         Protected Overridable Sub OnValidating(ByVal e As ValidatingEventArgs)
             RaiseEvent Validating(Me, e)
+            If e.Validated AndAlso _Validator IsNot Nothing AndAlso Not _Validator() Then e.Validated = False
         End Sub
+
+        ' Contrôle ajouté par l'écran qui édite l'entité (non sérialisé).
+        <NonSerialized()>
+        Private _Validator As ExternalEntityValidationFunc
+
+        ''' <summary>
+        ''' Contrôle supplémentaire, fourni par l'appelant, fait à chaque validation après ceux de
+        ''' l'entité ; Nothing n'en fait aucun.
+        ''' </summary>
+        Public Property Validator As ExternalEntityValidationFunc
+            Get
+                Return _Validator
+            End Get
+            Set(ByVal value As ExternalEntityValidationFunc)
+                _Validator = value
+            End Set
+        End Property
 
         ''' <summary>
         ''' Exécute la validation et renvoie son résultat.

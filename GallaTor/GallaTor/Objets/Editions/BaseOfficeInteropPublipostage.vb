@@ -17,7 +17,7 @@ Namespace GallaTor.Objets.Editions
     ''' </summary>
     Public MustInherit Class BaseOfficeInteropPublipostage(Of TEntity As DataEntity)
         Inherits UIComplientObject
-        Implements IBasePublipostage, ICapaciteEdition
+        Implements IBasePublipostage, ICapaciteEdition, IDisposable
 
 #Region " Champs "
 
@@ -32,6 +32,8 @@ Namespace GallaTor.Objets.Editions
         Private _IsDataLoading As Boolean
         Private _NombreElementProcessed As Integer
         Private _NombreElementPrinted As Integer
+        ' Groups of documents the printings used: their documents are closed on Dispose.
+        Private ReadOnly _GroupesCharges As New HashSet(Of BaseOfficeGroupeDocument(Of TEntity))
 
 #End Region
 
@@ -497,7 +499,7 @@ Namespace GallaTor.Objets.Editions
         ''' <summary>
         ''' Writes the Word documents for each selected entity and saves them in
         ''' <paramref name="folder"/> (SaveFileName.SaveFileWordExtension) instead of printing them;
-        ''' nothing is recorded in the history. The entities saved are unselected.
+        ''' nothing is recorded in the history.
         ''' </summary>
         Public Sub SaveAsWordFile(ByVal folder As IO.DirectoryInfo)
             SaveAsWordFile(folder, False, False)
@@ -521,7 +523,6 @@ Namespace GallaTor.Objets.Editions
                                        Not word.WriteData(entity, ModeEditionDocument.Editer_fichier, Nothing).Cancel Then word.Document.SaveAs(fichier)
                                 Next
                             Next
-                            entity.Selected = False
                             Return True
                         End Function, entities, Nothing)
         End Sub
@@ -587,8 +588,19 @@ Namespace GallaTor.Objets.Editions
         Private Function LoadGroupes(ByVal mode As ModeEditionDocument) As List(Of BaseOfficeGroupeDocument(Of TEntity))
             Dim e As New LoadingGroupeDocumentsEventArgs(Of TEntity)(mode)
             OnLoadingGroupeDocuments(e)
+            _GroupesCharges.UnionWith(e.Groupes)
             Return e.Groupes
         End Function
+
+        ''' <summary>Closes the documents the printings left open.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each groupe In _GroupesCharges
+                For Each document As IDisposable In groupe.Documents
+                    document.Dispose()
+                Next
+            Next
+            _GroupesCharges.Clear()
+        End Sub
 
         ''' <summary>Stores a new history entry (none when the group keeps no history).</summary>
         Private Shared Function SaveEdition(ByVal edit As IEditHisto) As Boolean

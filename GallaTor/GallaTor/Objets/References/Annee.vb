@@ -173,6 +173,11 @@ Namespace GallaTor.Objets.References
             Throw New ArgumentOutOfRangeException("periode", periode, "La période doit être un mois (01 à 12) ou un bimestre (B1 à B6).")
         End Function
 
+        ''' <summary>A copy of the year: the instance itself, since a year never changes (the "all years" value stays itself).</summary>
+        Public Function Copy() As Annee
+            Return Me
+        End Function
+
         Public Overrides Function ToString() As String
             If _Annee = 0 Then Return "(Toutes)"
             Return Notation4Chiffres

@@ -22,6 +22,12 @@ Namespace GallaTor.UI.Core
             Add(New DataFieldInfo(headerText, width, dataPropertyName, frozen, [readOnly], sortMode, colorStyle, FieldVisualType.Text, listItems))
         End Sub
 
+        ''' <summary>A drop-down column without color style whose values are the given combo items.</summary>
+        Public Overloads Sub Add(ByVal headerText As String, ByVal width As Integer, ByVal dataPropertyName As String, ByVal frozen As Boolean, ByVal [readOnly] As Boolean,
+                                 ByVal sortMode As FieldSortMode, ByVal listItems As IEnumerable)
+            Add(headerText, width, dataPropertyName, frozen, [readOnly], sortMode, FieldColorStyle.None, listItems)
+        End Sub
+
     End Class
 
 End Namespace

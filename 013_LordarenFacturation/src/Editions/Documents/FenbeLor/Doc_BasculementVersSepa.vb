@@ -65,7 +65,7 @@ Namespace Editions.Documents.FenbeLor
             If Facture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
                 PrelevementAuto = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
             End If
-            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, Facturation.Objets.BaseFacture), PrelevementAuto.AdresseCourrier)
+            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
 
             If Sepa IsNot Nothing Then
                 If Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.ReprisePrelNational Then
@@ -168,7 +168,7 @@ Namespace Editions.Documents.FenbeLor
                 PrelevementAuto = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
             End If
 
-            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, Facturation.Objets.BaseFacture), PrelevementAuto.AdresseCourrier)
+            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
 
             If Sepa IsNot Nothing Then
                 ' For a LettreInformation initialisation this is the complement of the switch

@@ -57,7 +57,7 @@ Namespace Editions.Documents.FenbeLor
                 PrelevementAuto = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
             End If
 
-            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, Facturation.Objets.BaseFacture), PrelevementAuto.AdresseCourrier)
+            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
 
             ' Recalculated before anything is read, so the TVA groups and Net totals printed below
             ' match the current articles.

@@ -351,7 +351,7 @@ Namespace Editions.Documents.FenbeLor
             For Each editHVFact As EditHistoViewFact In model.Editions
                 ' A previous edition with this model code marks the herd as already edited. In
                 ' that case the dashboard and herd-book paragraphs are left out.
-                If editHVFact.CodeModele = 40108 Then
+                If editHVFact.EditHisto.CodeModele = 40108 Then
                     isEditioned = True
                 End If
             Next

@@ -137,10 +137,10 @@ Namespace Editions.Publipostages.FenbeLor
             If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
             ' "And" evaluates both sides and rejects only when both differ. A cotisation passes
-            ' this filter if either its category is COTISATION_CARA or its special type is
-            ' COTISATION_BOVINE.
-            If entity.Prestation.CodeCategorie <> TypesLib.CategPrestation.COTISATION_CARA.Code And _
-               entity.Prestation.TypeSpecial <> TypesLib.TypesSpecifiques.COTISATION_BOVINE.Code Then
+            ' this filter if either its category is IPGBO or its special type is
+            ' COBO.
+            If entity.Prestation.CodeCategorie <> "IPGBO" And _
+               entity.Prestation.TypeSpecial <> "COBO" Then
                 Return False
 
             Else
@@ -184,7 +184,7 @@ Namespace Editions.Publipostages.FenbeLor
 
             ' Only the special type is tested. The category code plays no part for sheep/goat
             ' cotisations.
-            If entity.Prestation.TypeSpecial <> TypesLib.TypesSpecifiques.COTISATION_OC.Code Then
+            If entity.Prestation.TypeSpecial <> "COOC" Then
                 Return False
 
             Else
@@ -381,7 +381,7 @@ Namespace Editions.Publipostages.FenbeLor
         Protected Overrides Function CheckElementValidity(entity As Facture) As Boolean
             If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
-            If entity.TypeFacture <> TypeFacture.Prestation.Code Then
+            If entity.TypeFacture <> "P" Then
                 Return False
 
             ElseIf entity.Annee.Notation2Chiffres <> Me.Annee.Notation2Chiffres Then
@@ -451,7 +451,7 @@ Namespace Editions.Publipostages.FenbeLor
         Protected Overrides Function CheckElementValidity(entity As Cotisation) As Boolean
             If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
-            If entity.TypeFacture <> TypeFacture.Prestation.Code Then
+            If entity.TypeFacture <> "P" Then
                 Return False
 
             ElseIf entity.Annee.Notation2Chiffres <> Me.Annee.Notation2Chiffres Then
@@ -485,7 +485,7 @@ Namespace Editions.Publipostages.FenbeLor
         Protected Overloads Function CheckElementValidity(entity As Facture) As Boolean
             If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
-            If entity.TypeFacture <> TypeFacture.Prestation.Code Then
+            If entity.TypeFacture <> "P" Then
                 Return False
 
             ElseIf entity.Annee.Notation2Chiffres <> Me.Annee.Notation2Chiffres Then
@@ -567,7 +567,7 @@ Namespace Editions.Publipostages.FenbeLor
         Protected Overrides Function CheckElementValidity(entity As Facture) As Boolean
             If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
-            If entity.TypeFacture <> TypeFacture.Recu.Code Then
+            If entity.TypeFacture <> "R" Then
                 Return False
 
             ElseIf entity.Annee.Notation2Chiffres <> Me.Annee.Notation2Chiffres Then

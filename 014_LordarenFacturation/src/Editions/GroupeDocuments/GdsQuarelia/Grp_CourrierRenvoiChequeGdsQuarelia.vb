@@ -29,7 +29,7 @@ Namespace Editions.GroupeDocuments.GdsQuarelia
 
         Public Overrides ReadOnly Property TypeDocument() As TypeDocEdit
             Get
-                ' Typed Courrier, not a contribution call, even though it belongs to the GdsQuarelia
+                ' Typed RenvoiCheque, not a contribution call, even though it belongs to the GdsQuarelia
                 ' organisation.
                 Return TypeDocEdit.RenvoiCheque
             End Get

@@ -32,7 +32,7 @@ Namespace Objets.ModeleCommande.Quarelia
 
 				' With no active bovine production the user decides. Yes returns True without
 				' running the base validation; No rejects the order.
-				Dim prodActive As Elevage.Objets.Belterex.ProductionActive = chep.GetProductionActive("B")
+				Dim prodActive As Elevage.Objets.Belterex.PeriodeProduction = chep.GetProductionActive("B")
 				If prodActive Is Nothing Then
 					'' Demander confirmation à l'utilisateur
 					Return GallaTor.UI.Core.UserMessage.MessageQuestion( _

@@ -290,7 +290,7 @@ Namespace Process.Extractions.Quarelia
 
             result.Add("Nb Moy.", 50, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreVachesMoyenne), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Cont. Calc.", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeProtocoleCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
-            result.Add("Prinono", 45, NameOf(CFOEA.ControleLaitierQuarelia.PrinonoDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
+            result.Add("Prinono", 45, NameOf(CFOEA.ControleLaitierQuarelia.BallmannDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
             result.Add("Cot. Base", 50, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreCotisationBase), False, False, CBU.FieldSortMode.None, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Nb Fact.", 50, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreVachesFacturees), False, False, CBU.FieldSortMode.None, CBU.FieldVisualType.RowStyleReadOnly)
             ' This column edits TypeProtocoleFacture through the year's dropdown instead of a free
@@ -343,7 +343,7 @@ Namespace Process.Extractions.Quarelia
 
             result.Add("Nb Moy.", 50, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreVachesMoyenne), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Cont. Calc.", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeProtocoleCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
-            result.Add("Prinono", 45, NameOf(CFOEA.ControleLaitierQuarelia.PrinonoDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
+            result.Add("Prinono", 45, NameOf(CFOEA.ControleLaitierQuarelia.BallmannDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
             result.Add("Cot. Base", 50, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreCotisationBase), False, False, CBU.FieldSortMode.None, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Nb Fact.", 50, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreVachesFacturees), False, False, CBU.FieldSortMode.None, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Cont. Fact.", 80, NameOf(CFOEA.ControleLaitierQuarelia.TypeProtocoleFacture), False, False, CBU.FieldSortMode.None, typeProtocole)
@@ -403,7 +403,7 @@ Namespace Process.Extractions.Quarelia
             result.Add("Protocole", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeProtocoleCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Nb Cons.", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreConseilCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Conseil", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeConseilCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
-            result.Add("Prinono", -1, NameOf(CFOEA.ControleLaitierQuarelia.PrinonoDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
+            result.Add("Prinono", -1, NameOf(CFOEA.ControleLaitierQuarelia.BallmannDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
             ' The colour styles group columns by billed block: Style4 for the base fee, Style1 for
             ' the protocol, Style2 for advice, Style3 for sampler rental, and Style6 for the
             ' observations.
@@ -469,7 +469,7 @@ Namespace Process.Extractions.Quarelia
             result.Add("Protocole", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeProtocoleCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Nb Cons.", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreConseilCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Conseil", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeConseilCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
-            result.Add("Prinono", -1, NameOf(CFOEA.ControleLaitierQuarelia.PrinonoDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
+            result.Add("Prinono", -1, NameOf(CFOEA.ControleLaitierQuarelia.BallmannDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
             result.Add("Cot. Base", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreCotisationBase), False, False, CBU.FieldSortMode.None, CBU.FieldColorStyle.Style4, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Nb VL Fact.", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreVachesFacturees), False, False, CBU.FieldSortMode.None, CBU.FieldColorStyle.Style1, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Prot. Fact.", -1, NameOf(CFOEA.ControleLaitierQuarelia.TypeProtocoleFacture), False, False, CBU.FieldSortMode.None, CBU.FieldColorStyle.Style1, typeProtocole)
@@ -530,7 +530,7 @@ Namespace Process.Extractions.Quarelia
             result.Add("Protocole", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeProtocoleCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Nb Cons.", 75, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreConseilCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
             result.Add("Conseil", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleTypeConseilCalcule), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.Text)
-            result.Add("Prinono", -1, NameOf(CFOEA.ControleLaitierQuarelia.PrinonoDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
+            result.Add("Prinono", -1, NameOf(CFOEA.ControleLaitierQuarelia.BallmannDemiCotisationBase), True, False, CBU.FieldSortMode.None, CBU.FieldVisualType.CheckBox)
             result.Add("Cot. Base", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreCotisationBase), False, False, CBU.FieldSortMode.None, CBU.FieldColorStyle.Style4, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Nb VL Fact.", -1, NameOf(CFOEA.ControleLaitierQuarelia.LibelleNombreVachesFacturees), False, False, CBU.FieldSortMode.None, CBU.FieldColorStyle.Style1, CBU.FieldVisualType.RowStyleReadOnly)
             result.Add("Prot. Fact.", -1, NameOf(CFOEA.ControleLaitierQuarelia.TypeProtocoleFacture), False, False, CBU.FieldSortMode.None, CBU.FieldColorStyle.Style1, typeProtocole)
@@ -605,7 +605,7 @@ Namespace Process.Extractions.Quarelia
 
                     ' A herd exempt from the base fee gets no base fee tariff. Every other herd is
                     ' billed NombreCotisationBase units of COT_BASE.
-                    If controleLaitier.PrinonoExemptCotisationBase = False Then
+                    If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
                         articleCotisationBase.CodeCommande = -1
@@ -617,8 +617,8 @@ Namespace Process.Extractions.Quarelia
                     ' Ajout de l'article du protocole facturé.
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
-                    articleBase.Observations = If(controleLaitier.PrinonoExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.PrinonoDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO exempt de cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO", controleLaitier.LibelleListeControles)
 
                     ' Only the branches that set this flag allow the rental line added below.
                     Dim locationRobotAutorisee As Boolean = False
@@ -780,7 +780,7 @@ Namespace Process.Extractions.Quarelia
                     Dim articleBaseCO As New CFO.CdeArticle()
                     Dim articleLocationRobot As New CFO.CdeArticle()
 
-                    If controleLaitier.PrinonoExemptCotisationBase = False Then
+                    If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
                         articleCotisationBase.CodeCommande = -1
                         articleCotisationBase.NombreElement = controleLaitier.NombreCotisationBase
@@ -795,14 +795,14 @@ Namespace Process.Extractions.Quarelia
                     ' The CO_ line takes the same count as the VP_ line, so the two protocol
                     ' charges always cover the same number of cows.
                     articleBaseCO.NombreElement = controleLaitier.NombreVachesFacturees
-                    If controleLaitier.PrinonoExemptCotisationBase = True Then
+                    If controleLaitier.BallmannExemptCotisationBase = True Then
                         articleBase.Observations = controleLaitier.LibelleListeControles & " - Cheptel PRINONO exempt de cotisation"
                         articleBaseCO.Observations = controleLaitier.LibelleListeControles & " - Cheptel PRINONO exempt de cotisation"
                     Else
                         articleBase.Observations = controleLaitier.LibelleListeControles
                         articleBaseCO.Observations = controleLaitier.LibelleListeControles
                     End If
-                    If controleLaitier.PrinonoDemiCotisationBase = True Then
+                    If controleLaitier.BallmannDemiCotisationBase = True Then
                         articleBase.Observations = controleLaitier.LibelleListeControles & " - Cheptel PRINONO"
                         articleBaseCO.Observations = controleLaitier.LibelleListeControles & " - Cheptel PRINONO"
                     Else
@@ -950,7 +950,7 @@ Namespace Process.Extractions.Quarelia
                     Dim articleConseilDeltaEleveur As New CFO.CdeArticle()
                     Dim articleLocationRobot As New CFO.CdeArticle()
 
-                    If controleLaitier.PrinonoExemptCotisationBase = False Then
+                    If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
                         articleCotisationBase.CodeCommande = -1
@@ -962,8 +962,8 @@ Namespace Process.Extractions.Quarelia
                     ' Ajout de l'article champ "A4" ou "AR4"
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
-                    articleBase.Observations = If(controleLaitier.PrinonoExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.PrinonoDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
 
                     Dim locationRobotAutorisee As Boolean = False
                     ' The protocol is read from the row itself here; 2009 and 2010 read the same
@@ -1153,7 +1153,7 @@ Namespace Process.Extractions.Quarelia
                     Dim articleConseilDeltaEleveur As New CFO.CdeArticle()
                     Dim articleLocationRobot As New CFO.CdeArticle()
 
-                    If controleLaitier.PrinonoExemptCotisationBase = False Then
+                    If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
                         articleCotisationBase.CodeCommande = -1
@@ -1165,8 +1165,8 @@ Namespace Process.Extractions.Quarelia
                     ' Ajout de l'article champ "A4" ou "AR4"
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
-                    articleBase.Observations = If(controleLaitier.PrinonoExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.PrinonoDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
 
                     Dim locationRobotAutorisee As Boolean = False
                     Dim typeProtocolefacture As CEOA.TypageProtocolePeseeCL = controleLaitier.TypeProtocoleFacture
@@ -1335,7 +1335,7 @@ Namespace Process.Extractions.Quarelia
                     Dim articleConseilDeltaEleveur As New CFO.CdeArticle()
                     Dim articleLocationRobot As New CFO.CdeArticle()
 
-                    If controleLaitier.PrinonoExemptCotisationBase = False Then
+                    If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
                         articleCotisationBase.CodeCommande = -1
@@ -1347,8 +1347,8 @@ Namespace Process.Extractions.Quarelia
                     ' Ajout de l'article champ "A4" ou "AR4"
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
-                    articleBase.Observations = If(controleLaitier.PrinonoExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.PrinonoDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
 
                     Dim locationRobotAutorisee As Boolean = False
                     Dim typeProtocolefacture As CEOA.TypageProtocolePeseeCL = controleLaitier.TypeProtocoleFacture

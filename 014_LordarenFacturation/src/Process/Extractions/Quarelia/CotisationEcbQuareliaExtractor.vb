@@ -163,7 +163,7 @@ Namespace Process.Extractions.Quarelia
 
             ' Replaces the whole list rather than adding to it, so earlier ticks are lost on every
             ' search.
-            _Elements = Extractions.CotisationCpbCollection.Load(an, Me.InternalPrestation, departement, nbMax,
+            _Elements = CotisationCpbCollection.Load(an, Me.InternalPrestation, departement, nbMax,
                                                                  adhHcp, adhCpl, adhCpv, adhCplv, AddressOf HandleBaseFormEvents)
         End Sub
 

@@ -153,7 +153,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             ' Any automatic-debit authorisation held by the herd at period end switches the
             ' invoice to "P" (Prélèvement); otherwise it is "F" (Facture). Error 12 flags the case
             ' where only the holder has one.
-            If AdhesionPrelAuto.GetCount(_NumeroCheptel, _CatPrest, _DtFinPeriode) = 0 Then
+            If AdhesionPrelAuto.GetCount(_NumeroCheptel, _CatPrest, _DtFinPeriode, True) = 0 Then
                 _TypeFacture = "F"
                 _LibelleTypeFacture = "Facture"
             Else
@@ -183,20 +183,20 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             actifFamM = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
 
             ' A herd listed as both plain and mountain cannot be billed automatically. The
-            ' computed value records FamPM, but the billed value is left undefined so someone has
+            ' computed value records PlaineMontagne, but the billed value is left undefined so someone has
             ' to choose; error 41 reports it during special billing.
             If actifFamP And actifFamM Then
-                _SubventionFamCalcule = TypeSubventionFam.FamPM
+                _SubventionFamCalcule = TypeSubventionFam.PlaineMontagne
                 _SubventionFamFacture = TypeSubventionFam.NonDefini
             ElseIf actifFamP And Not actifFamM Then
-                _SubventionFamCalcule = TypeSubventionFam.FamPPlaine
-                _SubventionFamFacture = TypeSubventionFam.FamPPlaine
+                _SubventionFamCalcule = TypeSubventionFam.Plaine
+                _SubventionFamFacture = TypeSubventionFam.Plaine
             ElseIf Not actifFamP And actifFamM Then
-                _SubventionFamCalcule = TypeSubventionFam.FamPMontagne
-                _SubventionFamFacture = TypeSubventionFam.FamPMontagne
+                _SubventionFamCalcule = TypeSubventionFam.Montagne
+                _SubventionFamFacture = TypeSubventionFam.Montagne
             Else
-                _SubventionFamCalcule = TypeSubventionFam.Aucune
-                _SubventionFamFacture = TypeSubventionFam.Aucune
+                _SubventionFamCalcule = TypeSubventionFam.Aucun
+                _SubventionFamFacture = TypeSubventionFam.Aucun
             End If
 
             ' Passages are sorted by control date and only the first three feed Controle1 to
@@ -484,8 +484,8 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End If
             ' The first count is for the holder, the second for the herd itself. When only the
             ' holder has an authorisation, the invoice type set in the constructor stays "F".
-            Dim prelevFinPeriodeEleveur As Integer = AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), _CatPrest, _DtFinPeriode)
-            Dim prelevFinPeriodeCheptel As Integer = AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, _CatPrest, _DtFinPeriode)
+            Dim prelevFinPeriodeEleveur As Integer = AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), _CatPrest, _DtFinPeriode, True)
+            Dim prelevFinPeriodeCheptel As Integer = AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, _CatPrest, _DtFinPeriode, True)
             If prelevFinPeriodeEleveur <> 0 And prelevFinPeriodeCheptel = 0 Then
                 _Errors.Add(12, "Le cheptel '{0}' a une autorisation de prélèvement active pour le contrôle laitier, mais elle ne correspond pas au détenteur 'FR {1}' actif sur ce cheptel en fin de période. Par précaution, la prestation à facturer est initialisée en mode 'Facture'. Il faut corriger l'autorisation de prélèvement enregistrée et relancer la recherche pour repasser en mode 'Prélèvement'.",
                             _Cheptel.FormattedNumeroTiers, _Cheptel.NumeroCheptel.NumeroDetenteur)
@@ -585,28 +585,28 @@ Namespace Facturation.Objets.Extractions.GaldeNia
 
             ' Subsidy consistency is checked only for special billing runs.
             If _FacturationSpeciale Then
-                If _SubventionFamCalcule = TypeSubventionFam.FamPM Then
+                If _SubventionFamCalcule = TypeSubventionFam.PlaineMontagne Then
                     _Errors.Add(41, "Impossible de déterminer la subvention France Agrimer à appliquer pour cet élevage car il est présent dans les 2 listes 'Plaine' et 'Montagne'.")
                 End If
-                If (_ConseilNonValide Or _TypeConseilCalcule = TypageConseilCL.NonApplicable) And SubventionFamCalcule = TypeSubventionFam.FamPPlaine Then
+                If (_ConseilNonValide Or _TypeConseilCalcule = TypageConseilCL.NonDefini) And SubventionFamCalcule = TypeSubventionFam.Plaine Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Plaine', mais il ne reçoit aucun conseil ou le type de conseil n'est pas valide.")
                 End If
-                If (_ConseilNonValide Or _TypeConseilCalcule = TypageConseilCL.NonApplicable) And SubventionFamCalcule = TypeSubventionFam.FamPMontagne Then
+                If (_ConseilNonValide Or _TypeConseilCalcule = TypageConseilCL.NonDefini) And SubventionFamCalcule = TypeSubventionFam.Montagne Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Montagne', mais il ne reçoit aucun conseil ou le type de conseil n'est pas valide.")
                 End If
-                If (_ConseilNonValide Or _TypeConseilCalcule = TypageConseilCL.NonApplicable) And SubventionFamCalcule = TypeSubventionFam.FamPM Then
+                If (_ConseilNonValide Or _TypeConseilCalcule = TypageConseilCL.NonDefini) And SubventionFamCalcule = TypeSubventionFam.PlaineMontagne Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Plaine' et 'Montagne', mais il ne reçoit aucun conseil ou le type de conseil n'est pas valide.")
                 End If
 
                 ' A subsidised herd is expected to be billed exactly one advisory unit.
                 ' _NbConseilCalcule is 0 for the types without advisory and 1 otherwise.
-                If _NbConseilCalcule <> 1 And SubventionFamCalcule = TypeSubventionFam.FamPPlaine Then
+                If _NbConseilCalcule <> 1 And SubventionFamCalcule = TypeSubventionFam.Plaine Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Plaine', mais la quantité de conseil facturée n'est pas égale à '1'.")
                 End If
-                If _NbConseilCalcule <> 1 And SubventionFamCalcule = TypeSubventionFam.FamPMontagne Then
+                If _NbConseilCalcule <> 1 And SubventionFamCalcule = TypeSubventionFam.Montagne Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Montagne', mais la quantité de conseil facturée n'est pas égale à '1'.")
                 End If
-                If _NbConseilCalcule <> 1 And SubventionFamCalcule = TypeSubventionFam.FamPM Then
+                If _NbConseilCalcule <> 1 And SubventionFamCalcule = TypeSubventionFam.PlaineMontagne Then
                     _Errors.Add(42, "Cet élevage figure dans la liste à subventionner France Agrimer sur le conseil 'Plaine' et 'Montagne', mais la quantité de conseil facturée n'est pas égale à '1'.")
                 End If
 
@@ -1134,13 +1134,13 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End Get
         End Property
         ''' <summary>
-        ''' True for the advisory types that bring no advisory quantity. NonApplicable is not listed
+        ''' True for the advisory types that bring no advisory quantity. NonDefini is not listed
         ''' here, although Calculer also bills 0 for it.
         ''' </summary>
         Public ReadOnly Property AbsenceConseilCalcule As Boolean
             Get
                 Select Case _TypeConseilCalcule
-                    Case TypageConseilCL.ConseilNonIntegre, TypageConseilCL.Formule3Ans2018, TypageConseilCL.Formule3Ans3A2014, TypageConseilCL.Formule3Ans3A2010
+                    Case TypageConseilCL.Aucun, TypageConseilCL.Formule3Ans2018, TypageConseilCL.Formule3Ans3A2014, TypageConseilCL.Formule3Ans3A2010
                         Return True
                     Case Else
                         Return False
@@ -1537,7 +1537,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             _ConseilNonValide = False
             ' These types bring no advisory quantity; every other type is billed 1.
             Select Case _TypeConseilCalcule
-                Case TypageConseilCL.NonApplicable, TypageConseilCL.ConseilNonIntegre, TypageConseilCL.Formule3Ans2018, TypageConseilCL.Formule3Ans3A2014, TypageConseilCL.Formule3Ans3A2010
+                Case TypageConseilCL.NonDefini, TypageConseilCL.Aucun, TypageConseilCL.Formule3Ans2018, TypageConseilCL.Formule3Ans3A2014, TypageConseilCL.Formule3Ans3A2010
                     _NbConseilCalcule = 0
                 Case Else
                     _NbConseilCalcule = 1

@@ -261,12 +261,12 @@ Namespace Facturation.Process.Extractions.GaldeNia
             Next
 
             Dim lstSubventionsFam As New TypeSubventionFamComboItemCollection
-            ' The subsidy choices include "?" for an undetermined subsidy. Hors_Cahier_des_charges
+            ' The subsidy choices include "?" for an undetermined subsidy. PlaineMontagne
             ' is not offered here, although order generation handles it.
-            lstSubventionsFam.Add(TypeSubventionFam.AIndéterminer, "?")
-            lstSubventionsFam.Add(TypeSubventionFam.SubvP, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvP))
-            lstSubventionsFam.Add(TypeSubventionFam.SubvM, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvM))
-            lstSubventionsFam.Add(TypeSubventionFam.SubvI, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvI))
+            lstSubventionsFam.Add(TypeSubventionFam.NonDefini, "?")
+            lstSubventionsFam.Add(TypeSubventionFam.Aucun, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Aucun))
+            lstSubventionsFam.Add(TypeSubventionFam.Plaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Plaine))
+            lstSubventionsFam.Add(TypeSubventionFam.Montagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Montagne))
 
             Dim facturationSpeciale As Boolean = EstFacturationSpeciale(New Annee(2016), periode)
 
@@ -340,10 +340,10 @@ Namespace Facturation.Process.Extractions.GaldeNia
             Next
 
             Dim lstSubventionsFam As New TypeSubventionFamComboItemCollection
-            lstSubventionsFam.Add(TypeSubventionFam.AIndéterminer, "?")
-            lstSubventionsFam.Add(TypeSubventionFam.SubvP, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvP))
-            lstSubventionsFam.Add(TypeSubventionFam.SubvM, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvM))
-            lstSubventionsFam.Add(TypeSubventionFam.SubvI, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvI))
+            lstSubventionsFam.Add(TypeSubventionFam.NonDefini, "?")
+            lstSubventionsFam.Add(TypeSubventionFam.Aucun, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Aucun))
+            lstSubventionsFam.Add(TypeSubventionFam.Plaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Plaine))
+            lstSubventionsFam.Add(TypeSubventionFam.Montagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Montagne))
 
             Dim facturationSpeciale As Boolean = EstFacturationSpeciale(New Annee(2017), periode)
 
@@ -412,10 +412,10 @@ Namespace Facturation.Process.Extractions.GaldeNia
             Next
 
             Dim lstSubventionsFam As New TypeSubventionFamComboItemCollection
-            lstSubventionsFam.Add(TypeSubventionFam.AIndéterminer, "?")
-            lstSubventionsFam.Add(TypeSubventionFam.SubvP, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvP))
-            lstSubventionsFam.Add(TypeSubventionFam.SubvM, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvM))
-            lstSubventionsFam.Add(TypeSubventionFam.SubvI, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.SubvI))
+            lstSubventionsFam.Add(TypeSubventionFam.NonDefini, "?")
+            lstSubventionsFam.Add(TypeSubventionFam.Aucun, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Aucun))
+            lstSubventionsFam.Add(TypeSubventionFam.Plaine, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Plaine))
+            lstSubventionsFam.Add(TypeSubventionFam.Montagne, TypeSubventionFamConverter.ToLibelle(TypeSubventionFam.Montagne))
 
             Dim facturationSpeciale As Boolean = EstFacturationSpeciale(New Annee(2018), periode)
 
@@ -555,25 +555,25 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
                     Select Case item.TypeProtocolePeseeFacture
                         Case TypageProtocolePeseeCL.A11 : cdeVachesFacturees.Tag = "VP_A11"
-                        Case TypageProtocolePeseeCL.A11C : cdeVachesFacturees.Tag = "VP_A11_C"
+                        Case TypageProtocolePeseeCL.A11Compteur : cdeVachesFacturees.Tag = "VP_A11_C"
                         ' Robot protocols also set the flag that drives the R_LOC_PR_R article
                         ' further down.
-                        Case TypageProtocolePeseeCL.AutoR : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR11"
+                        Case TypageProtocolePeseeCL.AR11 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR11"
                         Case TypageProtocolePeseeCL.A9 : cdeVachesFacturees.Tag = "VP_A9"
-                        Case TypageProtocolePeseeCL.ATT : cdeVachesFacturees.Tag = "VP_AT11"
+                        Case TypageProtocolePeseeCL.AT11 : cdeVachesFacturees.Tag = "VP_AT11"
                         Case TypageProtocolePeseeCL.B11 : cdeVachesFacturees.Tag = "VP_B11"
-                        Case TypageProtocolePeseeCL.BAutoR : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR11"
-                        Case TypageProtocolePeseeCL.CZ11COLL : cdeVachesFacturees.Tag = "VP_CZ11_C"
-                        Case TypageProtocolePeseeCL.CZ11LAIT : cdeVachesFacturees.Tag = "VP_CZ11_L"
-                        Case TypageProtocolePeseeCL.AZ11LAIT : cdeVachesFacturees.Tag = "VP_AZ11_L"
-                        Case TypageProtocolePeseeCL.BAutoR8 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR8"
-                        Case TypageProtocolePeseeCL.BAutoR6 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR6"
-                        Case TypageProtocolePeseeCL.BZ11C : cdeVachesFacturees.Tag = "VP_BZ11_C"
-                        Case TypageProtocolePeseeCL.BZ11L : cdeVachesFacturees.Tag = "VP_BZ11_L"
-                        Case TypageProtocolePeseeCL.BZ9L : cdeVachesFacturees.Tag = "VP_BZ9_L"
-                        Case TypageProtocolePeseeCL.AZ11LAIT : cdeVachesFacturees.Tag = "VP_AZ11_L"
-                        Case TypageProtocolePeseeCL.BAutoZ9 : cdeVachesFacturees.Tag = "VP_AZ9"
-                        Case TypageProtocolePeseeCL.A6BIS : cdeVachesFacturees.Tag = "VP_A6_TT"
+                        Case TypageProtocolePeseeCL.BR11 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR11"
+                        Case TypageProtocolePeseeCL.CZ11Compteur : cdeVachesFacturees.Tag = "VP_CZ11_C"
+                        Case TypageProtocolePeseeCL.CZ11Lacto : cdeVachesFacturees.Tag = "VP_CZ11_L"
+                        Case TypageProtocolePeseeCL.AZ11Lacto : cdeVachesFacturees.Tag = "VP_AZ11_L"
+                        Case TypageProtocolePeseeCL.BR8 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR8"
+                        Case TypageProtocolePeseeCL.BR6 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR6"
+                        Case TypageProtocolePeseeCL.BZ11Compteur : cdeVachesFacturees.Tag = "VP_BZ11_C"
+                        Case TypageProtocolePeseeCL.BZ11Lacto : cdeVachesFacturees.Tag = "VP_BZ11_L"
+                        Case TypageProtocolePeseeCL.BZ9Lacto : cdeVachesFacturees.Tag = "VP_BZ9_L"
+                        Case TypageProtocolePeseeCL.AZ11Lacto : cdeVachesFacturees.Tag = "VP_AZ11_L"
+                        Case TypageProtocolePeseeCL.AZ9 : cdeVachesFacturees.Tag = "VP_AZ9"
+                        Case TypageProtocolePeseeCL.A6TruTest : cdeVachesFacturees.Tag = "VP_A6_TT"
                         Case TypageProtocolePeseeCL.CZ6 : cdeVachesFacturees.Tag = "VP_CZ6"
                         Case TypageProtocolePeseeCL.CZ8 : cdeVachesFacturees.Tag = "VP_CZ8"
 
@@ -600,29 +600,29 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     cdeSubventionMontagne.NombreElement = Decimal.One
 
                     Select Case TypeConseilCLDictionary.GiveTypeAdhesionSimplifiee(item.TypeConseilFacture)
-                        Case TypageConseilCL.ConseilElite
+                        Case TypageConseilCL.Elite
 
                             If facturationSpeciale Then
                                 ' In the special billing period the subsidy choice decides which
                                 ' articles are billed. Undetermined, out-of-spec and any other
-                                ' value drop the herd without a message. SubvP bills the ordinary
-                                ' advice article and needs at least one advice. SubvM and SubvI
+                                ' value drop the herd without a message. Aucun bills the ordinary
+                                ' advice article and needs at least one advice. Plaine and Montagne
                                 ' need exactly one advice. They bill a subsidised advice article
                                 ' plus a one-unit aid article instead of the ordinary advice
                                 ' article, and they replace the order comment copied from the row.
                                 Select Case item.SubventionFamFacture
-                                    Case TypeSubventionFam.AIndéterminer
+                                    Case TypeSubventionFam.NonDefini
                                         ' Rien
                                         Continue For
-                                    Case TypeSubventionFam.Hors_Cahier_des_charges
+                                    Case TypeSubventionFam.PlaineMontagne
                                         ' Rien
                                         Continue For
-                                    Case TypeSubventionFam.SubvP
+                                    Case TypeSubventionFam.Aucun
                                         If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                                         cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_ELITE")
                                         cdeConseilsFactures.Tag = "CO_ELITE"
-                                    Case TypeSubventionFam.SubvM
+                                    Case TypeSubventionFam.Plaine
                                         If item.NombreConseilFacture <> Decimal.One Then Continue For
 
                                         cdeSubventionPlaine.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_ELI_FA1")
@@ -630,7 +630,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                         cdeSubventionMontagne.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "AIDE_FAM_P")
                                         cdeSubventionMontagne.Tag = "AIDE_FAM_P"
                                         cde.Commentaire = "Subventionné France Agrimer - Conseil 'Plaine'"
-                                    Case TypeSubventionFam.SubvI
+                                    Case TypeSubventionFam.Montagne
                                         If item.NombreConseilFacture <> Decimal.One Then Continue For
 
                                         cdeSubventionPlaine.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_ELI_FA3")
@@ -651,22 +651,22 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 cdeConseilsFactures.Tag = "CO_ELITE"
                             End If
 
-                        Case TypageConseilCL.ConseilPro
+                        Case TypageConseilCL.Pro
 
                             If facturationSpeciale Then
                                 Select Case item.SubventionFamFacture
-                                    Case TypeSubventionFam.AIndéterminer
+                                    Case TypeSubventionFam.NonDefini
                                         ' Rien
                                         Continue For
-                                    Case TypeSubventionFam.Hors_Cahier_des_charges
+                                    Case TypeSubventionFam.PlaineMontagne
                                         ' Rien
                                         Continue For
-                                    Case TypeSubventionFam.SubvP
+                                    Case TypeSubventionFam.Aucun
                                         If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                                         cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_PRO")
                                         cdeConseilsFactures.Tag = "CO_PRO"
-                                    Case TypeSubventionFam.SubvM
+                                    Case TypeSubventionFam.Plaine
                                         If item.NombreConseilFacture <> Decimal.One Then Continue For
 
                                         cdeSubventionPlaine.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_PRO_FA1")
@@ -674,7 +674,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                         cdeSubventionMontagne.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "AIDE_FAM_P")
                                         cdeSubventionMontagne.Tag = "AIDE_FAM_P"
                                         cde.Commentaire = "Subventionné France Agrimer - Conseil 'Plaine'"
-                                    Case TypeSubventionFam.SubvI
+                                    Case TypeSubventionFam.Montagne
                                         If item.NombreConseilFacture <> Decimal.One Then Continue For
 
                                         cdeSubventionPlaine.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_PRO_FA3")
@@ -692,22 +692,22 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 cdeConseilsFactures.Tag = "CO_PRO"
                             End If
 
-                        Case TypageConseilCL.ConseilMini
+                        Case TypageConseilCL.Mini
 
                             If facturationSpeciale Then
                                 Select Case item.SubventionFamFacture
-                                    Case TypeSubventionFam.AIndéterminer
+                                    Case TypeSubventionFam.NonDefini
                                         ' Rien
                                         Continue For
-                                    Case TypeSubventionFam.Hors_Cahier_des_charges
+                                    Case TypeSubventionFam.PlaineMontagne
                                         ' Rien
                                         Continue For
-                                    Case TypeSubventionFam.SubvP
+                                    Case TypeSubventionFam.Aucun
                                         If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                                         cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_MINI")
                                         cdeConseilsFactures.Tag = "CO_MINI"
-                                    Case TypeSubventionFam.SubvM
+                                    Case TypeSubventionFam.Plaine
                                         If item.NombreConseilFacture <> Decimal.One Then Continue For
 
                                         cdeSubventionPlaine.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_STD_FA1")
@@ -715,7 +715,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                         cdeSubventionMontagne.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "AIDE_FAM_P")
                                         cdeSubventionMontagne.Tag = "AIDE_FAM_P"
                                         cde.Commentaire = "Subventionné France Agrimer - Conseil 'Plaine'"
-                                    Case TypeSubventionFam.SubvI
+                                    Case TypeSubventionFam.Montagne
                                         If item.NombreConseilFacture <> Decimal.One Then Continue For
 
                                         cdeSubventionPlaine.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CO_STD_FA3")
@@ -735,12 +735,12 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
                         ' No advice tariff is loaded for a herd without advice, so its advice
                         ' article is skipped when articles are added further down. In the special
-                        ' period only a SubvP herd may be billed without advice; any other subsidy
+                        ' period only an Aucun herd may be billed without advice; any other subsidy
                         ' value drops the herd.
-                        Case TypageConseilCL.AucunConseil
+                        Case TypageConseilCL.Aucun
 
                             If facturationSpeciale Then
-                                If item.SubventionFamFacture <> TypeSubventionFam.SubvP Then
+                                If item.SubventionFamFacture <> TypeSubventionFam.Aucun Then
                                     Continue For
                                 Else
                                     cdeConseilsFactures.Selected = False
@@ -789,9 +789,9 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                                     cdeVachesFacturees.Tag)
                         Continue For
                     ElseIf facturationSpeciale Then
-                        ' For SubvI and SubvM the subsidy articles are checked instead of the
+                        ' For Montagne and Plaine the subsidy articles are checked instead of the
                         ' ordinary advice article, which those paths leave without a tariff.
-                        If item.SubventionFamFacture = TypeSubventionFam.SubvI Or item.SubventionFamFacture = TypeSubventionFam.SubvM Then
+                        If item.SubventionFamFacture = TypeSubventionFam.Montagne Or item.SubventionFamFacture = TypeSubventionFam.Plaine Then
                             If cdeSubventionPlaine IsNot Nothing AndAlso (cdeSubventionPlaine.NombreElement > Decimal.Zero And cdeSubventionPlaine.TarifArticle Is Nothing) Then
                                 UserMessage.MessageCritical("Tarif non trouvé !",
                                                             "Le tarif '{0}' n'a pas pu être initialisé correctement.",
@@ -975,25 +975,25 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
                     Select Case item.TypeProtocolePeseeFacture
                         Case TypageProtocolePeseeCL.A11 : cdeVachesFacturees.Tag = "VP_A11"
-                        Case TypageProtocolePeseeCL.A11C : cdeVachesFacturees.Tag = "VP_A11_C"
+                        Case TypageProtocolePeseeCL.A11Compteur : cdeVachesFacturees.Tag = "VP_A11_C"
                         ' 2017 adds the A6 and A8 robot protocols, and both set the rental flag.
-                        Case TypageProtocolePeseeCL.A6Auto_R : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR6"
-                        Case TypageProtocolePeseeCL.A8Auto_R : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR8"
-                        Case TypageProtocolePeseeCL.AutoR : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR11"
+                        Case TypageProtocolePeseeCL.AR6 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR6"
+                        Case TypageProtocolePeseeCL.AR8 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR8"
+                        Case TypageProtocolePeseeCL.AR11 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_AR11"
                         Case TypageProtocolePeseeCL.A9 : cdeVachesFacturees.Tag = "VP_A9"
-                        Case TypageProtocolePeseeCL.ATT : cdeVachesFacturees.Tag = "VP_AT11"
+                        Case TypageProtocolePeseeCL.AT11 : cdeVachesFacturees.Tag = "VP_AT11"
                         Case TypageProtocolePeseeCL.B11 : cdeVachesFacturees.Tag = "VP_B11"
-                        Case TypageProtocolePeseeCL.BAutoR : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR11"
-                        Case TypageProtocolePeseeCL.CZ11COLL : cdeVachesFacturees.Tag = "VP_CZ11_C"
-                        Case TypageProtocolePeseeCL.CZ11LAIT : cdeVachesFacturees.Tag = "VP_CZ11_L"
-                        Case TypageProtocolePeseeCL.BAutoR8 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR8"
-                        Case TypageProtocolePeseeCL.BAutoR6 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR6"
-                        Case TypageProtocolePeseeCL.BZ11C : cdeVachesFacturees.Tag = "VP_BZ11_C"
-                        Case TypageProtocolePeseeCL.BZ11L : cdeVachesFacturees.Tag = "VP_BZ11_L"
-                        Case TypageProtocolePeseeCL.BZ9L : cdeVachesFacturees.Tag = "VP_BZ9_L"
-                        Case TypageProtocolePeseeCL.AZ11LAIT : cdeVachesFacturees.Tag = "VP_AZ11_L"
-                        Case TypageProtocolePeseeCL.BAutoZ9 : cdeVachesFacturees.Tag = "VP_AZ9"
-                        Case TypageProtocolePeseeCL.A6BIS : cdeVachesFacturees.Tag = "VP_A6_TT"
+                        Case TypageProtocolePeseeCL.BR11 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR11"
+                        Case TypageProtocolePeseeCL.CZ11Compteur : cdeVachesFacturees.Tag = "VP_CZ11_C"
+                        Case TypageProtocolePeseeCL.CZ11Lacto : cdeVachesFacturees.Tag = "VP_CZ11_L"
+                        Case TypageProtocolePeseeCL.BR8 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR8"
+                        Case TypageProtocolePeseeCL.BR6 : cheptelLPRandARGRobot = True : cdeVachesFacturees.Tag = "VP_BR6"
+                        Case TypageProtocolePeseeCL.BZ11Compteur : cdeVachesFacturees.Tag = "VP_BZ11_C"
+                        Case TypageProtocolePeseeCL.BZ11Lacto : cdeVachesFacturees.Tag = "VP_BZ11_L"
+                        Case TypageProtocolePeseeCL.BZ9Lacto : cdeVachesFacturees.Tag = "VP_BZ9_L"
+                        Case TypageProtocolePeseeCL.AZ11Lacto : cdeVachesFacturees.Tag = "VP_AZ11_L"
+                        Case TypageProtocolePeseeCL.AZ9 : cdeVachesFacturees.Tag = "VP_AZ9"
+                        Case TypageProtocolePeseeCL.A6TruTest : cdeVachesFacturees.Tag = "VP_A6_TT"
                         Case TypageProtocolePeseeCL.CZ6 : cdeVachesFacturees.Tag = "VP_CZ6"
                         Case TypageProtocolePeseeCL.CZ8 : cdeVachesFacturees.Tag = "VP_CZ8"
                         Case TypageProtocolePeseeCL.AT6 : cdeVachesFacturees.Tag = "VP_AT6"
@@ -1017,27 +1017,27 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     ' subsidy handling. A zero or negative advice count drops the herd even though
                     ' an advice type is billed.
                     Select Case TypeConseilCLDictionary.GiveTypeAdhesionSimplifiee(item.TypeConseilFacture)
-                        Case TypageConseilCL.CHPERF
+                        Case TypageConseilCL.Forfait15H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_15H")
                             cdeConseilsFactures.Tag = "CONS_15H"
-                        Case TypageConseilCL.ELITE
+                        Case TypageConseilCL.Forfait20H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_20H")
                             cdeConseilsFactures.Tag = "CONS_20H"
-                        Case TypageConseilCL.PRO
+                        Case TypageConseilCL.Forfait25H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_25H")
                             cdeConseilsFactures.Tag = "CONS_25H"
-                        Case TypageConseilCL.PREST
+                        Case TypageConseilCL.Forfait30H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_30H")
                             cdeConseilsFactures.Tag = "CONS_30H"
-                        Case TypageConseilCL.MINI
+                        Case TypageConseilCL.Forfait35H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_35H")
@@ -1045,7 +1045,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
                         ' No tariff is loaded here, so a herd without advice gets no advice
                         ' article.
-                        Case TypageConseilCL.AucunConseil
+                        Case TypageConseilCL.Aucun
                             cdeConseilsFactures.Selected = False
 
                         Case Else
@@ -1206,25 +1206,25 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     ' flag, and no rental article is built.
                     Select Case item.TypeProtocolePeseeFacture
                         Case TypageProtocolePeseeCL.A11 : cdeVachesFacturees.Tag = "VP_A11"
-                        Case TypageProtocolePeseeCL.A11C : cdeVachesFacturees.Tag = "VP_A11_C"
-                        Case TypageProtocolePeseeCL.A11M : cdeVachesFacturees.Tag = "VP_A11_M"
-                        Case TypageProtocolePeseeCL.A6Auto_R : cdeVachesFacturees.Tag = "VP_AR6"
-                        Case TypageProtocolePeseeCL.A8Auto_R : cdeVachesFacturees.Tag = "VP_AR8"
-                        Case TypageProtocolePeseeCL.AutoR : cdeVachesFacturees.Tag = "VP_AR11"
+                        Case TypageProtocolePeseeCL.A11Compteur : cdeVachesFacturees.Tag = "VP_A11_C"
+                        Case TypageProtocolePeseeCL.A11Monotraite : cdeVachesFacturees.Tag = "VP_A11_M"
+                        Case TypageProtocolePeseeCL.AR6 : cdeVachesFacturees.Tag = "VP_AR6"
+                        Case TypageProtocolePeseeCL.AR8 : cdeVachesFacturees.Tag = "VP_AR8"
+                        Case TypageProtocolePeseeCL.AR11 : cdeVachesFacturees.Tag = "VP_AR11"
                         Case TypageProtocolePeseeCL.A9 : cdeVachesFacturees.Tag = "VP_A9"
-                        Case TypageProtocolePeseeCL.ATT : cdeVachesFacturees.Tag = "VP_AT11"
+                        Case TypageProtocolePeseeCL.AT11 : cdeVachesFacturees.Tag = "VP_AT11"
                         Case TypageProtocolePeseeCL.B11 : cdeVachesFacturees.Tag = "VP_B11"
-                        Case TypageProtocolePeseeCL.BAutoR : cdeVachesFacturees.Tag = "VP_BR11"
-                        Case TypageProtocolePeseeCL.CZ11COLL : cdeVachesFacturees.Tag = "VP_CZ11_C"
-                        Case TypageProtocolePeseeCL.CZ11LAIT : cdeVachesFacturees.Tag = "VP_CZ11_L"
-                        Case TypageProtocolePeseeCL.BAutoR8 : cdeVachesFacturees.Tag = "VP_BR8"
-                        Case TypageProtocolePeseeCL.BAutoR6 : cdeVachesFacturees.Tag = "VP_BR6"
-                        Case TypageProtocolePeseeCL.BZ11C : cdeVachesFacturees.Tag = "VP_BZ11_C"
-                        Case TypageProtocolePeseeCL.BZ11L : cdeVachesFacturees.Tag = "VP_BZ11_L"
-                        Case TypageProtocolePeseeCL.BZ9L : cdeVachesFacturees.Tag = "VP_BZ9_L"
-                        Case TypageProtocolePeseeCL.AZ11LAIT : cdeVachesFacturees.Tag = "VP_AZ11_L"
-                        Case TypageProtocolePeseeCL.BAutoZ9 : cdeVachesFacturees.Tag = "VP_AZ9"
-                        Case TypageProtocolePeseeCL.A6BIS : cdeVachesFacturees.Tag = "VP_A6_TT"
+                        Case TypageProtocolePeseeCL.BR11 : cdeVachesFacturees.Tag = "VP_BR11"
+                        Case TypageProtocolePeseeCL.CZ11Compteur : cdeVachesFacturees.Tag = "VP_CZ11_C"
+                        Case TypageProtocolePeseeCL.CZ11Lacto : cdeVachesFacturees.Tag = "VP_CZ11_L"
+                        Case TypageProtocolePeseeCL.BR8 : cdeVachesFacturees.Tag = "VP_BR8"
+                        Case TypageProtocolePeseeCL.BR6 : cdeVachesFacturees.Tag = "VP_BR6"
+                        Case TypageProtocolePeseeCL.BZ11Compteur : cdeVachesFacturees.Tag = "VP_BZ11_C"
+                        Case TypageProtocolePeseeCL.BZ11Lacto : cdeVachesFacturees.Tag = "VP_BZ11_L"
+                        Case TypageProtocolePeseeCL.BZ9Lacto : cdeVachesFacturees.Tag = "VP_BZ9_L"
+                        Case TypageProtocolePeseeCL.AZ11Lacto : cdeVachesFacturees.Tag = "VP_AZ11_L"
+                        Case TypageProtocolePeseeCL.AZ9 : cdeVachesFacturees.Tag = "VP_AZ9"
+                        Case TypageProtocolePeseeCL.A6TruTest : cdeVachesFacturees.Tag = "VP_A6_TT"
                         Case TypageProtocolePeseeCL.CZ6 : cdeVachesFacturees.Tag = "VP_CZ6"
                         Case TypageProtocolePeseeCL.CZ8 : cdeVachesFacturees.Tag = "VP_CZ8"
                         Case TypageProtocolePeseeCL.AT6 : cdeVachesFacturees.Tag = "VP_AT6"
@@ -1245,33 +1245,33 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     cdeConseilsFactures.NombreElement = item.NombreConseilFacture
 
                     Select Case TypeConseilCLDictionary.GiveTypeAdhesionSimplifiee(item.TypeConseilFacture)
-                        Case TypageConseilCL.CHPERF
+                        Case TypageConseilCL.Forfait15H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_15H")
                             cdeConseilsFactures.Tag = "CONS_15H"
-                        Case TypageConseilCL.ELITE
+                        Case TypageConseilCL.Forfait20H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_20H")
                             cdeConseilsFactures.Tag = "CONS_20H"
-                        Case TypageConseilCL.PRO
+                        Case TypageConseilCL.Forfait25H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_25H")
                             cdeConseilsFactures.Tag = "CONS_25H"
-                        Case TypageConseilCL.PREST
+                        Case TypageConseilCL.Forfait30H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_30H")
                             cdeConseilsFactures.Tag = "CONS_30H"
-                        Case TypageConseilCL.MINI
+                        Case TypageConseilCL.Forfait35H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_35H")
                             cdeConseilsFactures.Tag = "CONS_35H"
                         ' GEAGRI40 advice is billed only in 2018.
-                        Case TypageConseilCL.GEAGRI40
+                        Case TypageConseilCL.Forfait40H
                             If item.NombreConseilFacture <= Decimal.Zero Then Continue For
 
                             cdeConseilsFactures.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", "CONS_40H")
@@ -1279,7 +1279,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
                         ' No tariff is loaded here, so a herd without advice gets no advice
                         ' article.
-                        Case TypageConseilCL.AucunConseil
+                        Case TypageConseilCL.Aucun
                             cdeConseilsFactures.Selected = False
 
                         Case Else

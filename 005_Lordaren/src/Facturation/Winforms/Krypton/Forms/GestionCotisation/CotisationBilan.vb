@@ -194,12 +194,12 @@ Public NotInheritable Class CotisationBilan
 
 #Region "Traitement des informations en cours"
 
-	Protected Overrides Sub BeginExecQueryAction(ByVal e As Data.BeginExecQueryEventArgs)
+	Protected Overrides Sub BeginExecQueryAction(ByVal e As GallaTor.Data.BeginExecQueryEventArgs)
 		MyBase.BeginExecQueryAction(e)
 		StatusSetInfo(UI.Core.FormIcons.Loupe, "Recherche des cotisations extraites ...")
 	End Sub
 
-	Protected Overrides Sub BeginLoadDataAction(ByVal e As Data.BeginLoadDataEventArgs)
+	Protected Overrides Sub BeginLoadDataAction(ByVal e As GallaTor.Data.BeginLoadDataEventArgs)
 		MyBase.BeginLoadDataAction(e)
 		StatusSetInfo(UI.Core.FormIcons.Import, "Chargement des données ...")
 	End Sub

@@ -7,7 +7,6 @@ Partial Public NotInheritable Class MajCotisation
     Implements IMajCotisationForm
 
 #Region " Contrôles "
-    Private Property dBindCotisation As System.Windows.Forms.BindingSource
     Private WithEvents panFacturationBouclesR2 As ComponentFactory.Krypton.Toolkit.KryptonPanel
     Private WithEvents txtNbFactBouclesR2_BREB As GallaTor.Winforms.Krypton.Controls.LabeledDecimalTextBox
     Private WithEvents txtNbFactBouclesR2Conv_BREB As GallaTor.Winforms.Krypton.Controls.LabeledDecimalTextBox
@@ -39,7 +38,7 @@ Partial Public NotInheritable Class MajCotisation
     Private _Disposed As Boolean = False
 #End Region
 
-    Public Event CotisationUpdated As EventHandler(Of Objets.CotisationUpdatedEventArgs) Implements IMajCotisationForm.CotisationUpdated
+    ' CotisationUpdated and dBindCotisation stand in MajCotisation.vb and MajCotisation.Designer.vb.
 
     ''' <summary>
     ''' Throws ArgumentNullException when either argument is Nothing. Construction order: copy and
