@@ -155,10 +155,16 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteButtonSpecStyle Type { get; set; } = PaletteButtonSpecStyle.Generic;
         public ButtonEnabled Enabled { get; set; } = ButtonEnabled.Container;
         public bool Visible { get; set; } = true;
+        /// <summary>The command executed when the button is clicked.</summary>
+        public KryptonCommand KryptonCommand { get; set; }
 
         public event EventHandler Click;
 
-        public void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
+        public void PerformClick()
+        {
+            Click?.Invoke(this, EventArgs.Empty);
+            KryptonCommand?.PerformExecute();
+        }
     }
 
     public class ButtonSpecCollection : List<ButtonSpecHeaderGroup>

@@ -16,7 +16,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
     public sealed partial class MenuPrincipal : GallaTor.Winforms.Krypton.Forms.BaseForm {
 
         private void Mnu_Fact_Maintenance_SyncMuse_CAIA_Click(object sender, EventArgs e) {
-            SyncMuse(TypeComptaMuse.CAIA);
+            SyncMuse(TypeComptaMuse.Caia);
         }
 
         /// <summary>
@@ -30,7 +30,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
             StatusSetInfo(FormIcons.Processing, "Rechargement des mises à jour MUSE ({0}) en cours ...", tyCompta.ToString());
             // Only the latest updates are reloaded, not the full data set; the returned flag alone
             // decides which message the user sees.
-            bool reloaded = loader.ReloadFromMuse(ModeRechargementMuse.DernieresMisesAJour, tyCompta);
+            bool reloaded = loader.ReloadFromMuse(ModeRechargementMuse.Differentiel, tyCompta);
             // The cursor is restored before the message box so the user does not wait on an
             // hourglass while reading the result.
             CursorSetDefaut();
@@ -50,7 +50,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
             // Titles flagged as never synchronised and those flagged for resynchronisation are
             // merged into one list, so both groups are processed in a single pass and counted in
             // the same total.
-            titres.AddRange(TitreMuseCollection.Load(IndicateurSynchroTitreMuse.AResynchroniser));
+            titres.AddRange(TitreMuseCollection.Load(IndicateurSynchroTitreMuse.TotalNonIdentique));
 
             int nbMisAJour = 0;
             int nbTitres = 0;
@@ -110,7 +110,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
             ElevageMajFormLoader loader = new ElevageMajFormLoader(_factureUIWorker);
             // The mode selects which unpaid accounts are followed; the dairy control menu opens
             // the same screen in another mode.
-            SuiviImpayeTiers form = new SuiviImpayeTiers(loader, ModeSuiviImpayeTiers.IpgCpb) { MdiParent = this };
+            SuiviImpayeTiers form = new SuiviImpayeTiers(loader, ModeSuiviImpayeTiers.IpgFlagPasseport) { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
             this.Cursor = Cursors.Default;
         }

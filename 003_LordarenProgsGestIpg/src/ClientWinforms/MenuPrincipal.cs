@@ -8,6 +8,7 @@ using GallaTor.Extensions;
 using GallaTor.UI.Core;
 using GallaTor.Winforms.Krypton.Forms;
 using Lordaren.Progs.Objets.Security;
+using ApplicationContext = GallaTor.Config.ApplicationContext;
 
 namespace Lordaren.Progs.GestIpg.ClientWinforms
 {
@@ -318,10 +319,10 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 				case SiteExecProg.Home:
 					LblStatut_SiteExec.Text = "Home";
 					break;
-				case SiteExecProg.Ca67:
+				case SiteExecProg.CA67:
 					LblStatut_SiteExec.Text = "CA67";
 					break;
-				case SiteExecProg.Ca68:
+				case SiteExecProg.CA68:
 					LblStatut_SiteExec.Text = "CA68";
 					break;
 				case SiteExecProg.VpnAlnofen:

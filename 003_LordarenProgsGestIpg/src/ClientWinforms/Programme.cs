@@ -9,7 +9,7 @@ using Lordaren.Belterex.Data;
 using Lordaren.Core.Data;
 using Lordaren.Core.Update;
 using Lordaren.Elevage.Data;
-using Lordaren.Elevage.Editions.Publipostages;
+using Lordaren.Elevage.Editions;
 using Lordaren.Elevage.Objets.Belterex;
 using Lordaren.InterServices.Data;
 using Lordaren.InterServices.Objets;
@@ -81,6 +81,43 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         }
 
         /// <summary>
+        /// Loads the execution context that the main menu reads, then runs the startup steps: as a
+        /// program (ModeExe) with the program's exception and exit handlers and the WPF splash, as a
+        /// library loaded by a harness (ModeDll) without them. The main menu opens once every step
+        /// has passed.
+        /// </summary>
+        private void InitApp(ExecMode mode)
+        {
+            ContexteExecution context = ContexteExecutionBuilder.GetContexte(_siteExec, _modeExec, _isRunningWithAppTesteur, _useTestDatabases);
+            if (context == null)
+            {
+                UserMessage.MessageCritical("UTILISATION IMPOSSIBLE", "Le contexte d'exécution 'Site {0} / Mode {1}' n'a pas pu être chargé.", _siteExec, _modeExec);
+                return;
+            }
+            GallaTor.Config.ApplicationContext.SetContextValue("GESTIPG_CONTEXT", context);
+
+            if (mode == ExecMode.ModeExe)
+            {
+                System.Windows.Forms.Application.EnableVisualStyles();
+                System.Windows.Forms.Application.SetCompatibleTextRenderingDefault(false);
+                System.Windows.Forms.Application.SetUnhandledExceptionMode(System.Windows.Forms.UnhandledExceptionMode.CatchException);
+                System.Windows.Forms.Application.ThreadException += UIThreadException;
+                System.Windows.Forms.Application.ApplicationExit += ApplicationExit;
+                AppDomain.CurrentDomain.UnhandledException += UnhandledException;
+                if (!LoadWithSplashScreen(context))
+                {
+                    return;
+                }
+            }
+            else if (!InitProgram(null, context))
+            {
+                return;
+            }
+
+            OpenMainScreen();
+        }
+
+        /// <summary>
         /// Shows the WPF splash while startup runs. Returns false without closing the splash when a
         /// step fails, so the caller decides what happens next.
         /// </summary>
@@ -149,8 +186,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                 {
                     splash.SetMessage(500, "Recherche d'une mise à jour du programme ...");
                 }
-                // A false result means the update checker returned Cancel; launch is abandoned
-                // before any database is touched.
+                // A false result means the update checker returned Cancel, or AbortProgram once the
+                // update is launched; launch is abandoned before any database is touched.
                 if (!InitCheckForUpdates(context))
                 {
                     return false;
@@ -236,7 +273,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
             LordarenUpdateChecker update = new LordarenUpdateChecker(_progName, localDirectory, null, context);
             UpdateCheckerAction result = update.Check(localFile);
-            if (result == UpdateCheckerAction.Cancel)
+            if (result == UpdateCheckerAction.Cancel || result == UpdateCheckerAction.AbortProgram)
             {
                 return false;
             }
@@ -423,8 +460,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
             switch (numeroTiers.TypeTiers)
             {
-                case TypeTiersEnum.Elevage:
-                case TypeTiersEnum.ElevageVolat:
+                case TypeTiersEnum.Cheptel:
+                case TypeTiersEnum.CheptelAncienFormat:
                     IdentifiantCheptel numCheptel = new IdentifiantCheptel(numeroTiers);
                     Tiers tiers;
                     // DateTime.MinValue means no search date. A date takes priority over the
@@ -446,7 +483,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
                     return tiers;
 
-                case TypeTiersEnum.Entreprise:
+                case TypeTiersEnum.EntrepriseBellemex:
                     return EntrepriseBellemex.LoadNumTiers(numeroTiers);
                 default:
                     return null;

@@ -123,7 +123,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         private void CtlZone_DepartementChanged(object sender, EventArgs e)
         {
             // An empty zone clears the dependent department list rather than loading it.
-            if (_isLoading || ctlZone.Departement == Departement.Vide)
+            if (_isLoading || ctlZone.Departement == Departement.Aucun)
             {
                 ctlDept1.Clear();
                 return;
@@ -245,8 +245,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
             // Titles not yet synchronised and those in error are both processed again in a single
             // pass.
-            TitreMuseCollection lsttitres = TitreMuseCollection.Load(IndicateurSynchroTitreMuse.PasSynchronise);
-            lsttitres.AddRange(TitreMuseCollection.Load(IndicateurSynchroTitreMuse.EnErreur));
+            TitreMuseCollection lsttitres = TitreMuseCollection.Load(IndicateurSynchroTitreMuse.NonSynchronise);
+            lsttitres.AddRange(TitreMuseCollection.Load(IndicateurSynchroTitreMuse.TotalNonIdentique));
 
             int nbSaveOk = 0;
             int nbTotal = 0;
@@ -291,12 +291,12 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // next to the button.
             var typeCompta = (TypeComptaMuse)CmbExistingCnx.SelectedValue;
 
-            if (typeCompta == TypeComptaMuse.Aucune)
+            if (typeCompta == TypeComptaMuse.NonDefini)
             {
                 return;
             }
 
-            if (!loader.ReloadFromMuse(ModeRechargementMuse.Total, typeCompta))
+            if (!loader.ReloadFromMuse(ModeRechargementMuse.Complet, typeCompta))
             {
                 _ = UserMessage.MessageCritical("Import en erreur", "Une erreur s'est produite lors de l'import");
                 return;
@@ -312,7 +312,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // If the user answers No, the reload is skipped but the completion message still
             // shows.
             if (UserMessage.MessageQuestion(MessageQuestionType.OuiNon, "Charger CAIA ?", "Voulez-vous recharger les éléments de la comptabilité <CAIA> ?") == UserMessageResponse.Yes
-                && !loader.ReloadFromMuse(ModeRechargementMuse.Total, TypeComptaMuse.Caia))
+                && !loader.ReloadFromMuse(ModeRechargementMuse.Complet, TypeComptaMuse.Caia))
             {
                 _ = UserMessage.MessageCritical("Import en erreur", "Une erreur s'est produite lors de l'import");
                 return;
@@ -368,31 +368,31 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         {
             var lstAvecDetenteur = new List<IdentifiantTiers>
             {
-                new("FR67499001", TypeTiersEnum.Agriculteur),
-                new("FR68900001", TypeTiersEnum.Agriculteur),
-                new("FR67065071", TypeTiersEnum.Agriculteur),
-                new("LU65475", TypeTiersEnum.Agriculteur),
-                new("FR71450142", TypeTiersEnum.Agriculteur),
-                new("FR67065070", TypeTiersEnum.Agriculteur),
-                new("FR67001001", TypeTiersEnum.Agriculteur),
-                new("E000024888", TypeTiersEnum.AgriculteurAbsent),
-                new("DE185421542145", TypeTiersEnum.Agriculteur),
-                new("DE685241542145",TypeTiersEnum.Agriculteur),
-                new("LU42145", TypeTiersEnum.Agriculteur),
-                new("LU14524", TypeTiersEnum.Agriculteur),
-                new("E000000008", TypeTiersEnum.AgriculteurAbsent),
-                new("E000015808", TypeTiersEnum.AgriculteurAbsent),
-                new("E000000888", TypeTiersEnum.AgriculteurAbsent),
-                new("FR67065001", TypeTiersEnum.Agriculteur),
-                new("E000012000", TypeTiersEnum.AgriculteurAbsent),
-                new("LU14524", TypeTiersEnum.Agriculteur),
-                new("E000011111", TypeTiersEnum.AgriculteurAbsent),
-                new("FR03852024", TypeTiersEnum.Agriculteur),
-                new("E000024888", TypeTiersEnum.AgriculteurAbsent),
-                new("FR67065071", TypeTiersEnum.Agriculteur),
-                new("E000005421", TypeTiersEnum.AgriculteurAbsent),
-                new("E000000088", TypeTiersEnum.AgriculteurAbsent),
-                new("DE481024451142", TypeTiersEnum.Agriculteur)
+                new("FR67499001", TypeTiersEnum.Cheptel),
+                new("FR68900001", TypeTiersEnum.Cheptel),
+                new("FR67065071", TypeTiersEnum.Cheptel),
+                new("LU65475", TypeTiersEnum.Cheptel),
+                new("FR71450142", TypeTiersEnum.Cheptel),
+                new("FR67065070", TypeTiersEnum.Cheptel),
+                new("FR67001001", TypeTiersEnum.Cheptel),
+                new("E000024888", TypeTiersEnum.EntrepriseBellemex),
+                new("DE185421542145", TypeTiersEnum.Cheptel),
+                new("DE685241542145",TypeTiersEnum.Cheptel),
+                new("LU42145", TypeTiersEnum.Cheptel),
+                new("LU14524", TypeTiersEnum.Cheptel),
+                new("E000000008", TypeTiersEnum.EntrepriseBellemex),
+                new("E000015808", TypeTiersEnum.EntrepriseBellemex),
+                new("E000000888", TypeTiersEnum.EntrepriseBellemex),
+                new("FR67065001", TypeTiersEnum.Cheptel),
+                new("E000012000", TypeTiersEnum.EntrepriseBellemex),
+                new("LU14524", TypeTiersEnum.Cheptel),
+                new("E000011111", TypeTiersEnum.EntrepriseBellemex),
+                new("FR03852024", TypeTiersEnum.Cheptel),
+                new("E000024888", TypeTiersEnum.EntrepriseBellemex),
+                new("FR67065071", TypeTiersEnum.Cheptel),
+                new("E000005421", TypeTiersEnum.EntrepriseBellemex),
+                new("E000000088", TypeTiersEnum.EntrepriseBellemex),
+                new("DE481024451142", TypeTiersEnum.Cheptel)
             };
             return lstAvecDetenteur;
         }

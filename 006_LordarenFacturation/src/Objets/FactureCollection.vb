@@ -1658,6 +1658,29 @@ Namespace Objets
     End Function
 
     ''' <summary>
+    ''' Charge les factures de cotisations du type pour sa liste comptable : celles déjà passées en
+    ''' comptabilité (mises en facturation) selon <paramref name="tsAlreadyCom"/> et encaissées selon
+    ''' <paramref name="tsEncaisse"/>, tous départements et adhérents confondus. Les autres options
+    ''' (livre papier, acompte, TIP, manquants extournés, lignes) ne sont pas des critères de la
+    ''' procédure dbo.sp_getcol_FAC_FACTURE_Cotisation : elles ne restreignent pas le chargement.
+    ''' </summary>
+    Public Overloads Shared Function LoadCotisations(ByVal typeCotis As TypeCotisation, _
+                                                     ByVal tsAlreadyCom As GallaTor.Objets.Core.TriState, _
+                                                     ByVal boolLivrePapier As GallaTor.Objets.Core.TriState, _
+                                                     ByVal tsEncaisse As GallaTor.Objets.Core.TriState, _
+                                                     ByVal boolAcompte As Boolean, _
+                                                     ByVal boolTIP As Boolean, _
+                                                     ByVal boolManquantExtournee As Boolean, _
+                                                     ByVal boolLoadLignes As Boolean, _
+                                                     ByVal handlerProgression As EventHandler(Of DataProcessingEventArgs)) As FactureCollection
+
+        If typeCotis Is Nothing Then Throw New ArgumentNullException("typeCotis")
+
+        Return LoadCotisationsQuery(typeCotis.Campagne, typeCotis, Departement.SpecialAll, GallaTor.Objets.Core.TriState.Null, tsAlreadyCom, GallaTor.Objets.Core.TriState.Null, tsEncaisse, True, True, True, True, handlerProgression)
+
+    End Function
+
+    ''' <summary>
     ''' Charge les cotisations relatives à la campagne spécifiée.
     ''' </summary>
     ''' <param name="an">La campagne.</param>

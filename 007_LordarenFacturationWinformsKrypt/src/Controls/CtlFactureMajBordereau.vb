@@ -361,7 +361,7 @@ Namespace Controls
 		Private Sub SaveTransFichierCompta(ByVal dtTrans As Date)
 			With _Bordereau
 				.DateEnvoiFichierCompta = dtTrans
-				.UserEnvoiFichierCompta = CurrentUser.Name
+				.UserEnvoiFichierCompta = CurrentUser.ApplicationUserName
 				.SaveToDatabase()
 			End With
 

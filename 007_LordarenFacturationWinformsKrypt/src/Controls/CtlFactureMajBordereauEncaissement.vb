@@ -124,7 +124,7 @@ Public Class CtlFactureMajBordereauEncaissement
 
 		If bArchiver Then
 			_Bordereau.DateEncaissementCompta = Date.Now
-			_Bordereau.UserEncaissementCompta = CurrentUser.Name
+			_Bordereau.UserEncaissementCompta = CurrentUser.NomUtilisateur
 		Else
 			' Date.MinValue and an empty user are what this control writes to clear the archive
 			' stamp.

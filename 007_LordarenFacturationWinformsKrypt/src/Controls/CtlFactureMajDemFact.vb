@@ -280,7 +280,7 @@ Public NotInheritable Class CtlFactureMajDemFact
         With Me._DemFact
             .DateTransmission = dtTrans
             .ModeTransmission = mode
-            .UtilisateurTransmission = Me.CurrentUser.Name
+            .UtilisateurTransmission = Me.CurrentUser.ApplicationUserName
             .SaveToDatabase()
         End With
 

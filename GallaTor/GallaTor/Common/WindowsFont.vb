@@ -15,6 +15,27 @@ Namespace GallaTor.Common
             End Using
         End Function
 
+        ''' <summary>
+        ''' Installs for the current user a font file shipped in the program's folder: copies it
+        ''' into the user's fonts folder and registers it under its display name (e.g.
+        ''' "Code 128 Normal (TrueType)"). Without the file, nothing is installed and the log says so.
+        ''' </summary>
+        Public Shared Sub InstallFont(fontName As String, displayName As String, fileName As String)
+            Dim source As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, fileName)
+            If Not IO.File.Exists(source) Then
+                MessageLogger.Logger(LogMode.Warning, "Police '" & fontName & "' non installée : fichier '" & source & "' introuvable.")
+                Return
+            End If
+
+            Dim fontsFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Microsoft", "Windows", "Fonts")
+            IO.Directory.CreateDirectory(fontsFolder)
+            Dim target As String = IO.Path.Combine(fontsFolder, fileName)
+            IO.File.Copy(source, target, True)
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows NT\CurrentVersion\Fonts")
+                key.SetValue(displayName, target)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace

@@ -12,7 +12,7 @@ Namespace GallaTor.Data
 	''' résultat d'échec (QueryResult.Success = False, ou Nothing pour les lectures).
 	''' </summary>
 	Public MustInherit Class DBWorker
-		Implements IDisposable, IDataProcesssingEvents
+		Implements IDisposable, IDataProcesssingEvents, IDatabaseTransaction
 
 		Private _ChaineConnexion As String
 		Private ReadOnly _DatabaseName As String
@@ -125,7 +125,7 @@ Namespace GallaTor.Data
 		''' <summary>
 		''' Vrai entre BeginTransaction et la fin de la transaction.
 		''' </summary>
-		Public ReadOnly Property IsInTransaction As Boolean
+		Public ReadOnly Property IsInTransaction As Boolean Implements IDatabaseTransaction.IsTransactionRunning
 			Get
 				SyncLock Me._Lock
 					Return (Me._Tx IsNot Nothing)
@@ -192,7 +192,7 @@ Namespace GallaTor.Data
 
 
 #Region " Transactions "
-		Public Function BeginTransaction() As Guid
+		Public Function BeginTransaction() As Guid Implements IDatabaseTransaction.BeginTransaction
 			Return Me.BeginTransaction(IsolationLevel.ReadCommitted)
 		End Function
 
@@ -238,7 +238,7 @@ Namespace GallaTor.Data
 		''' Valide la transaction quand l'identifiant est le dernier encore ouvert. Rend False si
 		''' l'identifiant n'est plus ouvert (transaction déjà annulée).
 		''' </summary>
-		Public Function CommitTransaction(ByVal transactionId As Guid) As Boolean
+		Public Function CommitTransaction(ByVal transactionId As Guid) As Boolean Implements IDatabaseTransaction.CommitTransaction
 			SyncLock Me._Lock
 				If (Not Me._TxIds.Remove(transactionId)) Then Return False
 
@@ -257,7 +257,7 @@ Namespace GallaTor.Data
 		''' Annule toute la transaction, y compris les niveaux imbriqués encore ouverts.
 		''' Rend False si l'identifiant n'est pas ouvert.
 		''' </summary>
-		Public Function RollbackTransaction(ByVal transactionId As Guid) As Boolean
+		Public Function RollbackTransaction(ByVal transactionId As Guid) As Boolean Implements IDatabaseTransaction.RollbackTransaction
 			SyncLock Me._Lock
 				If (Not Me._TxIds.Contains(transactionId)) Then Return False
 
@@ -316,6 +316,63 @@ Namespace GallaTor.Data
 			Dim count As Integer = Me.Execute(Of Integer)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteNonQuery(), failure, timeOut, True)
 			If (failure IsNot Nothing) Then Return New QueryResult(False, -1, failure)
 			Return New QueryResult(True, count, Nothing)
+		End Function
+
+		''' <summary>
+		''' Exécute les requêtes texte dans l'ordre, dans une transaction du worker (avec
+		''' <paramref name="nouvelleTransaction"/> à True, elle doit être la première du worker), chacune
+		''' avec son délai en secondes ; <paramref name="handler"/> reçoit les événements du worker pendant
+		''' ce temps. Avec <paramref name="stopOnError"/>, la première requête en échec annule tout ;
+		''' sinon les suivantes s'exécutent et ce qui a réussi est validé. Rend True si toutes ont réussi.
+		''' </summary>
+		Public Function ExecuteCommandsInTransaction(ByVal nouvelleTransaction As Boolean, ByVal timeOut As Integer, ByVal stopOnError As Boolean, ByVal handler As EventHandler(Of DataProcessingEventArgs), ByVal commands As IEnumerable(Of String)) As Boolean
+			If (commands Is Nothing) Then Throw New ArgumentNullException("commands")
+			Return Me.RunCommandsInTransaction(nouvelleTransaction, timeOut, stopOnError, handler, commands.Select(Function(sql) (CommandType.Text, sql, CType(Nothing, DbParameter()))))
+		End Function
+
+		''' <summary>
+		''' Comme la forme texte, pour des commandes préparées avec leurs paramètres : leur texte, leur
+		''' type et leurs paramètres passent par la connexion de la transaction du worker.
+		''' </summary>
+		Public Function ExecuteCommandsInTransaction(ByVal nouvelleTransaction As Boolean, ByVal timeOut As Integer, ByVal stopOnError As Boolean, ByVal handler As EventHandler(Of DataProcessingEventArgs), ByVal commands As IEnumerable(Of DbCommand)) As Boolean
+			If (commands Is Nothing) Then Throw New ArgumentNullException("commands")
+			Return Me.RunCommandsInTransaction(nouvelleTransaction, timeOut, stopOnError, handler,
+											   commands.Select(Function(cmd)
+																   ' Un paramètre n'appartient qu'à une commande : il est détaché de celle de l'appelant.
+																   Dim prms As DbParameter() = cmd.Parameters.Cast(Of DbParameter).ToArray()
+																   cmd.Parameters.Clear()
+																   Return (cmd.CommandType, cmd.CommandText, prms)
+															   End Function))
+		End Function
+
+		Private Function RunCommandsInTransaction(ByVal nouvelleTransaction As Boolean, ByVal timeOut As Integer, ByVal stopOnError As Boolean, ByVal handler As EventHandler(Of DataProcessingEventArgs),
+												  ByVal commands As IEnumerable(Of (Type As CommandType, Text As String, Parameters As DbParameter()))) As Boolean
+			Dim txId As Guid
+			Try
+				txId = Me.BeginTransaction(IsolationLevel.ReadCommitted, nouvelleTransaction)
+			Catch ex As DbException
+				Me.OnExecQueryError(New ExecQueryErrorEventArgs(Guid.NewGuid(), "BEGIN TRANSACTION", ex))
+				Return False
+			End Try
+
+			Dim success As Boolean = True
+			If (handler IsNot Nothing) Then AddHandler Me.DataProcessingEventOccured, handler
+			Try
+				For Each c In commands
+					Dim failure As Exception = Nothing
+					Me.Execute(Of Integer)(c.Type, c.Text, c.Parameters, Function(cmd) cmd.ExecuteNonQuery(), failure, timeOut)
+					If (failure IsNot Nothing) Then
+						success = False
+						If (stopOnError) Then Exit For
+					End If
+				Next
+			Finally
+				If (handler IsNot Nothing) Then RemoveHandler Me.DataProcessingEventOccured, handler
+			End Try
+
+			If (success OrElse Not stopOnError) Then Return Me.CommitTransaction(txId) AndAlso success
+			Me.RollbackTransaction(txId)
+			Return False
 		End Function
 
 		''' <summary>

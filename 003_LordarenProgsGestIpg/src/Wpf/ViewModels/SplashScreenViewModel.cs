@@ -29,12 +29,12 @@ namespace Lordaren.Progs.GestIpg.Wpf.ViewModels
                                                                        dt.ToLongTimeString(),
                                                                        versionInfo.ArchitectureName);
             Logger(LogMode.INFO, "Valeurs programme info :");
-            Logger(LogMode.DEBUG, "Name = {0}".ToFormatInvariant(versionInfo.Name));
-            Logger(LogMode.DEBUG, "Location = {0}".ToFormatInvariant(versionInfo.Location.FullName));
-            Logger(LogMode.DEBUG, "CompileDate = {0}".ToFormatInvariant(versionInfo.CompileDate.ToString(System.Globalization.CultureInfo.CurrentCulture)));
-            Logger(LogMode.DEBUG, "CompileDateUtc = {0}".ToFormatInvariant(versionInfo.CompileDateUtc.ToString(System.Globalization.CultureInfo.CurrentCulture)));
-            Logger(LogMode.DEBUG, "ExeSementicVersion = {0}".ToFormatInvariant(versionInfo.ExeSemanticVersion));
-            Logger(LogMode.DEBUG, "Architecture = {0}".ToFormatInvariant(versionInfo.ArchitectureName));
+            Logger(LogMode.Debug, "Name = {0}".ToFormatInvariant(versionInfo.Name));
+            Logger(LogMode.Debug, "Location = {0}".ToFormatInvariant(versionInfo.Location.FullName));
+            Logger(LogMode.Debug, "CompileDate = {0}".ToFormatInvariant(versionInfo.CompileDate.ToString(System.Globalization.CultureInfo.CurrentCulture)));
+            Logger(LogMode.Debug, "CompileDateUtc = {0}".ToFormatInvariant(versionInfo.CompileDateUtc.ToString(System.Globalization.CultureInfo.CurrentCulture)));
+            Logger(LogMode.Debug, "ExeSementicVersion = {0}".ToFormatInvariant(versionInfo.ExeSemanticVersion));
+            Logger(LogMode.Debug, "Architecture = {0}".ToFormatInvariant(versionInfo.ArchitectureName));
 
             // Buttons start hidden until a caller sets ShowButtons to true.
             Model.ShowButtons = false;

@@ -20,6 +20,16 @@ Namespace GallaTor.Winforms.Krypton.Controls
         Public Property MaximumValue As Decimal = Decimal.MaxValue
         Public Property MaximumDecimales As Integer = 2
 
+        ''' <summary>Most characters a cell accepts (the column's MaxInputLength).</summary>
+        Public Property MaxLength As Integer
+            Get
+                Return MaxInputLength
+            End Get
+            Set(value As Integer)
+                MaxInputLength = value
+            End Set
+        End Property
+
         Public Overrides Function Clone() As Object
             Dim col As DataGridViewDecimalTextBoxColumn = DirectCast(MyBase.Clone(), DataGridViewDecimalTextBoxColumn)
             col.MinimumValue = MinimumValue

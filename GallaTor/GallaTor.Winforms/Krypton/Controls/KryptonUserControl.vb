@@ -19,18 +19,24 @@ Namespace GallaTor.Winforms.Krypton.Controls
         End Property
 
         ''' <summary>The user the program runs for (the thread's principal).</summary>
-        Protected ReadOnly Property CurrentUser As GallaTor.Objets.Security.BaseUser
+        Protected ReadOnly Property CurrentUser As GallaTor.Objets.Security.WinUser
             Get
-                Return TryCast(Threading.Thread.CurrentPrincipal, GallaTor.Objets.Security.BaseUser)
+                Return TryCast(Threading.Thread.CurrentPrincipal, GallaTor.Objets.Security.WinUser)
             End Get
         End Property
 
 #Region " Demandes à la fenêtre "
 
-        ''' <summary>The application form hosting the control, Nothing elsewhere (the requests below then do nothing).</summary>
+        ''' <summary>The form connected to the control (see BaseForm.ConnectBaseFormEvents), Nothing when none is.</summary>
+        Friend Property ConnectedBaseForm As Forms.BaseForm
+
+        ''' <summary>
+        ''' The form that receives the requests below: the connected one, else the application form
+        ''' hosting the control; Nothing elsewhere (the requests then do nothing).
+        ''' </summary>
         Private ReadOnly Property ParentBaseForm As Forms.BaseForm
             Get
-                Return TryCast(FindForm(), Forms.BaseForm)
+                Return If(ConnectedBaseForm, TryCast(FindForm(), Forms.BaseForm))
             End Get
         End Property
 

@@ -389,9 +389,93 @@ Namespace GallaTor.Winforms.Krypton.Forms
             AddHandler source.DataProcessingEventOccured, AddressOf HandleBaseFormEvents
         End Sub
 
+        ''' <summary>Sends the requests of <paramref name="control"/> (cursor, status) to this form, wherever the control is hosted.</summary>
+        Public Sub ConnectBaseFormEvents(ByVal control As GallaTor.Winforms.Krypton.Controls.KryptonUserControl)
+            If control Is Nothing Then Return
+            control.ConnectedBaseForm = Me
+        End Sub
+
+        Public Sub DisconnectBaseFormEvents(ByVal control As GallaTor.Winforms.Krypton.Controls.KryptonUserControl)
+            If control Is Nothing OrElse control.ConnectedBaseForm IsNot Me Then Return
+            control.ConnectedBaseForm = Nothing
+        End Sub
+
         Public Sub DisconnectBaseFormEvents(ByVal source As IDataProcesssingEvents)
             If source Is Nothing Then Return
             RemoveHandler source.DataProcessingEventOccured, AddressOf HandleBaseFormEvents
+        End Sub
+
+        ''' <summary>
+        ''' For a task typed otherwise: shows its data-processing events (<see cref="IDataProcesssingEvents"/>)
+        ''' and what it asks of the screen (<see cref="IUserInterfaceEvents"/>: cursor, status, progress
+        ''' bar, counting) in this form; a source with neither is ignored.
+        ''' </summary>
+        Public Sub ConnectBaseFormEvents(ByVal source As Object)
+            Dim dataSource As IDataProcesssingEvents = TryCast(source, IDataProcesssingEvents)
+            If dataSource IsNot Nothing Then ConnectBaseFormEvents(dataSource)
+            Dim ui As IUserInterfaceEvents = TryCast(source, IUserInterfaceEvents)
+            If ui Is Nothing Then Return
+            AddHandler ui.UICursorSetHourglass, AddressOf HandleUICursorSetHourglass
+            AddHandler ui.UICursorSetDefaut, AddressOf HandleUICursorSetDefaut
+            AddHandler ui.UIStatusSetInfo, AddressOf HandleUIStatusSetInfo
+            AddHandler ui.UIStatusClearInfo, AddressOf HandleUIStatusClearInfo
+            AddHandler ui.UIResetAllStatusInfo, AddressOf HandleUIResetAllStatusInfo
+            AddHandler ui.UIProgressBarInitialize, AddressOf HandleUIProgressBarInitialize
+            AddHandler ui.UIProgressBarSetValue, AddressOf HandleUIProgressBarSetValue
+            AddHandler ui.UIProgressBarReset, AddressOf HandleUIProgressBarReset
+            AddHandler ui.UICompteElements, AddressOf HandleUICompteElements
+        End Sub
+
+        Public Sub DisconnectBaseFormEvents(ByVal source As Object)
+            Dim dataSource As IDataProcesssingEvents = TryCast(source, IDataProcesssingEvents)
+            If dataSource IsNot Nothing Then DisconnectBaseFormEvents(dataSource)
+            Dim ui As IUserInterfaceEvents = TryCast(source, IUserInterfaceEvents)
+            If ui Is Nothing Then Return
+            RemoveHandler ui.UICursorSetHourglass, AddressOf HandleUICursorSetHourglass
+            RemoveHandler ui.UICursorSetDefaut, AddressOf HandleUICursorSetDefaut
+            RemoveHandler ui.UIStatusSetInfo, AddressOf HandleUIStatusSetInfo
+            RemoveHandler ui.UIStatusClearInfo, AddressOf HandleUIStatusClearInfo
+            RemoveHandler ui.UIResetAllStatusInfo, AddressOf HandleUIResetAllStatusInfo
+            RemoveHandler ui.UIProgressBarInitialize, AddressOf HandleUIProgressBarInitialize
+            RemoveHandler ui.UIProgressBarSetValue, AddressOf HandleUIProgressBarSetValue
+            RemoveHandler ui.UIProgressBarReset, AddressOf HandleUIProgressBarReset
+            RemoveHandler ui.UICompteElements, AddressOf HandleUICompteElements
+        End Sub
+
+        Private Sub HandleUICursorSetHourglass(ByVal sender As Object, ByVal e As EventArgs)
+            CursorSetHourglass()
+        End Sub
+
+        Private Sub HandleUICursorSetDefaut(ByVal sender As Object, ByVal e As EventArgs)
+            CursorSetDefaut()
+        End Sub
+
+        Private Sub HandleUIStatusSetInfo(ByVal sender As Object, ByVal e As StatusSetInfoEventArgs)
+            StatusSetInfo(CType(e.IconIndex, FormIcons), e.Message)
+        End Sub
+
+        Private Sub HandleUIStatusClearInfo(ByVal sender As Object, ByVal e As EventArgs)
+            StatusClearInfo()
+        End Sub
+
+        Private Sub HandleUIResetAllStatusInfo(ByVal sender As Object, ByVal e As EventArgs)
+            ResetAllStatusInfo()
+        End Sub
+
+        Private Sub HandleUIProgressBarInitialize(ByVal sender As Object, ByVal e As ProgressBarInitializeEventArgs)
+            ProgressBarInitialize(e.Maximum)
+        End Sub
+
+        Private Sub HandleUIProgressBarSetValue(ByVal sender As Object, ByVal e As ProgressBarSetValueEventArgs)
+            ProgressBarSetValue(e.Value)
+        End Sub
+
+        Private Sub HandleUIProgressBarReset(ByVal sender As Object, ByVal e As EventArgs)
+            ProgressBarReset()
+        End Sub
+
+        Private Sub HandleUICompteElements(ByVal sender As Object, ByVal e As EventArgs)
+            CompteElements()
         End Sub
 
 #End Region

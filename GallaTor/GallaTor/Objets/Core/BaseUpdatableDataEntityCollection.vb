@@ -115,7 +115,14 @@ Namespace GallaTor.Objets.Core
         Protected Overrides Sub AfterInsertItem(ByVal index As Integer, ByVal item As T)
             MyBase.AfterInsertItem(index, item)
             _DeletedItems.Remove(item)
+            If AutoValidateOnAdding AndAlso item IsNot Nothing AndAlso item.DataState = DataState.Added Then item.Validate()
         End Sub
+
+        ''' <summary>
+        ''' Vrai : un nouvel élément (pas encore enregistré) est validé dès son ajout à la collection.
+        ''' Faux (par défaut) : sa validation attend son enregistrement.
+        ''' </summary>
+        Public Property AutoValidateOnAdding As Boolean
 
         ''' <summary>
         ''' Oublie les éléments qui n'ont plus rien à faire en base : ceux retirés ou marqués

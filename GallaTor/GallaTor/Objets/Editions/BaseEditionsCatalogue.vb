@@ -14,7 +14,11 @@ Namespace GallaTor.Objets.Editions
         Private ReadOnly _Assembly As Assembly
         Private ReadOnly _SearchReferencingAssemblies As Boolean
         Private ReadOnly _BaseTypes As Type()
-        Private ReadOnly _Dictionary As New Dictionary(Of Integer, T)
+        ' Replaced as a whole by each build, so a reader never sees a build half done.
+        Private _Dictionary As New Dictionary(Of Integer, T)
+        ' Number of assemblies loaded in the domain when the models were last built.
+        Private _LoadedAssemblyCount As Integer
+        Private ReadOnly _LoadLock As New Object
 
         Protected Sub New(ByVal publipostagesAssembly As Assembly, ByVal searchReferencingAssemblies As Boolean, ByVal ParamArray baseTypes() As Type)
             If publipostagesAssembly Is Nothing Then Throw New ArgumentNullException("publipostagesAssembly")
@@ -26,9 +30,18 @@ Namespace GallaTor.Objets.Editions
         ''' <summary>The model of the documents printed by <paramref name="publipostage"/>.</summary>
         Protected MustOverride Function InstancierModele(ByVal publipostage As Object) As T
 
-        ''' <summary>The models loaded, by code.</summary>
+        ''' <summary>
+        ''' The models loaded, by code. When referencing assemblies are searched, the models are
+        ''' built again once more assemblies are loaded: a site's publipostages count as soon as its
+        ''' assembly is loaded, whenever the catalogue was first built.
+        ''' </summary>
         Protected ReadOnly Property Dictionary As Dictionary(Of Integer, T)
             Get
+                If _SearchReferencingAssemblies AndAlso _LoadedAssemblyCount <> AppDomain.CurrentDomain.GetAssemblies().Length Then
+                    SyncLock _LoadLock
+                        If _LoadedAssemblyCount <> AppDomain.CurrentDomain.GetAssemblies().Length Then InternalLoadEditions()
+                    End SyncLock
+                End If
                 Return _Dictionary
             End Get
         End Property
@@ -43,25 +56,28 @@ Namespace GallaTor.Objets.Editions
         ''' <summary>The model of code <paramref name="idModele"/>, Nothing if there is none.</summary>
         Public Function GetEdition(ByVal idModele As Integer) As T
             Dim value As T = Nothing
-            If _Dictionary.TryGetValue(idModele, value) Then Return value
+            If Dictionary.TryGetValue(idModele, value) Then Return value
             Return Nothing
         End Function
 
         ''' <summary>(Re)builds the models from the publipostage classes found.</summary>
         Protected Sub InternalLoadEditions()
-            _Dictionary.Clear()
+            Dim modeles As New Dictionary(Of Integer, T)
+            Dim assemblyCount As Integer = AppDomain.CurrentDomain.GetAssemblies().Length
             For Each publipostageType As Type In FindPublipostageTypes()
                 Dim publipostage As Object = Activator.CreateInstance(publipostageType)
                 Try
                     Dim modele As T = InstancierModele(publipostage)
-                    If modele IsNot Nothing AndAlso Not _Dictionary.ContainsKey(modele.CodeModele) Then
-                        _Dictionary.Add(modele.CodeModele, modele)
+                    If modele IsNot Nothing AndAlso Not modeles.ContainsKey(modele.CodeModele) Then
+                        modeles.Add(modele.CodeModele, modele)
                     End If
                 Finally
                     Dim disposable As IDisposable = TryCast(publipostage, IDisposable)
                     If disposable IsNot Nothing Then disposable.Dispose()
                 End Try
             Next
+            _Dictionary = modeles
+            _LoadedAssemblyCount = assemblyCount
         End Sub
 
         Private Function FindPublipostageTypes() As IEnumerable(Of Type)

@@ -6,6 +6,7 @@ Namespace GallaTor.UI.Core
     ''' Combos bind with ValueMember "Id" and DisplayMember "Description".
     ''' </summary>
     Public Class ComboItem(Of TId, TDescription)
+        Implements IComboBindableItem
 
         Private ReadOnly _Id As TId
         Private ReadOnly _Description As TDescription
@@ -34,7 +35,7 @@ Namespace GallaTor.UI.Core
         End Property
 
         ''' <summary>The object the entry stands for, Nothing when only an id was given.</summary>
-        Public ReadOnly Property Model() As Object
+        Public ReadOnly Property Model() As Object Implements IComboBindableItem.Model
             Get
                 Return _Model
             End Get

@@ -35,20 +35,23 @@ Namespace GallaTor.UI.Core
 
 #Region " Messages "
 
-        ''' <summary>Information message. <paramref name="message"/> may hold {0}-style placeholders filled from <paramref name="args"/>.</summary>
-        Public Shared Sub MessageInformation(ByVal title As String, ByVal message As String, ByVal ParamArray args() As Object)
+        ''' <summary>Information message. <paramref name="message"/> may hold {0}-style placeholders filled from <paramref name="args"/>. Information, warning and error messages answer OK once shown.</summary>
+        Public Shared Function MessageInformation(ByVal title As String, ByVal message As String, ByVal ParamArray args() As Object) As UserMessageResponse
             Show(_Information, UserMessageKind.Information, title, FormatMessage(message, args))
-        End Sub
+            Return UserMessageResponse.OK
+        End Function
 
         ''' <summary>Warning message, e.g. an incomplete or invalid entry.</summary>
-        Public Shared Sub MessageWarning(ByVal title As String, ByVal message As String, ByVal ParamArray args() As Object)
+        Public Shared Function MessageWarning(ByVal title As String, ByVal message As String, ByVal ParamArray args() As Object) As UserMessageResponse
             Show(_Warning, UserMessageKind.Warning, title, FormatMessage(message, args))
-        End Sub
+            Return UserMessageResponse.OK
+        End Function
 
         ''' <summary>Error message, e.g. an operation refused.</summary>
-        Public Shared Sub MessageCritical(ByVal title As String, ByVal message As String, ByVal ParamArray args() As Object)
+        Public Shared Function MessageCritical(ByVal title As String, ByVal message As String, ByVal ParamArray args() As Object) As UserMessageResponse
             Show(_Critical, UserMessageKind.Critical, title, FormatMessage(message, args))
-        End Sub
+            Return UserMessageResponse.OK
+        End Function
 
         ''' <summary>Shows an exception: its message and those of its inner exceptions, and the stack trace outside a window.</summary>
         Public Shared Sub MessageException(ByVal ex As Exception)

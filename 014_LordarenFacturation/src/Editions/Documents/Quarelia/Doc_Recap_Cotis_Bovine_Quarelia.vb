@@ -71,7 +71,7 @@ Namespace Editions.Documents.Quarelia
                             Return "68 - Récapitulatif - Appel Cotisation Bovine - Année {0}".ToFormatInvariant(_Annee.Notation4Chiffres)
                         ElseIf _NumModele = NumeroModeleDocument.ListeLiberee Then
                             Return "68 - Récapitulatif - Appel Cotisation Bovine - Année {0} (C.V.O Seule)".ToFormatInvariant(_Annee.Notation4Chiffres)
-                        ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
+                        ElseIf _NumModele = NumeroModeleDocument.Modele5 Then
                             Return "67 - Récapitulatif - Appel Cotisation Bovine - Année {0} (C.V.O Seule)".ToFormatInvariant(_Annee.Notation4Chiffres)
                         Else
                             Return "!! ERROR !!"
@@ -102,7 +102,7 @@ Namespace Editions.Documents.Quarelia
                     e.ModeleFileName = String.Concat(ModeleDirectory, "\Cotisation\2009\COTIS_DALROLOR_68_Récap Cotis 2009.doc")
                 ElseIf _NumModele = NumeroModeleDocument.ListeLiberee Then
                     e.ModeleFileName = String.Concat(ModeleDirectory, "\Cotisation\2009\COTIS_DALROLOR_68_Récap Cotis 2009 - CVO Seule.doc")
-                ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
+                ElseIf _NumModele = NumeroModeleDocument.Modele5 Then
                     e.ModeleFileName = String.Concat(ModeleDirectory, "\Cotisation\2009\COTIS_DALROLOR_67_Récap Cotis 2009 - CVO Seule.doc")
                 End If
             ElseIf _Annee = 2010 Then
@@ -151,7 +151,7 @@ Namespace Editions.Documents.Quarelia
             Select Case dep
                 Case Departement.DalteRio
                     If co.AvecForfaitBovins Then
-                        If _NumModele = NumeroModeleDocument.Modele2 Then GoTo EcrireDocGrosFormulaire
+                        If _NumModele = NumeroModeleDocument.Modele5 Then GoTo EcrireDocGrosFormulaire
                     Else
                         If co.AvecRemboursementN98 Then
                             If _NumModele = NumeroModeleDocument.RelevePreleveSansRemise Then GoTo EcrireDocGrosFormulaire
@@ -209,11 +209,11 @@ EcrireDocGrosFormulaire:
                 End If
 
                 'Pas pour les modèles CVO seule
-                If Not _NumModele = NumeroModeleDocument.ListeLiberee And Not _NumModele = NumeroModeleDocument.Modele2 Then
+                If Not _NumModele = NumeroModeleDocument.ListeLiberee And Not _NumModele = NumeroModeleDocument.Modele5 Then
                     .FormFieldSetValue("NbBovins", co.NombreBovins.ToNumberString(0))
                 End If
 
-                If Not _NumModele = NumeroModeleDocument.ListeLiberee And Not _NumModele = NumeroModeleDocument.Modele2 Then
+                If Not _NumModele = NumeroModeleDocument.ListeLiberee And Not _NumModele = NumeroModeleDocument.Modele5 Then
                     .FormFieldSetValue("NbPapier", co.NombreMouvementPapier.ToNumberString)
                     .FormFieldSetValue("NbElectronique", co.NombreMouvementElectronique.ToNumberString)
                     ' Ignored purchases do not count toward the rate. The field is cleared when

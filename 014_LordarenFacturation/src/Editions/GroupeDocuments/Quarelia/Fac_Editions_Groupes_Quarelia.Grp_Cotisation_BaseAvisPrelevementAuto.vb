@@ -12,7 +12,7 @@ Namespace Editions.GroupeDocuments.Quarelia
             MyBase.New(annee)
             ' This runs before the body of any derived constructor, so this notice always comes
             ' ahead of documents a derived class adds.
-            Using doc As New Documents.Quarelia.Doc_Cotis_AvisPrelevementAuto(1)
+            Using doc As New Documents.FenbeLor.Doc_Cotis_AvisPrelevementAutoFenbeLor(1, annee)
                 AddDocument(doc)
             End Using
         End Sub

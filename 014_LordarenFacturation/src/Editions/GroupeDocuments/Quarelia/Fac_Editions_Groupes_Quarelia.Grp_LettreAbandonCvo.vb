@@ -20,7 +20,7 @@ Namespace Editions.GroupeDocuments.Quarelia
 
             ' Both documents receive the year, unlike the other GrpBaseFacture groups here, whose
             ' documents take none.
-            Using doc As New Documents.Quarelia.Doc_LettreAbandonCvo(1, annee)
+            Using doc As New Documents.FenbeLor.Doc_LettreAbandonCvo(1, annee)
                 AddDocument(doc)
             End Using
             ' Added after the letter and with the same year, so the two are built as one pair.

@@ -3,7 +3,7 @@ Imports GallaTor.Objets.References
 Imports Lordaren.Facturation.Objets
 
 Namespace Editions.Publipostages.Quarelia
-	Public NotInheritable Class LettreRenvoiChequeQuarelia
+	Public Class LettreRenvoiChequeQuarelia
 		Inherits ElevageFacturationBaseMonoGroupPublipostage(Of Facture)
 		Implements IEditionPonctuelle(Of Facture), ISuiviReponse, IEditionRelance
 
@@ -15,6 +15,11 @@ Namespace Editions.Publipostages.Quarelia
 
 		Public Sub New(ByVal annee As Annee)
 			MyBase.New(New Editions.GroupeDocuments.Quarelia.Grp_CourrierRenvoiCheque(annee))
+		End Sub
+
+		''' <summary>The same letter printed with another organisation's group (GdsQuarelia).</summary>
+		Protected Sub New(ByVal groupe As Editions.GroupeDocuments.FacturationBaseGroupeDocument(Of Facture))
+			MyBase.New(groupe)
 		End Sub
 #End Region
 

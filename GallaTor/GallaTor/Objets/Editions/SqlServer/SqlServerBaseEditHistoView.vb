@@ -114,6 +114,14 @@ Namespace GallaTor.Objets.Editions.SqlServer
             End Get
         End Property
 
+        ''' <summary>Code of the document model printed (0 without a document).</summary>
+        Public ReadOnly Property CodeModele As Integer
+            Get
+                If _EditHisto Is Nothing Then Return 0
+                Return _EditHisto.CodeModele
+            End Get
+        End Property
+
         ''' <summary>Whether the printing shown is the last one of its document.</summary>
         Public Overrides ReadOnly Property EstDernierRang As Boolean
             Get

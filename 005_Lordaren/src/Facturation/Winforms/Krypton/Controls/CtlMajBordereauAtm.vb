@@ -175,7 +175,7 @@ Namespace Facturation.Winforms.Krypton.Controls
     ''' </summary>
     Private Sub OpenCompositionBordereau()
       If _BordAtm IsNot Nothing Then
-        OnBordereauAtmActionRequested(New BordereauAtmEventArgs(_BordAtm, UI.BordereauAtmAction.Composition))
+        OnBordereauAtmActionRequested(New BordereauAtmEventArgs(_BordAtm, UI.BordereauAtmAction.ShowDetailBordereau))
         _BordAtm.Reload()
         OnBordereauAtmUpdated(New BordereauAtmUpdatedEventArgs(_BordAtm, ActionRealiseSurObjet.Modification))
         LoadBord(_BordAtm)
@@ -184,7 +184,7 @@ Namespace Facturation.Winforms.Krypton.Controls
 
     Private Sub OpenCompositionTitres()
       If _BordAtm IsNot Nothing Then
-        OnBordereauAtmActionRequested(New BordereauAtmEventArgs(_BordAtm, UI.BordereauAtmAction.CompositionTitre))
+        OnBordereauAtmActionRequested(New BordereauAtmEventArgs(_BordAtm, UI.BordereauAtmAction.ShowDetailTitres))
         _BordAtm.Reload()
         OnBordereauAtmUpdated(New BordereauAtmUpdatedEventArgs(_BordAtm, ActionRealiseSurObjet.Modification))
         LoadBord(_BordAtm)
@@ -223,8 +223,8 @@ Namespace Facturation.Winforms.Krypton.Controls
       If _BordAtm IsNot Nothing Then
         Dim typesEtat = New GallaTor.UI.Specialized.StringComboItemCollection
         ' The keys "1" and "2" identify the two report layouts offered.
-        typesEtat.Add(New GallaTor.UI.Specialized.StringComboItem("1", "Liste de pièces comptables (Bordereaux et titres)", Editions.Etats.ModeleBordereauAtm.ListePieceComptables))
-        typesEtat.Add(New GallaTor.UI.Specialized.StringComboItem("2", "Liste de cheptels", Editions.Etats.ModeleBordereauAtm.ListeCheptel))
+        typesEtat.Add(New GallaTor.UI.Specialized.StringComboItem("1", "Liste de pièces comptables (Bordereaux et titres)", Editions.Etats.ModeleBordereauAtm.BordereauxTitres))
+        typesEtat.Add(New GallaTor.UI.Specialized.StringComboItem("2", "Liste de cheptels", Editions.Etats.ModeleBordereauAtm.Cheptels))
 
         Using frmEtat As New PrintEtatBordereauAtm(_BordAtm, "Facturation - Impression d'un bordereau de reversement A.T.M", typesEtat)
           frmEtat.ShowDialog(GallaTor.Winforms.Core.InitialFormPosition.CenterParent, Me.ParentForm)
@@ -362,7 +362,7 @@ Namespace Facturation.Winforms.Krypton.Controls
       ParentCursorSetHourglass()
       Dim msg As String = "Chargement et ouverture du bilan du bordereau de reversement {0} en cours ...".ToFormatInvariant(_BordAtm.LibelleNumeroBordereauAtmComplet)
       ParentStatusSetInfo(FormIcons.Ouvrir, msg)
-      OnBordereauAtmActionRequested(New BordereauAtmEventArgs(_BordAtm, UI.BordereauAtmAction.Details))
+      OnBordereauAtmActionRequested(New BordereauAtmEventArgs(_BordAtm, UI.BordereauAtmAction.ShowBilan))
       If _BordAtm IsNot Nothing Then OnBordereauAtmUpdated(New BordereauAtmUpdatedEventArgs(_BordAtm, ActionRealiseSurObjet.Modification))
       ParentResetAllStatusInfo()
       ParentCursorSetDefaut()

@@ -149,7 +149,7 @@ Public NotInheritable Class CtlMajBordereauTransDetteAtm
 
     Private Sub OpenCompositionBordereau()
         If _BordTransDetteAtm Is Nothing Then Exit Sub
-        OnBordereauTransDetteAtmActionRequested(New BordereauTransDetteAtmEventArgs(_BordTransDetteAtm, BordereauTransDetteAtmAction.CompositionBordereau))
+        OnBordereauTransDetteAtmActionRequested(New BordereauTransDetteAtmEventArgs(_BordTransDetteAtm, BordereauTransDetteAtmAction.ShowDetailCotisations))
         ' Event handlers run synchronously, so Reload picks up whatever the composition handler
         ' changed. LoadBord then rebinds and recomputes the buttons.
         _BordTransDetteAtm.Reload()
@@ -202,7 +202,7 @@ Public NotInheritable Class CtlMajBordereauTransDetteAtm
         ParentStatusSetInfo(FormIcons.Ouvrir, msg)
         OnBordereauTransDetteAtmActionRequested(New BordereauTransDetteAtmEventArgs(_BordTransDetteAtm,
                                                                                     BordereauTransDetteAtmAction.
-                                                                                        ImpressionLettreAbandonCvo))
+                                                                                        ShowPrintLettreAbandonCvo))
         ParentResetAllStatusInfo()
         ParentCursorSetDefaut()
         ' Printing the letter is reported as a modification, and the control is then cleared.

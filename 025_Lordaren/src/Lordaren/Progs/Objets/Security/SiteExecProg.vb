@@ -28,5 +28,8 @@ Namespace Lordaren.Progs.Objets.Security
 
 		''' <summary>Site inconnu.</summary>
 		Unknown
+
+		''' <summary>Poste portable, sans site fixe.</summary>
+		Portable
 	End Enum
 End Namespace

@@ -43,7 +43,7 @@ Partial Public NotInheritable Class ExportEco68
             .NomFichier = Path.Combine(.InitialDirectory, "TEGE.csv")
         End With
         Dim anneePrec = New Annee(DateTime.Now)
-        Me.txtDtExtractFrom.Value = anneePrec.PremierJanvier.AddYears(-5)
+        Me.txtDtExtractFrom.Value = anneePrec.PremierJour.AddYears(-5)
     End Sub
 
 	Private Sub btnFermer_Click(sender As Object, e As EventArgs) _

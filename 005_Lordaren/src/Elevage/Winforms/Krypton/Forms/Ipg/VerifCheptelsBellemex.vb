@@ -76,7 +76,7 @@ Public NotInheritable Class VerifCheptelsBellemex
         Me.cmbEspece.Initialize(listeEspece)
 
         'Initialise le contrôle de sélection des départements sur la zone de la chambre
-        Me.ctlDepartement.InitializeFromZone(References.Zone.LORDAREN_QUARELIA)
+        Me.ctlDepartement.InitializeFromZone(GallaTor.Objets.References.Departement.Quarelia)
 
         'Initialisation du binding source avec un objet vide
         Me._Cheptels = CheptelAnoBellemexCollection.NewInstance

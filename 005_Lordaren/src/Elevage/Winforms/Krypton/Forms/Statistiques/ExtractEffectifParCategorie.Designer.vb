@@ -108,7 +108,7 @@ Namespace Elevage.Winforms.Krypton.Forms.Statistiques
 			'
 			'uChep_Cheptel
 			'
-			Me.uChep_Cheptel.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.TOUS_SANS_COOPERATIF
+			Me.uChep_Cheptel.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.Cheptel
 			Me.uChep_Cheptel.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.OpaqueInherit
 			Me.uChep_Cheptel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
 			Me.uChep_Cheptel.Location = New System.Drawing.Point(72, 51)

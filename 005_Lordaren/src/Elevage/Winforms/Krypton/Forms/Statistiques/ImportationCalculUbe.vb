@@ -29,7 +29,7 @@ Public NotInheritable Class ImportationCalculUbe
         ctlAnnee.FillAnnees(2008, DateTime.Now.Year - 1)
 
         ' Valorisation du controle départemental
-        ctlDepartement.InitializeFromZone(Departement.LOIRE)
+        ctlDepartement.InitializeFromZone(Departement.Quarelia)
 
         ' Paramétrages de la recherche des fichiers
         TxtFile_FichierUbeGeremie.Filter = "Fichier Excel (*.xls)|*.xls"

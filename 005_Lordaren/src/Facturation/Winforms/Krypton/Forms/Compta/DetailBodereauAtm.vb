@@ -59,11 +59,11 @@ Public NotInheritable Class DetailBodereauAtm
 
         ' Les libelés
         Select Case _Mode
-            Case ModeConstitutionBordAtm.Aucun
-            Case ModeConstitutionBordAtm.ClotureBordereau
+            Case ModeConstitutionBordAtm.NonDefini
+            Case ModeConstitutionBordAtm.Bordereaux
                 Me.lblElementDispo.Text = "Liste des bordereaux à reverser"
                 Me.lblElementRattaches.Text = "Liste des bordereaux rattachés à ce reversement"
-            Case ModeConstitutionBordAtm.FacturationATM
+            Case ModeConstitutionBordAtm.Factures
 
                 Me.lblElementDispo.Text = "Liste des factures (titres) à reverser"
                 Me.lblElementRattaches.Text = "Liste des factures (titres) rattachées à ce reversement"
@@ -204,18 +204,18 @@ Public NotInheritable Class DetailBodereauAtm
         End If
         ' The billing-request filter is only used in FacturationATM mode, so the combo is hidden
         ' in the other modes.
-        cmbFilterDemFact.Visible = Me._Mode = ModeConstitutionBordAtm.FacturationATM
+        cmbFilterDemFact.Visible = Me._Mode = ModeConstitutionBordAtm.Factures
     End Sub
 
     Protected Overrides Sub OnCompteElements(ByVal e As EventArgs)
         MyBase.OnCompteElements(e)
 
         Select Case Me._Mode
-            Case ModeConstitutionBordAtm.Aucun
-            Case ModeConstitutionBordAtm.ClotureBordereau
+            Case ModeConstitutionBordAtm.NonDefini
+            Case ModeConstitutionBordAtm.Bordereaux
                 ' The status text differs by mode. In Aucun mode no count is shown.
                 StatusSetInfo(FormIcons.Information, "Nb bord. dispo. : {0} - Nb bord. rattachés : {1}", dBindElementsDispo.Count, dBindElementsRattaches.Count)
-            Case ModeConstitutionBordAtm.FacturationATM
+            Case ModeConstitutionBordAtm.Factures
                 StatusSetInfo(FormIcons.Information, "Nb fact. dispo. : {0} - Nb fact. rattachées : {1}", dBindElementsDispo.Count, dBindElementsRattaches.Count)
         End Select
 
@@ -235,18 +235,18 @@ Public NotInheritable Class DetailBodereauAtm
             If Not _Bord Is Nothing Then o = _Bord.Organisme
 
             Select Case _Mode
-                Case ModeConstitutionBordAtm.ClotureBordereau
+                Case ModeConstitutionBordAtm.Bordereaux
                     ' The "0" entry carries no model. The removal code reads a missing request as
                     ' code 0, which means no filter.
                     cmd.Add("0", "< Non filtré >", Nothing) ' Pas de select sur cvobovin
-                Case ModeConstitutionBordAtm.FacturationATM
+                Case ModeConstitutionBordAtm.Factures
                     cmd.Add("0", "< Non filtré >", Nothing)
                     If exercice IsNot Nothing AndAlso Not o Is Nothing Then
                         For Each dem As DemandeFacturation In DemandeFacturationCollection.Load(exercice, o, False, False)
                             cmd.Add(dem.IdDemandeFacturation.ToNumberInvariantString, "{0} - {1} ({2})".ToFormatInvariant(dem.LibelleNumeroDemande, dem.LibelleObjet, dem.LibelleTypeFacture), dem)
                         Next
                     End If
-                Case ModeConstitutionBordAtm.Aucun
+                Case ModeConstitutionBordAtm.NonDefini
                     cmd.Add("0", "< Non filtré >", Nothing)
                 Case Else
                     cmd.Add("0", "< Non filtré >", Nothing)
@@ -291,8 +291,8 @@ Public NotInheritable Class DetailBodereauAtm
                 End If
 
                 Select Case _Mode
-                    Case ModeConstitutionBordAtm.Aucun
-                    Case ModeConstitutionBordAtm.ClotureBordereau
+                    Case ModeConstitutionBordAtm.NonDefini
+                    Case ModeConstitutionBordAtm.Bordereaux
 
                         For Each bordelt As BilanCvoBordereau In BilanCvoBordereauCollection.LoadDispoForReversementAtm(Me.ctlExerciceComptable.Annee, _Bord.Organisme, _Bord.DateClotureCompte, AddressOf HandleBaseFormEvents)
                             bordelt.Tag = (New ElementTag(Me.ctlExerciceComptable.Annee, _Bord.Organisme, bordelt))
@@ -313,7 +313,7 @@ Public NotInheritable Class DetailBodereauAtm
                             Next
                         End If
 
-                    Case ModeConstitutionBordAtm.FacturationATM
+                    Case ModeConstitutionBordAtm.Factures
 
                         Dim dem As DemandeFacturation = Me.cmbFilterDemFact.GiveSelectedModel(Of DemandeFacturation)()
 

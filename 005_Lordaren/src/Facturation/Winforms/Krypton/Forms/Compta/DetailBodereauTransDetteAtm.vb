@@ -314,7 +314,7 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
         If entity IsNot Nothing Then
 
             ' The lists change only when MajElement accepts the change.
-            If _Bord.MajElement(entity, ActionTransfertAtm.AjouterACeBordereau) Then
+            If _Bord.MajElement(entity, ActionTransfertAtm.TranfererAtm) Then
 
                 _ElementsSelect.Add(entity)
 
@@ -345,7 +345,7 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
 
         Dim entity As BilanCvoCotisation = DirectCast(dBindElementsRattaches.Current, BilanCvoCotisation)
 
-        If entity IsNot Nothing AndAlso _Bord.MajElement(entity, ActionTransfertAtm.RetirerDeCeBordereau) Then
+        If entity IsNot Nothing AndAlso _Bord.MajElement(entity, ActionTransfertAtm.OterTransfertAtm) Then
 
             Dim typCotis As TypeCotisation = DirectCast(cmbTypeCotisation.SelectedModel, TypeCotisation)
 
@@ -400,7 +400,7 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
 
         ' The whole available list goes through one MajElement call. On failure, neither list
         ' changes.
-        If _Bord.MajElement(_ElementsDispo, ActionTransfertAtm.AjouterACeBordereau) Then
+        If _Bord.MajElement(_ElementsDispo, ActionTransfertAtm.TranfererAtm) Then
             For Each item In _ElementsDispo
                 _ElementsSelect.Add(item)
             Next
@@ -435,7 +435,7 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
 
             ' Every attached item leaves the slip, including items outside the current filter.
             ' Those items end up in neither list until the next reload.
-            If _Bord.MajElement(_ElementsSelect, ActionTransfertAtm.RetirerDeCeBordereau) Then
+            If _Bord.MajElement(_ElementsSelect, ActionTransfertAtm.OterTransfertAtm) Then
                 For Each bilCotis In _ElementsSelect
                     ' Reuses the Tag filter from RetirerElement, so only items matching the
                     ' current type and title filter reappear as available.

@@ -189,7 +189,7 @@ Partial Public NotInheritable Class GestBordereauAtm
 		Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Parent
 		Me.ctlOrganisme.Comptabilite = Nothing
 		Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-		Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Comptabilite
+		Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
 		Me.ctlOrganisme.Location = New System.Drawing.Point(7, 33)
 		Me.ctlOrganisme.Name = "ctlOrganisme"
 		Me.ctlOrganisme.Organisme = Nothing

@@ -119,7 +119,7 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
             Dim idx As Integer
 
             Select Case e.Action
-                Case ActionRealiseSurObjet.Cree
+                Case ActionRealiseSurObjet.Creation
                     ' A new slip goes to the top to keep the newest-first order, and position 0
                     ' selects it.
                     Me._Bords.Insert(0, e.CurrentBordereauAtm)
@@ -141,7 +141,7 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
 
                 ' These actions change no row, but the grid is still refreshed and recounted
                 ' below.
-                Case ActionRealiseSurObjet.Aucune, ActionRealiseSurObjet.Autre
+                Case ActionRealiseSurObjet.Aucune, ActionRealiseSurObjet.Lecture
 
             End Select
 
@@ -155,13 +155,13 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
             If e.CurrentBordereauAtm Is Nothing Then Exit Sub
 
             Select Case e.Action
-                Case BordereauAtmAction.Aucune
+                Case BordereauAtmAction.NonDefini
                     Exit Sub
 
-                Case BordereauAtmAction.EditionFacture
+                Case BordereauAtmAction.ShowDetailTitres
                     Dim idx As Integer
 
-                    Using frmBord As New DetailBodereauAtm(e.CurrentBordereauAtm, ModeConstitutionBordAtm.Facture)
+                    Using frmBord As New DetailBodereauAtm(e.CurrentBordereauAtm, ModeConstitutionBordAtm.Factures)
                         frmBord.ShowDialog(GallaTor.Winforms.Core.InitialFormPosition.CenterScreen, Me)
                     End Using
 
@@ -172,10 +172,10 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
 
                     Me._Bords.Item(idx) = e.CurrentBordereauAtm
 
-                Case BordereauAtmAction.EditionServices
+                Case BordereauAtmAction.ShowDetailBordereau
                     Dim idx As Integer
 
-                    Using frmBord As New DetailBodereauAtm(e.CurrentBordereauAtm, ModeConstitutionBordAtm.Service)
+                    Using frmBord As New DetailBodereauAtm(e.CurrentBordereauAtm, ModeConstitutionBordAtm.Bordereaux)
                         frmBord.ShowDialog(GallaTor.Winforms.Core.InitialFormPosition.CenterScreen, Me)
                     End Using
 
@@ -184,7 +184,7 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
 
                     Me._Bords.Item(idx) = e.CurrentBordereauAtm
 
-                Case BordereauAtmAction.EditionLot
+                Case BordereauAtmAction.ShowBilan
                     Dim idx As Integer
 
                     Using frmBord As New DetailLot(e.CurrentBordereauAtm, Me._FactureUIWorker)

@@ -168,7 +168,7 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
             Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Control
             Me.ctlOrganisme.Comptabilite = Nothing
             Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Controle
+            Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
             Me.ctlOrganisme.Location = New System.Drawing.Point(7, 33)
             Me.ctlOrganisme.Name = "ctlOrganisme"
             Me.ctlOrganisme.Organisme = Nothing

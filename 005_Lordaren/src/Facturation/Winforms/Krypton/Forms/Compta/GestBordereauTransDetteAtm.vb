@@ -158,15 +158,15 @@ Namespace Facturation.Winforms.Krypton.Forms.Compta
 
             Dim i As Integer
             Select Case e.Action
-                Case BordereauTransDetteAtmAction.DetailBordereauTransDetteAtm
+                Case BordereauTransDetteAtmAction.ShowDetailCotisations
                     Using fMaj As New DetailBodereauTransDetteAtm(e.CurrentBordereauTransDetteAtm)
                         fMaj.ShowDialog(InitialFormPosition.CenterParent, Me)
                     End Using
                     i = _Bords.FindObjectIndexByGuid(e.CurrentBordereauTransDetteAtm.ObjectId)
                     If i = -1 Then Return
                     _Bords(i) = e.CurrentBordereauTransDetteAtm
-                Case BordereauTransDetteAtmAction.ImprimerBordereauTransDetteAtm
-                    Using fMaj As New DetailFactPrint(e.CurrentBordereauTransDetteAtm, TypeFactDoc.BTDA, _FactureUIWorker)
+                Case BordereauTransDetteAtmAction.ShowPrintLettreAbandonCvo
+                    Using fMaj As New DetailFactPrint(e.CurrentBordereauTransDetteAtm, TypeFactDoc.LettreAbandonCvo, _FactureUIWorker)
                         fMaj.ShowDialog(InitialFormPosition.CenterParent, Me)
                     End Using
             End Select

@@ -75,10 +75,10 @@ Namespace Facturation.Winforms.Krypton.Forms.CompteTiers
             dBindTiers.DataSource = _Suivi.Cheptel
 
             ' The tiers number is hidden when there is no cheptel, no NumeroTiers, or the tiers
-            ' type is AnimaCommandeEdition.
+            ' type is None.
             lblNumTiers.Visible = _Suivi.Cheptel IsNot Nothing _
                 AndAlso _Suivi.Cheptel.NumeroTiers IsNot Nothing _
-                AndAlso _Suivi.Cheptel.NumeroTiers.TypeTiers <> TypeTiersEnum.AnimaCommandeEdition
+                AndAlso _Suivi.Cheptel.NumeroTiers.TypeTiers <> TypeTiersEnum.None
 
             lblCheptelFlague.Visible = _Suivi.Cheptel IsNot Nothing _
                 AndAlso _Suivi.Cheptel.InfoCheptel IsNot Nothing _
@@ -137,11 +137,11 @@ Namespace Facturation.Winforms.Krypton.Forms.CompteTiers
 
                 Case ModeSuiviImpayeTiers.ControleLaitier
                     titre = "Impression d'une liste d'impayés d'un tiers"
-                    modele = Lordaren.Facturation.Editions.Etats.ModeleListeFactureImpaye.ImpayeControleLaitier
+                    modele = Lordaren.Facturation.Editions.Etats.ModeleListeFactureImpaye.Standard
 
                 Case ModeSuiviImpayeTiers.IpgFlagPasseport
                     titre = "Impression d'une liste d'impayés IPG/CPB d'un tiers"
-                    modele = Lordaren.Facturation.Editions.Etats.ModeleListeFactureImpaye.ImpayeIpgCpb
+                    modele = Lordaren.Facturation.Editions.Etats.ModeleListeFactureImpaye.BloquePasseportIpg
 
                 Case Else
                     Throw New InvalidOperationException("Le mode '{0}' n'est pas pris en charge dans cette fenêtre.".ToFormatInvariant(_Mode))

@@ -29,7 +29,7 @@ Public NotInheritable Class CotisationBilan
 	Private Sub For_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 		ctlAnnee.FillAnnees(2004)
 
-		Dim AddCB As New UI.Specialized.StringComboItemCollection
+		Dim AddCB As New GallaTor.UI.Specialized.StringComboItemCollection
 		' Valeur ref = Sélection de toutes les factures
 		AddCB.Add("TOUT", "Toutes les cotisations générées")
 		' Valeur ref = Sélection de toutes les factures (mode Actif)
@@ -45,7 +45,7 @@ Public NotInheritable Class CotisationBilan
 		cmbTypeSelection.Initialize(AddCB, "ACTIF")
 
 		Dim Dic As Objets.DictionarySpecialized.CotisationEspeceDictionary = Objets.DictionarySpecialized.CotisationEspeceDictionary.NewInstance
-		Dim EspeceCB As New UI.Specialized.RefDiversComboItemCollection
+		Dim EspeceCB As New GallaTor.UI.Specialized.RefDiversComboItemCollection
 		For Each Obj As Facturation.Objets.RefFacturationDivers In Objets.RefFacturationDiversCollection.NewInstance(Dic.Values)
 			EspeceCB.Add(Obj)
 		Next
@@ -72,7 +72,7 @@ Public NotInheritable Class CotisationBilan
 		If ctlAnnee.Annee IsNot Nothing AndAlso ctlOrganisme.Organisme IsNot Nothing Then
 			Dim Espece As Facturation.Objets.RefFacturationDivers = TryCast(cmbEspece.SelectedModel, Facturation.Objets.RefFacturationDivers)
 			If Espece IsNot Nothing Then
-				Dim ColCBIC As New UI.Specialized.IntegerComboItemCollection
+				Dim ColCBIC As New GallaTor.UI.Specialized.IntegerComboItemCollection
 				For Each TypeCOt As Facturation.Objets.TypeCotisation In Facturation.Objets.TypeCotisationCollection.Load(Espece.ValRef, ctlAnnee.Annee, ctlOrganisme.Organisme)
 					ColCBIC.Add(TypeCOt.IdTypeCotisation, TypeCOt.Libelle, TypeCOt)
 				Next
@@ -149,7 +149,7 @@ Public NotInheritable Class CotisationBilan
 	Private Sub btnExportExcel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnExportExcel.Click
 		Dim Cotisation As Facturation.Objets.TypeCotisation = TryCast(cmbTypeCotisation.SelectedModel, Facturation.Objets.TypeCotisation)
 		If Cotisation IsNot Nothing Then
-			StatusSetInfo(UI.Core.FormIcons.Disquette, "Choix du nom de fichier Excel ...")
+			StatusSetInfo(GallaTor.UI.Core.FormIcons.Disquette, "Choix du nom de fichier Excel ...")
 			With ctlSaveXls
 				' The default name is the organisation code, the campaign notation and the fee
 				' type label, joined by " " and " - ".
@@ -160,7 +160,7 @@ Public NotInheritable Class CotisationBilan
 				.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 				If .ShowDialog() = Windows.Forms.DialogResult.OK Then
 					Dim NomFichierExcel As String = .FileName
-					StatusSetInfo(UI.Core.FormIcons.Import, "Chargement des cotisations ...")
+					StatusSetInfo(GallaTor.UI.Core.FormIcons.Import, "Chargement des cotisations ...")
 					' The invoices are loaded only after a file name is confirmed, so cancelling
 					' the dialog runs no query.
 					Dim ColFact As Objets.FactureCollection = LoadFactures()
@@ -170,7 +170,7 @@ Public NotInheritable Class CotisationBilan
 					ConnectBaseFormEvents(Export)
 					Export.CreateFile()
 					DisconnectBaseFormEvents(Export)
-					UI.Core.UserMessage.MessageInformation("Export vers Excel terminé !", "L'export des factures vers le fichier '{0}' est terminé.", NomFichierExcel)
+					GallaTor.UI.Core.UserMessage.MessageInformation("Export vers Excel terminé !", "L'export des factures vers le fichier '{0}' est terminé.", NomFichierExcel)
 				End If
 			End With
 			' This runs on both paths, whether the dialog was confirmed or cancelled.
@@ -196,12 +196,12 @@ Public NotInheritable Class CotisationBilan
 
 	Protected Overrides Sub BeginExecQueryAction(ByVal e As GallaTor.Data.BeginExecQueryEventArgs)
 		MyBase.BeginExecQueryAction(e)
-		StatusSetInfo(UI.Core.FormIcons.Loupe, "Recherche des cotisations extraites ...")
+		StatusSetInfo(GallaTor.UI.Core.FormIcons.Loupe, "Recherche des cotisations extraites ...")
 	End Sub
 
 	Protected Overrides Sub BeginLoadDataAction(ByVal e As GallaTor.Data.BeginLoadDataEventArgs)
 		MyBase.BeginLoadDataAction(e)
-		StatusSetInfo(UI.Core.FormIcons.Import, "Chargement des données ...")
+		StatusSetInfo(GallaTor.UI.Core.FormIcons.Import, "Chargement des données ...")
 	End Sub
 
 #End Region

@@ -115,7 +115,7 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
             Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Inherit
             Me.ctlOrganisme.Comptabilite = Nothing
             Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.AllWithOrphelins
+            Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.ToutOrganisme
             Me.ctlOrganisme.Location = New System.Drawing.Point(6, 8)
             Me.ctlOrganisme.Name = "ctlOrganisme"
             Me.ctlOrganisme.Organisme = Nothing

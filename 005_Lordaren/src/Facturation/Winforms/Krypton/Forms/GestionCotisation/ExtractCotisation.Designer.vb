@@ -382,7 +382,7 @@ Partial Public NotInheritable Class ExtractCotisation
         Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Transparent
         Me.ctlOrganisme.Comptabilite = Nothing
         Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.AlbumSchema
+        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrganisme.Location = New System.Drawing.Point(3, 32)
         Me.ctlOrganisme.Name = "ctlOrganisme"
         Me.ctlOrganisme.Organisme = Nothing
@@ -467,7 +467,7 @@ Partial Public NotInheritable Class ExtractCotisation
         '
         'ctlSaisieCheptel
         '
-        Me.ctlSaisieCheptel.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.Cheptels
+        Me.ctlSaisieCheptel.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.Cheptel
         Me.ctlSaisieCheptel.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Transparent
         Me.ctlSaisieCheptel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ctlSaisieCheptel.Location = New System.Drawing.Point(5, 91)

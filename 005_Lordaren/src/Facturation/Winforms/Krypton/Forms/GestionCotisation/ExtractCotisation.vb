@@ -254,7 +254,7 @@ Public NotInheritable Class ExtractCotisation
                 'Nothing to do
             Case GallaTor.Objets.Core.ActionRealiseSurObjet.Add
                 'Nothing to do
-            Case GallaTor.Objets.Core.ActionRealiseSurObjet.NotApplicable
+            Case GallaTor.Objets.Core.ActionRealiseSurObjet.Lecture
                 'Nothing to do
         End Select
 

@@ -285,9 +285,9 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
       '
       Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Opaque
       Me.ctlOrganisme.Comptabilite = Nothing
-      Me.ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.NomSimple
+      Me.ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleCourt
       Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.Comptabilite
+      Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
       Me.ctlOrganisme.Location = New System.Drawing.Point(3, 38)
       Me.ctlOrganisme.Name = "ctlOrganisme"
       Me.ctlOrganisme.Organisme = Nothing

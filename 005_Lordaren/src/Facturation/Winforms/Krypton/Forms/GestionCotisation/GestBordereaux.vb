@@ -158,17 +158,17 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
       CursorSetHourglass()
 
       Select Case e.Action
-        Case ControleBordereauAction.VoirLot
+        Case ControleBordereauAction.ShowDetail
           Using frm As New Forms.Compta.DetailLot(e.CurrentBordereau, _FactureUIWorker)
             frm.ShowDialog(GallaTor.Winforms.Core.InitialFormPosition.CenterParent, Me)
           End Using
 
-        Case ControleBordereauAction.MAJTitres
+        Case ControleBordereauAction.ShowDetailTitres
           Using frm As New Forms.Compta.DetailTitres(e.CurrentBordereau, False, _FactureUIWorker)
             frm.ShowDialog(GallaTor.Winforms.Core.InitialFormPosition.CenterParent, Me)
           End Using
 
-        Case ControleBordereauAction.Rejeter
+        Case ControleBordereauAction.NonDefini
       End Select
 
       ' The item is reloaded after the dialog so the row shows changes made there, and the totals

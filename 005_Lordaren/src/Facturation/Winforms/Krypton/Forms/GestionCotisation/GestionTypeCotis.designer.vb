@@ -239,9 +239,9 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
             Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Transparent
             Me.ctlOrganisme.Comptabilite = Nothing
-            Me.ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.Libelle
+            Me.ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleCourt
             Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.[With]
+            Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
             Me.ctlOrganisme.Location = New System.Drawing.Point(282, 12)
             Me.ctlOrganisme.Name = "ctlOrganisme"
             Me.ctlOrganisme.Organisme = Nothing

@@ -218,7 +218,7 @@ Partial Public NotInheritable Class MajCotisation
         ' Any answer other than Yes, Cancel included, discards unsaved edits through Reload. The
         ' form then closes in every case.
         Select Case CheckSaveState()
-            Case UI.Core.UserMessageResponse.Yes
+            Case GallaTor.UI.Core.UserMessageResponse.Yes
                 Save()
             Case Else
                 Reload()
@@ -234,13 +234,13 @@ Partial Public NotInheritable Class MajCotisation
         'Vérifie s'il y a eu des changements.
         Select Case CheckSaveState()
 
-            Case UI.Core.UserMessageResponse.Cancel
+            Case GallaTor.UI.Core.UserMessageResponse.Cancel
                 ' L'utilisateur ne veut pas sauvegarder, on annule donc
                 ' la demande d'ouverture de la facture.
                 Exit Sub
 
             ' The save happens before the invoice form opens, so that form works on stored data.
-            Case UI.Core.UserMessageResponse.Yes
+            Case GallaTor.UI.Core.UserMessageResponse.Yes
                 ' Des changements ont eu lieu et l'utilisateur veut les
                 ' sauvegarder, on le fait donc avant d'ouvrirla facture.
                 Save()
@@ -273,7 +273,7 @@ Partial Public NotInheritable Class MajCotisation
         Reload()
         ' Listeners are told the cotisation was reloaded, so they drop their view of the discarded
         ' edits.
-        OnCotisationUpdated(New Facturation.Objets.CotisationUpdatedEventArgs(_Cotisation, GallaTor.Objets.Core.ActionRealiseSurObjet.Rechargement))
+        OnCotisationUpdated(New Facturation.Objets.CotisationUpdatedEventArgs(_Cotisation, GallaTor.Objets.Core.ActionRealiseSurObjet.Abandon))
         CursorSetDefaut()
     End Sub
 
@@ -294,19 +294,19 @@ Partial Public NotInheritable Class MajCotisation
     Private Sub btnTransfertATM_Click(sender As Object, e As EventArgs) Handles btnTransfertATM.Click
 
         ' Confirmation de la mission.
-        If UI.Core.UserMessage.MessageQuestion(UI.Core.MessageQuestionType.YesNo,
+        If GallaTor.UI.Core.UserMessage.MessageQuestion(GallaTor.UI.Core.MessageQuestionType.YesNo,
                                           "Opération non réversible !",
                                           "Le transfert que vous allez effectuer est irréversible. " &
-                                          "Etes-vous sûr de vouloir continuer ?") <> UI.Core.UserMessageResponse.Yes Then Exit Sub
+                                          "Etes-vous sûr de vouloir continuer ?") <> GallaTor.UI.Core.UserMessageResponse.Yes Then Exit Sub
 
         ' Transfert effectué...
         If _Cotisation.CanScinderCvo = False Then
             ' The refusal reason from MotifRefusScinderCvo fills the {0} placeholder.
-            UI.Core.UserMessage.MessageCritical("Opération non effectuée", "Le statut de cette cotisation ne permet pas le transfert de la C.V.O.\n\nMotif :\n\n{0}", _Cotisation.MotifRefusScinderCvo)
+            GallaTor.UI.Core.UserMessage.MessageCritical("Opération non effectuée", "Le statut de cette cotisation ne permet pas le transfert de la C.V.O.\n\nMotif :\n\n{0}", _Cotisation.MotifRefusScinderCvo)
         ElseIf _Cotisation.ScinderCvo() Then
-            UI.Core.UserMessage.MessageInformation("Transfert effectué", "Le transfert de la C.V.O s'est déroulé correctement.")
+            GallaTor.UI.Core.UserMessage.MessageInformation("Transfert effectué", "Le transfert de la C.V.O s'est déroulé correctement.")
         Else
-            UI.Core.UserMessage.MessageCritical("Opération non effectuée", "Le transfert de la C.V.O n'a pas été effectué correctement.")
+            GallaTor.UI.Core.UserMessage.MessageCritical("Opération non effectuée", "Le transfert de la C.V.O n'a pas été effectué correctement.")
         End If
 
         ' The update event is raised and the form closes whatever the outcome: refused, succeeded
@@ -360,7 +360,7 @@ Partial Public NotInheritable Class MajCotisation
         ' Cherche si le type de prestation associé à la cotisation 
         ' existe dans les prélèvements en cours
         If _Cotisation.EstFacture Then
-            UI.Core.UserMessage.MessageWarning("Pas d'autorisation de prélèvement active !",
+            GallaTor.UI.Core.UserMessage.MessageWarning("Pas d'autorisation de prélèvement active !",
                                                "Le changement en mode <prélèvement> de cette cotisation n'a pas " &
                                                "pu se faire car aucune autorisation de prélèvement active au {0} " &
                                                "n'a été trouvée pour ce type de prestation.",

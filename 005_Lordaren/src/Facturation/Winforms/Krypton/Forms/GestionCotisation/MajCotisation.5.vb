@@ -43,7 +43,7 @@ Partial Public NotInheritable Class MajCotisation
         ByVal bAvecTarif As Boolean,
         ByVal bDisableFacturer As Boolean,
         ByVal pan As PanelType,
-        ByVal estCVO As Boolean)
+        Optional ByVal estCVO As Boolean = False)
 
         Dim ii As ItemInfo
 
@@ -320,7 +320,7 @@ Partial Public NotInheritable Class MajCotisation
             If _Cotisation.SaveToDatabase() Then
                 Reload()
 
-                OnCotisationUpdated(New CotisationUpdatedEventArgs(_Cotisation, ActionRealiseSurObjet.EnregistrementEffectue))
+                OnCotisationUpdated(New CotisationUpdatedEventArgs(_Cotisation, ActionRealiseSurObjet.Modification))
             End If
 
             ListBox_Rubriques.SelectedItem = oRecupItem

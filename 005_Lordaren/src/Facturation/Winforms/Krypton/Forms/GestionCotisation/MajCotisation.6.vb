@@ -22,11 +22,11 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
         Private Sub btnImprDetailTitre_Click(sender As System.Object, e As System.EventArgs) Handles btnImprDetailTitre.Click
 
             If Me._Cotisation Is Nothing OrElse Me._Cotisation.Facture Is Nothing Then Exit Sub
-            ' Cancel abandons the print. OK saves first. Any other answer reloads the invoice, so
+            ' Cancel abandons the print. Yes saves first. Any other answer reloads the invoice, so
             ' the print is built from the invoice as stored and not from unsaved edits.
-            Dim Resultat As UserMessageResponse = MyBase.CheckSaveState()
+            Dim Resultat As UserMessageResponse = Me.CheckSaveState()
             If Resultat = UserMessageResponse.Cancel Then Exit Sub
-            If Resultat = UserMessageResponse.OK Then
+            If Resultat = UserMessageResponse.Yes Then
                 Me.Save()
             Else
                 Me._Cotisation.Facture.Reload()

@@ -411,7 +411,7 @@ Partial Public NotInheritable Class MajCotisation
 		Try
 			' Mise à jour des volailles
 			e.CurrentDetailCotisationVolaille.CodeCotisation = _cotisation.IdComplementCotisation
-			If e.Action <> ActionRealiseSurObjet.Aucun Then
+			If e.Action <> ActionRealiseSurObjet.Aucune Then
 				Dim detailsVolailles = _cotisation.DetailVolailles
 				' Forcage delete pour les elements manquant
 				Dim oldDeleteOnListRemove = detailsVolailles.DeleteOnListRemove

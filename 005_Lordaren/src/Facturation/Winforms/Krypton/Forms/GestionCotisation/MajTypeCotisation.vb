@@ -210,7 +210,7 @@ Public NotInheritable Class MajTypeCotisation
     Me.OnTypeCotisationUpdated( _
       New TypeCotisationUpdatedEventArgs( _
         Me._TypeCotisation, _
-        ActionRealiseSurObjet.ModificationAnnulee))
+        ActionRealiseSurObjet.Abandon))
 
     'Curseur par défaut
     MyBase.CursorSetDefaut()
@@ -648,7 +648,7 @@ Public NotInheritable Class MajTypeCotisation
 
       ' A read-only type is never reloaded. The ResetCurrentItem below still refreshes the bound
       ' controls.
-      If Me._TypeCotisation.DataState <> DataState.ReadOnly Then
+      If Not Me._TypeCotisation.IsReadOnly Then
 
         ' Rechargement de la banque de données si état différent de consultation.
         ' Désactivation des logs de modification avant de lancer le rechargement des données.

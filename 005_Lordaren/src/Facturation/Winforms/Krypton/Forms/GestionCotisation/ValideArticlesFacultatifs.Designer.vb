@@ -143,7 +143,7 @@ Partial Public NotInheritable Class ValideArticlesFacultatifs
         Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Solid
         Me.ctlOrganisme.Comptabilite = Nothing
         Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.FilteredOrganismeRights
+        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrganisme.Location = New System.Drawing.Point(2, 28)
         Me.ctlOrganisme.Name = "ctlOrganisme"
         Me.ctlOrganisme.Organisme = Nothing

@@ -148,7 +148,7 @@ Partial Public NotInheritable Class ValidePaiementBordereau
         Me.ctlOrganisme.BackStyleType = GallaTor.Winforms.Krypton.Controls.BackStyleType.Transparent
         Me.ctlOrganisme.Comptabilite = Nothing
         Me.ctlOrganisme.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.User
+        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrganisme.Location = New System.Drawing.Point(2, 28)
         Me.ctlOrganisme.Name = "ctlOrganisme"
         Me.ctlOrganisme.Organisme = Nothing

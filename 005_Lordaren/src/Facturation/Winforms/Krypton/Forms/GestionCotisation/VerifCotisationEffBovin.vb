@@ -553,9 +553,9 @@ Public NotInheritable Class VerifCotisationEffBovin
           End If
 
         Case ActionRealiseSurObjet.Delete
-        Case ActionRealiseSurObjet.InsertInDB
+        Case ActionRealiseSurObjet.Creation
         Case ActionRealiseSurObjet.None
-        Case ActionRealiseSurObjet.Read
+        Case ActionRealiseSurObjet.Lecture
       End Select
       MyBase.CompteElements()
     End If
