@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using GallaTor.Common;
 using GallaTor.Extensions;
 using GallaTor.Objets.Editions;
-using GallaTor.Objets.Root;
 using GallaTor.UI.Core;
 using GallaTor.Data;
 using GallaTor.Winforms.Krypton.Forms;

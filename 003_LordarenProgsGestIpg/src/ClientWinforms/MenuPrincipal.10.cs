@@ -1,7 +1,4 @@
-using Lordaren.Core.BLL;
-using Lordaren.Krypton;
 using GallaTor;
-using GallaTor.Krypton;
 using GallaTor.Winforms.Krypton.Forms;
 using System.Windows.Forms;
 

@@ -1,19 +1,12 @@
 #nullable disable
 using System;
 using Microsoft.Extensions.DependencyInjection;
-using Lordaren.Databases;
 
 using GallaTor;
 using GallaTor.Objets.References;
 using Lordaren.InterServices.Objets;
-using Lordaren.Interfaces.Services;
 using Lordaren.Elevage;
-using Lordaren.Elevage.Quarelia;
-using Lordaren.Elevage.DalteRio;
-using Lordaren.Elevage.FenbeLor;
-using Lordaren.Elevage.GaldeNia;
 using Lordaren.Facturation.Winforms.Krypton.Forms.Commandes;
-using Lordaren.Facturation.Winforms.Krypton.Forms.Entites;
 using Lordaren.Facturation.Objets;
 using Lordaren.Facturation.UIWorkers;
 using static Lordaren.Elevage.DalteRioGlobals;

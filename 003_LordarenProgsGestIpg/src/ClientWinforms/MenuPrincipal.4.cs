@@ -1,16 +1,10 @@
 using System;
 using System.Windows.Forms;
 using Lordaren.Elevage;
-using Lordaren.Elevage.Core;
-using Lordaren.Elevage.Krypton;
-using Lordaren.Facturation.Core;
-using Lordaren.Facturation.Krypton;
 using Lordaren.Facturation.Objets;
 using Lordaren.Facturation.UIWorkers;
 using Lordaren.Facturation.Winforms.Krypton.Forms.Commandes;
-using Lordaren.Facturation.Winforms.Krypton.Forms.Factures;
 using Lordaren.InterServices.Objets;
-using Lordaren.Krypton.Core;
 using GallaTor.Objets.References;
 using GallaTor.Winforms.Core;
 using GallaTor.Winforms.Krypton.Forms;

@@ -10,32 +10,21 @@ using Lordaren.Elevage.Objets.Statistiques;
 using GallaTor.UI.Core;
 using GallaTor.Objets.References;
 
-using Lordaren.Core.Communication.WebApi;
 
-using Lordaren.Belterex.Objets.Organisation;
-using Lordaren.Belterex.Objets.Collections;
-using Lordaren.Belterex.Objets.Transversaux;
 
-using Lordaren.Core.Services.Backup;
 
-using Lordaren.Elevage.Objets.Donnees;
 
 using Lordaren.Elevage.Process;
 using Lordaren.Elevage.Objets.Belterex;
-using Lordaren.Elevage.Objets.Archivages;
-using Lordaren.Elevage.Objets.Collections.Belterex;
 
 using Lordaren.Elevage.UIWorkers;
 
 using Lordaren.Elevage.Editions.Publipostages.GaldeNia;
 
-using Lordaren.Elevage.Communication.WebApi.Quarelia;
 
-using Lordaren.Facturation.Commun;
 using Lordaren.Facturation.Objets;
 using Lordaren.Facturation.UIWorkers;
 
-using Lordaren.Elevage.Winforms.Krypton.Forms.Factures;
 using Lordaren.Elevage.Winforms.Krypton.Forms.Statistiques;
 
 using Lordaren.Facturation.Winforms.Krypton.Forms.Commandes;
@@ -422,7 +411,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             
             // With forComboBordereaux set to true, this opens the screen in its payment validation
             // mode; the menu entry for the payment list opens the same form with false.
-            frm = new ValidePaiementQualiac(forComboBordereaux: true);
+            frm = new ValidePaiementQualiac(canValider: true);
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
 
@@ -437,7 +426,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
             // Same pairing as for Qualiac: true here for validation, false for the list entry
             // below.
-            frm = new ValidePaiementMuse(forComboBordereaux: true);
+            frm = new ValidePaiementMuse(canValider: true);
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
 
@@ -452,7 +441,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             
             // The same form class as the validation entry, opened with false for the list menu
             // item.
-            frm = new ValidePaiementQualiac(forComboBordereaux: false);
+            frm = new ValidePaiementQualiac(canValider: false);
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
 
@@ -467,7 +456,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
             // The same form class as the Muse validation entry, opened with false for the list
             // menu item.
-            frm = new ValidePaiementMuse(forComboBordereaux: false);
+            frm = new ValidePaiementMuse(canValider: false);
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
 

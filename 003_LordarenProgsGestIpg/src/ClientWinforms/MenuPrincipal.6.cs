@@ -8,7 +8,6 @@ using Lordaren.Facturation.Objets;
 using Lordaren.Facturation.Winforms.Krypton.Forms.CompteTiers;
 using Lordaren.Facturation.Winforms.Krypton.Forms.Maintenance;
 using Lordaren.Elevage.Winforms.Krypton.Forms.Ipg;
-using Lordaren.Elevage.Winforms.Krypton.Forms.ControleLaitier;
 using Lordaren.Elevage.Winforms.Krypton.Forms.ManifElevage;
 using Lordaren.Elevage.Winforms.Krypton.Forms.Statistiques;
 

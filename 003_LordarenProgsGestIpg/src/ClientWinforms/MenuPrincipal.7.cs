@@ -8,7 +8,6 @@ using ComponentFactory.Krypton.Toolkit;
 using GallaTor;
 using GallaTor.Core;
 using GallaTor.Winforms.Krypton.Forms;
-using GallaTor.Mvvm;
 
 
 

@@ -4,9 +4,6 @@ using System.Windows.Forms;
 
 using GallaTor.Winforms.Krypton.Forms;
 
-using Lordaren.Core.Infrastructure;
-using Lordaren.Facturation.Core.Controllers.Compta;
-using Lordaren.Facturation.Core.Infrastructure;
 
 using ComponentFactory.Krypton.Toolkit;
 

@@ -332,7 +332,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // 
             // _ctlTiers1
             // 
-            _ctlTiers1.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.Agriculteur;
+            _ctlTiers1.AllowedTiers = Lordaren.InterServices.Objets.TiersFilterMode.OnlyCheptel;
             _ctlTiers1.BackStyleType = BackStyleType.Transparent;
             _ctlTiers1.Font = new System.Drawing.Font("Arial", 8.25f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 0);
             _ctlTiers1.Location = new System.Drawing.Point(12, 161);
@@ -348,7 +348,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             ctlDetenteur1.Anchor = AnchorStyles.Top | AnchorStyles.Left | AnchorStyles.Right;
             ctlDetenteur1.BackStyleType = BackStyleType.Transparent;
             ctlDetenteur1.BaseTiers = null;
-            ctlDetenteur1.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.Agriculteur;
+            ctlDetenteur1.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlDetenteurDisplayMode.Complet;
             ctlDetenteur1.Font = new System.Drawing.Font("Arial", 8.25f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 0);
             ctlDetenteur1.Location = new System.Drawing.Point(138, 162);
             ctlDetenteur1.Name = "ctlDetenteur1";
@@ -362,9 +362,9 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // 
             _ctlOrganisme.BackStyleType = BackStyleType.Transparent;
             _ctlOrganisme.Comptabilite = null;
-            _ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.CodeNomLongPlusLienTiers;
+            _ctlOrganisme.DisplayMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeDisplayMode.LibelleLong;
             _ctlOrganisme.Font = new System.Drawing.Font("Arial", 8.25f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 0);
-            _ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.ForMuse;
+            _ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.SelonComptabilite;
             _ctlOrganisme.Location = new System.Drawing.Point(7, 122);
             _ctlOrganisme.Name = "_ctlOrganisme";
             _ctlOrganisme.Organisme = null;
@@ -436,7 +436,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             ctlPeriode.Periode = null;
             ctlPeriode.Size = new System.Drawing.Size(230, 18);
             ctlPeriode.TabIndex = 11;
-            ctlPeriode.TypePeriode = Lordaren.Facturation.Objets.TypePeriodeFacturation.Vide;
+            ctlPeriode.TypePeriode = Lordaren.Facturation.Objets.TypePeriodeFacturation.NoPeriode;
             // 
             // _btnVoirPeriode
             // 

@@ -283,6 +283,53 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             _ = UserMessage.MessageInformation("Traitement terminé", "{0} ont été mis à jour sur {1}", nbSaveOk, nbTotal);
         }
 
+        /// <summary>
+        /// Gives each synchronised title the tiers of its first MUSE reste when they differ, and
+        /// saves the titles changed.
+        /// </summary>
+        private void Btn_SynchroTiersTitres_Click(object sender, EventArgs e)
+        {
+            StatusSetInfo(FormIcons.Processing, "Chargement des titres .....");
+
+            TitreMuseCollection lsttitres = TitreMuseCollection.Load(IndicateurSynchroTitreMuse.SynchroOk);
+
+            int nbSaveOk = 0;
+            int nbTotal = 0;
+
+            if (lsttitres is not null && lsttitres.Count > 0)
+            {
+                nbTotal = lsttitres.Count;
+
+                StatusSetInfo(FormIcons.Processing, "Synchronisation des tiers des titres .....");
+
+                ProgressBarInitialize(nbTotal);
+
+                int step = 0;
+                foreach (TitreMuse titre in lsttitres)
+                {
+                    step++;
+
+                    ResteMuse reste = titre.Restes?.FirstOrDefault();
+                    if (reste is not null)
+                    {
+                        titre.MajTiersFromReste(reste);
+                    }
+
+                    if (titre.IsDirty && titre.SaveToDatabase())
+                    {
+                        nbSaveOk++;
+                    }
+
+                    ProgressBarSetValue(step);
+                }
+
+                ProgressBarReset();
+                StatusClearInfo();
+            }
+
+            _ = UserMessage.MessageInformation("Traitement terminé", "{0} ont été mis à jour sur {1}", nbSaveOk, nbTotal);
+        }
+
         private void Btn_Reload_Muse_Click(object sender, EventArgs e)
         {
             var loader = new MuseLoader();

@@ -495,6 +495,7 @@ Namespace GallaTor.Data
 
 				If (failure IsNot Nothing) Then
 					Me.OnExecQueryError(New ExecQueryErrorEventArgs(queryId, commandText, failure))
+					GallaTor.UI.Core.UserMessage.MessageException(failure)
 					Return Nothing
 				End If
 

@@ -631,15 +631,29 @@ fin:
         End Function
 
         ''' <summary>
+        ''' Discount-reset export in a single file (no sample), its tiers in the given order.
+        ''' </summary>
+        Public Function ExporterInterfaceTiers(sDestinationPath As String, tri As ModeTriExport) As FileInfo
+            If _Mode <> ModeExportMuse.NettoyageTiersMuse OrElse _Compta Is Nothing Then
+                Return ExporterInterfaceTiers(sDestinationPath, 0)
+            End If
+            Dim res As TiersResult = InternalExporterInterfaceTiers(_Compta, sDestinationPath, 0, tri)
+            Return If(res IsNot Nothing AndAlso res.Passed, res.File, Nothing)
+        End Function
+
+        ''' <summary>
         ''' Writes tiers lines that reset the discount to 0 for every tiers of the accounting that
         ''' has one. The files are split into a sample and a rest when possible.
         ''' </summary>
-        Private Function InternalExporterInterfaceTiers(compta As Lordaren.InterServices.Objets.Comptabilite, sDestinationPath As String, nbEchantillon As Integer) As TiersResult
+        Private Function InternalExporterInterfaceTiers(compta As Lordaren.InterServices.Objets.Comptabilite, sDestinationPath As String, nbEchantillon As Integer, Optional tri As ModeTriExport = ModeTriExport.Aucun) As TiersResult
             Dim result As TiersResult
             Dim tempPath As String = sDestinationPath & "\temp_zip"
 
             Dim resTiers As New TiersResult
             Dim foundTiers As TiersMuseCollection = TiersMuseCollection.LoadAvecRemise(compta)
+            If tri = ModeTriExport.ParNumeroTiers AndAlso foundTiers IsNot Nothing Then
+                foundTiers = TiersMuseCollection.NewInstance(foundTiers.OrderBy(Function(ti) ti.CodeTiers, StringComparer.Ordinal))
+            End If
             ' Without any tiers carrying a discount, nothing is created and Nothing is returned.
             If foundTiers Is Nothing OrElse foundTiers.Count = 0 Then
                 GallaTor.UI.Core.UserMessage.MessageCritical("Pas de tiers à mettre à jour", "L'extration d'un fichier de mise à zero de la remise sur les tiers n'a pas abouti car aucun tiers ne comporte de remise pour la comptabilité '{0}'.", _Compta.IdComptabilite)

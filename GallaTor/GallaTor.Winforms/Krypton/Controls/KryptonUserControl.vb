@@ -25,6 +25,16 @@ Namespace GallaTor.Winforms.Krypton.Controls
             End Get
         End Property
 
+        ''' <summary>
+        ''' Whether the control runs inside a designer: its site's design mode, or the designer's
+        ''' licence context while it is being built (DesignMode is still False then).
+        ''' </summary>
+        Public ReadOnly Property IsDesignMode As Boolean
+            Get
+                Return DesignMode OrElse LicenseManager.UsageMode = LicenseUsageMode.Designtime
+            End Get
+        End Property
+
 #Region " Demandes à la fenêtre "
 
         ''' <summary>The form connected to the control (see BaseForm.ConnectBaseFormEvents), Nothing when none is.</summary>

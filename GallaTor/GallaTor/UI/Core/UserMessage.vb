@@ -54,11 +54,11 @@ Namespace GallaTor.UI.Core
         End Function
 
         ''' <summary>Shows an exception: its message and those of its inner exceptions, and the stack trace outside a window.</summary>
-        Public Shared Sub MessageException(ByVal ex As Exception)
+        Public Shared Function MessageException(ByVal ex As Exception) As UserMessageResponse
             If ex Is Nothing Then Throw New ArgumentNullException("ex")
             If _Exception IsNot Nothing Then
                 _Exception.ShowException(ex)
-                Return
+                Return UserMessageResponse.OK
             End If
 
             Dim sb As New StringBuilder(ex.Message)
@@ -73,7 +73,8 @@ Namespace GallaTor.UI.Core
             Else
                 WriteOut("EXCEPTION", ex.GetType().FullName, ex.ToString())
             End If
-        End Sub
+            Return UserMessageResponse.OK
+        End Function
 
         ''' <summary>
         ''' Asks a question. Outside a window the question is written out and the answer is No

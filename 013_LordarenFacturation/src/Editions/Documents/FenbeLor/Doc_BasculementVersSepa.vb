@@ -6,7 +6,7 @@ Namespace Editions.Documents.FenbeLor
 
     ''' <summary>
     ''' Information letter about switching to SEPA direct debit. Write produces it only for the
-    ''' first SEPA debit, with a LettreInformation initialisation and a value date on or before the
+    ''' first SEPA debit, with a ReprisePrelNational initialisation and a value date on or before the
     ''' cut-off. Any other contribution cancels it.
     ''' </summary>
     Friend NotInheritable Class Doc_Cotis_LettreBasculementSEPA
@@ -70,7 +70,7 @@ Namespace Editions.Documents.FenbeLor
             If Sepa IsNot Nothing Then
                 If Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.ReprisePrelNational Then
                     ' This cut-off mirrors the one in Doc_Cotis_LettreDemarrageSEPA. A
-                    ' LettreInformation debit valued on or before it gets this letter, and a later
+                    ' ReprisePrelNational debit valued on or before it gets this letter, and a later
                     ' value date goes to the start letter instead.
                     If Facture.DateValeur <= New Date(2014, 12, 31) AndAlso Sepa.IsFirst Then
 
@@ -96,7 +96,7 @@ Namespace Editions.Documents.FenbeLor
                         e.Cancel = True
                     End If
                 Else
-                    ' Only LettreInformation initialisations get this letter.
+                    ' Only ReprisePrelNational initialisations get this letter.
                     e.Cancel = True
 
                 End If
@@ -119,7 +119,7 @@ Namespace Editions.Documents.FenbeLor
 
     ''' <summary>
     ''' Start-of-SEPA letter for the first SEPA debit. It is produced when the value date is after
-    ''' the cut-off, or at any date for a Mandat initialisation.
+    ''' the cut-off, or at any date for a MandatSepa initialisation.
     ''' </summary>
     Friend NotInheritable Class Doc_Cotis_LettreDemarrageSEPA
         Inherits LordarenWordDocument(Of Objets.Cotisation)
@@ -171,8 +171,8 @@ Namespace Editions.Documents.FenbeLor
             Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
 
             If Sepa IsNot Nothing Then
-                ' For a LettreInformation initialisation this is the complement of the switch
-                ' letter's test. Before the cut-off, only a Mandat initialisation qualifies here.
+                ' For a ReprisePrelNational initialisation this is the complement of the switch
+                ' letter's test. Before the cut-off, only a MandatSepa initialisation qualifies here.
                 If Facture.DateValeur > New Date(2014, 12, 31) OrElse Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.MandatSepa Then
 
                     ' Debits after the first get no letter. The edition date follows the same rule

@@ -67,7 +67,7 @@ Namespace Editions.Documents.FenbeLor
             Dim adresse As IAdresse = If(cheptelTiers Is Nothing, DirectCast(factureCourante, IAdresse), cheptelTiers.AdresseCourrier)
 
             ' Any failed condition cancels this document only. Missing SEPA data, an
-            ' initialisation other than MigrationEncours, a value date after the cut-off, or
+            ' initialisation other than ReprisePrelNational, a value date after the cut-off, or
             ' IsFirst being false all skip the letter.
             If sepa Is Nothing Then
                 e.Cancel = True

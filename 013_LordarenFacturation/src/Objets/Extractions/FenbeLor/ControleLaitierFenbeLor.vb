@@ -184,7 +184,7 @@ Namespace Objets.Extractions.FenbeLor
             Dim compFAM_M As TypeComplementCheptel = TypeComplementCheptel.Load("FACL_FAM_M", FenbeLorGlobals.ServiceElevageCara)
             Dim fam_P As Boolean = compFAM_P.IsComplementActif(_Cheptel, _DtFinPeriode)
             Dim fam_M As Boolean = compFAM_M.IsComplementActif(_Cheptel, _DtFinPeriode)
-            ' A herd on both FAM lists is calculated as Majoree, but its billed value is left
+            ' A herd on both FAM lists is calculated as PlaineMontagne, but its billed value is left
             ' NonDefini so that staff must choose. Error 41 reports this in FAM mode. Each single
             ' list is billed as calculated.
             If fam_P And fam_M Then

@@ -465,7 +465,7 @@ Namespace Process.Extractions.FenbeLor
 
 							Dim IsRobot As Boolean = False
 
-							' AR4_11, BR4_11 and BR9 are the robot protocols. Only they set
+							' AR11, BR11 and BR9 are the robot protocols. Only they set
 							' IsRobot, and IsRobot is the only way a sampler rental article gets
 							' billed.
 							If elt.TypeProtocoleFacture = TypageProtocolePeseeCL.A11 Then
@@ -691,7 +691,7 @@ Namespace Process.Extractions.FenbeLor
 							Select Case TypeConseilCLDictionary.GiveTypeAdhesionSimplifiee(elt.TypeConseilFacture)
 								Case TypageConseilCL.Elite
 									' On the special bimester, the subsidy state chosen in the
-									' grid picks the articles. ElevagePlaine keeps the normal
+									' grid picks the articles. Aucun keeps the normal
 									' advisory article. The other two subsidy states use a
 									' separate advisory article plus a complement with quantity 1,
 									' and only when exactly one advisory is billed. Any other
@@ -832,7 +832,7 @@ Namespace Process.Extractions.FenbeLor
 
 								Case TypageConseilCL.Aucun '1/2 cotisations
 									' On the special bimester, a half-fee line is billed only when
-									' its subsidy state is ElevagePlaine. Outside that bimester it
+									' its subsidy state is Aucun. Outside that bimester it
 									' is always billed. The advisory article is unselected and
 									' gets no tariff, so only the base fee, cows and any rental
 									' article are ordered.

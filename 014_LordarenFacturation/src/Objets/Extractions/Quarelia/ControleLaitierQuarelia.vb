@@ -863,7 +863,7 @@ Namespace Objets.Extractions.Quarelia
 
     Public ReadOnly Property AbsenceConseilCalcule As Boolean
       Get
-        ' Same three types that give zero advisory units in Calculer, without Inconnu.
+        ' Same three types that give zero advisory units in Calculer, without NonDefini.
         Return _TypeConseilCalcule = TypageConseilCL.AbsenceConseil Or _TypeConseilCalcule = TypageConseilCL.AbsenceConseilSuiviPrelStockage Or _TypeConseilCalcule = TypageConseilCL.ConseilAuDattSansOIT
       End Get
     End Property
@@ -1070,7 +1070,7 @@ Namespace Objets.Extractions.Quarelia
       Else
         _ContratDifferents = False
         ' The first non-empty visit sets the protocol. A later visit with another protocol marks
-        ' the contracts as different, unless the protocol held so far is Inconnu. In that case it
+        ' the contracts as different, unless the protocol held so far is NonDefini. In that case it
         ' is simply replaced.
         If Not _Controle1.IsEmpty Then
           If protocole <> _Controle1.TypeProtocole Then
@@ -1116,9 +1116,9 @@ Namespace Objets.Extractions.Quarelia
         End If
       End If
 
-      ' Visits with differing protocols give Inconnu rather than picking one of them.
+      ' Visits with differing protocols give NonDefini rather than picking one of them.
       _TypeProtocoleCalcule = If(_ContratDifferents, TypageProtocolePeseeCL.NonDefini, protocole)
-      ' A protocol that is not valid for the visit year is billed as Inconnu, even when all visits
+      ' A protocol that is not valid for the visit year is billed as NonDefini, even when all visits
       ' agree on it.
       _TypeProtocoleFacture = If(_ProtocoleNonValide, TypageProtocolePeseeCL.NonDefini, _TypeProtocoleCalcule)
 
@@ -1313,7 +1313,7 @@ Namespace Objets.Extractions.Quarelia
         ' LoadContratFromDate does not run for visits loaded here.
         _DtControle = reflet.DateControle
         ' The protocol is that of the contract in force on the visit date; no contract on that
-        ' date gives Inconnu.
+        ' date gives NonDefini.
         Dim contrat As ContratPeseeCL = ContratPeseeCL.Load(reflet.NumeroCheptel, reflet.DateControle)
         _TypeProtocole = If(contrat Is Nothing, TypageProtocolePeseeCL.NonDefini, contrat.TypeProtocolePeseeCL)
         _NbVP = reflet.NombreVachesPresentes
@@ -1443,7 +1443,7 @@ Namespace Objets.Extractions.Quarelia
 
 #Region " Méthodes publiques "
       ''' <summary>
-      ''' Clearing the date through the property also sets the protocol to Inconnu, raising Changed
+      ''' Clearing the date through the property also sets the protocol to NonDefini, raising Changed
       ''' only for what actually changed.
       ''' </summary>
       Public Sub Reset()

@@ -1074,8 +1074,8 @@ Namespace Process.Extractions.Quarelia
                         If articleBase.Validate() = False Then Continue For 'NEXT - Bizarre!
                         commande.Articles.Add(articleBase)
                     End If
-                    ' Only a conseil line with a loaded tariff is added. This is how the EL_11A,
-                    ' EL_11P and EL_9A types end up with no advice line.
+                    ' Only a conseil line with a loaded tariff is added. This is how the Aucun11,
+                    ' Aucun5 and Aucun9 types end up with no advice line.
                     If articleConseil IsNot Nothing AndAlso articleConseil.TarifArticle IsNot Nothing Then
                         ' Validation de l'article champ 'Conseil'.
                         If articleConseil.Validate() = False Then Continue For 'NEXT - Bizarre!
@@ -1393,7 +1393,7 @@ Namespace Process.Extractions.Quarelia
                     ' matches the 2013 grid, which has no Réduc. Cons. column.
                     articleConseil.NombreElement = controleLaitier.NombreConseilFacture
 
-                    ' EL_11IN and EL_9P have no branch in 2013, so rows billed with them fall to
+                    ' ElitePlus11 and ElitePlus9 have no branch in 2013, so rows billed with them fall to
                     ' the Else and are skipped.
                     Dim typeConseilFacture As CEOA.TypageConseilCL = controleLaitier.TypeConseilFacture
                     If typeConseilFacture = CEOA.TypageConseilCL.Aucun11 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun5 Or typeConseilFacture = CEOA.TypageConseilCL.Aucun9 Then
