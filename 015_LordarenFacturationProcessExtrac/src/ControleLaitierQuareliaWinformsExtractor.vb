@@ -50,7 +50,7 @@ Public Class ControleLaitierQuareliaWinformsExtractor
                     e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                     ' A passage with no recorded protocol is flagged only if the passage itself is
                     ' not empty.
-                    If leControle.ProtocolePassage1 = TypageProtocolePeseeCL.NonRenseigne And Not leControle.IsEmptyPassage1 Then
+                    If leControle.ProtocolePassage1 = TypageProtocolePeseeCL.NonDefini And Not leControle.IsEmptyPassage1 Then
                         e.CellStyle.BackColor = Color.LightSalmon
                     End If
 
@@ -62,7 +62,7 @@ Public Class ControleLaitierQuareliaWinformsExtractor
 
                 Case "col_ContratPassage2"
                     e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                    If leControle.ProtocolePassage2 = TypageProtocolePeseeCL.NonRenseigne And Not leControle.IsEmptyPassage2 Then
+                    If leControle.ProtocolePassage2 = TypageProtocolePeseeCL.NonDefini And Not leControle.IsEmptyPassage2 Then
                         e.CellStyle.BackColor = Color.LightSalmon
                     End If
 
@@ -74,7 +74,7 @@ Public Class ControleLaitierQuareliaWinformsExtractor
 
                 Case "col_ContratPassage3"
                     e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                    If leControle.ProtocolePassage3 = TypageProtocolePeseeCL.NonRenseigne And Not leControle.IsEmptyPassage3 Then
+                    If leControle.ProtocolePassage3 = TypageProtocolePeseeCL.NonDefini And Not leControle.IsEmptyPassage3 Then
                         e.CellStyle.BackColor = Color.LightSalmon
                     End If
 
@@ -110,7 +110,7 @@ Public Class ControleLaitierQuareliaWinformsExtractor
                 ' This column and col_TypeConseilFacture set no alignment and keep the default.
                 Case "col_TypeContratFacture"
 
-                    If leControle.TypeProtocoleFacture = TypageProtocolePeseeCL.NonRenseigne Then
+                    If leControle.TypeProtocoleFacture = TypageProtocolePeseeCL.NonDefini Then
                         e.CellStyle.BackColor = Color.LightSalmon
                     End If
 
@@ -126,7 +126,7 @@ Public Class ControleLaitierQuareliaWinformsExtractor
 
                 Case "col_TypeConseilFacture"
 
-                    If leControle.TypeConseilFacture = TypageConseilCL.NonRenseigne Then
+                    If leControle.TypeConseilFacture = TypageConseilCL.NonDefini Then
                         e.CellStyle.BackColor = Color.LightSalmon
                     End If
 

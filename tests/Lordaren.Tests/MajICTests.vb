@@ -37,7 +37,7 @@ Public Class MajICTests
     End Function
 
     ''' <summary>Takes the messages the program shows (and answers No to its questions).</summary>
-    Private NotInheritable Class Messages
+    Friend NotInheritable Class Messages
         Implements IUserMessageDisplay
 
         Public ReadOnly Shown As New List(Of String)

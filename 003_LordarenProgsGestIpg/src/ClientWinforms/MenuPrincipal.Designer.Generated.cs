@@ -310,6 +310,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_GaldeNia_Click(object sender, EventArgs e)
         {
+#if SCREEN_CONTROLE_LAITIER_GALDE_NIA_WINFORMS_EXTRACTOR // ControleLaitierGaldeNiaWinformsExtractor: no file holds this screen yet; the entry waits for it.
             using (var cotisationEcbGaldeNiaExtractor = new Lordaren.Facturation.Process.Extractions.GaldeNia.ControleLaitierGaldeNiaWinformsExtractor())
             {
                 new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbGaldeNiaExtractor)
@@ -317,6 +318,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                     MdiParent = this,
                 }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
             }
+#endif
         }
 
         /// <summary>
@@ -324,6 +326,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_FenbeLor_Click(object sender, EventArgs e)
         {
+#if SCREEN_CONTROLE_LAITIER_FENBE_LOR_WINFORMS_EXTRACTOR // ControleLaitierFenbeLorWinformsExtractor: no file holds this screen yet; the entry waits for it.
             using (var cotisationEcbFenbeLorExtractor = new Lordaren.Facturation.Process.Extractions.FenbeLor.ControleLaitierFenbeLorWinformsExtractor())
             {
                 new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbFenbeLorExtractor)
@@ -331,6 +334,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                     MdiParent = this,
                 }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
             }
+#endif
         }
 
         /// <summary>
@@ -371,10 +375,12 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // The wait cursor covers only the construction and display of the window, because Show
             // does not wait for it to close.
             Cursor = Cursors.WaitCursor;
+#if SCREEN_LOT_COMMANDES // LotCommandes: no file holds this screen yet; the entry waits for it.
             new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.LotCommandes(_factureUIWorker)
             {
                 MdiParent = this,
             }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
+#endif
             Cursor = Cursors.Default;
         }
 

@@ -350,7 +350,8 @@ Namespace GallaTor.Data
 			Dim txId As Guid
 			Try
 				txId = Me.BeginTransaction(IsolationLevel.ReadCommitted, nouvelleTransaction)
-			Catch ex As DbException
+			Catch ex As Exception When TypeOf ex Is DbException OrElse TypeOf ex Is TypeInitializationException
+				' Serveur injoignable, ou client du moteur inutilisable (SqlClient sans sa bibliothèque native sous Mono).
 				Me.OnExecQueryError(New ExecQueryErrorEventArgs(Guid.NewGuid(), "BEGIN TRANSACTION", ex))
 				Return False
 			End Try

@@ -100,13 +100,23 @@ Namespace GallaTor.Objets.Editions
                     types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
                 End Try
                 For Each candidate As Type In types
-                    If candidate.IsClass AndAlso Not candidate.IsAbstract AndAlso Not candidate.ContainsGenericParameters AndAlso
-                       candidate.GetConstructor(Type.EmptyTypes) IsNot Nothing AndAlso DerivesFromBaseType(candidate) Then
-                        result.Add(candidate)
-                    End If
+                    If IsPublipostageType(candidate) Then result.Add(candidate)
                 Next
             Next
             Return result
+        End Function
+
+        ''' <summary>
+        ''' A type whose base class cannot be loaded (under Mono, a WPF window: Mono has no WPF) is
+        ''' no publipostage.
+        ''' </summary>
+        Private Function IsPublipostageType(ByVal candidate As Type) As Boolean
+            Try
+                Return candidate.IsClass AndAlso Not candidate.IsAbstract AndAlso Not candidate.ContainsGenericParameters AndAlso
+                       candidate.GetConstructor(Type.EmptyTypes) IsNot Nothing AndAlso DerivesFromBaseType(candidate)
+            Catch ex As TypeLoadException
+                Return False
+            End Try
         End Function
 
         Private Function DerivesFromBaseType(ByVal candidate As Type) As Boolean

@@ -1,0 +1,230 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Security.Principal
+Imports System.Threading
+Imports System.Windows.Forms
+Imports GallaTor.Objets.Editions
+Imports GallaTor.Objets.References
+Imports GallaTor.UI.Core
+Imports GallaTor.UI.Specialized
+Imports GallaTor.Winforms.Krypton.Controls
+Imports Lordaren.Facturation
+Imports Lordaren.Facturation.Objets
+Imports Lordaren.Facturation.UIWorkers
+Imports Lordaren.Facturation.Winforms.Krypton
+Imports Lordaren.Facturation.Winforms.Krypton.Forms
+Imports Lordaren.InterServices.Objets
+Imports Lordaren.Progs.Objets.Security
+
+''' <summary>
+''' The invoicing screens and controls of Lordaren.Facturation.Winforms.Krypton (part 007), up to
+''' their first call to a server: their designers and resources, and the rules that run without data.
+''' </summary>
+<Collection("MajIC")>
+Public Class FacturationWinformsTests
+
+#Region "Helpers"
+
+    Private Shared Function Organisme() As Organisme
+        Return New Organisme With {.IdOrganisme = "CAIAE", .LibelleCourt = "CAIA"}
+    End Function
+
+    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>The exception comes from the data layer: a worker of a database, or the SQL Server client it opens.</summary>
+    Private Shared Function ReachedServer(ex As Exception) As Boolean
+        Dim text As String = ex.ToString()
+        Return text.Contains("DataWorker.NewInstance") OrElse text.Contains("at GallaTor.Data.") OrElse text.Contains("Microsoft.Data.SqlClient")
+    End Function
+
+    Private Shared Sub Click(button As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Every screen builds its controls and images, or stops at its first call to a server (a data
+    ''' worker of the invoicing or rights databases); nothing fails before.
+    ''' </summary>
+    <Fact>
+    Public Sub ScreensBuildUntilTheirFirstCallToAServer()
+        Dim w As New NoEditionWorker()
+        Dim annee As New Annee(2024)
+        Dim screens As New Dictionary(Of String, Func(Of Control)) From {
+            {"InfoImportTiers", Function() New InfoImportTiers()},
+            {"MajFacture", Function() New MajFacture(New Facture(), w)},
+            {"CdeCoursGeneric", Function() New Forms.Commandes.CdeCoursGeneric(w)},
+            {"CommandesActives", Function() New Forms.Commandes.CommandesActives(New CategoriePrestation(), w)},
+            {"CommandesMasse", Function() New Forms.Commandes.CommandesMasse()},
+            {"CreerLotCde", Function() New Forms.Commandes.CreerLotCde(Organisme(), New CategoriePrestation(), annee, CommandeCollection.NewInstance())},
+            {"DetailCommandes", Function() New Forms.Commandes.DetailCommandes(New LotCde(), w)},
+            {"ExtractCommandes", Function() New Forms.Commandes.ExtractCommandes(Nothing)},
+            {"MajCommande", Function() New Forms.Commandes.MajCommande(New Prestation(), w)},
+            {"TiersAdhPrelAuto", Function() New Forms.CompteTiers.TiersAdhPrelAuto(Nothing)},
+            {"FactTiers", Function() New Forms.CompteTiers.FactTiers(Nothing)},
+            {"ParamTarif", Function() New Forms.Parametres.ParamTarif()},
+            {"ParamPrestation", Function() New Forms.Parametres.ParamPrestation()},
+            {"ParamOffreService", Function() New Forms.Parametres.ParamOffreService()},
+            {"DiversTraitements", Function() New Forms.Maintenance.DiversTraitements()},
+            {"FactRecalculStatut", Function() New Forms.Maintenance.FactRecalculStatut()},
+            {"EditionMasseCotis", Function() New Forms.Editions.EditionMasseCotis("Editions", 2020, New EditionMasseFactureUIWorker())},
+            {"PrintEtatParamListeTarifs", Function() New Forms.Editions.PrintEtatParamListeTarifs(New ParamListeTarifs(Organisme(), Date.Today), "Tarifs", New StringComboItemCollection())},
+            {"EncaisBordereaux", Function() New Forms.Compta.EncaisBordereaux(w)},
+            {"GestLotsPaiements", Function() New Forms.Compta.GestLotsPaiements(w)},
+            {"DetailLotPaiements", Function() New Forms.Compta.DetailLotPaiements(New LotPaiements With {.Annee = annee}, w)},
+            {"DetailTitres", Function() New Forms.Compta.DetailTitres(New Bordereau(), True, w)},
+            {"ChoixCdeBellemex", Function() New Forms.Compta.ChoixCdeBellemex(Lordaren.Bellemex.Objets.CommandeBellemexCollection.NewInstance())},
+            {"MajRestesMuse", Function() New Forms.Compta.MajRestesMuse()},
+            {"ValidePaiementQualiac", Function() New Forms.Compta.ValidePaiementQualiac(True)},
+            {"ValidePaiementMuse", Function() New Forms.Compta.ValidePaiementMuse(True)},
+            {"DetailOldAFacturer", Function() New Forms.Compta.DetailOldAFacturer(AttenteFacturationCollection.NewInstance(), annee)},
+            {"DetailLot", Function() New Forms.Compta.DetailLot(FactureCollection.NewInstance(), False, w)},
+            {"DetailFactPrint", Function() New Forms.Compta.DetailFactPrint(New DemandeFacturation(), Forms.Compta.TypeFactDoc.DetailTitre, w)},
+            {"CreerDemFact", Function() New Forms.Compta.CreerDemFact(FactureCollection.NewInstance(), New RefFacturationDivers("FATYFA", "F", "Facture"), annee, annee, Organisme(), w)},
+            {"FactAFacturer", Function() New Forms.Compta.FactAFacturer(w)},
+            {"CtlFactureMajDemFact", Function() New Controls.CtlFactureMajDemFact()},
+            {"CtlFactureMajBordereau", Function() New Controls.CtlFactureMajBordereau()},
+            {"CtlFactureMajBordereauEncaissement", Function() New Controls.CtlFactureMajBordereauEncaissement()},
+            {"CtlFactureMajLotPaiements", Function() New Controls.CtlFactureMajLotPaiements()},
+            {"CtlFactureMajDetailCotisationVolaille", Function() New Controls.CtlFactureMajDetailCotisationVolaille()},
+            {"CtlFindFactTiers", Function() New Controls.CtlFindFactTiers()},
+            {"CtlMajLotCde", Function() New Controls.CtlMajLotCde()},
+            {"CtlRib", Function() New Controls.CtlRib()},
+            {"ComptabiliteSelector", Function() New Controls.ComptabiliteSelector()},
+            {"PeriodeSelector", Function() New Controls.PeriodeSelector()}
+        }
+        Dim previous As IPrincipal = Thread.CurrentPrincipal
+        Thread.CurrentPrincipal = New LordarenUser()
+        Dim failures As New List(Of String)
+        Try
+            For Each screen In screens
+                Try
+                    screen.Value.Invoke().Dispose()
+                Catch ex As Exception When ReachedServer(ex)
+                    ' The screen has reached its first server.
+                Catch ex As Exception
+                    failures.Add(screen.Key & ": " & ex.ToString())
+                End Try
+            Next
+        Finally
+            Thread.CurrentPrincipal = previous
+        End Try
+        Assert.Empty(failures)
+    End Sub
+
+    ''' <summary>Date.MinValue is "no date": unchecked, no nullable value; a date outside the bounds is brought inside.</summary>
+    <Fact>
+    Public Sub DateSelectorHoldsNoDateAsMinValue()
+        Using selector As New LabeledDateSelector() With {.MinDate = New Date(2000, 1, 1), .MaxDate = New Date(2030, 12, 31)}
+            selector.Value = Date.MinValue
+            Assert.False(selector.Checked)
+            Assert.Null(selector.ValueNullable)
+
+            selector.ValueNullable = New Date(1990, 5, 1)
+            Assert.Equal(New Date(2000, 1, 1), selector.Value)
+            Assert.True(selector.Checked)
+
+            selector.Checked = False
+            Assert.Equal(Date.MinValue, selector.Value)
+        End Using
+    End Sub
+
+    ''' <summary>An entry is read as a French number, kept in its bounds and decimals; one that is no number keeps the value and shows in error.</summary>
+    <Fact>
+    Public Sub DecimalTextBoxReadsItsEntryWhenValidated()
+        Using box As New DecimalTextBox() With {.MaximumDecimales = 2, .MaximumValue = 1000D}
+            Dim validate As MethodInfo = GetType(DecimalTextBox).GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic)
+
+            box.Text = "12,346"
+            validate.Invoke(box, {New System.ComponentModel.CancelEventArgs()})
+            Assert.Equal(12.35D, box.Value)
+
+            box.Text = "5000"
+            validate.Invoke(box, {New System.ComponentModel.CancelEventArgs()})
+            Assert.Equal(1000D, box.Value)
+
+            box.Text = "douze"
+            validate.Invoke(box, {New System.ComponentModel.CancelEventArgs()})
+            Assert.Equal(1000D, box.Value)
+            Assert.Equal(box.ErrorContentBackColor, box.BackColor)
+        End Using
+    End Sub
+
+    ''' <summary>The slips' "treated" column shows the icon of each slip's code.</summary>
+    <Fact>
+    Public Sub IconColumnShowsTheImageOfItsCode()
+        Using form As New Form()
+            Dim grid As New System.Windows.Forms.DataGridView() With {.AutoGenerateColumns = False}
+            grid.Columns.Add(New DataGridViewIconColumn() With {.DataPropertyName = "IconeEncaissementCompta"})
+            form.Controls.Add(grid)
+            grid.DataSource = New List(Of Bordereau) From {New Bordereau()}
+            Assert.Equal(BasicIcons.Warning, grid.Rows(0).Cells(0).Value)
+            Assert.IsAssignableFrom(Of Image)(grid.Rows(0).Cells(0).FormattedValue)
+        End Using
+    End Sub
+
+    ''' <summary>The tariffs list is titled with its organisme and date, and prints the category chosen.</summary>
+    <Fact>
+    Public Sub TariffsPrintDialogTitlesTheListAndGivesTheChosenCategory()
+        Dim categorie As New CategorieArticle()
+        Dim categories As New StringComboItemCollection From {{"1", "Catégorie 1", categorie}}
+        Using dialog As New Forms.Editions.PrintEtatParamListeTarifs(New ParamListeTarifs(Organisme(), New Date(2024, 3, 1)), "Tarifs", categories)
+            Assert.Equal("CAIA - Tarifs au " & New Date(2024, 3, 1).ToShortDateString(), dialog.LibelleEdition)
+            Dim model As MethodInfo = GetType(GallaTor.Winforms.Krypton.Forms.BasePrintEtat).GetMethod("GiveComboCurrentModel", BindingFlags.Instance Or BindingFlags.NonPublic).MakeGenericMethod(GetType(CategorieArticle))
+            Assert.Same(categorie, model.Invoke(dialog, Nothing))
+        End Using
+    End Sub
+
+    ''' <summary>The titles of a slip can be saved only where the caller lets them be changed.</summary>
+    <Fact>
+    Public Sub TitlesOfASlipAreSavedOnlyWhereTheyMayChange()
+        Dim w As New NoEditionWorker()
+        Using consultation As New Forms.Compta.DetailTitres(New Bordereau(), False, w)
+            Assert.False(Find(Of Button)(consultation, "Btn_Enregistrer").Visible)
+            Assert.True(Find(Of System.Windows.Forms.DataGridView)(consultation, "dGrid_Titres").ReadOnly)
+        End Using
+        Using saisie As New Forms.Compta.DetailTitres(New Bordereau(), True, w)
+            ' Nothing is loaded yet, so there is nothing to save.
+            Assert.False(Find(Of Button)(saisie, "Btn_Enregistrer").Enabled)
+            Assert.False(Find(Of System.Windows.Forms.DataGridView)(saisie, "dGrid_Titres").ReadOnly)
+        End Using
+    End Sub
+
+    ''' <summary>A billing request is not created without an object, nor a direct-debit one without a due date.</summary>
+    <Fact>
+    Public Sub BillingRequestNeedsAnObjectAndADirectDebitADueDate()
+        Dim messages As New MajICTests.Messages()
+        UserMessage.Initialize(messages, messages, messages, messages, messages)
+        Try
+            Using dialog As New Forms.Compta.CreerDemFact(FactureCollection.NewInstance(), New RefFacturationDivers("FATYFA", "P", "Prélèvement"), New Annee(2024), New Annee(2024), Organisme(), New NoEditionWorker())
+                Click(Find(Of Button)(dialog, "Btn_Creer"))
+                Find(Of LabeledTextBox)(dialog, "txtLibelleObjet").Text = "Cotisations 2024"
+                Click(Find(Of Button)(dialog, "Btn_Creer"))
+            End Using
+        Finally
+            UserMessage.Initialize(Nothing, Nothing, Nothing, Nothing, Nothing)
+        End Try
+        Assert.Equal({"Création impossible | L'objet de la demande de facturation doit être renseigné.",
+                      "Création impossible | Une demande de facturation de type 'Prélèvement automatique' doit avoir une date d'échéance."}, messages.Shown)
+    End Sub
+
+    ''' <summary>The folder the user picked for the MUSE exports is found again by the next session; the desktop before any choice.</summary>
+    <Fact>
+    Public Sub UserSettingsRememberTheExportFolder()
+        Dim fichier As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ini")
+        GallaTor.Config.ApplicationContext.SetContextValue("UserConfigFileName", fichier)
+        Try
+            Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), New FacturationUserSettings().ExportMuseFolder)
+            Dim settings As New FacturationUserSettings With {.ExportMuseFolder = "/exports/muse"}
+            Assert.Equal("/exports/muse", New FacturationUserSettings().ExportMuseFolder)
+        Finally
+            GallaTor.Config.ApplicationContext.SetContextValue("UserConfigFileName", Nothing)
+            File.Delete(fichier)
+        End Try
+    End Sub
+
+End Class
