@@ -14,7 +14,7 @@ Imports Lordaren.Winforms.Krypton.Forms.Security
 ''' </summary>
 Public Class WinformsKryptonTests
 
-    Private Shared Sub AsUser(user As IPrincipal, action As Action)
+    Friend Shared Sub AsUser(user As IPrincipal, action As Action)
         Dim previous As IPrincipal = Thread.CurrentPrincipal
         Thread.CurrentPrincipal = user
         Try

@@ -289,45 +289,27 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Btn_SynchroTiersTitres_Click(object sender, EventArgs e)
         {
-            StatusSetInfo(FormIcons.Processing, "Chargement des titres .....");
+            StatusSetInfo(FormIcons.Processing, "Synchronisation des tiers des titres .....");
 
-            TitreMuseCollection lsttitres = TitreMuseCollection.Load(IndicateurSynchroTitreMuse.SynchroOk);
-
+            TitreMuseCollection titres = TitreMuseCollection.Load(IndicateurSynchroTitreMuse.SynchroOk) ?? TitreMuseCollection.NewInstance();
             int nbSaveOk = 0;
-            int nbTotal = 0;
-
-            if (lsttitres is not null && lsttitres.Count > 0)
+            foreach (TitreMuse titre in titres)
             {
-                nbTotal = lsttitres.Count;
-
-                StatusSetInfo(FormIcons.Processing, "Synchronisation des tiers des titres .....");
-
-                ProgressBarInitialize(nbTotal);
-
-                int step = 0;
-                foreach (TitreMuse titre in lsttitres)
+                ResteMuse reste = titre.Restes?.FirstOrDefault();
+                if (reste is null)
                 {
-                    step++;
-
-                    ResteMuse reste = titre.Restes?.FirstOrDefault();
-                    if (reste is not null)
-                    {
-                        titre.MajTiersFromReste(reste);
-                    }
-
-                    if (titre.IsDirty && titre.SaveToDatabase())
-                    {
-                        nbSaveOk++;
-                    }
-
-                    ProgressBarSetValue(step);
+                    continue;
                 }
 
-                ProgressBarReset();
-                StatusClearInfo();
+                titre.MajTiersFromReste(reste);
+                if (titre.IsDirty && titre.SaveToDatabase())
+                {
+                    nbSaveOk++;
+                }
             }
 
-            _ = UserMessage.MessageInformation("Traitement terminé", "{0} ont été mis à jour sur {1}", nbSaveOk, nbTotal);
+            StatusClearInfo();
+            _ = UserMessage.MessageInformation("Traitement terminé", "{0} ont été mis à jour sur {1}", nbSaveOk, titres.Count);
         }
 
         private void Btn_Reload_Muse_Click(object sender, EventArgs e)

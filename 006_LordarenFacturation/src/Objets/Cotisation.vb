@@ -646,8 +646,11 @@ Partial Public Class Cotisation
             ' Reading the dictionary does not subscribe this object to its updates. The handler is
             ' attached again here, otherwise article updates on a restored instance would not
             ' reach HandleCotisationArticleUpdated.
-            _DicArticlesTous.ReconnectEvents()
-            AddHandler _DicArticlesTous.CotisationArticleUpdated, AddressOf HandleCotisationArticleUpdated
+            ' A cotisation copied before its articles were read has no dictionary yet.
+            If _DicArticlesTous IsNot Nothing Then
+                _DicArticlesTous.ReconnectEvents()
+                AddHandler _DicArticlesTous.CotisationArticleUpdated, AddressOf HandleCotisationArticleUpdated
+            End If
             _DicArticlesFacultatifs = DirectCast(.ReadObject(), CotisationArticleDictionary)
             _LockRegenererFacture = .ReadBoolean()
             _CotisationValidee = .ReadBoolean()

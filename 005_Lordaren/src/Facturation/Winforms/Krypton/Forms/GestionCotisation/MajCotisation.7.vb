@@ -381,7 +381,7 @@ Partial Public NotInheritable Class MajCotisation
     Private Sub MajAffiche_ForfaitELevageBovin()
         If _cotisation IsNot Nothing AndAlso _cotisation.TypeCotisation IsNot Nothing AndAlso _cotisation.TypeCotisation.HasEspeceBovins Then
             ' The reference date is the day before the campaign's first day.
-            lblExplicationForfaitOC.Text = "Le forfait élevage est dû pour tous les détenteurs de bovins actifs au {0} et encore actifs au moment de la génération de cette cotisation.".ToFormat(_cotisation.TypeCotisation.Campagne.PremierJour.AddDays(-1).ToShortDateString())
+            KryptonWrapLabel8.Text = "Le forfait élevage est dû pour tous les détenteurs de bovins actifs au {0} et encore actifs au moment de la génération de cette cotisation.".ToFormat(_cotisation.TypeCotisation.Campagne.PremierJour.AddDays(-1).ToShortDateString())
         End If
     End Sub
 	Private Sub MajAffiche_ForfaitElevageVolaille()
