@@ -9,6 +9,8 @@ Imports Lordaren.Progs.Objets.Security
 ''' The upgrade chain of the 'belterex' schema, read through the upgrader's own LoadUpdater; no
 ''' server is reached (the workers only build their connection strings).
 ''' </summary>
+' Sets LordarenSqlServerWorker.Contexte for the process, as the MajIC starts do.
+<Collection("MajIC")>
 Public Class BelterexUpgradeTests
 
     ''' <summary>
