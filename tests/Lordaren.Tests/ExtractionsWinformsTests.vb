@@ -13,7 +13,7 @@ Imports Lordaren.Facturation.Process.Extractions.Quarelia
 ''' </summary>
 Public Class ExtractionsWinformsTests
 
-    Private Shared Function Formatting(Of T)(extractor As Lordaren.Facturation.Process.Extractions.IWinformsCommandeExtractor, columnName As String) As DataGridViewCellStyle
+    Friend Shared Function Formatting(Of T)(extractor As Lordaren.Facturation.Process.Extractions.IWinformsCommandeExtractor, columnName As String) As DataGridViewCellStyle
         Dim row As Object = FormatterServices.GetUninitializedObject(GetType(T))
         Dim e As New DataGridViewCellFormattingEventArgs(0, 0, Nothing, GetType(String), New DataGridViewCellStyle())
         extractor.CellFormatting(Nothing, columnName, row, e)

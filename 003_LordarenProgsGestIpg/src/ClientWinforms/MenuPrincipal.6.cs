@@ -111,19 +111,15 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
             ElevageMajFormLoader loader = new ElevageMajFormLoader(_factureUIWorker);
             // The mode selects which unpaid accounts are followed; the dairy control menu opens
             // the same screen in another mode.
-#if SCREEN_SUIVI_IMPAYE_TIERS // SuiviImpayeTiers: no file holds this screen yet; the entry waits for it.
             SuiviImpayeTiers form = new SuiviImpayeTiers(loader, ModeSuiviImpayeTiers.IpgFlagPasseport) { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
             this.Cursor = Cursors.Default;
         }
 
         private void Mnu_ActivitesEDE_StockDocCirc_Click(object sender, EventArgs e) {
             this.Cursor = Cursors.WaitCursor;
-#if SCREEN_STOCK_DOC_CIRC // StockDocCirc: no file holds this screen yet; the entry waits for it.
             StockDocCirc form = new StockDocCirc() { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
             this.Cursor = Cursors.Default;
         }
 
@@ -145,10 +141,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
 
         private void Mnu_Cheptels_Equarrisseur_Click(object sender, EventArgs e) {
             this.Cursor = Cursors.WaitCursor;
-#if SCREEN_CONSULT_EQUA // ConsultEqua: no file holds this screen yet; the entry waits for it.
             ConsultEqua form = new ConsultEqua() { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
             this.Cursor = Cursors.Default;
         }
 
@@ -163,19 +157,15 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
             this.Cursor = Cursors.WaitCursor;
             ElevageMajFormLoader loader = new ElevageMajFormLoader(_factureUIWorker);
             // Same screen as the livestock unpaid-accounts entry, opened in dairy control mode.
-#if SCREEN_SUIVI_IMPAYE_TIERS // SuiviImpayeTiers: no file holds this screen yet; the entry waits for it.
             SuiviImpayeTiers form = new SuiviImpayeTiers(loader, ModeSuiviImpayeTiers.ControleLaitier) { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
             this.Cursor = Cursors.Default;
         }
 
         private void Mnu_CPL_SuiviActivite_Click(object sender, EventArgs e) {
             this.Cursor = Cursors.WaitCursor;
-#if SCREEN_SUIVI_ACTIVITE_C_L // SuiviActiviteCL: no file holds this screen yet; the entry waits for it.
             SuiviActiviteCL form = new SuiviActiviteCL() { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
             this.Cursor = Cursors.Default;
         }
 
@@ -293,10 +283,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
         }
 
         private void Mnu_Help_MachineInfo_Click(object sender, EventArgs e) {
-#if SCREEN_TEST_MACHINE_INFO // TestMachineInfo: no file holds this screen yet; the entry waits for it.
             TestMachineInfo form = new TestMachineInfo() { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
         }
 
         private void Mnu_Help_Correctifs_Click(object sender, EventArgs e) {

@@ -310,7 +310,6 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_GaldeNia_Click(object sender, EventArgs e)
         {
-#if SCREEN_CONTROLE_LAITIER_GALDE_NIA_WINFORMS_EXTRACTOR // ControleLaitierGaldeNiaWinformsExtractor: no file holds this screen yet; the entry waits for it.
             using (var cotisationEcbGaldeNiaExtractor = new Lordaren.Facturation.Process.Extractions.GaldeNia.ControleLaitierGaldeNiaWinformsExtractor())
             {
                 new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbGaldeNiaExtractor)
@@ -318,7 +317,6 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                     MdiParent = this,
                 }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
             }
-#endif
         }
 
         /// <summary>
@@ -326,7 +324,6 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_FenbeLor_Click(object sender, EventArgs e)
         {
-#if SCREEN_CONTROLE_LAITIER_FENBE_LOR_WINFORMS_EXTRACTOR // ControleLaitierFenbeLorWinformsExtractor: no file holds this screen yet; the entry waits for it.
             using (var cotisationEcbFenbeLorExtractor = new Lordaren.Facturation.Process.Extractions.FenbeLor.ControleLaitierFenbeLorWinformsExtractor())
             {
                 new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbFenbeLorExtractor)
@@ -334,7 +331,6 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                     MdiParent = this,
                 }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
             }
-#endif
         }
 
         /// <summary>

@@ -36,7 +36,7 @@ Namespace GallaTor.Winforms.Krypton.Controls
                 End If
                 col.HeaderText = f.HeaderText
                 col.DataPropertyName = f.DataPropertyName
-                col.Name = "gen_" & f.DataPropertyName
+                col.Name = "col_" & f.DataPropertyName
                 If f.Width < 0 Then
                     col.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                 Else
