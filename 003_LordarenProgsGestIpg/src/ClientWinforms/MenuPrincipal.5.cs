@@ -199,11 +199,9 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         {
             this.Cursor = Cursors.WaitCursor;
 
-#if SCREEN_VERIF_COTISATION_MVT_BOVIN // VerifCotisationMvtBovin: no file holds this screen yet; the entry waits for it.
             VerifCotisationMvtBovin frm = new VerifCotisationMvtBovin(_factureUIWorker);
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
-#endif
 
             this.Cursor = Cursors.Default;
         }
@@ -400,13 +398,11 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             }
 
             // Display
-#if SCREEN_GEST_DEM_FACT // GestDemFact: no file holds this screen yet; the entry waits for it.
             GestDemFact frm = new GestDemFact(_factureUIWorker);
             // The set is assigned before Show so that the form has it when it first displays.
             frm.IgnoredAnomaliesSet = ignoressSet;
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
-#endif
 
             this.Cursor = Cursors.Default;
         }

@@ -371,12 +371,10 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // The wait cursor covers only the construction and display of the window, because Show
             // does not wait for it to close.
             Cursor = Cursors.WaitCursor;
-#if SCREEN_LOT_COMMANDES // LotCommandes: no file holds this screen yet; the entry waits for it.
             new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.LotCommandes(_factureUIWorker)
             {
                 MdiParent = this,
             }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-#endif
             Cursor = Cursors.Default;
         }
 

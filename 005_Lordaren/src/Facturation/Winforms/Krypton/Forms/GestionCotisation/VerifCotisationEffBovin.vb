@@ -75,7 +75,11 @@ Public NotInheritable Class VerifCotisationEffBovin
 
   Private Sub For_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
     Me.ctlAnnee.FillAnnees(2004)
+    cmbEspece.Initialize(EspecesBovines())
+  End Sub
 
+  ''' <summary>The species whose fees count cattle: bovine and mixed.</summary>
+  Friend Shared Function EspecesBovines() As RefDiversComboItemCollection
     Dim especeDictValues = Lordaren.Facturation.Objets.DictionarySpecialized.CotisationEspeceDictionary.NewInstance.Values
     Dim especeCollection As New RefDiversComboItemCollection
     For Each especeRef As Lordaren.Facturation.Objets.RefFacturationDivers In Lordaren.Facturation.Objets.RefFacturationDiversCollection.NewInstance(especeDictValues)
@@ -84,8 +88,8 @@ Public NotInheritable Class VerifCotisationEffBovin
           especeCollection.Add(especeRef)
       End Select
     Next
-    cmbEspece.Initialize(especeCollection)
-  End Sub
+    Return especeCollection
+  End Function
 
 #End Region ' Méthodes chargement du Formulaire 
 
