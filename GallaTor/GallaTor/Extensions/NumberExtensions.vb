@@ -17,7 +17,7 @@ Namespace GallaTor.Extensions
 		''' </summary>
 		<Extension>
 		Public Function ToNumberFixedString(ByVal value As Integer, Optional ByVal digits As Integer = 0) As String
-			Return value.ToString("D" & digits.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+			Return value.ToString(FormatSpec("D", digits), CultureInfo.InvariantCulture)
 		End Function
 
 		<Extension>
@@ -32,7 +32,7 @@ Namespace GallaTor.Extensions
 
 		<Extension>
 		Public Function ToNumberFixedString(ByVal value As Long, ByVal digits As Integer) As String
-			Return value.ToString("D" & digits.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+			Return value.ToString(FormatSpec("D", digits), CultureInfo.InvariantCulture)
 		End Function
 
 		''' <summary>
@@ -41,12 +41,12 @@ Namespace GallaTor.Extensions
 		''' </summary>
 		<Extension>
 		Public Function ToNumberInvariantString(ByVal value As Decimal, ByVal decimals As Integer) As String
-			Return value.ToString("F" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+			Return value.ToString(FormatSpec("F", decimals), CultureInfo.InvariantCulture)
 		End Function
 
 		<Extension>
 		Public Function ToNumberInvariantString(ByVal value As Double, ByVal decimals As Integer) As String
-			Return value.ToString("F" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+			Return value.ToString(FormatSpec("F", decimals), CultureInfo.InvariantCulture)
 		End Function
 
 		''' <summary>
@@ -68,12 +68,12 @@ Namespace GallaTor.Extensions
 		''' </summary>
 		<Extension>
 		Public Function ToNumberString(ByVal value As Decimal, Optional ByVal decimals As Integer = 0) As String
-			Return value.ToString("N" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+			Return value.ToString(FormatSpec("N", decimals), CultureInfo.CurrentCulture)
 		End Function
 
 		<Extension>
 		Public Function ToNumberString(ByVal value As Double, Optional ByVal decimals As Integer = 0) As String
-			Return value.ToString("N" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+			Return value.ToString(FormatSpec("N", decimals), CultureInfo.CurrentCulture)
 		End Function
 
 		<Extension>
@@ -141,12 +141,12 @@ Namespace GallaTor.Extensions
 		''' </summary>
 		<Extension>
 		Public Function ToCurrencyString(ByVal value As Decimal, Optional ByVal decimals As Integer = 2) As String
-			Return value.ToString("C" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+			Return value.ToString(FormatSpec("C", decimals), CultureInfo.CurrentCulture)
 		End Function
 
 		<Extension>
 		Public Function ToCurrencyString(ByVal value As Double, Optional ByVal decimals As Integer = 2) As String
-			Return value.ToString("C" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+			Return value.ToString(FormatSpec("C", decimals), CultureInfo.CurrentCulture)
 		End Function
 
 		''' <summary>
@@ -155,7 +155,7 @@ Namespace GallaTor.Extensions
 		''' </summary>
 		<Extension>
 		Public Function ToPourcentString(ByVal value As Decimal, Optional ByVal decimals As Integer = 2) As String
-			Return value.ToString("P" & decimals.ToString(CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+			Return value.ToString(FormatSpec("P", decimals), CultureInfo.InvariantCulture)
 		End Function
 
 		<Extension>
@@ -170,6 +170,11 @@ Namespace GallaTor.Extensions
 		<Extension>
 		Public Function Arrondi(ByVal value As Decimal, ByVal decimals As Integer) As Decimal
 			Return Math.Round(value, decimals, MidpointRounding.AwayFromZero)
+		End Function
+
+		''' <summary>A standard numeric format such as "N2": the format letter followed by the count.</summary>
+		Private Function FormatSpec(ByVal letter As String, ByVal count As Integer) As String
+			Return letter & count.ToString(CultureInfo.InvariantCulture)
 		End Function
 
 		''' <summary>

@@ -29,7 +29,7 @@ Namespace GallaTor.Winforms.Krypton.Controls
                 Return _Value
             End Get
             Set(value As Decimal)
-                Dim v As Decimal = Math.Round(Math.Max(MinimumValue, Math.Min(MaximumValue, value)), _MaximumDecimales)
+                Dim v As Decimal = BoundValue(value, MinimumValue, MaximumValue, _MaximumDecimales)
                 Dim changed As Boolean = (v <> _Value)
                 _Value = v
                 ShowValue()
@@ -94,9 +94,8 @@ Namespace GallaTor.Winforms.Krypton.Controls
         Public Property ErrorTextColor As Color = Color.Red
 
         Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
-            Dim txt As String = Text.Trim()
             Dim v As Decimal
-            If txt.Length > 0 AndAlso Not Decimal.TryParse(txt.Replace("."c, ","c), NumberStyles.Number, CultureInfo.GetCultureInfo("fr-FR"), v) Then
+            If Not TryReadEntry(Text, v) Then
                 If Not ErrorContentBackColor.IsEmpty Then BackColor = ErrorContentBackColor
                 If Not ErrorTextColor.IsEmpty Then ForeColor = ErrorTextColor
             Else
@@ -108,12 +107,26 @@ Namespace GallaTor.Winforms.Krypton.Controls
         End Sub
 
         Private Sub ShowValue()
-            If _Value = 0D AndAlso Not _ShowZero Then
-                Text = String.Empty
-            Else
-                Text = _Value.ToString("N" & _MaximumDecimales.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
-            End If
+            Text = DisplayText(_Value, _MaximumDecimales, _ShowZero)
         End Sub
+
+        ''' <summary>The value brought between <paramref name="minimum"/> and <paramref name="maximum"/>, rounded to <paramref name="decimales"/> decimals.</summary>
+        Friend Shared Function BoundValue(ByVal value As Decimal, ByVal minimum As Decimal, ByVal maximum As Decimal, ByVal decimales As Integer) As Decimal
+            Return Math.Round(Math.Max(minimum, Math.Min(maximum, value)), decimales)
+        End Function
+
+        ''' <summary>Reads an entry ("," or "." as separator); an empty entry is 0. False when it is no number.</summary>
+        Friend Shared Function TryReadEntry(ByVal entry As String, ByRef value As Decimal) As Boolean
+            Dim txt As String = entry.Trim()
+            value = 0D
+            Return txt.Length = 0 OrElse Decimal.TryParse(txt.Replace("."c, ","c), NumberStyles.Number, CultureInfo.GetCultureInfo("fr-FR"), value)
+        End Function
+
+        ''' <summary>The value as shown, with <paramref name="decimales"/> decimals; empty for 0 unless <paramref name="showZero"/>.</summary>
+        Friend Shared Function DisplayText(ByVal value As Decimal, ByVal decimales As Integer, ByVal showZero As Boolean) As String
+            If value = 0D AndAlso Not showZero Then Return String.Empty
+            Return value.ToString("N" & decimales.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+        End Function
 
     End Class
 

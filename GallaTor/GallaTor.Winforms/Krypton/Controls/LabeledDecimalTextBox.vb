@@ -1,5 +1,3 @@
-Imports System.Globalization
-
 Namespace GallaTor.Winforms.Krypton.Controls
 
     ''' <summary>
@@ -48,7 +46,7 @@ Namespace GallaTor.Winforms.Krypton.Controls
                 Return _Value
             End Get
             Set(value As Decimal)
-                Dim v As Decimal = Math.Round(Math.Max(_MinimumValue, Math.Min(_MaximumValue, value)), _MaximumDecimales)
+                Dim v As Decimal = DecimalTextBox.BoundValue(value, _MinimumValue, _MaximumValue, _MaximumDecimales)
                 Dim changed As Boolean = (v <> _Value)
                 _Value = v
                 ShowValue()
@@ -147,11 +145,8 @@ Namespace GallaTor.Winforms.Krypton.Controls
 
         ''' <summary>Reads the entry into <see cref="Value"/>; returns False (and shows the error colours) when it is no number.</summary>
         Public Shadows Function Validate() As Boolean
-            Dim txt As String = _TextBox.Text.Trim()
             Dim v As Decimal
-            If txt.Length = 0 Then
-                v = 0D
-            ElseIf Not Decimal.TryParse(txt.Replace("."c, ","c), NumberStyles.Number, CultureInfo.GetCultureInfo("fr-FR"), v) Then
+            If Not DecimalTextBox.TryReadEntry(_TextBox.Text, v) Then
                 If Not ErrorContentBackColor.IsEmpty Then _TextBox.BackColor = ErrorContentBackColor
                 If Not ErrorTextColor.IsEmpty Then _TextBox.ForeColor = ErrorTextColor
                 Return False
@@ -163,11 +158,7 @@ Namespace GallaTor.Winforms.Krypton.Controls
         End Function
 
         Private Sub ShowValue()
-            If _Value = 0D AndAlso Not _ShowZero Then
-                _TextBox.Text = String.Empty
-            Else
-                _TextBox.Text = _Value.ToString("N" & _MaximumDecimales.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
-            End If
+            _TextBox.Text = DecimalTextBox.DisplayText(_Value, _MaximumDecimales, _ShowZero)
         End Sub
 
     End Class

@@ -295,7 +295,7 @@ Namespace GallaTor.Objets.Core
 
 #Region " Helpers "
 
-        Private Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean
+        Friend Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean
             Return String.Equals(If(a, String.Empty).Trim(), If(b, String.Empty).Trim(), StringComparison.Ordinal)
         End Function
 

@@ -209,12 +209,12 @@ Namespace GallaTor.Objets.Core
         ''' </summary>
         Public Function CompareAdresse(ByVal otherAdresse As ISimpleAdresse) As Boolean Implements ISimpleAdresse.CompareAdresse
             If otherAdresse Is Nothing Then Return False
-            Return SameText(_Civilite, otherAdresse.Civilite) _
-                AndAlso SameText(_Nom, otherAdresse.Nom) _
-                AndAlso SameText(_Adresse1, otherAdresse.Adresse1) _
-                AndAlso SameText(_Adresse2, otherAdresse.Adresse2) _
-                AndAlso SameText(_CodePostal, otherAdresse.CodePostal) _
-                AndAlso SameText(_Commune, otherAdresse.Commune)
+            Return Adresse.SameText(_Civilite, otherAdresse.Civilite) _
+                AndAlso Adresse.SameText(_Nom, otherAdresse.Nom) _
+                AndAlso Adresse.SameText(_Adresse1, otherAdresse.Adresse1) _
+                AndAlso Adresse.SameText(_Adresse2, otherAdresse.Adresse2) _
+                AndAlso Adresse.SameText(_CodePostal, otherAdresse.CodePostal) _
+                AndAlso Adresse.SameText(_Commune, otherAdresse.Commune)
         End Function
 
         Public Function ToAdresse() As Adresse Implements ISimpleAdresse.ToAdresse
@@ -242,10 +242,6 @@ Namespace GallaTor.Objets.Core
         End Function
 
 #End Region
-
-        Private Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean
-            Return String.Equals(If(a, String.Empty).Trim(), If(b, String.Empty).Trim(), StringComparison.Ordinal)
-        End Function
 
     End Class
 
