@@ -64,8 +64,7 @@ Public Class ElevageFacturationWinformsTests
 
     <Fact>
     Public Sub ScreensBuildUntilTheirFirstCallToAServer()
-        ' Nothing here prints: the worker has no mail-merge templates.
-        Dim w As New EditionFactureUIWorker(Nothing, Nothing)
+        Dim w As New NoEditionWorker()
         Dim screens As New Dictionary(Of String, Func(Of Control)) From {
             {"ExportEco68", Function() New EF.Ipg.ExportEco68()},
             {"VerifCheptelsBellemex", Function() New EF.Ipg.VerifCheptelsBellemex()},
@@ -94,19 +93,8 @@ Public Class ElevageFacturationWinformsTests
             {"CtlMajBordereauTransDetteAtm", Function() New FF.Controls.CtlMajBordereauTransDetteAtm()},
             {"CtlMajBordereauAtm", Function() New FF.Controls.CtlMajBordereauAtm()}
         }
-        Dim failures As New List(Of String)
-        AsRegisteredUser(
-            Sub()
-                For Each screen In screens
-                    Try
-                        screen.Value.Invoke().Dispose()
-                    Catch ex As Exception When ReachedAServer(ex)
-                        ' The screen has reached its first server.
-                    Catch ex As Exception
-                        failures.Add(screen.Key & ": " & ex.ToString())
-                    End Try
-                Next
-            End Sub)
+        Dim failures As List(Of String) = Nothing
+        AsRegisteredUser(Sub() failures = FailuresBeforeAServer(screens, AddressOf ReachedAServer))
         Assert.Empty(failures)
     End Sub
 

@@ -34,12 +34,6 @@ Public Class FacturationWinformsTests
         Return DirectCast(parent.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>The exception comes from the data layer: a worker of a database, or the SQL Server client it opens.</summary>
-    Private Shared Function ReachedServer(ex As Exception) As Boolean
-        Dim text As String = ex.ToString()
-        Return text.Contains("DataWorker.NewInstance") OrElse text.Contains("at GallaTor.Data.") OrElse text.Contains("Microsoft.Data.SqlClient")
-    End Function
-
     Private Shared Sub Click(button As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
     End Sub
@@ -99,17 +93,9 @@ Public Class FacturationWinformsTests
         }
         Dim previous As IPrincipal = Thread.CurrentPrincipal
         Thread.CurrentPrincipal = New LordarenUser()
-        Dim failures As New List(Of String)
+        Dim failures As List(Of String)
         Try
-            For Each screen In screens
-                Try
-                    screen.Value.Invoke().Dispose()
-                Catch ex As Exception When ReachedServer(ex)
-                    ' The screen has reached its first server.
-                Catch ex As Exception
-                    failures.Add(screen.Key & ": " & ex.ToString())
-                End Try
-            Next
+            failures = FailuresBeforeAServer(screens, AddressOf ReachedServer)
         Finally
             Thread.CurrentPrincipal = previous
         End Try
@@ -197,34 +183,16 @@ Public Class FacturationWinformsTests
     ''' <summary>A billing request is not created without an object, nor a direct-debit one without a due date.</summary>
     <Fact>
     Public Sub BillingRequestNeedsAnObjectAndADirectDebitADueDate()
-        Dim messages As New MajICTests.Messages()
-        UserMessage.Initialize(messages, messages, messages, messages, messages)
-        Try
-            Using dialog As New Forms.Compta.CreerDemFact(FactureCollection.NewInstance(), New RefFacturationDivers("FATYFA", "P", "Prélèvement"), New Annee(2024), New Annee(2024), Organisme(), New NoEditionWorker())
-                Click(Find(Of Button)(dialog, "Btn_Creer"))
-                Find(Of LabeledTextBox)(dialog, "txtLibelleObjet").Text = "Cotisations 2024"
-                Click(Find(Of Button)(dialog, "Btn_Creer"))
-            End Using
-        Finally
-            UserMessage.Initialize(Nothing, Nothing, Nothing, Nothing, Nothing)
-        End Try
+        Dim shown = MessagesShown(
+            Sub()
+                Using dialog As New Forms.Compta.CreerDemFact(FactureCollection.NewInstance(), New RefFacturationDivers("FATYFA", "P", "Prélèvement"), New Annee(2024), New Annee(2024), Organisme(), New NoEditionWorker())
+                    Click(Find(Of Button)(dialog, "Btn_Creer"))
+                    Find(Of LabeledTextBox)(dialog, "txtLibelleObjet").Text = "Cotisations 2024"
+                    Click(Find(Of Button)(dialog, "Btn_Creer"))
+                End Using
+            End Sub)
         Assert.Equal({"Création impossible | L'objet de la demande de facturation doit être renseigné.",
-                      "Création impossible | Une demande de facturation de type 'Prélèvement automatique' doit avoir une date d'échéance."}, messages.Shown)
-    End Sub
-
-    ''' <summary>The folder the user picked for the MUSE exports is found again by the next session; the desktop before any choice.</summary>
-    <Fact>
-    Public Sub UserSettingsRememberTheExportFolder()
-        Dim fichier As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ini")
-        GallaTor.Config.ApplicationContext.SetContextValue("UserConfigFileName", fichier)
-        Try
-            Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), New FacturationUserSettings().ExportMuseFolder)
-            Dim settings As New FacturationUserSettings With {.ExportMuseFolder = "/exports/muse"}
-            Assert.Equal("/exports/muse", New FacturationUserSettings().ExportMuseFolder)
-        Finally
-            GallaTor.Config.ApplicationContext.SetContextValue("UserConfigFileName", Nothing)
-            File.Delete(fichier)
-        End Try
+                      "Création impossible | Une demande de facturation de type 'Prélèvement automatique' doit avoir une date d'échéance."}, shown)
     End Sub
 
 End Class

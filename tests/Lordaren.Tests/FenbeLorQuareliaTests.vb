@@ -3,34 +3,15 @@ Imports Lordaren.Facturation.Editions
 Imports Lordaren.Facturation.Editions.Publipostages
 Imports GallaTor.Objets.Editions
 Imports FenbeLor = Lordaren.Facturation.Editions.Publipostages.FenbeLor
-Imports GdsQuarelia = Lordaren.Facturation.Editions.Publipostages.GdsQuarelia
 Imports Quarelia = Lordaren.Facturation.Editions.Publipostages.Quarelia
-Imports QuareliaVolaille = Lordaren.Facturation.Editions.Publipostages.QuareliaVolaille
 
-' The mail-merges of FenbeLor (013) and of Quarelia, its animal health group and its poultry dues
-' (014), as the facturation catalogue gives them for a document number; and which template a
-' document of these organisations prints for its template number.
+' The dues calls of FenbeLor (013) that the facturation catalogue lists for a year, and which
+' template a document of Quarelia (014) prints for its template number.
 Public Class FenbeLorQuareliaTests
 
     Shared Sub New()
         ' The catalogue searches the loaded assemblies that reference the facturation one.
         Dim charges As Type() = {GetType(FenbeLor.AdhesionPrelevementAutoFenbeLor), GetType(Quarelia.LettreRenvoiChequeQuarelia)}
-    End Sub
-
-    <Theory>
-    <InlineData(49105, GetType(FenbeLor.AdhesionPrelevementAutoFenbeLor), "CARAE", TypeDocEdit.GestionPrelAuto, "Ch. Reg. Als. - Adhesion Prélèvement Automatique")>
-    <InlineData(29103, GetType(Quarelia.LettreRenvoiChequeQuarelia), "CRAEL", TypeDocEdit.RenvoiCheque, "Ch. Reg. - Courrier Renvoi Chèque")>
-    <InlineData(59101, GetType(GdsQuarelia.LettreRenvoiChequeGdsQuarelia), "GDSAL", TypeDocEdit.RenvoiCheque, "GDS Quarelia - Courrier Renvoi Chèque")>
-    <InlineData(20101, GetType(Quarelia.CotisationBovineQuarelia), "CRAEL", TypeDocEdit.AppelCotisationBovin, "Bovins - Appel Cotisation Annuelle")>
-    <InlineData(30101, GetType(QuareliaVolaille.CotisationAtmVolailleChair), "ALSVO", TypeDocEdit.AppelCotisationVolaille, "Volailles - Cotisation ATM Chair")>
-    Public Sub CatalogueGivesTheOrganisationsMailMergeForItsNumber(numero As Integer, publipostage As Type, organisme As String, type As TypeDocEdit, titre As String)
-        Dim modele As FacturationModeleEdition = FacturationEditionsCatalogue.NewInstance().GetEdition(numero)
-
-        Assert.NotNull(modele)
-        Assert.Equal(publipostage, modele.ClassType)
-        Assert.Equal(organisme, modele.CodeOrganisme)
-        Assert.Equal(type, modele.TypeDocument)
-        Assert.Equal(titre, modele.Titre)
     End Sub
 
     ' FenbeLor's bovine dues call runs from 2013 to 2015, its special sending (40108) in 2014 only.

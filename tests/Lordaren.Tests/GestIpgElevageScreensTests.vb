@@ -33,7 +33,7 @@ Public Class GestIpgElevageScreensTests
 
     <Fact>
     Public Sub SuiviImpayeTiersSearchesTheUnpaidAccountsOfItsMode()
-        Dim loader As New FC.ElevageMajFormLoader(New EditionFactureUIWorker(Nothing, Nothing))
+        Dim loader As New FC.ElevageMajFormLoader(New NoEditionWorker())
         Using form As New FC.SuiviImpayeTiers(loader, FC.ModeSuiviImpayeTiers.ControleLaitier)
             Invoke(form, "OnLoad", EventArgs.Empty)
             Assert.StartsWith("Contrôle Laitier", form.Text)

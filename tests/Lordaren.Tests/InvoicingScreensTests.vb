@@ -14,12 +14,6 @@ Imports Lordaren.Progs.Objets.Security
 <Collection("MajIC")>
 Public Class InvoicingScreensTests
 
-    ''' <summary>The exception comes from the data layer: a worker of a database, or the SQL Server client it opens.</summary>
-    Private Shared Function ReachedServer(ex As Exception) As Boolean
-        Dim text As String = ex.ToString()
-        Return text.Contains("DataWorker.NewInstance") OrElse text.Contains("at GallaTor.Data.") OrElse text.Contains("Microsoft.Data.SqlClient")
-    End Function
-
     Private Shared Sub WithUser(action As Action)
         WinformsKryptonTests.AsUser(New LordarenUser(), action)
     End Sub
@@ -40,23 +34,20 @@ Public Class InvoicingScreensTests
     ''' <summary>The screen takes the batch modified in its control to the database, and tells the user when the batch is refused.</summary>
     <Fact>
     Public Sub OrderBatchesScreenSavesTheBatchModifiedInItsControl()
-        Dim messages As New MajICTests.Messages()
-        UserMessage.Initialize(messages, messages, messages, messages, messages)
-        Try
-            WithUser(Sub()
-                         Using frm As New Forms.Commandes.LotCommandes(New NoEditionWorker())
-                             Dim ctl As Controls.CtlMajLotCde = DirectCast(frm.Controls.Find("Ctl_MajLotCde", True).Single(), Controls.CtlMajLotCde)
-                             ' The control hands over its working copy as its "Modifier" button does; this one has no category.
-                             Dim raise As MethodInfo = GetType(Controls.CtlMajLotCde).GetMethod("OnLotCdeUpdated", BindingFlags.Instance Or BindingFlags.NonPublic)
-                             raise.Invoke(ctl, {New LotCdeUpdatedEventArgs(New LotCde With {.Annee = New Annee(2024)}, ActionRealiseSurObjet.Modification, True)})
-                         End Using
-                     End Sub)
-        Finally
-            UserMessage.Initialize(Nothing, Nothing, Nothing, Nothing, Nothing)
-        End Try
-        Assert.Equal(2, messages.Shown.Count)
-        Assert.EndsWith("La catégorie de lot de commande n'est pas définie !", messages.Shown(0))
-        Assert.StartsWith("Erreur lors de l'enregistrement du lot !", messages.Shown(1))
+        Dim shown = MessagesShown(
+            Sub()
+                WithUser(Sub()
+                             Using frm As New Forms.Commandes.LotCommandes(New NoEditionWorker())
+                                 Dim ctl As Controls.CtlMajLotCde = DirectCast(frm.Controls.Find("Ctl_MajLotCde", True).Single(), Controls.CtlMajLotCde)
+                                 ' The control hands over its working copy as its "Modifier" button does; this one has no category.
+                                 Dim raise As MethodInfo = GetType(Controls.CtlMajLotCde).GetMethod("OnLotCdeUpdated", BindingFlags.Instance Or BindingFlags.NonPublic)
+                                 raise.Invoke(ctl, {New LotCdeUpdatedEventArgs(New LotCde With {.Annee = New Annee(2024)}, ActionRealiseSurObjet.Modification, True)})
+                             End Using
+                         End Sub)
+            End Sub)
+        Assert.Equal(2, shown.Count)
+        Assert.EndsWith("La catégorie de lot de commande n'est pas définie !", shown(0))
+        Assert.StartsWith("Erreur lors de l'enregistrement du lot !", shown(1))
     End Sub
 
     ''' <summary>The movements check screen opens and loads its campaigns and species, stopping at its first call to a server.</summary>

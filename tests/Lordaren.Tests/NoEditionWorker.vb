@@ -22,3 +22,41 @@ Friend NotInheritable Class NoEditionWorker
     Public Sub Print() Implements IEditionFactureUIWorker.Print
     End Sub
 End Class
+
+''' <summary>The screens' tests build each screen up to its first call to a server.</summary>
+Friend Module ScreenBuilding
+
+    ''' <summary>The exception comes from the data layer: a worker of a database, or the SQL Server client it opens.</summary>
+    Friend Function ReachedServer(ex As Exception) As Boolean
+        Dim text As String = ex.ToString()
+        Return text.Contains("DataWorker.NewInstance") OrElse text.Contains("at GallaTor.Data.") OrElse text.Contains("Microsoft.Data.SqlClient")
+    End Function
+
+    ''' <summary>Builds and disposes each screen; gives those that fail before <paramref name="reached"/> says they reached a server.</summary>
+    Friend Function FailuresBeforeAServer(screens As Dictionary(Of String, Func(Of System.Windows.Forms.Control)), reached As Func(Of Exception, Boolean)) As List(Of String)
+        Dim failures As New List(Of String)
+        For Each screen In screens
+            Try
+                screen.Value.Invoke().Dispose()
+            Catch ex As Exception When reached(ex)
+                ' The screen has reached its first server.
+            Catch ex As Exception
+                failures.Add(screen.Key & ": " & ex.ToString())
+            End Try
+        Next
+        Return failures
+    End Function
+
+    ''' <summary>The messages shown to the user while <paramref name="action"/> runs.</summary>
+    Friend Function MessagesShown(action As Action) As List(Of String)
+        Dim messages As New MajICTests.Messages()
+        GallaTor.UI.Core.UserMessage.Initialize(messages, messages, messages, messages, messages)
+        Try
+            action()
+        Finally
+            GallaTor.UI.Core.UserMessage.Initialize(Nothing, Nothing, Nothing, Nothing, Nothing)
+        End Try
+        Return messages.Shown
+    End Function
+
+End Module

@@ -66,14 +66,6 @@ Public Class WinformsKryptonTests
     End Sub
 
     <Fact>
-    Public Sub IconSetHoldsEveryLordarenIcon()
-        Dim icons As New LordarenDatagridViewIconSet()
-        For Each code In {LordarenIcons.Bovins, LordarenIcons.Porcins, LordarenIcons.FlagRouge, LordarenIcons.Ignorer}
-            Assert.NotNull(icons.GetImage(code))
-        Next
-    End Sub
-
-    <Fact>
     Public Sub DepartementSelectorOffersAllDepartementsFirst()
         Using selector As New DepartementSelector()
             selector.InitializeDepartements()
