@@ -4,10 +4,13 @@
 ''' </summary>
 Public Module Demarrage
 
+    ''' <summary>Code of the application in the rights system, as DBUpdaterDroitUpdater names it.</summary>
+    Friend Const CodeApplication As String = "DBUPDATER"
+
     <STAThread>
     Public Sub Main()
         GallaTor.Common.ServerInformation.RedirectedHost = My.Settings.RedirectedHost
-        Call New Programme("DBUpdater", False, My.Settings.UseTestDatabases, My.Settings.CheckForUpdate,
+        Call New Programme(CodeApplication, False, My.Settings.UseTestDatabases, My.Settings.CheckForUpdate,
                            My.Settings.Site, My.Settings.Mode, Nothing).Run()
     End Sub
 

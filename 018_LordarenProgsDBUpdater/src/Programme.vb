@@ -71,8 +71,8 @@ Public NotInheritable Class Programme
         LordarenSqlServerWorker.Contexte = myContext
 
         If Not _IsRunningWithAppTesteur And _CheckForUpdate Then
-            ' With _ProgName "DBUpdater", the package path is
-            ' PublicationDirectory\DBUpdater\DBUpdater_Update.zip.
+            ' With _ProgName "DBUPDATER", the package path is
+            ' PublicationDirectory\DBUPDATER\DBUPDATER_Update.zip.
             Dim di As New System.IO.DirectoryInfo(System.IO.Path.Combine(myContext.PublicationDirectory, _ProgName))
             Dim fi As New System.IO.FileInfo(System.IO.Path.Combine(di.FullName, $"{_ProgName}_Update.zip"))
             Dim myController As New LordarenUpdateChecker(_ProgName, di, Nothing, myContext)

@@ -149,16 +149,29 @@ namespace ComponentFactory.Krypton.Toolkit
     /// <summary>A button shown in the header of a KryptonHeaderGroup.</summary>
     public class ButtonSpecHeaderGroup : Component
     {
-        public string Text { get; set; }
-        public Image Image { get; set; }
+        private string _text;
+        private Image _image;
+        private ButtonEnabled _enabled = ButtonEnabled.Container;
+        private bool _visible = true;
+
+        public string Text { get { return _text; } set { _text = value; OnChanged(); } }
+        public Image Image { get { return _image; } set { _image = value; OnChanged(); } }
         public string UniqueName { get; set; }
         public PaletteButtonSpecStyle Type { get; set; } = PaletteButtonSpecStyle.Generic;
-        public ButtonEnabled Enabled { get; set; } = ButtonEnabled.Container;
-        public bool Visible { get; set; } = true;
+        public ButtonEnabled Enabled { get { return _enabled; } set { _enabled = value; OnChanged(); } }
+        public bool Visible { get { return _visible; } set { _visible = value; OnChanged(); } }
         /// <summary>The command executed when the button is clicked.</summary>
         public KryptonCommand KryptonCommand { get; set; }
 
         public event EventHandler Click;
+
+        /// <summary>Raised when the text, image, Visible or Enabled change, so that the header shows them.</summary>
+        internal event EventHandler Changed;
+
+        private void OnChanged()
+        {
+            Changed?.Invoke(this, EventArgs.Empty);
+        }
 
         public void PerformClick()
         {
@@ -167,8 +180,21 @@ namespace ComponentFactory.Krypton.Toolkit
         }
     }
 
-    public class ButtonSpecCollection : List<ButtonSpecHeaderGroup>
+    /// <summary>The header's buttons; the header group shows each one added.</summary>
+    public class ButtonSpecCollection : System.Collections.ObjectModel.Collection<ButtonSpecHeaderGroup>
     {
+        internal event EventHandler Changed;
+
+        public void AddRange(IEnumerable<ButtonSpecHeaderGroup> specs)
+        {
+            foreach (ButtonSpecHeaderGroup spec in specs) Add(spec);
+        }
+
+        protected override void InsertItem(int index, ButtonSpecHeaderGroup item)
+        {
+            base.InsertItem(index, item);
+            Changed?.Invoke(this, EventArgs.Empty);
+        }
     }
 
     public class KryptonPaletteCommon

@@ -141,6 +141,24 @@ namespace ComponentFactory.Krypton.Toolkit
         {
             Dock = DockStyle.Fill;
         }
+
+        /// <summary>
+        /// Takes the bounds its group gives it once the designer has set the group's size (after placing the
+        /// controls), and anchors those controls to that size, where the designer laid them out.
+        /// </summary>
+        internal void Fit(Rectangle bounds)
+        {
+            SuspendLayout();
+            Bounds = bounds;
+            foreach (Control c in Controls)
+            {
+                if (c.Dock != DockStyle.None) continue;
+                AnchorStyles anchor = c.Anchor;
+                c.Anchor = AnchorStyles.None;
+                c.Anchor = anchor;
+            }
+            ResumeLayout(false);
+        }
     }
 
     public class KryptonGroup : Panel, ISupportInitialize
@@ -157,7 +175,7 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteTriple StateCommon { get; } = new PaletteTriple();
 
         public void BeginInit() { }
-        public void EndInit() { }
+        public void EndInit() { Panel.Fit(DisplayRectangle); }
     }
 
     public class KryptonGroupBox : GroupBox, ISupportInitialize
@@ -177,7 +195,7 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteTriple StateCommon { get; } = new PaletteTriple();
 
         public void BeginInit() { }
-        public void EndInit() { }
+        public void EndInit() { Panel.Fit(DisplayRectangle); }
     }
 
     /// <summary>A group with a primary header (its heading is the control's text) and a secondary one.</summary>
@@ -186,6 +204,7 @@ namespace ComponentFactory.Krypton.Toolkit
         private readonly Label _header = new Label { Dock = DockStyle.Top, Height = 22, TextAlign = ContentAlignment.MiddleLeft, Font = new Font(Control.DefaultFont, FontStyle.Bold) };
         private readonly Label _secondary = new Label { Dock = DockStyle.Bottom, Height = 18, TextAlign = ContentAlignment.MiddleLeft };
         private bool _collapsed;
+        private bool _secondaryShown = true;
 
         public KryptonHeaderGroup()
         {
@@ -195,6 +214,28 @@ namespace ComponentFactory.Krypton.Toolkit
             Controls.Add(Panel);
             Controls.Add(_header);
             Controls.Add(_secondary);
+            ButtonSpecs.Changed += (s, e) => ShowButtonSpecs();
+        }
+
+        /// <summary>Shows each button spec as a button at the right of the primary header, following its Visible and Enabled.</summary>
+        private void ShowButtonSpecs()
+        {
+            _header.Controls.Clear();
+            foreach (ButtonSpecHeaderGroup spec in ButtonSpecs)
+            {
+                Button button = new Button { Dock = DockStyle.Right, AutoSize = true, FlatStyle = FlatStyle.Flat, Name = spec.UniqueName };
+                EventHandler show = (s, e) =>
+                {
+                    button.Text = spec.Text;
+                    button.Image = spec.Image;
+                    button.Visible = spec.Visible;
+                    button.Enabled = spec.Enabled != ButtonEnabled.False;
+                };
+                show(null, EventArgs.Empty);
+                spec.Changed += show;
+                button.Click += (s, e) => spec.PerformClick();
+                _header.Controls.Add(button);
+            }
         }
 
         public KryptonGroupPanel Panel { get; }
@@ -206,7 +247,7 @@ namespace ComponentFactory.Krypton.Toolkit
         public bool HeaderVisibleSecondary
         {
             get { return _secondary.Visible; }
-            set { _secondary.Visible = value; }
+            set { _secondary.Visible = _secondaryShown = value; }
         }
 
         public bool Collapsed
@@ -216,7 +257,14 @@ namespace ComponentFactory.Krypton.Toolkit
         }
 
         public void BeginInit() { }
-        public void EndInit() { }
+
+        public void EndInit()
+        {
+            Rectangle bounds = DisplayRectangle;
+            bounds.Y += _header.Height;
+            bounds.Height -= _header.Height + (_secondaryShown ? _secondary.Height : 0);
+            Panel.Fit(bounds);
+        }
     }
 
     /// <summary>A splitter panel of KryptonSplitContainer; it fills the Windows Forms splitter panel it sits in.</summary>

@@ -56,6 +56,14 @@ public sealed class GestIpgTests : IDisposable
 	}
 
 	[Fact]
+	public void Start_AsksForTheApplicationThatItsRightsUpdaterAnswersTo()
+	{
+		var context = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, false, false);
+		var user = new LordarenUser(new LordarenApplication { CodeApplication = Demarrage.CodeApplication }, context);
+		Assert.NotNull(new Lordaren.Progs.GestIpg.GestIpgDroitUpdater(user).Application);
+	}
+
+	[Fact]
 	public void CommandLine_OnlyTheTSwitchAsksForTheTestDatabases()
 	{
 		Assert.True(new LigneCommande("/t").ReleaseTest);

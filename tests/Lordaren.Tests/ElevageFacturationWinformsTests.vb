@@ -79,6 +79,7 @@ Public Class ElevageFacturationWinformsTests
             {"VerifCotisationEffBovin", Function() New FF.Forms.GestionCotisation.VerifCotisationEffBovin(w)},
             {"CotisationBilanPeriode", Function() New FF.Forms.GestionCotisation.CotisationBilanPeriode(w)},
             {"MajTypeCotisation", Function() New FF.Forms.GestionCotisation.MajTypeCotisation(New TypeCotisation(), ModeMajObjet.Ajout)},
+            {"MajCotisation", Function() New FF.Forms.GestionCotisation.MajCotisation(New Cotisation(New TypeCotisation() With {.Campagne = New Annee(2024)}), w)},
             {"GestBordereaux", Function() New FF.Forms.GestionCotisation.GestBordereaux(w)},
             {"CotisationPrintListe", Function() New FF.Forms.GestionCotisation.CotisationPrintListe(True)},
             {"ValideArticlesFacultatifs", Function() New FF.Forms.GestionCotisation.ValideArticlesFacultatifs()},

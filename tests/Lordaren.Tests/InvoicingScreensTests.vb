@@ -15,7 +15,7 @@ Imports Lordaren.Progs.Objets.Security
 Public Class InvoicingScreensTests
 
     Private Shared Sub WithUser(action As Action)
-        WinformsKryptonTests.AsUser(New LordarenUser(), action)
+        WinformsKryptonTests.AsUser(MenuDeadEndsTests.RegisteredLordarenUser(), action)
     End Sub
 
     ''' <summary>The requests screen builds its list and request control, whose first act is to read a setting from the server.</summary>

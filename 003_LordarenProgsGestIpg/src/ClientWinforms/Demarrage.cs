@@ -9,12 +9,15 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
     /// </summary>
     internal static class Demarrage
     {
+        /// <summary>Code of the application in the rights system, as GestIpgDroitUpdater names it.</summary>
+        internal const string CodeApplication = "GESTIPG";
+
         [STAThread]
         private static void Main(string[] args)
         {
             var ligneCommande = new LigneCommande(args);
             GallaTor.Common.ServerInformation.RedirectedHost = Settings.Default.RedirectedHost;
-            new Programme("GestIpg", false, ligneCommande.ReleaseTest, Settings.Default.CheckForUpdate,
+            new Programme(CodeApplication, false, ligneCommande.ReleaseTest, Settings.Default.CheckForUpdate,
                           Settings.Default.Site, Settings.Default.Mode, null, args).Run();
         }
     }

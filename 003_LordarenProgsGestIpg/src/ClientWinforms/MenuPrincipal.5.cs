@@ -210,11 +210,9 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         {
             this.Cursor = Cursors.WaitCursor;
 
-#if SCREEN_MISE_FACTURATION_COTISATION // MiseFacturationCotisation: no file holds this screen yet; the entry waits for it.
             MiseFacturationCotisation frm = new MiseFacturationCotisation();
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
-#endif
 
             this.Cursor = Cursors.Default;
         }
@@ -350,11 +348,9 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         {
             this.Cursor = Cursors.WaitCursor;
 
-#if SCREEN_RECH_NUM_COMPTA // RechNumCompta: no file holds this screen yet; the entry waits for it.
             RechNumCompta frm = new RechNumCompta();
             frm.MdiParent = this;
             frm.Show(GallaTor.Winforms.Core.InitialFormPosition.FormAlignedBottomRight);
-#endif
 
             this.Cursor = Cursors.Default;
         }

@@ -125,10 +125,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
 
         private void Mnu_ActivitesEDE_OpCom_Vse_Click(object sender, EventArgs e) {
             this.Cursor = Cursors.WaitCursor;
-#if SCREEN_OP_COM_VERS_VSE // OpComVersVse: no file holds this screen yet; the entry waits for it.
             OpComVersVse form = new OpComVersVse() { MdiParent = this };
             form.Show(InitialFormPosition.CenterParent);
-#endif
             this.Cursor = Cursors.Default;
         }
 

@@ -267,7 +267,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         private bool InitCheckForUpdates(ContexteExecution context)
         {
             // The expected package is <publication directory>/<progName>/<progName>_Update.zip,
-            // e.g. for progName "GestIpg": .../GestIpg/GestIpg_Update.zip.
+            // e.g. for progName "GESTIPG": .../GESTIPG/GESTIPG_Update.zip.
             DirectoryInfo localDirectory = new DirectoryInfo(Path.Combine(context.PublicationDirectory, _progName));
             FileInfo localFile = new FileInfo(Path.Combine(localDirectory.FullName, _progName + "_Update.zip"));
 

@@ -253,6 +253,33 @@ Namespace Objets
             Me._LoadedTiers = False
         End Sub
 
+        ''' <summary>Sauvegarder en base cette entité métier</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdAdhesion As New SqlParameter("@IdAdhesion", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdAdhesion))}
+            Dim qr As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_ADH_PREL_AUTO",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdAdhesion,
+                New SqlParameter("@TypeTiers", SqlDbType.Int) With {.Value = FillParameter(CInt(Me._NumeroTiers.TypeTiers))},
+                New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodeOrganisme)},
+                New SqlParameter("@CdCatPrest", SqlDbType.VarChar, 5) With {.Value = FillParameter(Me._CdCategoriePrest)},
+                New SqlParameter("@DtDebutAutorisation", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtDebAutorisation)},
+                New SqlParameter("@DtFinAutorisation", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtFinAutorisation)},
+                New SqlParameter("@CodeBanque", SqlDbType.Char, 5) With {.Value = FillParameter(Me._CodeBanque)},
+                New SqlParameter("@CodeGuichet", SqlDbType.Char, 5) With {.Value = FillParameter(Me._CodeGuichet)},
+                New SqlParameter("@NumCompte", SqlDbType.Char, 11) With {.Value = FillParameter(Me._NumCompte)},
+                New SqlParameter("@CleRib", SqlDbType.Char, 2) With {.Value = FillParameter(Me._CleRib)},
+                New SqlParameter("@NomBanque", SqlDbType.VarChar, 30) With {.Value = FillParameter(Me._NomBanque)},
+                New SqlParameter("@Observations", SqlDbType.VarChar, 255) With {.Value = FillParameter(Me._Observations)},
+                New SqlParameter("@NumDetenteur", SqlDbType.VarChar, 12) With {.Value = If(String.IsNullOrEmpty(Me._NumeroTiers.NumeroDetenteur), DBNull.Value, CObj(Me._NumeroTiers.NumeroDetenteur))},
+                New SqlParameter("@Iban", SqlDbType.VarChar, 34) With {.Value = FillParameter(Me._Iban)},
+                New SqlParameter("@Bic", SqlDbType.VarChar, 11) With {.Value = FillParameter(Me._Bic)},
+                New SqlParameter("@NumeroTiers", SqlDbType.VarChar, 16) With {.Value = FillParameter(Me._NumeroTiers.Numero)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdAdhesion.Value))
+            Return success
+        End Function
+
         Protected Overrides Sub OnValidating(e As ValidatingEventArgs)
             If e Is Nothing Then Throw New ArgumentNullException("e")
 

@@ -113,6 +113,23 @@ Public NotInheritable Class Article
       ' The base fill runs last, after the key and parent code are set.
       MyBase.FillEntityFromDataRow(dRow, rowPosition)
    End Sub
+
+   ''' <summary>Mise à jour de l'article par dbo.Action_FAC_ARTICLE.</summary>
+   Protected Overrides Function InternalSaveEntityToDatabase(mode As String) As Boolean
+      Dim pIdArticle As New SqlParameter("@IdArticle", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdArticle))}
+      Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_ARTICLE",
+         New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+         pIdArticle,
+         New SqlParameter("@CdFacture", SqlDbType.Int) With {.Value = FillParameter(CodeFacture)},
+         New SqlParameter("@NbElement", SqlDbType.Decimal) With {.Precision = 9, .Scale = 3, .Value = FillParameter(NombreElement)},
+         New SqlParameter("@CdTarifArticle", SqlDbType.Int) With {.Value = FillParameter(CodeTarifArticle)},
+         New SqlParameter("@Observations", SqlDbType.VarChar, 255) With {.Value = FillParameter(Observations)},
+         New SqlParameter("@TauxRemise", SqlDbType.Decimal) With {.Precision = 5, .Scale = 4, .Value = FillParameter(TauxRemise)},
+         New SqlParameter("@BellemexCleRdo", SqlDbType.VarChar, 50) With {.Value = FillParameter(_BellemexCleRdo)}))
+      ' Sur une insertion, la procédure rend la clé créée.
+      If success AndAlso mode = ModeInsert AndAlso TypeOf pIdArticle.Value Is Integer Then SetObjectDatabasePrimaryKeyValue(pIdArticle.Value)
+      Return success
+   End Function
 #End Region
 
    Protected Overrides Sub OnValidating(e As ValidatingEventArgs)

@@ -588,6 +588,47 @@ Namespace Objets
             _Volaille.SetNombrePieces(CInt(dRow("VolailleNbPieces")))
         End Sub
 
+        ''' <summary>
+        ''' Sauvegarde commune aux six bilans : le code externe va dans la colonne de référence de
+        ''' son type de pièce, les cinq autres restent à NULL.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdBilanCvo As New SqlParameter("@IdBilanCvo", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(IdBilanCvo))}
+            Dim parametres As New List(Of SqlParameter) From {
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdBilanCvo,
+                New SqlParameter("@CdFacture", SqlDbType.Int) With {.Value = If(_TypeBilanCvo = TypeBilanCvo.Facture, CObj(_CdExterne), DBNull.Value)},
+                New SqlParameter("@CdBordereau", SqlDbType.Int) With {.Value = If(_TypeBilanCvo = TypeBilanCvo.Bordereau, CObj(_CdExterne), DBNull.Value)},
+                New SqlParameter("@CdBordereauATM", SqlDbType.Int) With {.Value = If(_TypeBilanCvo = TypeBilanCvo.BordereauAtm, CObj(_CdExterne), DBNull.Value)},
+                New SqlParameter("@CdBordereauATMDetail", SqlDbType.Int) With {.Value = If(_TypeBilanCvo = TypeBilanCvo.BordereauAtmDetail, CObj(_CdExterne), DBNull.Value)},
+                New SqlParameter("@CdTransfertDetteAtm", SqlDbType.Int) With {.Value = If(_TypeBilanCvo = TypeBilanCvo.BordereauTransfertDetteAtm, CObj(_CdExterne), DBNull.Value)},
+                New SqlParameter("@CdComplCotisation", SqlDbType.Int) With {.Value = If(_TypeBilanCvo = TypeBilanCvo.Cotisation, CObj(_CdExterne), DBNull.Value)}}
+            parametres.AddRange(ParametresCvo("Bovin", _Bovin))
+            parametres.AddRange(ParametresCvo("Ovin", _Ovin))
+            parametres.AddRange(ParametresCvo("Caprin", _Caprin))
+            parametres.AddRange(ParametresCvo("ForfaitOC", _ForfaitOC))
+            parametres.AddRange(ParametresCvo("OvinCaprin", _OvinCaprin))
+            parametres.AddRange(ParametresCvo("Equin", _Equin))
+            parametres.AddRange(ParametresCvo("Volaille", _Volaille))
+            parametres.AddRange(ParametresCvo("ForfaitBovin", _ForfaitBovin))
+
+            Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_BILAN_CVO", parametres.ToArray())
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            If success AndAlso mode = ModeInsert AndAlso pIdBilanCvo.Value IsNot Nothing AndAlso pIdBilanCvo.Value IsNot DBNull.Value Then
+                SetObjectDatabasePrimaryKeyValue(CInt(pIdBilanCvo.Value))
+            End If
+            Return success
+        End Function
+
+        ''' <summary>Les cinq paramètres d'une espèce : Ube, HT, TVA, TTC et NbPieces.</summary>
+        Private Shared Function ParametresCvo(ByVal espece As String, ByVal montant As MontantCvo) As SqlParameter()
+            Return {New SqlParameter("@" & espece & "Ube", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = montant.TotalUbe},
+                    New SqlParameter("@" & espece & "HT", SqlDbType.Decimal) With {.Precision = 10, .Scale = 2, .Value = montant.HT},
+                    New SqlParameter("@" & espece & "TVA", SqlDbType.Decimal) With {.Precision = 10, .Scale = 2, .Value = montant.Tva},
+                    New SqlParameter("@" & espece & "TTC", SqlDbType.Decimal) With {.Precision = 10, .Scale = 2, .Value = montant.Ttc},
+                    New SqlParameter("@" & espece & "NbPieces", SqlDbType.Int) With {.Value = montant.NombrePieces}}
+        End Function
+
         ' Implémentation de la IsDirty pour contrer le problème du Github #40
         ' Si la saisie générant le Cvo est en erreur (Assujetie + Année 2014 + pas de date),
         ' et qu'un Cvo HT existe ==> IsDirty doit remonter qu'il faut sauvegarder le Bilan pour 

@@ -647,6 +647,39 @@ Namespace Objets
 
 #Region "Persistence"
         ''' <summary>
+        ''' Le code comptabilité est celui de l'organisme ; un code de bordereau ATM à 0 part à NULL.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(mode As String) As Boolean
+            Dim pIdBordereau As New SqlParameter("@IdBordereau", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(IdBordereau))}
+            Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_BORDEREAU",
+                                     New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                                     New SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(CodeComptabilite)},
+                                     pIdBordereau,
+                                     New SqlParameter("@AnneeCompta", SqlDbType.Char, 2) With {.Value = FillParameter(_AnneeCompta.Notation2Chiffres)},
+                                     New SqlParameter("@TypeBordereau", SqlDbType.Char, 1) With {.Value = FillParameter(_TypeBordereau)},
+                                     New SqlParameter("@DtEmission", SqlDbType.DateTime) With {.Value = FillParameter(_DtEmission)},
+                                     New SqlParameter("@DtValidation", SqlDbType.DateTime) With {.Value = FillParameter(_DtValidation)},
+                                     New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+                                     New SqlParameter("@CdTypeCotisation", SqlDbType.Int) With {.Value = FillParameter(_CdTypeCotisation)},
+                                     New SqlParameter("@CdBordereauATM", SqlDbType.Int) With {.Value = If(_CdBordereauATM = 0, DBNull.Value, CObj(_CdBordereauATM))},
+                                     New SqlParameter("@ModeTri", SqlDbType.Char, 1) With {.Value = FillParameter(_ModeTri)},
+                                     New SqlParameter("@DtEnvoiFichierCompta", SqlDbType.DateTime) With {.Value = FillParameter(_DtTransFichierCompta)},
+                                     New SqlParameter("@UserEnvoiFichierCompta", SqlDbType.VarChar, 50) With {.Value = FillParameter(_UserTransFichierCompta)},
+                                     New SqlParameter("@MontantTotal", SqlDbType.Decimal) With {.Precision = 10, .Scale = 2, .Value = FillParameter(_MontantTotal)},
+                                     New SqlParameter("@NbPaiements", SqlDbType.Int) With {.Value = FillParameter(_NbPaiements)},
+                                     New SqlParameter("@NbTitresRenseignes", SqlDbType.Int) With {.Value = FillParameter(_NbTitresRenseignes)},
+                                     New SqlParameter("@TitresCompletes", SqlDbType.Bit) With {.Value = FillParameter(_TitresCompletes)},
+                                     New SqlParameter("@DtEncaisCompta", SqlDbType.DateTime) With {.Value = FillParameter(_DtEncaisCompta)},
+                                     New SqlParameter("@UserEncaisCompta", SqlDbType.VarChar, 50) With {.Value = FillParameter(_UserEncaisCompta)},
+                                     New SqlParameter("@NumRemise", SqlDbType.VarChar, 10) With {.Value = FillParameter(_NumRemise)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            If success AndAlso mode = ModeInsert AndAlso pIdBordereau.Value IsNot Nothing AndAlso pIdBordereau.Value IsNot DBNull.Value Then
+                SetObjectDatabasePrimaryKeyValue(CInt(pIdBordereau.Value))
+            End If
+            Return success
+        End Function
+
+        ''' <summary>
         ''' Runs after the insert, once IdBordereau exists. Each payment not marked for deletion is
         ''' stamped with the new ID and saved; the first failure aborts.
         ''' </summary>

@@ -267,6 +267,28 @@ Public NotInheritable Class BordereauAtm
     End Sub
 
     ''' <summary>
+    ''' Le code comptabilité est celui de l'organisme ; la clé créée revient dans IdBordereauAtm.
+    ''' </summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+        Dim pIdBordereauAtm As New SqlParameter("@IDBordereauATM", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(IdBordereauAtm))}
+        Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_BORDEREAU_ATM",
+                                 New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                                 New SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(CodeComptabilite)},
+                                 pIdBordereauAtm,
+                                 New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+                                 New SqlParameter("@AnneeCompta", SqlDbType.Char, 2) With {.Value = FillParameter(_AnneeCompta.Notation2Chiffres)},
+                                 New SqlParameter("@DtCreation", SqlDbType.DateTime) With {.Value = FillParameter(_DtCreation)},
+                                 New SqlParameter("@DtValidation", SqlDbType.DateTime) With {.Value = FillParameter(_DtValidation)},
+                                 New SqlParameter("@Description", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Description)},
+                                 New SqlParameter("@DtClotureCompte", SqlDbType.DateTime) With {.Value = FillParameter(_DtClotureCompte)})
+        Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+        If success AndAlso mode = ModeInsert AndAlso pIdBordereauAtm.Value IsNot Nothing AndAlso pIdBordereauAtm.Value IsNot DBNull.Value Then
+            SetObjectDatabasePrimaryKeyValue(CInt(pIdBordereauAtm.Value))
+        End If
+        Return success
+    End Function
+
+    ''' <summary>
     ''' Runs after the header insert, so IdBordereauAtm is known here. Each piece not marked deleted
     ''' is linked to this bordereau and saved. The first failure returns False and stops the
     ''' remaining saves.

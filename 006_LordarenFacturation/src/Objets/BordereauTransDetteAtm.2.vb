@@ -508,6 +508,24 @@ Namespace Objets
 		End Sub
 
 		''' <summary>
+		''' Enregistre cet envoi ATM ; la clé créée revient dans IdBordereauTransDetteAtmEnvoi.
+		''' </summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdEnvoi As New SqlParameter("@IDBordTransDetteATMEnvoi", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(IdBordereauTransDetteAtmEnvoi))}
+			Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_TRANSFERT_DETTE_ATM_ENVOI",
+			 New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+			 pIdEnvoi,
+			 New SqlParameter("@CdTransfertDetteAtm", SqlDbType.Int) With {.Value = FillParameter(_CdBordereauTransDetteATM)},
+			 New SqlParameter("@DtEnvoi", SqlDbType.DateTime) With {.Value = FillParameter(_DtEnvoi)},
+			 New SqlParameter("@UserEnvoi", SqlDbType.VarChar, 50) With {.Value = FillParameter(_UserEnvoi)})
+			Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+			If (success AndAlso mode = ModeInsert AndAlso pIdEnvoi.Value IsNot Nothing AndAlso pIdEnvoi.Value IsNot DBNull.Value) Then
+				SetObjectDatabasePrimaryKeyValue(CInt(pIdEnvoi.Value))
+			End If
+			Return success
+		End Function
+
+		''' <summary>
 		''' Valide les données de cet objet
 		''' </summary>
 		''' <param name="e">Argument de l'évènement 'Validating'</param>

@@ -311,6 +311,29 @@ Namespace Objets
         End Sub
 
         ''' <summary>
+        ''' Le code comptabilité est celui de l'organisme ; la clé créée revient dans
+        ''' IdBordereauTransDetteAtm.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdTransfertDetteAtm As New SqlParameter("@IdTransfertDetteAtm", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(IdBordereauTransDetteAtm))}
+            Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_TRANSFERT_DETTE_ATM",
+                                     New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                                     New SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(CodeComptabilite)},
+                                     pIdTransfertDetteAtm,
+                                     New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+                                     New SqlParameter("@AnneeCompta", SqlDbType.Char, 2) With {.Value = FillParameter(_AnneeCompta.Notation2Chiffres)},
+                                     New SqlParameter("@DtCreation", SqlDbType.DateTime) With {.Value = FillParameter(_DtCreation)},
+                                     New SqlParameter("@DtValidation", SqlDbType.DateTime) With {.Value = FillParameter(_DtValidation)},
+                                     New SqlParameter("@Description", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Description)},
+                                     New SqlParameter("@Campagne", SqlDbType.Char, 2) With {.Value = FillParameter(_Campagne.Notation2Chiffres)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            If success AndAlso mode = ModeInsert AndAlso pIdTransfertDetteAtm.Value IsNot Nothing AndAlso pIdTransfertDetteAtm.Value IsNot DBNull.Value Then
+                SetObjectDatabasePrimaryKeyValue(CInt(pIdTransfertDetteAtm.Value))
+            End If
+            Return success
+        End Function
+
+        ''' <summary>
         ''' The order is cotisations, then bilan, then envois. The first failed save returns False,
         ''' and saves made before it are not undone here.
         ''' </summary>

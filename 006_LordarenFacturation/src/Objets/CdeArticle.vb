@@ -124,6 +124,22 @@ Namespace Objets
 
 		End Sub
 
+		''' <summary>Mise à jour de l'article de commande par dbo.Action_FAC_CDE_ARTICLE.</summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdArticleCommande As New SqlParameter("@IdArticleCommande", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdArticle))}
+			Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_CDE_ARTICLE",
+				New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+				pIdArticleCommande,
+				New SqlParameter("@CdCommande", SqlDbType.Int) With {.Value = FillParameter(Me.CodeCommande)},
+				New SqlParameter("@NbElement", SqlDbType.Decimal) With {.Precision = 9, .Scale = 3, .Value = FillParameter(Me.NombreElement)},
+				New SqlParameter("@CdTarifArticle", SqlDbType.Int) With {.Value = FillParameter(Me.CodeTarifArticle)},
+				New SqlParameter("@Observations", SqlDbType.VarChar, 255) With {.Value = FillParameter(Me.Observations)},
+				New SqlParameter("@TauxRemise", SqlDbType.Decimal) With {.Precision = 5, .Scale = 4, .Value = FillParameter(Me.TauxRemise)}))
+			' Sur une insertion, la procédure rend la clé créée.
+			If success AndAlso mode = ModeInsert AndAlso TypeOf pIdArticleCommande.Value Is Integer Then Me.SetObjectDatabasePrimaryKeyValue(pIdArticleCommande.Value)
+			Return success
+		End Function
+
 		Public Overrides ReadOnly Property TypeEntiteMetier() As String
 			Get
 				Return "Article d'une commande"

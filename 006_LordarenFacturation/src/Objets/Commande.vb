@@ -456,6 +456,39 @@ Namespace Objets
             MajCaracteristiquesPrestation()
         End Sub
 
+		''' <summary>
+		''' Mise à jour de la commande par dbo.Action_FAC_CDE_COMMANDE. Le lot 0 et les codes vides de
+		''' fabricant, de paiement et de détenteur partent à NULL, comme ils sont lus.
+		''' </summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdCommande As New SqlParameter("@IdCommande", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdCommande))}
+			Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_CDE_COMMANDE",
+				New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+				New SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(CodeComptabilite)},
+				pIdCommande,
+				New SqlParameter("@CdAnnee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+				New SqlParameter("@CdPrestation", SqlDbType.Int) With {.Value = FillParameter(_CdPrestation)},
+				New SqlParameter("@TypeTiers", SqlDbType.Int) With {.Value = FillParameter(CInt(_NumeroTiers.TypeTiers))},
+				New SqlParameter("@CdFabricant", SqlDbType.VarChar, 1) With {.Value = If(String.IsNullOrEmpty(_CdFabricant), DBNull.Value, CObj(_CdFabricant))},
+				New SqlParameter("@TypeFacture", SqlDbType.Char, 1) With {.Value = FillParameter(_TypeFacture)},
+				New SqlParameter("@TypePaiement", SqlDbType.VarChar, 1) With {.Value = If(String.IsNullOrEmpty(_TypePaiement), DBNull.Value, CObj(_TypePaiement))},
+				New SqlParameter("@DetailPaiement", SqlDbType.VarChar, 50) With {.Value = FillParameter(_DetailPaiement)},
+				New SqlParameter("@Commentaire", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Commentaire)},
+				New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+				New SqlParameter("@CdLotCommandes", SqlDbType.Int) With {.Value = If(_CdLotCommandes = 0, DBNull.Value, CObj(_CdLotCommandes))},
+				New SqlParameter("@MoisCL", SqlDbType.VarChar, 6) With {.Value = FillParameter(AnneeMoisCL)},
+				New SqlParameter("@SectCL", SqlDbType.VarChar, 3) With {.Value = FillParameter(_SecteurCL)},
+				New SqlParameter("@DtValeur", SqlDbType.DateTime) With {.Value = FillParameter(_DtValeur)},
+				New SqlParameter("@DtRealisationPrestation", SqlDbType.DateTime) With {.Value = FillParameter(_DtRealisationPrestation)},
+				New SqlParameter("@NumDetenteur", SqlDbType.VarChar, 12) With {.Value = If(String.IsNullOrEmpty(_NumeroTiers.NumeroDetenteur), DBNull.Value, CObj(_NumeroTiers.NumeroDetenteur))},
+				New SqlParameter("@BonCommandeUid", SqlDbType.VarChar, 20) With {.Value = FillParameter(_BonCommandeUid)},
+				New SqlParameter("@TauxRemise", SqlDbType.Decimal) With {.Precision = 5, .Scale = 2, .Value = FillParameter(_TauxRemise)},
+				New SqlParameter("@NumeroTiers", SqlDbType.VarChar, 16) With {.Value = FillParameter(_NumeroTiers.Numero)}))
+			' Sur une insertion, la procédure rend la clé créée.
+			If success AndAlso mode = ModeInsert AndAlso TypeOf pIdCommande.Value Is Integer Then SetObjectDatabasePrimaryKeyValue(pIdCommande.Value)
+			Return success
+		End Function
+
         Protected Overrides Function DependanceUpdateAfterAdding() As Boolean
             ' After an insert, the invoice is regenerated and saved first. Only then does each
             ' article that is not deleted receive the new IdCommande and get saved. The first

@@ -553,6 +553,34 @@ Namespace Objets
 			_Loaded_Stats = False
 		End Sub
 
+		''' <summary>Mise à jour de la demande de facturation par dbo.Action_FAC_DEMANDE_FACTURATION.</summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdDemFact As New Microsoft.Data.SqlClient.SqlParameter("@IdDemFact", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdDemandeFacturation))}
+			Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_DEMANDE_FACTURATION",
+				New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+				New Microsoft.Data.SqlClient.SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(CodeComptabilite)},
+				pIdDemFact,
+				New Microsoft.Data.SqlClient.SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+				New Microsoft.Data.SqlClient.SqlParameter("@Annee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+				New Microsoft.Data.SqlClient.SqlParameter("@DtCreation", SqlDbType.DateTime) With {.Value = FillParameter(_DtCreation)},
+				New Microsoft.Data.SqlClient.SqlParameter("@DtValidation", SqlDbType.DateTime) With {.Value = FillParameter(_DtValidation)},
+				New Microsoft.Data.SqlClient.SqlParameter("@TypeFacture", SqlDbType.Char, 1) With {.Value = FillParameter(_TypeFacture)},
+				New Microsoft.Data.SqlClient.SqlParameter("@DtEcheance", SqlDbType.DateTime) With {.Value = FillParameter(_DtEcheance)},
+				New Microsoft.Data.SqlClient.SqlParameter("@DtReglement", SqlDbType.DateTime) With {.Value = FillParameter(_DtReglement)},
+				New Microsoft.Data.SqlClient.SqlParameter("@LibelleObjet", SqlDbType.VarChar, 100) With {.Value = FillParameter(_LibelleObjet)},
+				New Microsoft.Data.SqlClient.SqlParameter("@Observations", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Observations)},
+				New Microsoft.Data.SqlClient.SqlParameter("@DtTransmission", SqlDbType.DateTime) With {.Value = FillParameter(_DtTransmission)},
+				New Microsoft.Data.SqlClient.SqlParameter("@ModeTransmission", SqlDbType.VarChar, 1) With {.Value = FillParameter(_ModeTransmission)},
+				New Microsoft.Data.SqlClient.SqlParameter("@UserTransmission", SqlDbType.VarChar, 50) With {.Value = FillParameter(_UserTransmission)},
+				New Microsoft.Data.SqlClient.SqlParameter("@ModeRegroupementFact", SqlDbType.VarChar, 4) With {.Value = FillParameter(_ModeRegroupementFactures)},
+				New Microsoft.Data.SqlClient.SqlParameter("@NbFactures", SqlDbType.Int) With {.Value = FillParameter(_NbFactures)},
+				New Microsoft.Data.SqlClient.SqlParameter("@NbTitresRenseignes", SqlDbType.Int) With {.Value = FillParameter(_NbTitresRenseignes)},
+				New Microsoft.Data.SqlClient.SqlParameter("@NbCdeBellemexValides", SqlDbType.Int) With {.Value = FillParameter(_NbCdeBellemexValides)}))
+			' Sur une insertion, la procédure rend la clé créée.
+			If success AndAlso mode = ModeInsert AndAlso TypeOf pIdDemFact.Value Is Integer Then SetObjectDatabasePrimaryKeyValue(pIdDemFact.Value)
+			Return success
+		End Function
+
 		''' <summary>
 		''' This runs after the insert, when the new id is known. Each invoice not marked for
 		''' deletion receives that id and is saved. The first failure stops the loop and returns

@@ -324,6 +324,24 @@ Namespace Objets
 
         End Sub
 
+        ''' <summary>Sauvegarder en base cette entité métier</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIDComplCotisVolaille As New SqlParameter("@IDComplCotisVolaille", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdDetailCotisationVolaille))}
+            Dim qr As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_COMPL_COTISATION_VOLAILLES",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIDComplCotisVolaille,
+                New SqlParameter("@CdComplCotisation", SqlDbType.Int) With {.Value = FillParameter(Me._CdCotisation)},
+                New SqlParameter("@TypeVolaille", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._CdTypeVolaille)},
+                New SqlParameter("@DtDebPeriode", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtDebPeriode)},
+                New SqlParameter("@DtFinPeriode", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtFinPeriode)},
+                New SqlParameter("@Quantite", SqlDbType.Decimal) With {.Precision = 10, .Scale = 0, .Value = FillParameter(Me._Quantite)},
+                New SqlParameter("@CdCategorieAtmVolaille", SqlDbType.Int) With {.Value = FillParameter(Me._CdCategorieAtmVolaille)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIDComplCotisVolaille.Value))
+            Return success
+        End Function
+
 #End Region
 
 #Region " Business Logic "

@@ -183,6 +183,26 @@ Namespace Objets
 		End Sub
 
 		''' <summary>
+		''' Mise à jour de la diminution par dbo.Action_FAC_DIMINUTION
+		''' </summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdDiminution As New SqlParameter("@IdDiminution", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdDiminution))}
+			Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_DIMINUTION",
+				New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+				pIdDiminution,
+				New SqlParameter("@CdFacture", SqlDbType.Int) With {.Value = FillParameter(Me._CdFacture)},
+				New SqlParameter("@MontantHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Me._Montant.HT)},
+				New SqlParameter("@MontantTVA", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Me._Montant.Tva)},
+				New SqlParameter("@MontantTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Me._Montant.Ttc)},
+				New SqlParameter("@NbUbe", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Me._NbUbe)},
+				New SqlParameter("@EspeceCVO", SqlDbType.VarChar, 2) With {.Value = FillParameter(Me._EspeceCVO)},
+				New SqlParameter("@Commentaire", SqlDbType.VarChar, 250) With {.Value = FillParameter(Me._Commentaire)}))
+			' Sur une insertion, la procédure rend la clé créée.
+			If success AndAlso mode = ModeInsert AndAlso TypeOf pIdDiminution.Value Is Integer Then Me.SetObjectDatabasePrimaryKeyValue(pIdDiminution.Value)
+			Return success
+		End Function
+
+		''' <summary>
 		''' Interception de la validation des données
 		''' </summary>
 		Protected Overrides Sub OnValidating(ByVal e As ValidatingEventArgs)

@@ -464,6 +464,79 @@ Partial Public Class Facture
 
     End Function
 
+    ''' <summary>
+    ''' Mise à jour de la facture (et des classes qui en dérivent) par dbo.Action_FAC_FACTURE. Les codes
+    ''' liés à 0 partent à NULL, comme ils sont lus ; les statistiques sont celles de la facture.
+    ''' </summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(mode As String) As Boolean
+        Dim prmIdFacture As New SqlParameter("@IdFacture", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdFacture))}
+        Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_FACTURE",
+            New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+            prmIdFacture,
+            New SqlParameter("@TypeTiers", SqlDbType.Int) With {.Value = FillParameter(CInt(_NumeroTiers.TypeTiers))},
+            New SqlParameter("@Annee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+            New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+            New SqlParameter("@UserCreation", SqlDbType.VarChar, 10) With {.Value = FillParameter(_UserCreation)},
+            New SqlParameter("@OrigineCreation", SqlDbType.Char, 1) With {.Value = FillParameter(_OrigineCreation)},
+            New SqlParameter("@DtMiseEnFact", SqlDbType.DateTime) With {.Value = FillParameter(_DtMiseEnFact)},
+            New SqlParameter("@CdDemandeFact", SqlDbType.Int) With {.Value = If(_CdDemFacturation = 0, DBNull.Value, CObj(_CdDemFacturation))},
+            New SqlParameter("@DtLimitePaiement", SqlDbType.DateTime) With {.Value = FillParameter(_DtLimitePaiement)},
+            New SqlParameter("@Annule", SqlDbType.Bit) With {.Value = FillParameter(_Annule)},
+            New SqlParameter("@DtAnnulation", SqlDbType.DateTime) With {.Value = FillParameter(_DtAnnulation)},
+            New SqlParameter("@MotifAnnulation", SqlDbType.VarChar, 50) With {.Value = FillParameter(_MotifAnnulation)},
+            New SqlParameter("@UserAnnulation", SqlDbType.VarChar, 10) With {.Value = FillParameter(_UserAnnulation)},
+            New SqlParameter("@SectCL", SqlDbType.VarChar, 3) With {.Value = FillParameter(_SectCL)},
+            New SqlParameter("@CdComplCotisation", SqlDbType.Int) With {.Value = If(_CdComplementCotisation = 0, DBNull.Value, CObj(_CdComplementCotisation))},
+            New SqlParameter("@TypeFacture", SqlDbType.Char, 1) With {.Value = FillParameter(_TypeFacture)},
+            New SqlParameter("@CdCommande", SqlDbType.Int) With {.Value = If(_CdCommande = 0, DBNull.Value, CObj(_CdCommande))},
+            New SqlParameter("@CdPrestation", SqlDbType.Int) With {.Value = FillParameter(_CdPrestation)},
+            New SqlParameter("@CdLotPaiements", SqlDbType.Int) With {.Value = If(_CdLotPaiements = 0, DBNull.Value, CObj(_CdLotPaiements))},
+            New SqlParameter("@OrdreLotPaiements", SqlDbType.SmallInt) With {.Value = If(_OrdreLotPaiements = 0, DBNull.Value, CObj(_OrdreLotPaiements))},
+            New SqlParameter("@MoisCL", SqlDbType.VarChar, 6) With {.Value = FillParameter(_AnneeMoisCL)},
+            New SqlParameter("@Observations", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Observations)},
+            New SqlParameter("@DtValeur", SqlDbType.DateTime) With {.Value = FillParameter(_DtValeur)},
+            New SqlParameter("@Statut", SqlDbType.VarChar, 2) With {.Value = FillParameter(Statut)},
+            New SqlParameter("@BrutHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Brut.HT)},
+            New SqlParameter("@BrutTVA", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Brut.Tva)},
+            New SqlParameter("@BrutTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Brut.Ttc)},
+            New SqlParameter("@RemiseHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Remise.HT)},
+            New SqlParameter("@RemiseTVA", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Remise.Tva)},
+            New SqlParameter("@RemiseTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Remise.Ttc)},
+            New SqlParameter("@NetHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Net.HT)},
+            New SqlParameter("@NetTVA", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Net.Tva)},
+            New SqlParameter("@NetTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Net.Ttc)},
+            New SqlParameter("@TotalPaye", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(TotalPaye)},
+            New SqlParameter("@ResteAPayer", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(RestePayer)},
+            New SqlParameter("@NbArticles", SqlDbType.Int) With {.Value = FillParameter(NombreArticles)},
+            New SqlParameter("@NbPaiements", SqlDbType.Int) With {.Value = FillParameter(NombrePaiements)},
+            New SqlParameter("@DerniereDatePaiement", SqlDbType.DateTime) With {.Value = FillParameter(DerniereDatePaiement)},
+            New SqlParameter("@DtRealisationPrestation", SqlDbType.DateTime) With {.Value = FillParameter(_DtRealisationPrestation)},
+            New SqlParameter("@NumDetenteur", SqlDbType.VarChar, 12) With {.Value = If(String.IsNullOrEmpty(_NumeroTiers.NumeroDetenteur), DBNull.Value, CObj(_NumeroTiers.NumeroDetenteur))},
+            New SqlParameter("@CdBordereauATM", SqlDbType.Int) With {.Value = If(_CdBordereauATM = 0, DBNull.Value, CObj(_CdBordereauATM))},
+            New SqlParameter("@CdMuseTitre", SqlDbType.Int) With {.Value = If(_CdMuseTitre = 0, DBNull.Value, CObj(_CdMuseTitre))},
+            New SqlParameter("@AjustementSuiteTitre", SqlDbType.Decimal) With {.Precision = 9, .Scale = 3, .Value = FillParameter(AjustementSuiteTitre)},
+            New SqlParameter("@TauxRemise", SqlDbType.Decimal) With {.Precision = 5, .Scale = 3, .Value = FillParameter(_TauxRemise)},
+            New SqlParameter("@NumeroTiers", SqlDbType.VarChar, 16) With {.Value = FillParameter(_NumeroTiers.Numero)},
+            New SqlParameter("@Destinataire1", SqlDbType.VarChar, 38) With {.Value = FillParameter(_MyAdresse.Destinataire1)},
+            New SqlParameter("@Destinataire2", SqlDbType.VarChar, 38) With {.Value = FillParameter(_MyAdresse.Destinataire2)},
+            New SqlParameter("@ComplAdresse", SqlDbType.VarChar, 38) With {.Value = FillParameter(_MyAdresse.ComplementAdresse)},
+            New SqlParameter("@AdresseVoie", SqlDbType.VarChar, 100) With {.Value = FillParameter(_MyAdresse.AdresseVoie)},
+            New SqlParameter("@DistribSpeciale", SqlDbType.VarChar, 38) With {.Value = FillParameter(_MyAdresse.DistributionSpeciale)},
+            New SqlParameter("@CPostal", SqlDbType.VarChar, 10) With {.Value = FillParameter(_MyAdresse.CodePostal)},
+            New SqlParameter("@Commune", SqlDbType.VarChar, 100) With {.Value = FillParameter(_MyAdresse.Commune)},
+            New SqlParameter("@Pays", SqlDbType.VarChar, 100) With {.Value = FillParameter(_MyAdresse.Pays)},
+            New SqlParameter("@DiminutionHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Diminution.HT)},
+            New SqlParameter("@DiminutionTVA", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Diminution.Tva)},
+            New SqlParameter("@DiminutionTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Diminution.Ttc)},
+            New SqlParameter("@TotalHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Total.HT)},
+            New SqlParameter("@TotalTVA", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Total.Tva)},
+            New SqlParameter("@TotalTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Total.Ttc)},
+            New SqlParameter("@BellemexUserCreation", SqlDbType.VarChar, 20) With {.Value = FillParameter(_BellemexUserCreation)}))
+        ' Sur une insertion, la procédure rend la clé créée.
+        If success AndAlso mode = ModeInsert AndAlso TypeOf prmIdFacture.Value Is Integer Then SetObjectDatabasePrimaryKeyValue(prmIdFacture.Value)
+        Return success
+    End Function
+
     ''' <inheritdoc/>
     Protected Overrides Sub FillEntityFromDataRow(dRow As DataRow, rowPosition As Integer)
 

@@ -179,6 +179,23 @@ Namespace Objets
             CalculTotaux()
         End Sub
 
+        ''' <summary>Mise à jour du lot de commandes par dbo.Action_FAC_CDE_LOTCOMMANDES.</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdLotCommande As New SqlParameter("@IdLotCommande", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdLotCommande))}
+            Dim success As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_CDE_LOTCOMMANDES",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdLotCommande,
+                New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodeOrganisme)},
+                New SqlParameter("@Annee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+                New SqlParameter("@CdCategoriePrestation", SqlDbType.VarChar, 5) With {.Value = FillParameter(_CdCategoriePrestation)},
+                New SqlParameter("@DtCreation", SqlDbType.DateTime) With {.Value = FillParameter(_DtCreation)},
+                New SqlParameter("@RefExterne", SqlDbType.VarChar, 30) With {.Value = FillParameter(_RefExterne)},
+                New SqlParameter("@Commentaire", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Commentaire)}))
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert AndAlso TypeOf pIdLotCommande.Value Is Integer Then MyBase.SetObjectDatabasePrimaryKeyValue(pIdLotCommande.Value)
+            Return success
+        End Function
+
         Protected Overrides Function DependanceUpdateAfterAdding() As Boolean
             ' Runs after the insert, when IdLotCommande is known. Each order not marked deleted is
             ' linked to that id and saved. The first failed save stops the loop and returns False,

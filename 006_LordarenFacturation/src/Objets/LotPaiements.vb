@@ -158,6 +158,28 @@ Namespace Objets
         End Sub
 
         ''' <summary>
+        ''' Le code comptabilité est celui de l'organisme ; la clé créée revient dans IdLotPaiements.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdLotPaiements As New Microsoft.Data.SqlClient.SqlParameter("@IdLotPaiements", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(IdLotPaiements))}
+            Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_LOTPAIEMENTS",
+                                     New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                                     New Microsoft.Data.SqlClient.SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(CodeComptabilite)},
+                                     pIdLotPaiements,
+                                     New Microsoft.Data.SqlClient.SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+                                     New Microsoft.Data.SqlClient.SqlParameter("@CdAnnee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+                                     New Microsoft.Data.SqlClient.SqlParameter("@DtCreation", SqlDbType.DateTime) With {.Value = FillParameter(_DtCreation)},
+                                     New Microsoft.Data.SqlClient.SqlParameter("@Commentaire", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Commentaire)},
+                                     New Microsoft.Data.SqlClient.SqlParameter("@DtCompta", SqlDbType.DateTime) With {.Value = FillParameter(_DtCompta)},
+                                     New Microsoft.Data.SqlClient.SqlParameter("@Libelle", SqlDbType.VarChar, 100) With {.Value = FillParameter(_Libelle)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            If success AndAlso mode = ModeInsert AndAlso pIdLotPaiements.Value IsNot Nothing AndAlso pIdLotPaiements.Value IsNot DBNull.Value Then
+                SetObjectDatabasePrimaryKeyValue(CInt(pIdLotPaiements.Value))
+            End If
+            Return success
+        End Function
+
+        ''' <summary>
         ''' The lot id exists only after the insert, so invoices get their link to the lot here.
         ''' Deleted invoices are skipped. The first failed save returns False, and invoices saved
         ''' before it stay saved.

@@ -209,6 +209,40 @@ Namespace Objets
 
 #Region "Membres liés à la persistance"
 
+        ''' <summary>
+        ''' Sauvegarde par dbo.Action_MVT_DOC_CIRC : le sens du mouvement est porté par le signe du
+        ''' nombre de documents, comme FillEntityFromDataRow le relit.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pMode As New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1)
+            Dim pIdMvtDocCirc As New Microsoft.Data.SqlClient.SqlParameter("@IdMvtDocCirc", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput}
+            Dim pTypeOperation As New Microsoft.Data.SqlClient.SqlParameter("@TypeOperation", SqlDbType.Char, 1)
+            Dim pTypeTiers As New Microsoft.Data.SqlClient.SqlParameter("@TypeTiers", SqlDbType.Int)
+            Dim pNumeroTiers As New Microsoft.Data.SqlClient.SqlParameter("@NumeroTiers", SqlDbType.VarChar, 16)
+            Dim pDtOperation As New Microsoft.Data.SqlClient.SqlParameter("@DtOperation", SqlDbType.DateTime)
+            Dim pNbDocuments As New Microsoft.Data.SqlClient.SqlParameter("@NbDocuments", SqlDbType.Decimal) With {.Precision = 9, .Scale = 3}
+            Dim pCommentaire As New Microsoft.Data.SqlClient.SqlParameter("@Commentaire", SqlDbType.VarChar, 250)
+
+            pMode.Value = FillParameter(mode)
+            pIdMvtDocCirc.Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(Me.UniqueId))
+            pTypeOperation.Value = FillParameter(Me.CodeTypeOperation)
+            ' Un numéro de tiers non valide vaut absence de tiers, comme dans OnValidating.
+            pTypeTiers.Value = If(Me.NumeroTiersIsValid, CObj(CInt(Me.NumeroTiers.TypeTiers)), DBNull.Value)
+            pNumeroTiers.Value = If(Me.NumeroTiersIsValid, CObj(Me.NumeroTiers.Numero), DBNull.Value)
+            pDtOperation.Value = FillParameter(Me.DateOperation)
+            pNbDocuments.Value = FillParameter(If(Me.ModeRetrait, -Me.NombreDocuments, Me.NombreDocuments))
+            pCommentaire.Value = If(String.IsNullOrEmpty(Me.Commentaire), DBNull.Value, CObj(Me.Commentaire))
+
+            Dim r As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_MVT_DOC_CIRC",
+                                                   pMode, pIdMvtDocCirc, pTypeOperation, pTypeTiers, pNumeroTiers,
+                                                   pDtOperation, pNbDocuments, pCommentaire)
+            Dim success As Boolean = ProcessEntityWithUpdateResults(r)
+            If success AndAlso mode = ModeInsert AndAlso pIdMvtDocCirc.Value IsNot Nothing AndAlso pIdMvtDocCirc.Value IsNot DBNull.Value Then
+                SetObjectDatabasePrimaryKeyValue(CInt(pIdMvtDocCirc.Value))
+            End If
+            Return success
+        End Function
+
         Private Shared Function ReadData(ByVal idMvtDocCirc As Integer) As DataRow
             Dim dRow As DataRow = DirectCast(InterServicesDataWorker.NewInstance(), SqlServerWorker) _
                                      .GetDataRow(CommandType.StoredProcedure,

@@ -115,6 +115,22 @@ Namespace Objets
             _TypeContrat = dRow("TypeContrat").ToString()
         End Sub
 
+        ''' <summary>Sauvegarder en base cette entité métier</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdOffreService As New Microsoft.Data.SqlClient.SqlParameter("@IdOffreService", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdOffreService))}
+            Dim qr As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_OFFRE_SERVICE",
+                New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdOffreService,
+                New Microsoft.Data.SqlClient.SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me._CdOrganisme)},
+                New Microsoft.Data.SqlClient.SqlParameter("@Intitule", SqlDbType.VarChar, 150) With {.Value = FillParameter(Me._Intitule)},
+                New Microsoft.Data.SqlClient.SqlParameter("@Detail", SqlDbType.VarChar, 250) With {.Value = FillParameter(Me._Detail)},
+                New Microsoft.Data.SqlClient.SqlParameter("@TypeContrat", SqlDbType.Char, 2) With {.Value = FillParameter(Me._TypeContrat)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdOffreService.Value))
+            Return success
+        End Function
+
         ''' <summary>
         ''' Procède à la validation de l'état de l'entité
         ''' </summary>

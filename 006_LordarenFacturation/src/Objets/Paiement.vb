@@ -189,6 +189,33 @@ Public NotInheritable Class Paiement
     End Sub
 
     ''' <summary>
+    ''' Les valeurs non renseignées repartent à NULL comme elles ont été lues : dates à
+    ''' Date.MinValue, codes de type vides et bordereau à 0.
+    ''' </summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+        Dim pIdPaiement As New Microsoft.Data.SqlClient.SqlParameter("@IdPaiement", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(Me.IdPaiement))}
+        Dim qr = Me.ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_PAIEMENT",
+                                    New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = Me.FillParameter(mode)},
+                                    pIdPaiement,
+                                    New Microsoft.Data.SqlClient.SqlParameter("@CdFacture", SqlDbType.Int) With {.Value = Me.FillParameter(Me._CdFacture)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@DtPaiement", SqlDbType.DateTime) With {.Value = Me.FillParameter(Me._DtPaiement)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@MontantPaye", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = Me.FillParameter(Me._MontantPaye)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@CdTypePaiement", SqlDbType.Char, 1) With {.Value = If(String.IsNullOrEmpty(Me._CdTypePaiement), DBNull.Value, CObj(Me._CdTypePaiement))},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@DtValidation", SqlDbType.DateTime) With {.Value = Me.FillParameter(Me._DtValidation)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@CdTypeValidation", SqlDbType.Char, 1) With {.Value = If(String.IsNullOrEmpty(Me._CdTypeValidation), DBNull.Value, CObj(Me._CdTypeValidation))},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@CdBordereau", SqlDbType.Int) With {.Value = If(Me._CdBordereau = 0, DBNull.Value, CObj(Me._CdBordereau))},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@Detail", SqlDbType.VarChar, 50) With {.Value = Me.FillParameter(Me._Detail)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@EstAutomatique", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._EstAutomatique)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@Origine", SqlDbType.VarChar, 4) With {.Value = Me.FillParameter(Me._Origine)},
+                                    New Microsoft.Data.SqlClient.SqlParameter("@DtConstatIncidentPaiement", SqlDbType.DateTime) With {.Value = Me.FillParameter(Me._DtConstatIncidentPaiement)})
+        Dim success As Boolean = Me.ProcessEntityWithUpdateResults(qr)
+        If success AndAlso mode = ModeInsert AndAlso pIdPaiement.Value IsNot Nothing AndAlso pIdPaiement.Value IsNot DBNull.Value Then
+            MyBase.SetObjectDatabasePrimaryKeyValue(CInt(pIdPaiement.Value))
+        End If
+        Return success
+    End Function
+
+    ''' <summary>
     ''' Checks run in order and stop at the first failure. One warning is shown and e.Validated is
     ''' set to False, so the user only sees the first problem.
     ''' </summary>

@@ -218,6 +218,28 @@ Namespace Objets
             _Groupe = If(Not dRow.IsNull("Groupe"), dRow("Groupe").ToString(), String.Empty)
         End Sub
 
+        ''' <summary>Sauvegarder en base cette entité métier</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdPrestation As New SqlParameter("@IdPrestation", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdPrestation))}
+            Dim qr As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_PRESTATIONS",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdPrestation,
+                New SqlParameter("@CodePrestation", SqlDbType.VarChar, 10) With {.Value = FillParameter(Me._CodePrestation)},
+                New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodeOrganisme)},
+                New SqlParameter("@CdCategorie", SqlDbType.VarChar, 5) With {.Value = FillParameter(Me._CdCategorie)},
+                New SqlParameter("@LibPrestation", SqlDbType.VarChar, 100) With {.Value = FillParameter(Me._LibPrestation)},
+                New SqlParameter("@LibForPrint", SqlDbType.VarChar, 100) With {.Value = FillParameter(Me._LibForPrint)},
+                New SqlParameter("@DtDebValidite", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtDebValidite)},
+                New SqlParameter("@DtFinValidite", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtFinValidite)},
+                New SqlParameter("@TypeSpecial", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._TypeSpecial)},
+                New SqlParameter("@TauxRemisePrelAuto", SqlDbType.Decimal) With {.Precision = 5, .Scale = 2, .Value = FillParameter(Me._TauxRemisePrelAuto)},
+                New SqlParameter("@Groupe", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._Groupe)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdPrestation.Value))
+            Return success
+        End Function
+
         ''' <summary>
         ''' Validation
         ''' </summary>

@@ -232,6 +232,21 @@ Namespace Objets
 			_Loaded_BilanCvo = False
 		End Sub
 
+		''' <summary>La clé créée revient dans IdBordereauAtmDetail.</summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdBordereauAtmDetail As New SqlParameter("@IDBordereauATMDetail", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(Me.IdBordereauAtmDetail))}
+			Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_BORDEREAU_ATM_DETAIL",
+									 New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+									 pIdBordereauAtmDetail,
+									 New SqlParameter("@CdBordereauATM", SqlDbType.Int) With {.Value = FillParameter(_CdBordereauATM)},
+									 New SqlParameter("@CdAnnee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)})
+			Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+			If success AndAlso mode = ModeInsert AndAlso pIdBordereauAtmDetail.Value IsNot Nothing AndAlso pIdBordereauAtmDetail.Value IsNot DBNull.Value Then
+				MyBase.SetObjectDatabasePrimaryKeyValue(CInt(pIdBordereauAtmDetail.Value))
+			End If
+			Return success
+		End Function
+
 		Protected Overrides Function DependanceUpdateAfterAdding() As Boolean
 			' The bilan is built only after the detail row is inserted. It is saved only when it
 			' carries a levy, and a failed save stops the base step.

@@ -196,6 +196,44 @@ Namespace Objets
         End Sub
 
         ''' <summary>
+        ''' Les données Muse sont celles de la base ; le niveau de relance, que le chargement ne lit
+        ''' pas, est celui que donne <see cref="BaseResteMuse.MuseNiveauRelance"/>.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdMuseReste As New SqlParameter("@IdMuseReste", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(Me.IdMuseReste))}
+            Dim qr = Me.ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_MUSE_RESTE",
+                                        New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = Me.FillParameter(mode)},
+                                        pIdMuseReste,
+                                        New SqlParameter("@CdMuseTitre", SqlDbType.Int) With {.Value = Me.FillParameter(_CdMuseTitre)},
+                                        New SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = Me.FillParameter(Me.InternalCodeComptabilite)},
+                                        New SqlParameter("@Etablissement", SqlDbType.VarChar, 5) With {.Value = Me.FillParameter(Me.MuseEtablissement)},
+                                        New SqlParameter("@Comptabilite", SqlDbType.VarChar, 2) With {.Value = Me.FillParameter(Me.MuseComptabilite)},
+                                        New SqlParameter("@Exercice", SqlDbType.VarChar, 4) With {.Value = Me.FillParameter(Me.MuseExercice.Notation4Chiffres)},
+                                        New SqlParameter("@CodeJournal", SqlDbType.VarChar, 2) With {.Value = Me.FillParameter(Me.MuseCodeJournal)},
+                                        New SqlParameter("@NumBrouillard", SqlDbType.Int) With {.Value = Me.FillParameter(Me.MuseNumeroBrouillard)},
+                                        New SqlParameter("@MoisComptable", SqlDbType.VarChar, 2) With {.Value = Me.FillParameter(Me.MuseMoisComptable)},
+                                        New SqlParameter("@LibelleEcriture", SqlDbType.VarChar, 50) With {.Value = Me.FillParameter(Me.MuseLibelleEcriture)},
+                                        New SqlParameter("@CompteImpute", SqlDbType.VarChar, 10) With {.Value = Me.FillParameter(Me.MuseCompteImpute)},
+                                        New SqlParameter("@LibelleCompte", SqlDbType.VarChar, 32) With {.Value = Me.FillParameter(Me.MuseLibelleCompte)},
+                                        New SqlParameter("@Lettrage", SqlDbType.VarChar, 20) With {.Value = Me.FillParameter(Me.MuseLettrage)},
+                                        New SqlParameter("@NatureTiers", SqlDbType.VarChar, 1) With {.Value = Me.FillParameter(Me.MuseNatureTiers)},
+                                        New SqlParameter("@CodeTiers", SqlDbType.VarChar, 15) With {.Value = Me.FillParameter(Me.MuseCodeTiers)},
+                                        New SqlParameter("@RaisonSociale", SqlDbType.VarChar, 38) With {.Value = Me.FillParameter(Me.MuseRaisonSociale)},
+                                        New SqlParameter("@DtEcriture", SqlDbType.DateTime) With {.Value = Me.FillParameter(Me.MuseDateEcriture)},
+                                        New SqlParameter("@Debit", SqlDbType.Decimal) With {.Precision = 15, .Scale = 2, .Value = Me.FillParameter(Me.MuseMontantDebit)},
+                                        New SqlParameter("@Credit", SqlDbType.Decimal) With {.Precision = 15, .Scale = 2, .Value = Me.FillParameter(Me.MuseMontantCredit)},
+                                        New SqlParameter("@NiveauRelance", SqlDbType.VarChar, 2) With {.Value = Me.FillParameter(Me.MuseNiveauRelance.ToNumberString())},
+                                        New SqlParameter("@DtDerniereRelance", SqlDbType.DateTime) With {.Value = Me.FillParameter(Me.MuseDateDerniereRelance)},
+                                        New SqlParameter("@CommentaireRelance", SqlDbType.VarChar, 60) With {.Value = Me.FillParameter(Me.MuseCommentaireRelance)},
+                                        New SqlParameter("@Observations", SqlDbType.VarChar, 30) With {.Value = Me.FillParameter(Me.MuseObservations)})
+            Dim success As Boolean = Me.ProcessEntityWithUpdateResults(qr)
+            If success AndAlso mode = ModeInsert AndAlso pIdMuseReste.Value IsNot Nothing AndAlso pIdMuseReste.Value IsNot DBNull.Value Then
+                Me.SetObjectDatabasePrimaryKeyValue(CInt(pIdMuseReste.Value))
+            End If
+            Return success
+        End Function
+
+        ''' <summary>
         ''' Récupère l'identification de l'entité métier telle qu'elle doit
         ''' être présentée à l'utilisateur.
         ''' </summary>

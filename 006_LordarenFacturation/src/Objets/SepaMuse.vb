@@ -203,6 +203,21 @@ Namespace Objets
         End Sub
 
         ''' <summary>
+        ''' Sauvegarde : la clé est le code du titre Muse, rien n'est relu après l'insertion.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim qr = Me.ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_MUSE_SEPA",
+                                        New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = Me.FillParameter(mode)},
+                                        New SqlParameter("@CdMuseTitre", SqlDbType.Int) With {.Value = Me.FillParameter(Me.CodeMuseTitre)},
+                                        New SqlParameter("@Iban", SqlDbType.VarChar, 34) With {.Value = Me.FillParameter(_Iban)},
+                                        New SqlParameter("@Bic", SqlDbType.VarChar, 11) With {.Value = Me.FillParameter(_Bic)},
+                                        New SqlParameter("@NomBanque", SqlDbType.VarChar, 30) With {.Value = Me.FillParameter(_NomBanque)},
+                                        New SqlParameter("@RefUniqueMandat", SqlDbType.VarChar, 35) With {.Value = Me.FillParameter(_RefUniqueMandat)},
+                                        New SqlParameter("@NumRibMuse", SqlDbType.Int) With {.Value = Me.FillParameter(_NumRibMuse)})
+            Return Me.ProcessEntityWithUpdateResults(qr)
+        End Function
+
+        ''' <summary>
         ''' Raises the <see cref="E:Validating"></see> event.
         ''' </summary>
         Protected Overrides Sub OnValidating(ByVal e As ValidatingEventArgs)

@@ -291,6 +291,31 @@ Namespace Objets
 
     End Sub
 
+    ''' <summary>Sauvegarder en base cette entité métier</summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+      Dim pIdTarifArticle As New SqlParameter("@IdTarifArticle", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdTarifArticle))}
+      Dim qr As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_TARIF_ARTICLE",
+        New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+        pIdTarifArticle,
+        New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodeOrganisme)},
+        New SqlParameter("@Libelle", SqlDbType.VarChar, 50) With {.Value = FillParameter(Me._Libelle)},
+        New SqlParameter("@MontantUnitHT", SqlDbType.Decimal) With {.Precision = 10, .Scale = 4, .Value = FillParameter(Me._MontantUnitHT)},
+        New SqlParameter("@DtDebValidite", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtDebValidite)},
+        New SqlParameter("@DtFinValidite", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtFinValidite)},
+        New SqlParameter("@CdCategorie", SqlDbType.VarChar, 5) With {.Value = FillParameter(Me._CdCategorie)},
+        New SqlParameter("@CdReference", SqlDbType.VarChar, 10) With {.Value = FillParameter(Me._CdReference)},
+        New SqlParameter("@Remisable", SqlDbType.Bit) With {.Value = FillParameter(Me._Remisable)},
+        New SqlParameter("@CdCompteBudgetaire", SqlDbType.Int) With {.Value = If(Me._CdCompteBudgetaire = 0, DBNull.Value, CObj(Me._CdCompteBudgetaire))},
+        New SqlParameter("@CdCompteAnalytique", SqlDbType.Int) With {.Value = If(Me._CdCompteAnalytique = 0, DBNull.Value, CObj(Me._CdCompteAnalytique))},
+        New SqlParameter("@CdSecteurTVA", SqlDbType.Int) With {.Value = FillParameter(Me._CdSecteurTva)},
+        New SqlParameter("@IdentifiantTechnique", SqlDbType.VarChar, 15) With {.Value = FillParameter(Me._IdentifiantTechnique)},
+        New SqlParameter("@RythmeFacturation", SqlDbType.Char, 1) With {.Value = FillParameter(Me._RythmeFacturation)})
+      Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+      ' Sur une insertion, la procédure rend la clé créée.
+      If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdTarifArticle.Value))
+      Return success
+    End Function
+
     Protected Overrides Sub OnValidating(ByVal e As GallaTor.Objets.Core.ValidatingEventArgs)
 
       If e Is Nothing Then Throw New ArgumentNullException("e")

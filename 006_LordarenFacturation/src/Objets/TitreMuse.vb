@@ -251,6 +251,108 @@ Namespace Objets
             _CodeAction = ActionTitreMuse.RienFaire
         End Sub
 
+        ''' <summary>
+        ''' Sauvegarde propre au titre : ses données et celles de la liquidation Muse qu'il porte ; la
+        ''' date de mise à jour est posée par la procédure.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(mode As String) As Boolean
+            Dim pIdMuseTitre As New SqlParameter("@IdMuseTitre", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, CObj(DBNull.Value), CObj(Me.IdMuseTitre))}
+            Dim qr = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_MUSE_TITRE",
+                                     New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                                     pIdMuseTitre,
+                                     New SqlParameter("@CdComptabilite", SqlDbType.VarChar, 3) With {.Value = FillParameter(Me.InternalCodeComptabilite)},
+                                     New SqlParameter("@TypeFacture", SqlDbType.Char, 1) With {.Value = FillParameter(_TypeFacture)},
+                                     New SqlParameter("@Exercice", SqlDbType.Char, 4) With {.Value = FillParameter(_Exercice.Notation4Chiffres)},
+                                     New SqlParameter("@NumTitre", SqlDbType.Int) With {.Value = FillParameter(_NumTitre)},
+                                     New SqlParameter("@DtTitre", SqlDbType.DateTime) With {.Value = FillParameter(_DtTitre)},
+                                     New SqlParameter("@TotalHT", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(_TotalHT)},
+                                     New SqlParameter("@TotalTTC", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(_TotalTTC)},
+                                     New SqlParameter("@ResteAPayer", SqlDbType.Decimal) With {.Precision = 15, .Scale = 2, .Value = FillParameter(_ResteAPayer)},
+                                     New SqlParameter("@NiveauRelance", SqlDbType.VarChar, 2) With {.Value = FillParameter(_NiveauRelance)},
+                                     New SqlParameter("@DtDerniereRelance", SqlDbType.DateTime) With {.Value = FillParameter(_DtDerniereRelance)},
+                                     New SqlParameter("@IndicateurSynchroMuse", SqlDbType.TinyInt) With {.Value = FillParameter(CByte(_IndicateurSynchroMuse))},
+                                     New SqlParameter("@DiffMontantMuse", SqlDbType.Decimal) With {.Precision = 15, .Scale = 3, .Value = FillParameter(_DiffMontantMuse)},
+                                     New SqlParameter("@TitreRecent", SqlDbType.Bit) With {.Value = FillParameter(_TitreRecent)},
+                                     New SqlParameter("@PaiementValideService", SqlDbType.Bit) With {.Value = FillParameter(_PaiementValideService)},
+                                     New SqlParameter("@COETAB", SqlDbType.VarChar, 5) With {.Value = FillParameter(MyBase.CodeEtablissement)},
+                                     New SqlParameter("@COCOMP", SqlDbType.VarChar, 2) With {.Value = FillParameter(MyBase.CodeComptabiliteMuse)},
+                                     New SqlParameter("@TYLIQU", SqlDbType.VarChar, 2) With {.Value = FillParameter(MyBase.TypeLiquidation)},
+                                     New SqlParameter("@EXERCI", SqlDbType.SmallInt) With {.Value = FillParameter(MyBase.ExerciceMuse)},
+                                     New SqlParameter("@JOLIQU", SqlDbType.VarChar, 2) With {.Value = FillParameter(MyBase.JournalLiquidation)},
+                                     New SqlParameter("@NULIQU", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroLiquidation)},
+                                     New SqlParameter("@NUBORD", SqlDbType.VarChar, 15) With {.Value = FillParameter(MyBase.NumeroBordereau)},
+                                     New SqlParameter("@DASAIS", SqlDbType.DateTime) With {.Value = FillParameter(MyBase.DateSaisie)},
+                                     New SqlParameter("@NUPRMA", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroPreMandat)},
+                                     New SqlParameter("@NUMAND", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroMandat)},
+                                     New SqlParameter("@REMAND", SqlDbType.Int) With {.Value = FillParameter(MyBase.ReferenceMandat)},
+                                     New SqlParameter("@COBILA", SqlDbType.VarChar, 10) With {.Value = FillParameter(MyBase.CompteBilan)},
+                                     New SqlParameter("@NATIER", SqlDbType.VarChar, 1) With {.Value = FillParameter(MyBase.NatureTiers)},
+                                     New SqlParameter("@COTIER", SqlDbType.VarChar, 15) With {.Value = FillParameter(MyBase.CodeTiers)},
+                                     New SqlParameter("@ANREMA", SqlDbType.SmallInt) With {.Value = FillParameter(MyBase.AnneeReferenceMarche)},
+                                     New SqlParameter("@TYMARC", SqlDbType.VarChar, 1) With {.Value = FillParameter(MyBase.TypeMarche)},
+                                     New SqlParameter("@NUMARC", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroMarche)},
+                                     New SqlParameter("@NUFACT", SqlDbType.VarChar, 20) With {.Value = FillParameter(MyBase.NumeroFacture)},
+                                     New SqlParameter("@DAFACT", SqlDbType.DateTime) With {.Value = FillParameter(MyBase.DateFacture)},
+                                     New SqlParameter("@MONTTC", SqlDbType.Decimal) With {.Precision = 15, .Scale = 3, .Value = FillParameter(MyBase.MontantTtc)},
+                                     New SqlParameter("@CODEVI", SqlDbType.VarChar, 3) With {.Value = FillParameter(MyBase.CodeDevise)},
+                                     New SqlParameter("@TACHAN", SqlDbType.Decimal) With {.Precision = 10, .Scale = 6, .Value = FillParameter(MyBase.TauxChange)},
+                                     New SqlParameter("@MOTTEU", SqlDbType.Decimal) With {.Precision = 14, .Scale = 2, .Value = FillParameter(MyBase.MontantEuro)},
+                                     New SqlParameter("@DAECHE", SqlDbType.DateTime) With {.Value = FillParameter(MyBase.DateEcheance)},
+                                     New SqlParameter("@ZOUTI1", SqlDbType.VarChar, 20) With {.Value = FillParameter(MyBase.ZoneUtilitaire1)},
+                                     New SqlParameter("@ZOUTI2", SqlDbType.VarChar, 20) With {.Value = FillParameter(MyBase.ZoneUtilitaire2)},
+                                     New SqlParameter("@ZOUTI3", SqlDbType.VarChar, 20) With {.Value = FillParameter(MyBase.ZoneUtilitaire3)},
+                                     New SqlParameter("@STLIQU", SqlDbType.VarChar, 3) With {.Value = FillParameter(MyBase.StatutLiquidation)},
+                                     New SqlParameter("@AVANCE", SqlDbType.VarChar, 1) With {.Value = FillParameter(MyBase.Avancement)},
+                                     New SqlParameter("@DENULI", SqlDbType.SmallInt) With {.Value = FillParameter(MyBase.DernierNumeroLigne)},
+                                     New SqlParameter("@NOLIGN", SqlDbType.SmallInt) With {.Value = FillParameter(MyBase.NombreLigne)},
+                                     New SqlParameter("@MOHTLI", SqlDbType.Decimal) With {.Precision = 15, .Scale = 3, .Value = FillParameter(MyBase.MontantHTLigne)},
+                                     New SqlParameter("@MOTTLI", SqlDbType.Decimal) With {.Precision = 15, .Scale = 3, .Value = FillParameter(MyBase.MontantTtcLigne)},
+                                     New SqlParameter("@MORETE", SqlDbType.Decimal) With {.Precision = 15, .Scale = 3, .Value = FillParameter(MyBase.MontantRetenues)},
+                                     New SqlParameter("@ZOCOCH", SqlDbType.VarChar, 1) With {.Value = FillParameter(MyBase.ZoneACocher)},
+                                     New SqlParameter("@CLLIQU", SqlDbType.VarChar, 13) With {.Value = FillParameter(MyBase.ClefLiquidation)},
+                                     New SqlParameter("@TYCOMM", SqlDbType.VarChar, 2) With {.Value = FillParameter(MyBase.TypeCommande)},
+                                     New SqlParameter("@NUCOMM", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroCommande)},
+                                     New SqlParameter("@REOPRE", SqlDbType.VarChar, 15) With {.Value = FillParameter(MyBase.ReferenceOpRecouv)},
+                                     New SqlParameter("@NUTIPA", SqlDbType.SmallInt) With {.Value = FillParameter(MyBase.NumeroRibTiersPaiement)},
+                                     New SqlParameter("@TYTIRE", SqlDbType.VarChar, 2) With {.Value = FillParameter(MyBase.TypeTitreReference)},
+                                     New SqlParameter("@ARFACT", SqlDbType.DateTime) With {.Value = FillParameter(MyBase.DateArriveeFact)},
+                                     New SqlParameter("@COBUDG", SqlDbType.VarChar, 15) With {.Value = FillParameter(MyBase.CompteBudgetaire)},
+                                     New SqlParameter("@NUPIVE", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroPieceVente)},
+                                     New SqlParameter("@COREPA", SqlDbType.VarChar, 1) With {.Value = FillParameter(MyBase.CodeRegroupementPaiement)},
+                                     New SqlParameter("@DESTIN", SqlDbType.VarChar, 40) With {.Value = FillParameter(MyBase.Destinataire)},
+                                     New SqlParameter("@LIBEL1", SqlDbType.VarChar, 80) With {.Value = FillParameter(MyBase.Libelle1)},
+                                     New SqlParameter("@LIBEL2", SqlDbType.VarChar, 80) With {.Value = FillParameter(MyBase.Libelle2)},
+                                     New SqlParameter("@LIBEL3", SqlDbType.VarChar, 80) With {.Value = FillParameter(MyBase.Libelle3)},
+                                     New SqlParameter("@LIBEL4", SqlDbType.VarChar, 80) With {.Value = FillParameter(MyBase.Libelle4)},
+                                     New SqlParameter("@LIBEL5", SqlDbType.VarChar, 80) With {.Value = FillParameter(MyBase.Libelle5)},
+                                     New SqlParameter("@CHPAPR", SqlDbType.TinyInt) With {.Value = FillParameter(MyBase.ChargeAPayerProdARecevoir)},
+                                     New SqlParameter("@COCOEX", SqlDbType.VarChar, 10) With {.Value = FillParameter(MyBase.CompteContreExtourne)},
+                                     New SqlParameter("@PIREEX", SqlDbType.TinyInt) With {.Value = FillParameter(MyBase.PieceReferenceExtourne)},
+                                     New SqlParameter("@PODEST", SqlDbType.TinyInt) With {.Value = FillParameter(MyBase.PositionDestinataire)},
+                                     New SqlParameter("@PRINTE", SqlDbType.TinyInt) With {.Value = FillParameter(MyBase.PrestationInterne)},
+                                     New SqlParameter("@DASEFA", SqlDbType.DateTime) With {.Value = FillParameter(MyBase.DateServiceFait)},
+                                     New SqlParameter("@OBSERV", SqlDbType.VarChar, 80) With {.Value = FillParameter(MyBase.Observations)},
+                                     New SqlParameter("@DELAI1", SqlDbType.SmallInt) With {.Value = FillParameter(MyBase.Delai)},
+                                     New SqlParameter("@LIINMO", SqlDbType.TinyInt) With {.Value = FillParameter(MyBase.LiquidationInteretMoratoire)},
+                                     New SqlParameter("@NUMAIM", SqlDbType.Int) With {.Value = FillParameter(MyBase.NumeroMandatInitInteretMoratoire)},
+                                     New SqlParameter("@LIVIRE", SqlDbType.VarChar, 40) With {.Value = FillParameter(MyBase.LibelleVirement)},
+                                     New SqlParameter("@NUCHEP", SqlDbType.VarChar, 8) With {.Value = FillParameter(MyBase.NumeroCheptel)},
+                                     New SqlParameter("@RASOTI", SqlDbType.VarChar, 30) With {.Value = FillParameter(MyBase.RaisonSociale)},
+                                     New SqlParameter("@ADTIE1", SqlDbType.VarChar, 35) With {.Value = FillParameter(MyBase.Adresse1)},
+                                     New SqlParameter("@ADTIE2", SqlDbType.VarChar, 35) With {.Value = FillParameter(MyBase.Adresse2)},
+                                     New SqlParameter("@ADTIE3", SqlDbType.VarChar, 35) With {.Value = FillParameter(MyBase.Adresse3)},
+                                     New SqlParameter("@ADTIE4", SqlDbType.VarChar, 35) With {.Value = FillParameter(MyBase.Adresse4)},
+                                     New SqlParameter("@ADTIE5", SqlDbType.VarChar, 35) With {.Value = FillParameter(MyBase.Adresse5)},
+                                     New SqlParameter("@COPOTI", SqlDbType.VarChar, 5) With {.Value = FillParameter(MyBase.CodePostal)},
+                                     New SqlParameter("@VITIER", SqlDbType.VarChar, 25) With {.Value = FillParameter(MyBase.Ville)},
+                                     New SqlParameter("@PATIER", SqlDbType.VarChar, 20) With {.Value = FillParameter(MyBase.Pays)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            If success AndAlso mode = ModeInsert AndAlso pIdMuseTitre.Value IsNot Nothing AndAlso pIdMuseTitre.Value IsNot DBNull.Value Then
+                Me.SetObjectDatabasePrimaryKeyValue(CInt(pIdMuseTitre.Value))
+            End If
+            Return success
+        End Function
+
         Protected Overrides Function DependanceUpdateAfterAdding() As Boolean
             ' Removed invoices are saved first, so their detachment is written before the current
             ' invoices are saved.

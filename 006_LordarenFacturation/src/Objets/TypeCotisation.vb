@@ -399,6 +399,57 @@ Public NotInheritable Class TypeCotisation
         MajCodeBarreVersion()
     End Sub
 
+    ''' <summary>Sauvegarder en base cette entité métier</summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+        Dim pIdTypeCotisation As New SqlParameter("@IdTypeCotisation", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdTypeCotisation))}
+        Dim qr As GallaTor.Data.QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_TYPE_COTISATION",
+            New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+            pIdTypeCotisation,
+            New SqlParameter("@CdCampagne", SqlDbType.Char, 2) With {.Value = FillParameter(Me._Campagne.Notation2Chiffres)},
+            New SqlParameter("@Espece", SqlDbType.Char, 2) With {.Value = FillParameter(Me.CodeEspece)},
+            New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodeOrganisme)},
+            New SqlParameter("@CdPrestation", SqlDbType.Int) With {.Value = FillParameter(Me._CdPrestation)},
+            New SqlParameter("@TauxMinRemiseNotifElectronique", SqlDbType.Int) With {.Value = FillParameter(Me._TauxMinRemiseNotifElectronique)},
+            New SqlParameter("@AvecRemiseNotifElectronique", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecRemiseNotifElectronique)},
+            New SqlParameter("@MinNbBovins", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Me._MinNbBovins)},
+            New SqlParameter("@MaxNbBovins", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(Me._MaxNbBovins)},
+            New SqlParameter("@Libelle", SqlDbType.VarChar, 100) With {.Value = FillParameter(Me._Libelle)},
+            New SqlParameter("@ModeSelection", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me.CodeModeSelection)},
+            New SqlParameter("@DepartementSelection", SqlDbType.VarChar, 2) With {.Value = FillParameter(Me.CodeDepartementSelection)},
+            New SqlParameter("@SousTypeCotisation", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me.CodeSousTypeCotisation)},
+            New SqlParameter("@AvecRemboursementN98", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecRemboursementN98)},
+            New SqlParameter("@FranchiseRemboursementN98", SqlDbType.Int) With {.Value = FillParameter(Me._FranchiseRemboursementN98)},
+            New SqlParameter("@DtRechActifOC", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtRechActifOC)},
+            New SqlParameter("@OnlyActifsDtJour", SqlDbType.Bit) With {.Value = FillParameter(Me._OnlyActifsDtJour)},
+            New SqlParameter("@AvecForfaitNotifElec", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecForfaitNotifElec)},
+            New SqlParameter("@AvecCotisationCPB", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecCotisationCPB)},
+            New SqlParameter("@AvecDocCircOC", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecDocCircOC)},
+            New SqlParameter("@AvecForfaitElevageVolaille", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecForfaitElevageVolaille)},
+            New SqlParameter("@AvecDetailVolaille", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecDetailVolaille)},
+            New SqlParameter("@AvecFactBouclesN10", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactBouclesN10)},
+            New SqlParameter("@AvecFactBouclesR2Elec", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactBouclesR2Elec)},
+            New SqlParameter("@NbBovinsArrondi", SqlDbType.Bit) With {.Value = FillParameter(Me._NbBovinsArrondi)},
+            New SqlParameter("@AvecArticleFacultatif", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecArticleFacultatif)},
+            New SqlParameter("@CodeBarreVersion", SqlDbType.Int) With {.Value = FillParameter(CInt(Me._CodeBarreVersion))},
+            New SqlParameter("@TitreArticleFacultatif", SqlDbType.VarChar, 30) With {.Value = FillParameter(Me._TitreArticleFacultatif)},
+            New SqlParameter("@CdTypeCotisTrfAtm", SqlDbType.Int) With {.Value = If(Me._CdTypeCotisTrfAtm = 0, DBNull.Value, CObj(Me._CdTypeCotisTrfAtm))},
+            New SqlParameter("@CdOrganismePrest", SqlDbType.Char, 5) With {.Value = FillParameter(Me._CdOrganismePrest)},
+            New SqlParameter("@ForcerDateValeur", SqlDbType.Bit) With {.Value = FillParameter(Me._ForcerDateValeur)},
+            New SqlParameter("@DateValeurForcee", SqlDbType.DateTime) With {.Value = FillParameter(Me._DateValeurForcee)},
+            New SqlParameter("@UseDtMiseFact", SqlDbType.Bit) With {.Value = FillParameter(Me._UtiliserDateMiseFacturation)},
+            New SqlParameter("@AvecCaisseCoupDurVolaille", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecCaisseCoupDurVolaille)},
+            New SqlParameter("@AvecFactMouvements", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactMouvements)},
+            New SqlParameter("@AvecFactBouclesNaisBov", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactBouclesNaisBov)},
+            New SqlParameter("@AvecFactBouclesR2", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactBouclesR2)},
+            New SqlParameter("@AvecFactBouclesN98", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactBouclesN98)},
+            New SqlParameter("@AvecFactBouclesR2Conv", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactBouclesR2Conv)},
+            New SqlParameter("@AvecFactVeauxCPB", SqlDbType.Bit) With {.Value = FillParameter(Me._AvecFactVeauxCPB)})
+        Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+        ' Sur une insertion, la procédure rend la clé créée.
+        If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdTypeCotisation.Value))
+        Return success
+    End Function
+
     ''' <summary>
     ''' Runs once the new row exists, so each child can be attached to this instance and saved
     ''' against it. Children marked Deleted are skipped. The first failed save stops the loop and

@@ -208,6 +208,24 @@ Public NotInheritable Class TypeCotisationArticle
 		_Loaded_TarifArticle = False
 	End Sub
 
+	''' <summary>Sauvegarder en base cette entité métier</summary>
+	Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+		Dim pIdTypeCotisationArticle As New SqlParameter("@IdTypeCotisationArticle", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdTypeCotisationArticle))}
+		Dim qr As GallaTor.Data.QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_TYPE_COTIS_ARTICLES",
+			New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+			pIdTypeCotisationArticle,
+			New SqlParameter("@CdTypeCotisation", SqlDbType.Int) With {.Value = FillParameter(Me._CdTypeCotisation)},
+			New SqlParameter("@ModeDecompte", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me.CodeModeDecompte)},
+			New SqlParameter("@CdTarifArticle", SqlDbType.Int) With {.Value = If(Me._CdTarifArticle = 0, DBNull.Value, CObj(Me._CdTarifArticle))},
+			New SqlParameter("@QuantiteFixe", SqlDbType.Decimal) With {.Precision = 9, .Scale = 3, .Value = FillParameter(Me._QuantiteFixe)},
+			New SqlParameter("@Facultatif", SqlDbType.Bit) With {.Value = FillParameter(Me._Facultatif)},
+			New SqlParameter("@FacultatifActive", SqlDbType.Bit) With {.Value = FillParameter(Me._FacultatifActive)})
+		Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+		' Sur une insertion, la procédure rend la clé créée.
+		If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdTypeCotisationArticle.Value))
+		Return success
+	End Function
+
 	''' <summary>
 	''' Validate entity by checking all its mandatory members and their values
 	''' </summary>

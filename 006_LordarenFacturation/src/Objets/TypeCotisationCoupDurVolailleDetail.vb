@@ -121,6 +121,20 @@ Namespace Objets
             _TypeVolaille = dRow("TypeVolaille").ToString
         End Sub
 
+        ''' <summary>Sauvegarder en base cette entité métier</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdTypeCotisationDetailCoupDurVolaille As New Microsoft.Data.SqlClient.SqlParameter("@IdTypeCotisationDetailCoupDurVolaille", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdTypeCotisationDetailCoupDurVolaille))}
+            Dim qr As QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_TYPE_COTISATION_DETAIL_CDVOL",
+                New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdTypeCotisationDetailCoupDurVolaille,
+                New Microsoft.Data.SqlClient.SqlParameter("@CdTypeCotisation", SqlDbType.Int) With {.Value = FillParameter(Me._CdTypeCotisation)},
+                New Microsoft.Data.SqlClient.SqlParameter("@TypeVolaille", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._TypeVolaille)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdTypeCotisationDetailCoupDurVolaille.Value))
+            Return success
+        End Function
+
         ''' <summary>
         ''' Checks stop at the first failure, so the user sees one warning per attempt. Reading
         ''' TypeCotisation here can trigger the lazy lookup from the stored code.

@@ -122,6 +122,24 @@ Namespace Objets
             _Commentaire = If(Not dRow.IsNull("Commentaire"), dRow("Commentaire").ToString, String.Empty)
         End Sub
 
+        ''' <summary>Sauvegarder en base cette entité métier</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdVersion As New Microsoft.Data.SqlClient.SqlParameter("@IdVersion", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdVersion))}
+            Dim qr As GallaTor.Data.QueryResult = ExecuteNonQuery(CommandType.StoredProcedure, "dbo.Action_FAC_VERSION_LISTE_COMPTA",
+                New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdVersion,
+                New Microsoft.Data.SqlClient.SqlParameter("@CdTypeCotisation", SqlDbType.Int) With {.Value = FillParameter(Me._CdTypeCotisation)},
+                New Microsoft.Data.SqlClient.SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodeOrganisme)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NumVersion", SqlDbType.TinyInt) With {.Value = FillParameter(Me._NumVersion)},
+                New Microsoft.Data.SqlClient.SqlParameter("@DtEditVersion", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtEditVersion)},
+                New Microsoft.Data.SqlClient.SqlParameter("@Utilisateur", SqlDbType.VarChar, 10) With {.Value = FillParameter(Me._Utilisateur)},
+                New Microsoft.Data.SqlClient.SqlParameter("@Commentaire", SqlDbType.VarChar, 255) With {.Value = FillParameter(Me._Commentaire)})
+            Dim success As Boolean = ProcessEntityWithUpdateResults(qr)
+            ' Sur une insertion, la procédure rend la clé créée.
+            If success AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdVersion.Value))
+            Return success
+        End Function
+
         Protected Overrides Sub OnValidating(e As GallaTor.Objets.Core.ValidatingEventArgs)
             If e Is Nothing Then
                 Throw New ArgumentNullException("e")

@@ -159,6 +159,31 @@ Public NotInheritable Class Element
         _Loaded_Progs = False
     End Sub
 
+    ''' <summary>
+    ''' Enregistrement par progs.Action_MAJIC_ELEMENTS. Le titre unique alimente TitreLabel et
+    ''' TitreElement (coupé à ses 7 caractères) ; une insertion relit l'IdElement créé.
+    ''' </summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+        Dim pIdElement As New Microsoft.Data.SqlClient.SqlParameter("@IdElement", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdElement))}
+        Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_MAJIC_ELEMENTS",
+            New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+            pIdElement,
+            New Microsoft.Data.SqlClient.SqlParameter("@TypePanel", SqlDbType.Char, 1) With {.Value = FillParameter(CStr(CInt(_TypePanel)))},
+            New Microsoft.Data.SqlClient.SqlParameter("@TitreLabel", SqlDbType.VarChar, 15) With {.Value = FillParameter(_Titre)},
+            New Microsoft.Data.SqlClient.SqlParameter("@TitreElement", SqlDbType.VarChar, 7) With {.Value = FillParameter(_Titre)},
+            New Microsoft.Data.SqlClient.SqlParameter("@NumColonne", SqlDbType.TinyInt) With {.Value = FillParameter(_NumColonne)},
+            New Microsoft.Data.SqlClient.SqlParameter("@NumLigne", SqlDbType.TinyInt) With {.Value = FillParameter(_NumLigne)},
+            New Microsoft.Data.SqlClient.SqlParameter("@Description", SqlDbType.VarChar, 50) With {.Value = FillParameter(_Description)},
+            New Microsoft.Data.SqlClient.SqlParameter("@ProcDebut", SqlDbType.VarChar, 100) With {.Value = FillParameter(_SpGlobaleDebut)},
+            New Microsoft.Data.SqlClient.SqlParameter("@ProcFin", SqlDbType.VarChar, 100) With {.Value = FillParameter(_SpGlobaleFin)},
+            New Microsoft.Data.SqlClient.SqlParameter("@DtMaj", SqlDbType.DateTime) With {.Value = FillParameter(_DtMajOK)},
+            New Microsoft.Data.SqlClient.SqlParameter("@NbEnr", SqlDbType.Int) With {.Value = FillParameter(_NbEnr)},
+            New Microsoft.Data.SqlClient.SqlParameter("@TpsExec", SqlDbType.BigInt) With {.Value = FillParameter(_TpsExec)},
+            New Microsoft.Data.SqlClient.SqlParameter("@ModeRechargement", SqlDbType.TinyInt) With {.Value = FillParameter(CByte(_ModeRechargement))}))
+        If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdElement.Value))
+        Return ok
+    End Function
+
     Protected Overrides Sub OnValidating(ByVal e As ValidatingEventArgs)
         MyBase.OnValidating(e)
         If e Is Nothing Then Throw New ArgumentNullException("e")

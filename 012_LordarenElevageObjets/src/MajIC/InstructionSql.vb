@@ -462,6 +462,31 @@ Namespace MajIC
 
 #End Region
 
+#Region " Sauvegarde "
+
+        ''' <summary>Sauvegarder en base par progs.Action_MAJIC_INSTRUCTIONSQL ; une insertion relit l'IdInstructionSql créé.</summary>
+        ''' <remarks>Le département (texte, vide si aucun) part en tinyint, comme la procédure le déclare.</remarks>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdInstructionSql As New SqlParameter("@IdInstructionSql", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdInstuctionSql))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_MAJIC_INSTRUCTIONSQL",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdInstructionSql,
+                New SqlParameter("@CdTable", SqlDbType.Int) With {.Value = FillParameter(_CdTable)},
+                New SqlParameter("@CdConnexion", SqlDbType.Int) With {.Value = FillParameter(CInt(_CdConnexion))},
+                New SqlParameter("@SqlText", SqlDbType.VarChar, 1000) With {.Value = FillParameter(_SqlText)},
+                New SqlParameter("@Ordre", SqlDbType.Int) With {.Value = FillParameter(_Ordre)},
+                New SqlParameter("@AvecDepartement", SqlDbType.Bit) With {.Value = FillParameter(_AvecDepartement)},
+                New SqlParameter("@Departement", SqlDbType.TinyInt) With {.Value = If(String.IsNullOrEmpty(_Departement), DBNull.Value, FillParameter(_Departement))},
+                New SqlParameter("@DtMaj", SqlDbType.DateTime) With {.Value = FillParameter(_DtMajOK)},
+                New SqlParameter("@NbEnr", SqlDbType.Int) With {.Value = FillParameter(_NbEnr)},
+                New SqlParameter("@TpsExec", SqlDbType.BigInt) With {.Value = FillParameter(_TpsExec)},
+                New SqlParameter("@TimeOut", SqlDbType.Decimal) With {.Precision = 2, .Scale = 0, .Value = FillParameter(_TimeOut)}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdInstructionSql.Value))
+            Return ok
+        End Function
+
+#End Region
+
 #Region " ValidationDonnees "
 
         ''' <summary>Valider les données de cet objet métier avant la Sauvegarde</summary>

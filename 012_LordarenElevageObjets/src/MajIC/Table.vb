@@ -316,6 +316,29 @@ Namespace MajIC
         End Sub
 
         ''' <summary>
+        ''' Enregistrement par progs.Action_MAJIC_TABLES ; une insertion relit l'IdTable créé.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdTable As New SqlParameter("@IdTable", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdTable))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_MAJIC_TABLES",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdTable,
+                New SqlParameter("@CdElement", SqlDbType.Int) With {.Value = FillParameter(_CdElement)},
+                New SqlParameter("@TitreTable", SqlDbType.VarChar, 30) With {.Value = FillParameter(_TitreTable)},
+                New SqlParameter("@ProcDebut", SqlDbType.VarChar, 100) With {.Value = FillParameter(_SpDebut)},
+                New SqlParameter("@ProcChargement", SqlDbType.VarChar, 100) With {.Value = FillParameter(_SpChargement)},
+                New SqlParameter("@SqlEffacement", SqlDbType.VarChar, 1000) With {.Value = FillParameter(_SqlEffacement)},
+                New SqlParameter("@NomTableLocale", SqlDbType.VarChar, 30) With {.Value = FillParameter(_NomTableLocale)},
+                New SqlParameter("@ProcFin", SqlDbType.VarChar, 100) With {.Value = FillParameter(_SpFin)},
+                New SqlParameter("@DtMaj", SqlDbType.DateTime) With {.Value = FillParameter(_DtMajOK)},
+                New SqlParameter("@NbEnr", SqlDbType.Int) With {.Value = FillParameter(_NbEnr)},
+                New SqlParameter("@TpsExec", SqlDbType.BigInt) With {.Value = FillParameter(_TpsExec)},
+                New SqlParameter("@ModeEffacement", SqlDbType.TinyInt) With {.Value = FillParameter(CByte(_ModeEffacement))}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdTable.Value))
+            Return ok
+        End Function
+
+        ''' <summary>
         ''' Validation globale avant sauvegarde de l'objet
         ''' </summary>
         ''' <param name="e">Arguments de l'évènement de validation</param>

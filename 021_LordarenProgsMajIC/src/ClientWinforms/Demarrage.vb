@@ -6,10 +6,13 @@ Namespace ClientWinforms
    ''' </summary>
    Public Module Demarrage
 
+      ''' <summary>Code of the application in the rights system, as MajICDroitUpdater names it.</summary>
+      Friend Const CodeApplication As String = "MAJ_IC"
+
       <STAThread>
       Public Sub Main()
          GallaTor.Common.ServerInformation.RedirectedHost = My.Settings.RedirectedHost
-         Call New Programme("MajIC", False, My.Settings.UseTestDatabases, My.Settings.CheckForUpdate,
+         Call New Programme(CodeApplication, False, My.Settings.UseTestDatabases, My.Settings.CheckForUpdate,
                             My.Settings.Site, My.Settings.Mode, Nothing).Run()
       End Sub
 

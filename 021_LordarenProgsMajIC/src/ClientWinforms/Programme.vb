@@ -106,8 +106,8 @@ Namespace ClientWinforms
             Dim mustContinue As Boolean = True
             ' When the check is skipped, mustContinue stays True.
             If Not Me._IsRunningWithAppTesteur And Me._CheckForUpdate Then
-               ' With progName "MajIC", the package is
-               ' <PublicationDirectory>\MajIC\MajIC_Update.zip.
+               ' With progName "MAJ_IC", the package is
+               ' <PublicationDirectory>\MAJ_IC\MAJ_IC_Update.zip.
                Dim updateFolder As IO.DirectoryInfo = New IO.DirectoryInfo(IO.Path.Combine(contexte.PublicationDirectory, Me._ProgName))
                Dim localUpdateFile As New IO.FileInfo(IO.Path.Combine(updateFolder.FullName, Me._ProgName & "_Update.zip"))
                Dim updateChecker As New LordarenUpdateChecker(Me._ProgName, updateFolder, Nothing, contexte)

@@ -295,6 +295,24 @@ Namespace Elevage.Editions
 
         End Sub
 
+        ''' <summary>Enregistrement par ede.Action_EDI_HISTO ; une insertion relit l'IdEditHisto créé.</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdEditHisto As New SqlParameter("@IdEditHisto", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Id))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_EDI_HISTO",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdEditHisto,
+                New SqlParameter("@CdEdition", SqlDbType.Int) With {.Value = FillParameter(CodeModele)},
+                New SqlParameter("@CdAnnee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+                New SqlParameter("@TypeEdition", SqlDbType.TinyInt) With {.Value = FillParameter(CByte(TypeEdition))},
+                New SqlParameter("@ExtLinkID", SqlDbType.Int) With {.Value = FillParameter(If(ExternalLink Is Nothing, 0, ExternalLink.Id))},
+                New SqlParameter("@ExtLinkType", SqlDbType.TinyInt) With {.Value = FillParameter(CByte(If(ExternalLink Is Nothing, LinkedObject.NoLink, ExternalLink.TypeObjet)))},
+                New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(CodeOrganisme)},
+                New SqlParameter("@TypeTiers", SqlDbType.Int) With {.Value = FillParameter(CInt(_TypeTiers))},
+                New SqlParameter("@NumeroTiers", SqlDbType.VarChar, 16) With {.Value = FillParameter(CodeExterne)}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdEditHisto.Value))
+            Return ok
+        End Function
+
         Protected Overrides Sub OnValidating(ByVal e As ValidatingEventArgs)
             If (e Is Nothing) Then Throw New ArgumentNullException("e")
 

@@ -8,7 +8,7 @@ namespace Lordaren.Progs.GestIpg.Wpf.Views
     public partial class SplashScreenWpf2013:BaseWindow
     {
         /// <summary>
-        /// Loads the markup of this splash screen, whose grid is empty in the XAML.
+        /// Loads the markup of this splash screen: version, build, message and close button of its view model.
         /// </summary>
         public SplashScreenWpf2013()
         {

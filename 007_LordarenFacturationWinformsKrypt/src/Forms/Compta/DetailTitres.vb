@@ -6,14 +6,15 @@ Imports Lordaren.Facturation.UIWorkers
 Namespace Forms.Compta
 
     ''' <summary>
-    ''' Les titres (numéro, date, année) des factures d'un bordereau. Modifiables ou non selon
-    ''' l'appelant ; les changements sont enregistrés ensemble (titres MUSE compris).
+    ''' Les titres (numéro, date, année) des factures d'un bordereau ou d'une demande de facturation.
+    ''' Modifiables ou non selon l'appelant ; les changements sont enregistrés ensemble (titres MUSE compris).
     ''' </summary>
     Partial Public NotInheritable Class DetailTitres
 
 #Region "Champs privés"
 
         Private ReadOnly _Bordereau As Bordereau
+        Private ReadOnly _DemFact As DemandeFacturation
         Private ReadOnly _Modifiable As Boolean
         Private ReadOnly _FactureUIWorker As IEditionFactureUIWorker
         Private _Titres As FactureMajTitreCollection
@@ -24,14 +25,27 @@ Namespace Forms.Compta
 
         ''' <param name="bModifiable">Vrai : les titres peuvent être saisis et enregistrés ; faux : consultation.</param>
         Public Sub New(ByVal bord As Bordereau, ByVal bModifiable As Boolean, ByVal factureUIWorker As IEditionFactureUIWorker)
+            Me.New(bModifiable, factureUIWorker)
+            If bord Is Nothing Then Throw New ArgumentNullException("bord")
+            _Bordereau = bord
+            BanniereTitre = "Titres du bordereau n°" & _Bordereau.NumeroOrdre.ToString(Globalization.CultureInfo.InvariantCulture)
+        End Sub
+
+        ''' <summary>Les titres des factures d'une demande de facturation, modifiables.</summary>
+        Public Sub New(ByVal demFact As DemandeFacturation, ByVal factureUIWorker As IEditionFactureUIWorker)
+            Me.New(True, factureUIWorker)
+            If demFact Is Nothing Then Throw New ArgumentNullException("demFact")
+            _DemFact = demFact
+            BanniereTitre = "Titres de la demande de facturation " & _DemFact.LibelleNumeroDemandeComplet
+        End Sub
+
+        Private Sub New(ByVal bModifiable As Boolean, ByVal factureUIWorker As IEditionFactureUIWorker)
 
             ' Cet appel est requis par le concepteur.
             InitializeComponent()
 
-            If bord Is Nothing Then Throw New ArgumentNullException("bord")
             If factureUIWorker Is Nothing Then Throw New ArgumentNullException("factureUIWorker")
 
-            _Bordereau = bord
             _Modifiable = bModifiable
             _FactureUIWorker = factureUIWorker
 
@@ -39,7 +53,6 @@ Namespace Forms.Compta
             Btn_Enregistrer.Visible = _Modifiable
             Btn_Annuler.Visible = _Modifiable
 
-            BanniereTitre = "Titres du bordereau n°" & _Bordereau.NumeroOrdre.ToString(Globalization.CultureInfo.InvariantCulture)
             BanniereTexte = If(_Modifiable,
                                "Saisissez le numéro, la date et l'année du titre de chaque facture, puis enregistrez.",
                                "La liste ci-dessous donne le titre de chaque facture du bordereau.")
@@ -56,7 +69,8 @@ Namespace Forms.Compta
 
         Private Sub LoadTitres()
             CursorSetHourglass()
-            _Titres = FactureMajTitreCollection.Load(_Bordereau, AddressOf HandleBaseFormEvents)
+            _Titres = If(_DemFact Is Nothing, FactureMajTitreCollection.Load(_Bordereau, AddressOf HandleBaseFormEvents),
+                         FactureMajTitreCollection.Load(_DemFact, AddressOf HandleBaseFormEvents))
             dBindTitres.DataSource = _Titres
             CursorSetDefaut()
             MajBoutons()

@@ -146,6 +146,7 @@ Partial Public NotInheritable Class GestDemFact
         '
         'ctlOrganisme
         '
+        Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
         Me.ctlOrganisme.Location = New System.Drawing.Point(3, 3)
         Me.ctlOrganisme.Name = "ctlOrganisme"
         Me.ctlOrganisme.Size = New System.Drawing.Size(360, 24)

@@ -151,8 +151,7 @@ Partial Public NotInheritable Class GestDemFact
     End Sub
 
     ''' <summary>
-    ''' Opens the window each button of the control asks for. No window of the suite shows the titles
-    ''' of a request, so ShowDetailTitres opens nothing.
+    ''' Opens the window each button of the control asks for.
     ''' </summary>
     Private Sub ucMajDemFact_DemandeFacturationActionRequested(sender As Object, e As DemandeFacturationEventArgs) Handles ucMajDemFact.DemandeFacturationActionRequested
 
@@ -161,6 +160,10 @@ Partial Public NotInheritable Class GestDemFact
         Select Case e.Action
             Case ControleDemandeFacturationAction.ShowDetailFactures
                 Using frm As New DetailLot(e.CurrentDemandeFacturation, Me._FactureUIWorker)
+                    frm.ShowDialog(InitialFormPosition.CenterParent, Me)
+                End Using
+            Case ControleDemandeFacturationAction.ShowDetailTitres
+                Using frm As New DetailTitres(e.CurrentDemandeFacturation, Me._FactureUIWorker)
                     frm.ShowDialog(InitialFormPosition.CenterParent, Me)
                 End Using
             Case ControleDemandeFacturationAction.ShowPrintFactures

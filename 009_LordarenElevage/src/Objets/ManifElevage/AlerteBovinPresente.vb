@@ -140,6 +140,26 @@ Namespace Objets.ManifElevage
         End Sub
 
         ''' <summary>
+        ''' Enregistrement par ede.Action_MANELV_ALERTES. @CurrentUser (UCRE/UMAJ) est l'utilisateur
+        ''' de l'application ; une insertion relit l'IdAlerte créé.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdAlerte As New SqlParameter("@IdAlerte", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdAlerte))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_MANELV_ALERTES",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdAlerte,
+                New SqlParameter("@CdBovin", SqlDbType.Int) With {.Value = FillParameter(_CdBovin)},
+                New SqlParameter("@Code", SqlDbType.TinyInt) With {.Value = FillParameter(_Code)},
+                New SqlParameter("@Libelle", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Libelle)},
+                New SqlParameter("@Commentaire", SqlDbType.VarChar, 250) With {.Value = FillParameter(_Commentaire)},
+                New SqlParameter("@DtLevee", SqlDbType.DateTime) With {.Value = FillParameter(_DtLevee)},
+                New SqlParameter("@UserLevee", SqlDbType.VarChar, 10) With {.Value = FillParameter(_UserLevee)},
+                New SqlParameter("@CurrentUser", SqlDbType.VarChar, 10) With {.Value = FillParameter(CurrentUser?.NomUtilisateur)}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdAlerte.Value))
+            Return ok
+        End Function
+
+        ''' <summary>
         ''' Validation métier.
         ''' </summary>
         ''' <param name="e"></param>

@@ -393,6 +393,61 @@ Namespace Objets.ManifElevage
 		End Sub
 
 		''' <summary>
+		''' Enregistrement par ede.Action_MANELV_BOVINS. @CurrentUser (UCRE/UMAJ) est l'utilisateur de
+		''' l'application ; une insertion relit l'IdBovin créé.
+		''' </summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(mode As String) As Boolean
+			Dim pIdBovin As New SqlParameter("@IdBovin", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdBovin))}
+			Dim ok As Boolean = Me.ProcessEntityWithUpdateResults(Me.ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_MANELV_BOVINS",
+				New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+				pIdBovin,
+				New SqlParameter("@CdEvenement", SqlDbType.Int) With {.Value = FillParameter(Me._Evenement.IdEvenement)},
+				New SqlParameter("@CdSection", SqlDbType.Int) With {.Value = If(Me._Section Is Nothing, DBNull.Value, FillParameter(Me._Section.IdSection))},
+				New SqlParameter("@NumOrdre", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._NumOrdre)},
+				New SqlParameter("@CpBovin", SqlDbType.Char, 2) With {.Value = FillParameter(Me._NumeroBovin.CodePays)},
+				New SqlParameter("@Bovin", SqlDbType.VarChar, 12) With {.Value = FillParameter(Me._NumeroBovin.NumeroNational)},
+				New SqlParameter("@AgeMois", SqlDbType.Int) With {.Value = FillParameter(Me._AgeMois)},
+				New SqlParameter("@Categorie", SqlDbType.Char, 2) With {.Value = FillParameter(Me._CodeCategorie)},
+				New SqlParameter("@NumLactEnCours", SqlDbType.SmallInt) With {.Value = FillParameter(Me._NumLactEnCours)},
+				New SqlParameter("@Sexe", SqlDbType.Char, 1) With {.Value = FillParameter(CStr(CInt(Me._Sexe)))},
+				New SqlParameter("@NumTravail", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._NumTravail)},
+				New SqlParameter("@DtNaiss", SqlDbType.DateTime) With {.Value = FillParameter(Me._DtNaiss)},
+				New SqlParameter("@Nom", SqlDbType.VarChar, 50) With {.Value = FillParameter(Me._Nom)},
+				New SqlParameter("@RaceSujet", SqlDbType.Char, 2) With {.Value = FillParameter(Me._RaceSujet?.CodeRace)},
+				New SqlParameter("@CpMere", SqlDbType.Char, 2) With {.Value = FillParameter(Me._Mere?.CodePays)},
+				New SqlParameter("@NumMere", SqlDbType.VarChar, 12) With {.Value = FillParameter(Me._Mere?.NumeroNational)},
+				New SqlParameter("@NomMere", SqlDbType.VarChar, 50) With {.Value = FillParameter(Me._NomMere)},
+				New SqlParameter("@RaceMere", SqlDbType.Char, 2) With {.Value = FillParameter(Me._RaceMere?.CodeRace)},
+				New SqlParameter("@CpPere", SqlDbType.Char, 2) With {.Value = FillParameter(Me._Pere?.CodePays)},
+				New SqlParameter("@NumPere", SqlDbType.VarChar, 12) With {.Value = FillParameter(Me._Pere?.NumeroNational)},
+				New SqlParameter("@NomPere", SqlDbType.VarChar, 50) With {.Value = FillParameter(Me._NomPere)},
+				New SqlParameter("@RacePere", SqlDbType.Char, 2) With {.Value = FillParameter(Me._RacePere?.CodeRace)},
+				New SqlParameter("@NomGrandPereMaternel", SqlDbType.VarChar, 50) With {.Value = FillParameter(Me._NomGrandPereMaternel)},
+				New SqlParameter("@DtDerniereIA", SqlDbType.DateTime) With {.Value = FillParameter(Me._DateDerniereIA)},
+				New SqlParameter("@DtDernierVelage", SqlDbType.DateTime) With {.Value = FillParameter(Me._DateDernierVelage)},
+				New SqlParameter("@DtPremierVelage", SqlDbType.DateTime) With {.Value = FillParameter(Me._DatePremierVelage)},
+				New SqlParameter("@CpChepDet", SqlDbType.Char, 2) With {.Value = FillParameter(Me.NumeroCheptelDetenteur?.CodePays)},
+				New SqlParameter("@NumChepDet", SqlDbType.Char, 8) With {.Value = FillParameter(Me.NumeroCheptelDetenteur?.NumeroSansEntete)},
+				New SqlParameter("@NomChepDet", SqlDbType.VarChar, 60) With {.Value = FillParameter(Me.NomCheptelDetenteur)},
+				New SqlParameter("@Adr1ChepDet", SqlDbType.VarChar, 60) With {.Value = FillParameter(Me.Adr1CheptelDetenteur)},
+				New SqlParameter("@Adr2ChepDet", SqlDbType.VarChar, 60) With {.Value = FillParameter(Me.Adr2CheptelDetenteur)},
+				New SqlParameter("@CPostChepDet", SqlDbType.Char, 5) With {.Value = FillParameter(Me.CodePostalCheptelDetenteur)},
+				New SqlParameter("@VilleChepDet", SqlDbType.VarChar, 60) With {.Value = FillParameter(Me.VilleCheptelDetenteur)},
+				New SqlParameter("@TypePerfLait", SqlDbType.VarChar, 4) With {.Value = FillParameter(Me._TypePerfLait)},
+				New SqlParameter("@PerfLaitNumLact", SqlDbType.SmallInt) With {.Value = FillParameter(Me._PerfLaitNumLact)},
+				New SqlParameter("@PerfLaitDureeLact", SqlDbType.SmallInt) With {.Value = FillParameter(Me._PerfLaitDureeLact)},
+				New SqlParameter("@PerfLaitProd305j", SqlDbType.Int) With {.Value = FillParameter(Me._PerfLaitProd305j)},
+				New SqlParameter("@PerfLaitTB305j", SqlDbType.Decimal) With {.Precision = 3, .Scale = 1, .Value = FillParameter(Me._PerfLaitTB305j)},
+				New SqlParameter("@PerfLaitTA305j", SqlDbType.Decimal) With {.Precision = 3, .Scale = 1, .Value = FillParameter(Me._PerfLaitTA305j)},
+				New SqlParameter("@PerfLaitDtControle", SqlDbType.DateTime) With {.Value = FillParameter(Me._PerfLaitDtControle)},
+				New SqlParameter("@CurrentUser", SqlDbType.VarChar, 10) With {.Value = FillParameter(CurrentUser?.NomUtilisateur)},
+				New SqlParameter("@PerfLaitProdMeilleurCtle", SqlDbType.Decimal) With {.Precision = 3, .Scale = 1, .Value = FillParameter(Me._PerfLaitProdMeilleurCtle)},
+				New SqlParameter("@AgePremierVelage", SqlDbType.Int) With {.Value = FillParameter(Me._AgePremierVelage)}))
+			If ok AndAlso mode = ModeInsert Then Me.SetObjectDatabasePrimaryKeyValue(CInt(pIdBovin.Value))
+			Return ok
+		End Function
+
+		''' <summary>
 		''' EvaluateAlertes runs before any check, so alerts are refreshed even when validation
 		''' fails. NettoyerPerfLaitieres then clears the performance fields the current type does
 		''' not use. Each failing check shows one message and stops, and MyBase.OnValidating runs

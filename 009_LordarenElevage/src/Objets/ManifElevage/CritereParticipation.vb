@@ -144,6 +144,31 @@ Namespace Objets.ManifElevage
             End Get
         End Property
 
+        ''' <summary>
+        ''' Enregistrement par ede.Action_MANELV_CRIT_PARTICIPATION ; une insertion relit l'IdCritPart créé.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(mode As String) As Boolean
+            Dim pIdCritPart As New SqlParameter("@IdCritPart", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdCritParticipation))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_MANELV_CRIT_PARTICIPATION",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdCritPart,
+                New SqlParameter("@CdEvenement", SqlDbType.Int) With {.Value = FillParameter(_CdEvenement)},
+                New SqlParameter("@Commentaire", SqlDbType.VarChar, 250) With {.Value = FillParameter(_Commentaire)},
+                New SqlParameter("@Race", SqlDbType.VarChar, 2) With {.Value = FillParameter(_CodeRace)},
+                New SqlParameter("@Categorie", SqlDbType.VarChar, 2) With {.Value = FillParameter(_CodeCategorie)},
+                New SqlParameter("@NumLact", SqlDbType.SmallInt) With {.Value = FillParameter(_NumLact)},
+                New SqlParameter("@AgeMinimum", SqlDbType.Int) With {.Value = FillParameter(_AgeMinimum)},
+                New SqlParameter("@AgeMaximum", SqlDbType.Int) With {.Value = FillParameter(_AgeMaximum)},
+                New SqlParameter("@TbMinimum", SqlDbType.Decimal) With {.Precision = 3, .Scale = 1, .Value = FillParameter(_TbMinimum)},
+                New SqlParameter("@TaMinimum", SqlDbType.Decimal) With {.Precision = 3, .Scale = 1, .Value = FillParameter(_TaMinimum)},
+                New SqlParameter("@LaitMinimum", SqlDbType.Int) With {.Value = FillParameter(_LaitMinimum)},
+                New SqlParameter("@AgePremVelageMinimum", SqlDbType.Int) With {.Value = FillParameter(_AgePremVelageMinimum)},
+                New SqlParameter("@AgePremVelageMaximum", SqlDbType.Int) With {.Value = FillParameter(_AgePremVelageMaximum)},
+                New SqlParameter("@LaitMeilleurControleMin", SqlDbType.Decimal) With {.Precision = 3, .Scale = 1, .Value = FillParameter(_LaitMeilleurControleMin)}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdCritPart.Value))
+            Return ok
+        End Function
+
 #End Region
 
 #Region " Validation de l'objet "

@@ -154,6 +154,21 @@ Namespace Objets.ManifElevage
 
 #Region "Gestion des mises à jour en base"
         ''' <summary>
+        ''' Enregistrement par ede.Action_MANELV_EVENTS ; une insertion relit l'IdEvenement créé
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdEvenement As New SqlParameter("@IdEvenement", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(Me.IdEvenement))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_MANELV_EVENTS",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdEvenement,
+                New SqlParameter("@CdAnnee", SqlDbType.Char, 2) With {.Value = FillParameter(_Annee.Notation2Chiffres)},
+                New SqlParameter("@Titre", SqlDbType.VarChar, 60) With {.Value = FillParameter(_Titre)},
+                New SqlParameter("@DateEvt", SqlDbType.DateTime) With {.Value = FillParameter(_DateEvt)}))
+            If ok AndAlso mode = ModeInsert Then Me.SetObjectDatabasePrimaryKeyValue(CInt(pIdEvenement.Value))
+            Return ok
+        End Function
+
+        ''' <summary>
         ''' Mise à jour de l'objet lui-même s'il est nouveau
         ''' </summary>
         ''' <returns>True si tout se passe bien</returns>

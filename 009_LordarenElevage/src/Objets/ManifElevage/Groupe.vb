@@ -128,6 +128,21 @@ Namespace Objets.ManifElevage
             End If
         End Sub
 
+        ''' <summary>Enregistrement par ede.Action_MANELV_GROUPE ; une insertion relit l'IdGroupe créé.</summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdGroupe As New SqlParameter("@IdGroupe", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdGroupe))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_MANELV_GROUPE",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdGroupe,
+                New SqlParameter("@CdEvenement", SqlDbType.Int) With {.Value = FillParameter(_CdEvenement)},
+                New SqlParameter("@Race", SqlDbType.Char, 2) With {.Value = FillParameter(CodeRace)},
+                New SqlParameter("@Ordre", SqlDbType.Int) With {.Value = FillParameter(_Ordre)},
+                New SqlParameter("@TitreGroupe", SqlDbType.VarChar, 30) With {.Value = FillParameter(_TitreGroupe)},
+                New SqlParameter("@DtEnvoiCatalogue", SqlDbType.DateTime) With {.Value = FillParameter(_DtEnvoiCatalogue)}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdGroupe.Value))
+            Return ok
+        End Function
+
         ''' <summary>
         ''' The checks stop at the first missing field, so only one warning is shown per validation.
         ''' An Ordre of 0 counts as missing.

@@ -138,6 +138,27 @@ Namespace Objets.ManifElevage
       _AgeMaximum = If(dRow.IsNull("AgeMaximum"), 0, CInt(dRow("AgeMaximum")))
     End Sub
 
+    ''' <summary>
+    ''' Enregistrement par ede.Action_MANELV_SECTION ; une insertion relit l'IdSection créé.
+    ''' </summary>
+    Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+      Dim pIdSection As New SqlParameter("@IdSection", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdSection))}
+      Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "ede.Action_MANELV_SECTION",
+        New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+        pIdSection,
+        New SqlParameter("@CdGroupe", SqlDbType.Int) With {.Value = FillParameter(_CdGroupe)},
+        New SqlParameter("@NumOrdre", SqlDbType.Int) With {.Value = FillParameter(_NumOrdre)},
+        New SqlParameter("@Description", SqlDbType.VarChar, 60) With {.Value = FillParameter(_Description)},
+        New SqlParameter("@Categorie", SqlDbType.Char, 2) With {.Value = FillParameter(_CodeCategorie)},
+        New SqlParameter("@Sexe", SqlDbType.Char, 1) With {.Value = FillParameter(CStr(CInt(_Sexe)))},
+        New SqlParameter("@NumLactationMin", SqlDbType.SmallInt) With {.Value = FillParameter(_NumLactationMin)},
+        New SqlParameter("@NumLactationMax", SqlDbType.SmallInt) With {.Value = FillParameter(_NumLactationMax)},
+        New SqlParameter("@AgeMinimum", SqlDbType.Int) With {.Value = FillParameter(_AgeMinimum)},
+        New SqlParameter("@AgeMaximum", SqlDbType.Int) With {.Value = FillParameter(_AgeMaximum)}))
+      If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdSection.Value))
+      Return ok
+    End Function
+
     Protected Overrides Sub OnValidating(ByVal e As ValidatingEventArgs)
       MyBase.OnValidating(e)
       If e Is Nothing Then Throw New ArgumentNullException("e")

@@ -125,6 +125,36 @@ Namespace Elevage.Objets.Statistiques
                 Return Nothing
             End Get
         End Property
+
+        ''' <summary>
+        ''' Enregistrement du calcul d'UBE importé par stats.Action_CALCUL_UBE (clé : cheptel et année).
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Return ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "stats.Action_CALCUL_UBE",
+                New Microsoft.Data.SqlClient.SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                New Microsoft.Data.SqlClient.SqlParameter("@CpCheptel", SqlDbType.Char, 2) With {.Value = FillParameter(NumeroCheptel.CodePays)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NumCheptel", SqlDbType.Char, 8) With {.Value = FillParameter(NumeroCheptel.NumeroSansEntete)},
+                New Microsoft.Data.SqlClient.SqlParameter("@CdAnnee", SqlDbType.Char, 2) With {.Value = FillParameter(Annee.Notation2Chiffres)},
+                New Microsoft.Data.SqlClient.SqlParameter("@CotisationBovine", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(CotisationBovine)},
+                New Microsoft.Data.SqlClient.SqlParameter("@CotisationOvine", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(CotisationOvine)},
+                New Microsoft.Data.SqlClient.SqlParameter("@CotisationCaprine", SqlDbType.Decimal) With {.Precision = 8, .Scale = 2, .Value = FillParameter(CotisationCaprine)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbJoursVache", SqlDbType.Int) With {.Value = FillParameter(NombreJoursVache)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbJoursMale", SqlDbType.Int) With {.Value = FillParameter(NombreJoursMale)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbJoursGenisse", SqlDbType.Int) With {.Value = FillParameter(NombreJoursGenisse)},
+                New Microsoft.Data.SqlClient.SqlParameter("@UbeVache", SqlDbType.Decimal) With {.Precision = 6, .Scale = 2, .Value = FillParameter(UbeVache)},
+                New Microsoft.Data.SqlClient.SqlParameter("@UbeAutresBovins", SqlDbType.Decimal) With {.Precision = 6, .Scale = 2, .Value = FillParameter(UbeAutresBovins)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbOvinsLait", SqlDbType.Int) With {.Value = FillParameter(NombreOvinsLait)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbOvinsViande", SqlDbType.Int) With {.Value = FillParameter(NombreOvinsViande)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbOvinsEngrais", SqlDbType.Int) With {.Value = FillParameter(NombreOvinsEngraissement)},
+                New Microsoft.Data.SqlClient.SqlParameter("@UbeOvinsRepro", SqlDbType.Decimal) With {.Precision = 6, .Scale = 2, .Value = FillParameter(UbeOvinsReproducteurs)},
+                New Microsoft.Data.SqlClient.SqlParameter("@UbeOvinsEngrais", SqlDbType.Decimal) With {.Precision = 6, .Scale = 2, .Value = FillParameter(UbeOvinsEngraissement)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbCaprinsLait", SqlDbType.Int) With {.Value = FillParameter(NombreCaprinsLait)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbCaprinsViande", SqlDbType.Int) With {.Value = FillParameter(NombreCaprinsViande)},
+                New Microsoft.Data.SqlClient.SqlParameter("@NbCaprinsEngrais", SqlDbType.Int) With {.Value = FillParameter(NombreCaprinsEngraissement)},
+                New Microsoft.Data.SqlClient.SqlParameter("@UbeCaprinsRepro", SqlDbType.Decimal) With {.Precision = 6, .Scale = 2, .Value = FillParameter(UbeCaprinsReproducteurs)},
+                New Microsoft.Data.SqlClient.SqlParameter("@UbeCaprinsEngrais", SqlDbType.Decimal) With {.Precision = 6, .Scale = 2, .Value = FillParameter(UbeCaprinsEngraissement)},
+                New Microsoft.Data.SqlClient.SqlParameter("@Departement", SqlDbType.Char, 2) With {.Value = FillParameter(Departement.ToNumberString())}))
+        End Function
 #End Region
 
 #Region " Propriétés "

@@ -218,6 +218,27 @@ Namespace Lordaren.Progs.Objets.Security
 
         End Sub
 
+        ''' <summary>
+        ''' Enregistrement par progs.Action_AUTH_DROITAFFECTE ; une insertion relit l'IdDroitAffecte créé.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdDroitAffecte As New SqlParameter("@IdDroitAffecte", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, Me.FillParameter(Me.IdDroitAffecte))}
+            Dim ok As Boolean = Me.ProcessEntityWithUpdateResults(Me.ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_AUTH_DROITAFFECTE",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = Me.FillParameter(mode)},
+                pIdDroitAffecte,
+                New SqlParameter("@CdProfil", SqlDbType.Int) With {.Value = Me.FillParameter(Me._CdProfil)},
+                New SqlParameter("@CdApplication", SqlDbType.Int) With {.Value = Me.FillParameter(Me._CdApplication)},
+                New SqlParameter("@CdTypeDroit", SqlDbType.VarChar, 50) With {.Value = Me.FillParameter(Me._CdTypeDroit)},
+                New SqlParameter("@Acces", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._Acces)},
+                New SqlParameter("@Visualisation", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._Visualisation)},
+                New SqlParameter("@Execution", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._Execution)},
+                New SqlParameter("@Ajout", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._Ajout)},
+                New SqlParameter("@Modification", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._Modification)},
+                New SqlParameter("@Suppression", SqlDbType.Bit) With {.Value = Me.FillParameter(Me._Suppression)}))
+            If ok AndAlso mode = ModeInsert Then MyBase.SetObjectDatabasePrimaryKeyValue(CInt(pIdDroitAffecte.Value))
+            Return ok
+        End Function
+
         Protected Overrides ReadOnly Property ReloadDataRow() As DataRow
             Get
                 ' Reloads by the current primary key.

@@ -122,6 +122,20 @@ Namespace Lordaren.Progs.Objets.Security
             _CdProfil = DirectCast(dRow("CdProfil"), Integer)
         End Sub
 
+        ''' <summary>
+        ''' Enregistrement par progs.Action_AUTH_USERPROFILS ; une insertion relit l'IdUserProfil créé.
+        ''' </summary>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdUserProfil As New SqlParameter("@IdUserProfil", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdUserProfil))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_AUTH_USERPROFILS",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdUserProfil,
+                New SqlParameter("@CdUser", SqlDbType.Int) With {.Value = FillParameter(_CdUser)},
+                New SqlParameter("@CdProfil", SqlDbType.Int) With {.Value = FillParameter(_CdProfil)}))
+            If ok AndAlso mode = ModeInsert Then Me.SetObjectDatabasePrimaryKeyValue(CInt(pIdUserProfil.Value))
+            Return ok
+        End Function
+
         Protected Overrides ReadOnly Property ReloadDataRow() As System.Data.DataRow
             Get
                 Return AffectationUsers.ReadData(Me.IdUserProfil)

@@ -144,6 +144,23 @@ Namespace Lordaren.Progs.Objets.Security
 			_Loaded_Users = False
 		End Sub
 
+		''' <summary>
+		''' Enregistrement par progs.Action_AUTH_PROFILS ; une insertion relit l'IdProfil créé. Le cache
+		''' des profils est vidé après un enregistrement réussi, comme celui des types de droits.
+		''' </summary>
+		Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+			Dim pIdProfil As New SqlParameter("@IdProfil", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdProfil))}
+			Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_AUTH_PROFILS",
+				New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+				pIdProfil,
+				New SqlParameter("@CdApplication", SqlDbType.Int) With {.Value = FillParameter(_CdApplication)},
+				New SqlParameter("@NomProfil", SqlDbType.VarChar, 50) With {.Value = FillParameter(_NomProfil)},
+				New SqlParameter("@Description", SqlDbType.VarChar, 255) With {.Value = FillParameter(_Description)}))
+			If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdProfil.Value))
+			If ok Then ResetDictionary()
+			Return ok
+		End Function
+
 		Protected Overrides ReadOnly Property ReloadDataRow As DataRow
 			Get
 				Return ReadData(IdProfil)

@@ -345,6 +345,31 @@ Namespace Lordaren.Progs.Objets.Security
         End Sub
 
         ''' <summary>
+        ''' Enregistre l'objet par progs.Action_AUTH_USERS ; une insertion relit l'IdUser créé et le
+        ''' dictionnaire des utilisateurs est vidé après un enregistrement réussi.
+        ''' </summary>
+        ''' <remarks>Active part en '1' ou '0' : la procédure le déclare char(1) pour une colonne bit.</remarks>
+        Protected Overrides Function InternalSaveEntityToDatabase(ByVal mode As String) As Boolean
+            Dim pIdUser As New SqlParameter("@IdUser", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(mode = ModeInsert, DBNull.Value, FillParameter(IdUser))}
+            Dim ok As Boolean = ProcessEntityWithUpdateResults(ExecuteNonQuery(CommandType.StoredProcedure, "progs.Action_AUTH_USERS",
+                New SqlParameter("@MODE", SqlDbType.Char, 1) With {.Value = FillParameter(mode)},
+                pIdUser,
+                New SqlParameter("@Active", SqlDbType.Char, 1) With {.Value = FillParameter(If(_Active, "1", "0"))},
+                New SqlParameter("@WindowsIdentity", SqlDbType.VarChar, 50) With {.Value = FillParameter(_WindowsIdentity)},
+                New SqlParameter("@Domaine", SqlDbType.VarChar, 20) With {.Value = FillParameter(_Domaine)},
+                New SqlParameter("@NomCourt", SqlDbType.VarChar, 10) With {.Value = FillParameter(_NomCourt)},
+                New SqlParameter("@Nom", SqlDbType.VarChar, 30) With {.Value = FillParameter(_Nom)},
+                New SqlParameter("@Prenom", SqlDbType.VarChar, 30) With {.Value = FillParameter(_Prenom)},
+                New SqlParameter("@CdOrganisme", SqlDbType.Char, 5) With {.Value = FillParameter(_CdOrganisme)},
+                New SqlParameter("@AllowedOrganismes", SqlDbType.VarChar, 255) With {.Value = FillParameter(AllowedOrganismesText)},
+                New SqlParameter("@Courriel", SqlDbType.VarChar, 100) With {.Value = FillParameter(_Courriel)},
+                New SqlParameter("@IdentifiantBellemex", SqlDbType.VarChar, 20) With {.Value = FillParameter(_IdentifiantBellemex)}))
+            If ok AndAlso mode = ModeInsert Then SetObjectDatabasePrimaryKeyValue(CInt(pIdUser.Value))
+            If ok Then ResetDictionary()
+            Return ok
+        End Function
+
+        ''' <summary>
         ''' Relit les données de l'objet depuis la source de données (montage classique)
         ''' </summary>
         Protected Overrides ReadOnly Property ReloadDataRow As DataRow

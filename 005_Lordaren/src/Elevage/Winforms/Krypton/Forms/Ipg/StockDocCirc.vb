@@ -2,12 +2,14 @@ Imports GallaTor.UI.Core
 Imports GallaTor.Winforms.Krypton
 
 Imports Lordaren.Facturation.Objets
+Imports Lordaren.InterServices.Objets
+Imports Lordaren.Progs.Objets.Security
 
 Namespace Elevage.Winforms.Krypton.Forms.Ipg
 
     ''' <summary>
     ''' Suivi du stock de documents de circulation : l'inventaire des mouvements (entrées et sorties
-    ''' de documents) et le stock restant.
+    ''' de documents), le stock restant et la saisie d'un mouvement.
     ''' </summary>
     Partial Public NotInheritable Class StockDocCirc
         Inherits GallaTor.Winforms.Krypton.Forms.BaseForm
@@ -20,6 +22,7 @@ Namespace Elevage.Winforms.Krypton.Forms.Ipg
         End Sub
 
         Private Sub StockDocCirc_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+            cmbTypeOperation.Items.AddRange(DictionarySpecialized.TypeOperationDocCircDictionary.NewInstance().Values.ToArray())
             Charger()
         End Sub
 
@@ -40,6 +43,24 @@ Namespace Elevage.Winforms.Krypton.Forms.Ipg
             Me.CursorSetDefaut()
             Me.StatusSetInfo(FormIcons.Information, "Nb mouvements : {0}", dBindInventaire.Count)
 
+        End Sub
+
+        ''' <summary>
+        ''' Le mouvement saisi passe les contrôles de MvtDocCirc avant d'être enregistré ; le tiers est
+        ''' du type par défaut de l'utilisateur.
+        ''' </summary>
+        Private Sub btnEnregistrer_Click(sender As Object, e As EventArgs) Handles btnEnregistrer.Click
+            Dim mvt As New MvtDocCirc() With {.TypeOperation = TryCast(cmbTypeOperation.SelectedItem, RefFacturationDivers),
+                                              .ModeRetrait = ckRetrait.Checked,
+                                              .NombreDocuments = nudNombreDocuments.Value,
+                                              .DateOperation = dtpDateOperation.Value,
+                                              .NumeroTiers = If(String.IsNullOrWhiteSpace(txtNumeroTiers.Text), Nothing,
+                                                                New IdentifiantTiers(txtNumeroTiers.Text.Trim(), CType(CurrentUser, LordarenUser).DefaultTiersType)),
+                                              .Commentaire = txtCommentaire.Text}
+            If mvt.SaveToDatabase() Then
+                nudNombreDocuments.Value = 0
+                Charger()
+            End If
         End Sub
 
         Private Sub dGrid_Inventaire_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles dGrid_Inventaire.DataError

@@ -65,6 +65,7 @@ Partial Public NotInheritable Class VerifCotisationMvtBovin
     '
     'ctlOrganisme
     '
+    Me.ctlOrganisme.LoadMode = Lordaren.Winforms.Krypton.Controls.CtlOrganismeLoadMode.UtiliserContexteSecurite
     Me.ctlOrganisme.Location = New System.Drawing.Point(3, 5)
     Me.ctlOrganisme.Name = "ctlOrganisme"
     Me.ctlOrganisme.Size = New System.Drawing.Size(330, 20)
