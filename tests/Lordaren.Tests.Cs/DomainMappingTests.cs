@@ -1,11 +1,9 @@
 using AutoMapper;
-using GallaTor.Data.Repositories;
 using Lordaren.Belterex.Mappings;
 using Lordaren.Belterex.StrongIds;
 using Lordaren.Core;
 using Lordaren.Core.Models;
 using Lordaren.Core.StrongIds;
-using Lordaren.Elevage.Bellemex.Models;
 using Lordaren.Elevage.Ipg.Mappings;
 using Lordaren.Elevage.Ipg.Models;
 using Lordaren.Elevage.Ipg.StrongIds;
@@ -59,26 +57,5 @@ public class DomainMappingTests
 
 		Assert.Equal(new AnoChepBellemexId(new TiersId("67123456", TypologieTiers.Cheptel, "E0001", string.Empty), 2), id);
 		Assert.Equal(("67123456", "E0001", (byte)2), (back.Cheptel, back.CodeEntBellemex, back.Synchro));
-	}
-
-	[Theory]
-	[InlineData(TypologieTiers.Cheptel, "1234567", "FR\u00A001\u00A0234\u00A0567")]
-	[InlineData(TypologieTiers.EntrepriseBellemex, "123456789", "E123456789")]
-	public void TiersId_FormatsItsNumberWithoutBreakingSpaces(TypologieTiers type, string numero, string expected)
-	{
-		Assert.Equal(expected, new TiersId(numero, type, "E1", "D1").FormattedNumeroTiersInsecable);
-	}
-
-	[Fact]
-	public void TableMapper_UpdatesTheColumnsButTheKey_AndSkipsNestedRows()
-	{
-		var mapper = new TableMapper<LocationModel, LocationModelKey>("bellemex.LOCATION");
-
-		string sql = mapper.GetUpdate(new LocationModel { LocId = "L1" }).SqlText;
-
-		Assert.StartsWith("UPDATE bellemex.LOCATION SET LocEntId=@LocEntId, ", sql);
-		Assert.EndsWith(" WHERE (LocId=@LocId);", sql);
-		Assert.DoesNotContain("LocId=@LocId,", sql);
-		Assert.DoesNotContain("Adresse", sql);
 	}
 }

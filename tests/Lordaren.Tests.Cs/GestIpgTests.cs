@@ -39,7 +39,6 @@ public sealed class GestIpgTests : IDisposable
 	public void Dispose()
 	{
 		UserMessage.Initialize(null, null, null, null, null);
-		ServerInformation.RedirectedHost = null;
 	}
 
 	[Fact]

@@ -7,7 +7,7 @@ namespace Lordaren.Tests;
 public sealed class TestMachineInfoTests
 {
 	[Fact]
-	public void WithoutAUserOfTheRightsSystem_ShowsTheWindowsSessionName()
+	public void HelpMenuComputerInformation_WithoutAUserOfTheRightsSystem_ShowsTheWindowsSessionName()
 	{
 		var previous = Thread.CurrentPrincipal;
 		Thread.CurrentPrincipal = new GenericPrincipal(new GenericIdentity("x"), Array.Empty<string>());

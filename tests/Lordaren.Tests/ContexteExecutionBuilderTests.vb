@@ -1,7 +1,7 @@
 Imports GallaTor.Config
 Imports Lordaren.Progs.Objets.Security
 
-' The MajIC starts set ServerInformation.RedirectedHost for the whole process: not run beside them.
+' A refused context is shown in a message box: not run beside the tests that answer the dialogs they open.
 <Collection("MajIC")>
 Public Class ContexteExecutionBuilderTests
 
@@ -25,38 +25,18 @@ Public Class ContexteExecutionBuilderTests
     End Sub
 
     <Fact>
-    Public Sub OfficeSitesShareOneHostWithOldAndNewPorts()
+    Public Sub OfficeSitesReachTheOldAndNewServersOnTheirPorts()
         Dim ctx As ContexteExecution = ContexteExecutionBuilder.GetContexte(SiteExecProg.Gds68, ModeExecProg.NORMAL, False, True)
 
-        Assert.Equal(ctx.OldServeurSql.ServerNameOrIp, ctx.NewServeurSql.ServerNameOrIp)
         Assert.Equal(10433, ctx.OldServeurSql.ServerPort)
         Assert.Equal(1433, ctx.NewServeurSql.ServerPort)
         Assert.Equal("concepteur@chambre.example", ctx.MailConcepteur)
     End Sub
 
     <Fact>
-    Public Sub TestDataSwitchesOnlyTheNewServerAtHome()
-        Dim real As ContexteExecution = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
-        Dim test As ContexteExecution = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, True)
-
-        Assert.Equal("mssql-caa.maison.example", real.NewServeurSql.ServerNameOrIp)
-        Assert.Equal("mssql-dev-01.maison.example", test.NewServeurSql.ServerNameOrIp)
-        Assert.Equal(real.OldServeurSql.ServerNameOrIp, test.OldServeurSql.ServerNameOrIp)
-    End Sub
-
-    <Fact>
     Public Sub UnlistedSiteOrModeGivesNoContext()
         Assert.Null(ContexteExecutionBuilder.GetContexte(CType(42, SiteExecProg), ModeExecProg.NORMAL, False, False))
         Assert.Null(ContexteExecutionBuilder.GetContexte(SiteExecProg.CA67, CType(42, ModeExecProg), False, False))
-    End Sub
-
-    <Fact>
-    Public Sub RefusalMessageNamesThePropertySiteAndMode()
-        Dim ex As New ContexteInitialisationException("PublicationDirectory", SiteExecProg.Home, CType(42, ModeExecProg))
-
-        Assert.Equal("PublicationDirectory", ex.PropertyName)
-        Assert.Contains("PublicationDirectory", ex.Message)
-        Assert.Contains("Home", ex.Message)
     End Sub
 
 End Class

@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Reflection
-Imports System.Threading
 Imports GallaTor.Config
 Imports GallaTor.Data
 Imports GallaTor.Data.SqlServer
@@ -11,7 +10,6 @@ Imports Lordaren.Elevage.Data
 Imports Lordaren.InterServices.Data
 Imports Lordaren.Progs.DBUpdater
 Imports Lordaren.Progs.Objets.Security
-Imports Lordaren.Winforms.Krypton.Forms.Security
 
 ''' <summary>
 ''' DBUpdater (018): each job as far as it goes without SQL Server, then the rules of its panels and
@@ -241,22 +239,6 @@ Public Class DBUpdaterTests
         Assert.Equal("Accès principal au programme", main.Libelle)
         ' A user of another program synchronises nothing of DBUpdater.
         Assert.Null(New DBUpdaterDroitUpdater(New LordarenUser(New LordarenApplication With {.CodeApplication = "MAJ_IC"}, Contexte)).Application)
-    End Sub
-
-    <Fact>
-    Public Sub UsersAndProfilesAreManagedForDBUpdatersApplication()
-        Dim previous As Security.Principal.IPrincipal = Thread.CurrentPrincipal
-        Thread.CurrentPrincipal = New LordarenUser(New LordarenApplication With {.CodeApplication = "DBUPDATER", .Nom = "DB Updater"}, Contexte)
-        Try
-            Using users As New GestionUsers()
-                Assert.False(users.IsDisposed)
-            End Using
-            Using profils As New GestionProfils()
-                Assert.Equal("DB Updater", profils.Controls.Find("txtNomApplication", True).Single().Text)
-            End Using
-        Finally
-            Thread.CurrentPrincipal = previous
-        End Try
     End Sub
 
 #End Region

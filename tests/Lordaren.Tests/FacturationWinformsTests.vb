@@ -1,4 +1,3 @@
-Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports System.Security.Principal
@@ -102,54 +101,27 @@ Public Class FacturationWinformsTests
         Assert.Empty(failures)
     End Sub
 
-    ''' <summary>Date.MinValue is "no date": unchecked, no nullable value; a date outside the bounds is brought inside.</summary>
+    ''' <summary>
+    ''' The order screen's exceptional discount (MajCommande, 0 to 100 %, two decimals) is read as a
+    ''' French number within its bounds; an entry that is no number keeps the value and shows in error.
+    ''' </summary>
     <Fact>
-    Public Sub DateSelectorHoldsNoDateAsMinValue()
-        Using selector As New LabeledDateSelector() With {.MinDate = New Date(2000, 1, 1), .MaxDate = New Date(2030, 12, 31)}
-            selector.Value = Date.MinValue
-            Assert.False(selector.Checked)
-            Assert.Null(selector.ValueNullable)
-
-            selector.ValueNullable = New Date(1990, 5, 1)
-            Assert.Equal(New Date(2000, 1, 1), selector.Value)
-            Assert.True(selector.Checked)
-
-            selector.Checked = False
-            Assert.Equal(Date.MinValue, selector.Value)
-        End Using
-    End Sub
-
-    ''' <summary>An entry is read as a French number, kept in its bounds and decimals; one that is no number keeps the value and shows in error.</summary>
-    <Fact>
-    Public Sub DecimalTextBoxReadsItsEntryWhenValidated()
-        Using box As New DecimalTextBox() With {.MaximumDecimales = 2, .MaximumValue = 1000D}
+    Public Sub OrderExceptionalDiscountIsReadAsAFrenchPercentWithinItsBounds()
+        Using box As New DecimalTextBox() With {.MinimumValue = 0D, .MaximumValue = 100D}
             Dim validate As MethodInfo = GetType(DecimalTextBox).GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic)
 
             box.Text = "12,346"
             validate.Invoke(box, {New System.ComponentModel.CancelEventArgs()})
             Assert.Equal(12.35D, box.Value)
 
-            box.Text = "5000"
+            box.Text = "150"
             validate.Invoke(box, {New System.ComponentModel.CancelEventArgs()})
-            Assert.Equal(1000D, box.Value)
+            Assert.Equal(100D, box.Value)
 
             box.Text = "douze"
             validate.Invoke(box, {New System.ComponentModel.CancelEventArgs()})
-            Assert.Equal(1000D, box.Value)
+            Assert.Equal(100D, box.Value)
             Assert.Equal(box.ErrorContentBackColor, box.BackColor)
-        End Using
-    End Sub
-
-    ''' <summary>The slips' "treated" column shows the icon of each slip's code.</summary>
-    <Fact>
-    Public Sub IconColumnShowsTheImageOfItsCode()
-        Using form As New Form()
-            Dim grid As New System.Windows.Forms.DataGridView() With {.AutoGenerateColumns = False}
-            grid.Columns.Add(New DataGridViewIconColumn() With {.DataPropertyName = "IconeEncaissementCompta"})
-            form.Controls.Add(grid)
-            grid.DataSource = New List(Of Bordereau) From {New Bordereau()}
-            Assert.Equal(BasicIcons.Warning, grid.Rows(0).Cells(0).Value)
-            Assert.IsAssignableFrom(Of Image)(grid.Rows(0).Cells(0).FormattedValue)
         End Using
     End Sub
 

@@ -30,8 +30,6 @@ Public Class MajICTests
         Finally
             Console.SetOut(stdout)
             Console.SetError(stderr)
-            ' The context built keeps localhost; servers made later by other tests keep their own names.
-            GallaTor.Common.ServerInformation.RedirectedHost = Nothing
         End Try
         Return out.ToString()
     End Function

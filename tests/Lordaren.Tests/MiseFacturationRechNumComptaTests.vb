@@ -21,11 +21,7 @@ Public Class MiseFacturationRechNumComptaTests
 
     ''' <summary>Runs <paramref name="action"/> as a user whose registration (rights, organisations) is already read.</summary>
     Private Shared Sub AsRegisteredUser(action As Action)
-        Dim user As New LordarenUser()
-        Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
-        GetType(LordarenUser).GetField("_UserInfo", flags).SetValue(user, New RegisteredUser())
-        GetType(LordarenUser).GetField("_Loaded_UserInfo", flags).SetValue(user, True)
-        WinformsKryptonTests.AsUser(user, action)
+        WinformsKryptonTests.AsUser(MenuDeadEndsTests.RegisteredLordarenUser(), action)
     End Sub
 
     Private Shared Sub Click(form As Control, name As String)

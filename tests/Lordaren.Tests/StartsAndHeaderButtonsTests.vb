@@ -9,6 +9,7 @@ Imports Lordaren.Progs.Objets.Security
 ''' What the starts ask the rights system for, and the header buttons of the screens
 ''' (MajCotisation's "Passer en facture" …, MajCommande's "Réinitialiser").
 ''' </summary>
+<Collection("MajIC")>
 Public Class StartsAndHeaderButtonsTests
 
     <Fact>
@@ -36,7 +37,8 @@ Public Class StartsAndHeaderButtonsTests
             Assert.False(button.Enabled)
 
             spec.Enabled = ButtonEnabled.True
-            button.PerformClick()
+            ' The click as the button raises it (PerformClick also asks the window to take the focus).
+            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
             Assert.Equal(1, clicks)
 
             spec.Visible = False

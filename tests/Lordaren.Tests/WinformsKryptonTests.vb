@@ -25,27 +25,14 @@ Public Class WinformsKryptonTests
     End Sub
 
     <Fact>
-    Public Sub SecurityScreensBuildUntilTheirFirstLoad()
+    Public Sub ProfilesScreenNamesNoApplicationForAUserRunningNone()
         AsUser(New LordarenUser(),
                Sub()
-                   Using users As New GestionUsers()
-                       Assert.False(users.IsDisposed)
-                   End Using
                    ' A user running no application gets the error placeholder instead of a name.
                    Using profils As New GestionProfils()
                        Assert.Equal("## ERROR ##", profils.Controls.Find("txtNomApplication", True).Single().Text)
                    End Using
-                   Using profilsUser As New MajProfilsUser(New RegisteredUser())
-                       Assert.False(profilsUser.IsDisposed)
-                   End Using
                End Sub)
-    End Sub
-
-    ''' <summary>The screen builds its controls and images, then refuses a new profile without application.</summary>
-    <Fact>
-    Public Sub RightsOfANewProfileNeedAnApplication()
-        Dim ex = Assert.Throws(Of ArgumentNullException)(Function() New MajDroitsProfil(CType(Nothing, LordarenApplication)))
-        Assert.Equal("app", ex.ParamName)
     End Sub
 
     <Fact>

@@ -136,7 +136,11 @@ Namespace Objets
                 c = Nothing
             Else
                 ' The loading event is fired, and dispatchEventChanged is false.
-                c.Fill(True, dt)
+                c.Fill( _
+                    fireLoadingEvent:=True, _
+                    dispatchEventChanged:=False, _
+                    data:=dt _
+                    )
             End If
 
             BaseDataEntityCollection(Of FacturePaiementMuse).DisconnectDataProcessingEvents(c, w, handler)
@@ -164,7 +168,11 @@ Namespace Objets
             If (dt Is Nothing) Then
                 c = Nothing
             Else
-                c.Fill(True, dt)
+                c.Fill( _
+                    fireLoadingEvent:=True, _
+                    dispatchEventChanged:=False, _
+                    data:=dt _
+                    )
             End If
 
             BaseDataEntityCollection(Of FacturePaiementMuse).DisconnectDataProcessingEvents(c, w, handler)
@@ -193,7 +201,11 @@ Namespace Objets
             If (dt Is Nothing) Then
                 c = Nothing
             Else
-                c.Fill(True, dt)
+                c.Fill( _
+                    fireLoadingEvent:=True, _
+                    dispatchEventChanged:=False, _
+                    data:=dt _
+                    )
             End If
 
             BaseDataEntityCollection(Of FacturePaiementMuse).DisconnectDataProcessingEvents(c, w, handler)

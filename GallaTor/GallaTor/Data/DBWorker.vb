@@ -289,9 +289,12 @@ Namespace GallaTor.Data
 			Return Me.ExecuteNonQuery(Nothing, commandType, commandText, parameters)
 		End Function
 
+		''' <summary>
+		''' <paramref name="handler"/> reçoit les événements de la commande (début, fin ou erreur).
+		''' </summary>
 		Public Function ExecuteNonQuery(ByVal handler As EventHandler(Of DataProcessingEventArgs), ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray parameters As DbParameter()) As QueryResult
 			Dim failure As Exception = Nothing
-			Dim count As Integer = Me.Execute(Of Integer)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteNonQuery(), failure)
+			Dim count As Integer = Me.WithHandler(handler, Function() Me.Execute(Of Integer)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteNonQuery(), failure))
 
 			If (failure IsNot Nothing) Then Return New QueryResult(False, -1, failure)
 			Return New QueryResult(True, count, Nothing)
@@ -411,9 +414,12 @@ Namespace GallaTor.Data
 			Return Me.ExecuteScalar(Nothing, commandType, commandText, parameters)
 		End Function
 
+		''' <summary>
+		''' <paramref name="handler"/> reçoit les événements de la commande (début, fin ou erreur).
+		''' </summary>
 		Public Function ExecuteScalar(ByVal handler As EventHandler(Of DataProcessingEventArgs), ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray parameters As DbParameter()) As Object
 			Dim failure As Exception = Nothing
-			Return Me.Execute(Of Object)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteScalar(), failure)
+			Return Me.WithHandler(handler, Function() Me.Execute(Of Object)(commandType, commandText, parameters, Function(cmd) cmd.ExecuteScalar(), failure))
 		End Function
 
 		''' <summary>
@@ -543,6 +549,19 @@ Namespace GallaTor.Data
 					If (ownConnection IsNot Nothing) Then ownConnection.Dispose()
 				End Try
 			End SyncLock
+		End Function
+
+		''' <summary>
+		''' Exécute <paramref name="run"/> avec <paramref name="handler"/> relié aux événements de requête
+		''' du worker (une seule fois s'il l'est déjà, par une collection).
+		''' </summary>
+		Private Function WithHandler(Of T)(ByVal handler As EventHandler(Of DataProcessingEventArgs), ByVal run As Func(Of T)) As T
+			DataProcessingEventsConnector.Connect(Me, handler)
+			Try
+				Return run()
+			Finally
+				DataProcessingEventsConnector.Disconnect(Me, handler)
+			End Try
 		End Function
 
 		Private Sub NotifyLoaded(ByVal handler As EventHandler(Of DataProcessingEventArgs), ByVal rowCount As Integer)

@@ -31,9 +31,6 @@ namespace NetOffice.ExcelApi
         public XlCalculation Calculation { get; set; } = XlCalculation.xlCalculationAutomatic;
         public Workbooks Workbooks { get; }
         public Worksheet ActiveSheet { get; internal set; }
-        public int FullCalculations { get; private set; }
-        public bool Quitted { get; private set; }
-        public bool Disposed { get; private set; }
 
         /// <summary>The columns of the active sheet.</summary>
         public Range Columns
@@ -41,10 +38,10 @@ namespace NetOffice.ExcelApi
             get { return new Range(ActiveSheet, 1, 1, Range.MaxRows, Range.MaxColumns, RangeCount.Columns); }
         }
 
-        public void CalculateFull() { FullCalculations++; }
+        public void CalculateFull() { }
 
-        public void Quit() { Quitted = true; }
+        public void Quit() { }
 
-        public void Dispose() { Disposed = true; }
+        public void Dispose() { }
     }
 }

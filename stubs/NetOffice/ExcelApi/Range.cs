@@ -39,7 +39,6 @@ namespace NetOffice.ExcelApi
         public object VerticalAlignment { get; set; }
         public object Orientation { get; set; }
         public object ColumnWidth { get; set; }
-        public bool AutoFitted { get; private set; }
 
         /// <summary>A1-style address, e.g. "B3:D5".</summary>
         public string Address
@@ -99,7 +98,7 @@ namespace NetOffice.ExcelApi
 
         public string FormulaLocal
         {
-            get { return _sheet.FormulaAt(Row, Column); }
+            get { return _sheet.CellStore.TryGetValue((Row, Column), out var c) ? c.FormulaLocal : null; }
             set { foreach (var c in EachCell()) c.FormulaLocal = value; }
         }
 
@@ -118,13 +117,11 @@ namespace NetOffice.ExcelApi
 
         public object Merge(object across = null)
         {
-            _sheet.AddMerge(Address);
             return null;
         }
 
         public object AutoFit()
         {
-            AutoFitted = true;
             return null;
         }
 

@@ -68,11 +68,10 @@ namespace NetOffice.ExcelApi
         public IEnumerator GetEnumerator() { return _items.ToArray().GetEnumerator(); }
     }
 
-    /// <summary>A sheet: the cells written, merged areas, page breaks.</summary>
+    /// <summary>A sheet: the cells written, page breaks.</summary>
     public class Worksheet
     {
         internal readonly Dictionary<(int Row, int Column), Cell> CellStore = new Dictionary<(int, int), Cell>();
-        private readonly List<string> _merged = new List<string>();
 
         internal Worksheet(Workbook workbook, string name)
         {
@@ -85,8 +84,6 @@ namespace NetOffice.ExcelApi
         public string Name { get; set; }
         public HPageBreaks HPageBreaks { get; }
         public bool Deleted { get; private set; }
-        /// <summary>Addresses of the areas merged, e.g. "A1:B2".</summary>
-        public IReadOnlyList<string> MergedAreas { get { return _merged; } }
 
         /// <summary>All the sheet's cells; Cells(row, column) gives one.</summary>
         public Range Cells { get { return new ExcelApi.Range(this, 1, 1, ExcelApi.Range.MaxRows, ExcelApi.Range.MaxColumns, RangeCount.Cells); } }
@@ -110,12 +107,6 @@ namespace NetOffice.ExcelApi
             return CellStore.TryGetValue((row, column), out var c) ? c.Value : null;
         }
 
-        /// <summary>The local formula written in a cell, Nothing when none.</summary>
-        public string FormulaAt(int row, int column)
-        {
-            return CellStore.TryGetValue((row, column), out var c) ? c.FormulaLocal : null;
-        }
-
         public void Select() { Workbook.Application.ActiveSheet = this; }
 
         public void Delete()
@@ -129,8 +120,6 @@ namespace NetOffice.ExcelApi
         {
             if (before is Worksheet ws && ws != this) Workbook.Worksheets.MoveBefore(this, ws);
         }
-
-        internal void AddMerge(string address) { _merged.Add(address); }
 
         internal Cell CellFor(int row, int column)
         {

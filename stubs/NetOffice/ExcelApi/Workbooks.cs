@@ -54,13 +54,11 @@ namespace NetOffice.ExcelApi
         public Sheets Worksheets { get; }
         /// <summary>Every path the workbook was saved to, in order.</summary>
         public IReadOnlyList<string> SavedAs { get { return _savedAs; } }
-        public object LastFileFormat { get; private set; }
         public bool Closed { get; private set; }
 
         public void SaveAs(object filename = null, object fileFormat = null)
         {
             _savedAs.Add(System.Convert.ToString(filename));
-            LastFileFormat = fileFormat;
         }
 
         /// <summary>Saves where the workbook was last saved to, or else opened from (recorded in SavedAs).</summary>

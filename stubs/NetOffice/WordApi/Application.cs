@@ -27,6 +27,8 @@ namespace NetOffice.WordApi
         }
 
         public bool Visible { get; set; }
+        /// <summary>The printer Word prints on (set by the program, recorded only).</summary>
+        public string ActivePrinter { get; set; }
         public Documents Documents { get; }
         /// <summary>Print jobs still spooling: this stand-in prints at once, so always 0.</summary>
         public int BackgroundPrintingStatus { get { return 0; } }

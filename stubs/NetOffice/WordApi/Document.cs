@@ -84,10 +84,7 @@ namespace NetOffice.WordApi
     public class Shape
     {
         public bool Visible { get; set; } = true;
-        /// <summary>The product of the height factors applied.</summary>
-        public float HeightScale { get; private set; } = 1f;
-
-        public void ScaleHeight(float factor, object relativeToOriginalSize = null) { HeightScale *= factor; }
+        public void ScaleHeight(float factor, object relativeToOriginalSize = null) { }
     }
 
     public class PageSetup

@@ -251,6 +251,30 @@ Namespace GallaTor.Winforms.Krypton.Forms
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Asks the user which of the documents of <paramref name="e"/> to print (all checked at first);
+        ''' the task is cancelled when the user cancels or keeps none.
+        ''' </summary>
+        Public Sub ShowChooseOptions(ByVal e As ChooseOptionsEventArgs)
+            If e Is Nothing Then Throw New ArgumentNullException(NameOf(e))
+            Using dlg As New Form With {.Text = "Documents à imprimer", .FormBorderStyle = FormBorderStyle.FixedDialog, .MinimizeBox = False, .MaximizeBox = False, .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterParent}
+                Dim liste As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True}
+                For Each document As String In e.Documents
+                    liste.Items.Add(document, True)
+                Next
+                Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
+                Dim annuler As New Button With {.Text = "Annuler", .DialogResult = DialogResult.Cancel}
+                Dim boutons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
+                boutons.Controls.AddRange({annuler, ok})
+                dlg.Controls.AddRange({liste, boutons})
+                dlg.AcceptButton = ok
+                dlg.CancelButton = annuler
+                Dim accepte As Boolean = (dlg.ShowDialog(Me) = DialogResult.OK)
+                e.Documents.RemoveAll(Function(d) Not liste.CheckedItems.Contains(d))
+                e.Cancel = Not accepte OrElse e.Documents.Count = 0
+            End Using
+        End Sub
+
         ''' <summary>The answer of the print dialog.</summary>
         Private NotInheritable Class ChoixImprimante
             Implements IUserChoosePrinter
@@ -383,10 +407,11 @@ Namespace GallaTor.Winforms.Krypton.Forms
             End Select
         End Sub
 
-        ''' <summary>Shows the data-processing events of <paramref name="source"/> in this form.</summary>
+        ''' <summary>Shows the data-processing events of <paramref name="source"/> in this form, and the choices (printer, documents) it asks for.</summary>
         Public Sub ConnectBaseFormEvents(ByVal source As IDataProcesssingEvents)
             If source Is Nothing Then Return
             AddHandler source.DataProcessingEventOccured, AddressOf HandleBaseFormEvents
+            ConnectChoixEvents(TryCast(source, IUserInterfaceEvents), True)
         End Sub
 
         ''' <summary>Sends the requests of <paramref name="control"/> (cursor, status) to this form, wherever the control is hosted.</summary>
@@ -403,12 +428,25 @@ Namespace GallaTor.Winforms.Krypton.Forms
         Public Sub DisconnectBaseFormEvents(ByVal source As IDataProcesssingEvents)
             If source Is Nothing Then Return
             RemoveHandler source.DataProcessingEventOccured, AddressOf HandleBaseFormEvents
+            ConnectChoixEvents(TryCast(source, IUserInterfaceEvents), False)
+        End Sub
+
+        ''' <summary>Shows in this form the printer and documents choices <paramref name="ui"/> asks for.</summary>
+        Private Sub ConnectChoixEvents(ByVal ui As IUserInterfaceEvents, ByVal connect As Boolean)
+            If ui Is Nothing Then Return
+            If connect Then
+                AddHandler ui.UIChoosePrinterUI, AddressOf HandleUIChoosePrinterUI
+                AddHandler ui.UIChooseOptionsUI, AddressOf HandleUIChooseOptionsUI
+            Else
+                RemoveHandler ui.UIChoosePrinterUI, AddressOf HandleUIChoosePrinterUI
+                RemoveHandler ui.UIChooseOptionsUI, AddressOf HandleUIChooseOptionsUI
+            End If
         End Sub
 
         ''' <summary>
         ''' For a task typed otherwise: shows its data-processing events (<see cref="IDataProcesssingEvents"/>)
         ''' and what it asks of the screen (<see cref="IUserInterfaceEvents"/>: cursor, status, progress
-        ''' bar, counting) in this form; a source with neither is ignored.
+        ''' bar, counting, printer and documents choices) in this form; a source with neither is ignored.
         ''' </summary>
         Public Sub ConnectBaseFormEvents(ByVal source As Object)
             Dim dataSource As IDataProcesssingEvents = TryCast(source, IDataProcesssingEvents)
@@ -424,6 +462,7 @@ Namespace GallaTor.Winforms.Krypton.Forms
             AddHandler ui.UIProgressBarSetValue, AddressOf HandleUIProgressBarSetValue
             AddHandler ui.UIProgressBarReset, AddressOf HandleUIProgressBarReset
             AddHandler ui.UICompteElements, AddressOf HandleUICompteElements
+            If dataSource Is Nothing Then ConnectChoixEvents(ui, True)
         End Sub
 
         Public Sub DisconnectBaseFormEvents(ByVal source As Object)
@@ -440,6 +479,7 @@ Namespace GallaTor.Winforms.Krypton.Forms
             RemoveHandler ui.UIProgressBarSetValue, AddressOf HandleUIProgressBarSetValue
             RemoveHandler ui.UIProgressBarReset, AddressOf HandleUIProgressBarReset
             RemoveHandler ui.UICompteElements, AddressOf HandleUICompteElements
+            If dataSource Is Nothing Then ConnectChoixEvents(ui, False)
         End Sub
 
         Private Sub HandleUICursorSetHourglass(ByVal sender As Object, ByVal e As EventArgs)
@@ -476,6 +516,14 @@ Namespace GallaTor.Winforms.Krypton.Forms
 
         Private Sub HandleUICompteElements(ByVal sender As Object, ByVal e As EventArgs)
             CompteElements()
+        End Sub
+
+        Private Sub HandleUIChoosePrinterUI(ByVal sender As Object, ByVal e As ChoosePrinterEventArgs)
+            ShowChoosePrinter(e)
+        End Sub
+
+        Private Sub HandleUIChooseOptionsUI(ByVal sender As Object, ByVal e As ChooseOptionsEventArgs)
+            ShowChooseOptions(e)
         End Sub
 
 #End Region

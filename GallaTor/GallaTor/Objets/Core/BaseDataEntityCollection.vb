@@ -62,11 +62,24 @@ Namespace GallaTor.Objets.Core
         ''' est gardé pendant le chargement (<see cref="IsAutoValidateOnElementLoading"/>).
         ''' </summary>
         Public Overridable Sub Fill(ByVal bClearCollectionBefore As Boolean, ByVal bAutoValidateOnElementLoading As Boolean, ByVal dTable As DataTable)
+            FillRows(bClearCollectionBefore, bAutoValidateOnElementLoading, dTable, True, True)
+        End Sub
+
+        ''' <summary>
+        ''' Ajoute une entité par ligne de <paramref name="data"/> sans vider la collection : le
+        ''' chargement n'est notifié que si <paramref name="fireLoadingEvent"/> est vrai, la
+        ''' réinitialisation de la liste (ListChanged) que si <paramref name="dispatchEventChanged"/> est vrai.
+        ''' </summary>
+        Public Sub Fill(ByVal data As DataTable, ByVal fireLoadingEvent As Boolean, ByVal dispatchEventChanged As Boolean)
+            FillRows(False, False, data, fireLoadingEvent, dispatchEventChanged)
+        End Sub
+
+        Private Sub FillRows(ByVal bClearCollectionBefore As Boolean, ByVal bAutoValidateOnElementLoading As Boolean, ByVal dTable As DataTable, ByVal fireLoadingEvent As Boolean, ByVal dispatchEventChanged As Boolean)
             If dTable Is Nothing Then Throw New ArgumentNullException("dTable")
 
             Dim blockId As Guid = Guid.NewGuid()
             Dim total As Integer = dTable.Rows.Count
-            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.BeginLoadData, New BeginLoadDataEventArgs(total, blockId)))
+            If fireLoadingEvent Then OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.BeginLoadData, New BeginLoadDataEventArgs(total, blockId)))
 
             Dim raiseEvents As Boolean = RaiseListChangedEvents
             BeginMajSync()
@@ -77,17 +90,17 @@ Namespace GallaTor.Objets.Core
                 For position As Integer = 0 To total - 1
                     Dim element As T = ProcessLoadingElement(CreateItemFromDataRow(dTable.Rows(position), position))
                     If CheckElementLoading(element) Then Add(element)
-                    OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.DataLoading, New DataLoadingEventArgs(position + 1, total, blockId)))
+                    If fireLoadingEvent Then OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.DataLoading, New DataLoadingEventArgs(position + 1, total, blockId)))
                 Next
                 RaiseListChangedEvents = raiseEvents
-                If raiseEvents Then ResetBindings()
+                If raiseEvents AndAlso dispatchEventChanged Then ResetBindings()
             Finally
                 _IsAutoValidateOnElementLoading = False
                 RaiseListChangedEvents = raiseEvents
                 EndMajSync()
             End Try
 
-            OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.EndLoadData, New EndLoadDataEventArgs(blockId)))
+            If fireLoadingEvent Then OnDataProcessingEventOccured(New DataProcessingEventArgs(DataProcessingEventType.EndLoadData, New EndLoadDataEventArgs(blockId)))
         End Sub
 
         ''' <summary>

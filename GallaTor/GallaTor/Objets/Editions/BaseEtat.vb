@@ -3,6 +3,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
 Imports System.Windows.Forms
 Imports GallaTor.Data
+Imports GallaTor.Objets.Core
 Imports GallaTor.UI.Core
 
 Namespace GallaTor.Objets.Editions
@@ -14,6 +15,8 @@ Namespace GallaTor.Objets.Editions
     ''' with the drawing helpers, whose coordinates start at the top-left corner of the margins. The
     ''' last <see cref="HauteurPiedPage"/> of the height inside the margins holds the footer
     ''' (PrintBasDePage). Apercu shows the pages in a preview, Imprimer sends them to the printer given.
+    ''' The screen follows the run through the data-processing events: the check of the data as a
+    ''' query (an error when the run fails), the pages drawn as a loading.
     ''' </summary>
     Public MustInherit Class BaseEtat
         Implements IDisposable, IDataProcesssingEvents
@@ -26,6 +29,9 @@ Namespace GallaTor.Objets.Editions
         Private _CurrentPageNumber As Integer
         Private _TotalPages As Integer
         Private _DatePrint As Date
+        Private _IsExecutingQuery As Boolean
+        Private _IsDataLoading As Boolean
+        Private _BlocPages As Guid
 
         Private Shared ReadOnly _Formats As New Dictionary(Of ContentAlignment, StringFormat)
 
@@ -225,7 +231,17 @@ Namespace GallaTor.Objets.Editions
         ''' <summary>Runs <paramref name="impression"/> once the data is checked.</summary>
         Protected Overridable Sub Executer(ByVal impression As Action)
             If impression Is Nothing Then Throw New ArgumentNullException(NameOf(impression))
-            If CheckDataIsValid() Then impression()
+            Dim requete As Guid = Guid.NewGuid()
+            Dim duree As Stopwatch = Stopwatch.StartNew()
+            OnDataProcessing(DataProcessingEventType.BeginExecQuery, New BeginExecQueryEventArgs(requete, CommandType.Text, NomDocument))
+            Try
+                Dim valide As Boolean = CheckDataIsValid()
+                OnDataProcessing(DataProcessingEventType.EndExecQuery, New EndExecQueryEventArgs(requete, duree.Elapsed))
+                If valide Then impression()
+            Catch ex As Exception
+                OnDataProcessing(DataProcessingEventType.ExecQueryError, New ExecQueryErrorEventArgs(requete, NomDocument, ex))
+                Throw
+            End Try
         End Sub
 
         ''' <summary>Counts the pages again (<see cref="TotalPages"/>) on the page given.</summary>
@@ -241,6 +257,8 @@ Namespace GallaTor.Objets.Editions
             Dim m As Margins = ps.Margins
             Dim marges As New Rectangle(page.Left + m.Left, page.Top + m.Top, page.Width - m.Left - m.Right, page.Height - m.Top - m.Bottom)
             CalculerNombrePages(New EtatPrintPageEventArgs(Nothing, marges, page, ps))
+            _BlocPages = Guid.NewGuid()
+            OnDataProcessing(DataProcessingEventType.BeginLoadData, New BeginLoadDataEventArgs(_TotalPages, _BlocPages))
             OnDocumentBeginPrint(e)
         End Sub
 
@@ -261,11 +279,13 @@ Namespace GallaTor.Objets.Editions
             End Try
             e.HasMorePages = ev.HasMorePages
             e.Cancel = ev.Cancel
+            OnDataProcessing(DataProcessingEventType.DataLoading, New DataLoadingEventArgs(_CurrentPageNumber, _TotalPages, _BlocPages))
             _CurrentPageNumber += 1
         End Sub
 
         Private Sub Document_EndPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
             OnDocumentEndPrint(e)
+            OnDataProcessing(DataProcessingEventType.EndLoadData, New EndLoadDataEventArgs(_BlocPages))
         End Sub
 
 #End Region
@@ -405,15 +425,40 @@ Namespace GallaTor.Objets.Editions
 
         Public ReadOnly Property IsExecutingQuery As Boolean Implements IDataQueryExecEvents.IsExecutingQuery
             Get
-                Return False
+                Return _IsExecutingQuery
             End Get
         End Property
 
         Public ReadOnly Property IsDataLoading As Boolean Implements IDataLoading.IsDataLoading
             Get
-                Return False
+                Return _IsDataLoading
             End Get
         End Property
+
+        ''' <summary>Raises the event of <paramref name="eventType"/>, then DataProcessingEventOccured.</summary>
+        Private Sub OnDataProcessing(ByVal eventType As DataProcessingEventType, ByVal e As EventArgs)
+            Select Case eventType
+                Case DataProcessingEventType.BeginExecQuery
+                    _IsExecutingQuery = True
+                    RaiseEvent BeginExecQuery(Me, DirectCast(e, BeginExecQueryEventArgs))
+                Case DataProcessingEventType.EndExecQuery
+                    _IsExecutingQuery = False
+                    RaiseEvent EndExecQuery(Me, DirectCast(e, EndExecQueryEventArgs))
+                Case DataProcessingEventType.ExecQueryError
+                    _IsExecutingQuery = False
+                    _IsDataLoading = False
+                    RaiseEvent ExecQueryError(Me, DirectCast(e, ExecQueryErrorEventArgs))
+                Case DataProcessingEventType.BeginLoadData
+                    _IsDataLoading = True
+                    RaiseEvent BeginLoadData(Me, DirectCast(e, BeginLoadDataEventArgs))
+                Case DataProcessingEventType.DataLoading
+                    RaiseEvent DataLoading(Me, DirectCast(e, DataLoadingEventArgs))
+                Case DataProcessingEventType.EndLoadData
+                    _IsDataLoading = False
+                    RaiseEvent EndLoadData(Me, DirectCast(e, EndLoadDataEventArgs))
+            End Select
+            RaiseEvent DataProcessingEventOccured(Me, New DataProcessingEventArgs(eventType, e))
+        End Sub
 
 #End Region
 

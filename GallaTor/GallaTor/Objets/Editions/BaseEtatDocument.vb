@@ -80,9 +80,10 @@ Namespace GallaTor.Objets.Editions
             Return e
         End Function
 
-        ''' <summary>Prints NombreExemplaires copies of the report.</summary>
+        ''' <summary>Prints NombreExemplaires copies of the report, none when the printing is switched off (ApplicationContext.PrintingEnabled).</summary>
         Public Sub PrintOut()
             Dim rpt As BaseEtat = RequireEtat()
+            If Not GallaTor.Config.ApplicationContext.PrintingEnabled Then Return
             For i As Integer = 1 To NombreExemplaires
                 rpt.Imprimer()
             Next

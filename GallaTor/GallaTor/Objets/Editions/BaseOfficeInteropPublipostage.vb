@@ -162,8 +162,8 @@ Namespace GallaTor.Objets.Editions
         End Function
 
         ''' <summary>
-        ''' Whether the user chooses the options of a printing (the screen's options dialog) before it
-        ''' starts (no by default).
+        ''' Whether the user chooses the groups of documents to print (the screen's options dialog)
+        ''' before a printing starts (no by default).
         ''' </summary>
         Protected Overridable ReadOnly Property AllowChooseDocuments As Boolean
             Get
@@ -423,14 +423,16 @@ Namespace GallaTor.Objets.Editions
         End Sub
 
         ''' <summary>
-        ''' Prints the documents for each selected entity and records them in the history; the
-        ''' entities printed are unselected.
+        ''' Prints the documents for each selected entity (with AllowChooseDocuments, the groups the
+        ''' user keeps) and records them in the history; the entities printed are unselected.
         ''' </summary>
         Public Sub Print(ByVal avecSuiviReponse As Boolean, ByVal choosePrinter As Boolean, ByVal ePrinter As ChoosePrinterEventArgs) Implements IBasePublipostage.Print
             Dim entities As List(Of TEntity) = _Items.SelectedItems
             If entities.Count = 0 Then Return
+            Dim options As ChooseOptionsEventArgs = Nothing
             If AllowChooseDocuments Then
-                Dim options As New ChooseOptionsEventArgs()
+                options = New ChooseOptionsEventArgs()
+                options.Documents.AddRange(LoadGroupes(ModeEditionDocument.Edition1).Select(Function(g) g.Titre))
                 ParentChooseOptions(options)
                 If options.Cancel Then Return
             End If
@@ -438,6 +440,7 @@ Namespace GallaTor.Objets.Editions
             RunPrinting(entities.Count,
                         Function(entity As TEntity, application As WordApplication)
                             For Each groupe In LoadGroupes(ModeEditionDocument.Edition1)
+                                If options IsNot Nothing AndAlso Not options.Documents.Contains(groupe.Titre) Then Continue For
                                 If Not SaveEdition(groupe.CreerEditionInitiale(entity, _ModeElements, avecSuiviReponse)) Then Return False
                                 PrintDocuments(groupe, entity, ModeEditionDocument.Edition1, Nothing, application)
                             Next
@@ -549,7 +552,7 @@ Namespace GallaTor.Objets.Editions
 
         ''' <summary>
         ''' Runs <paramref name="printElement"/> for each element with the progress bar of the
-        ''' screen and one Word session; stops at the first element that fails.
+        ''' screen and one Word session on the printer chosen; stops at the first element that fails.
         ''' </summary>
         Private Sub RunPrinting(Of TElement)(ByVal total As Integer, ByVal printElement As Func(Of TElement, WordApplication, Boolean), ByVal elements As IEnumerable(Of TElement), ByVal ePrinter As ChoosePrinterEventArgs)
             _IsPrinting = True
@@ -566,6 +569,7 @@ Namespace GallaTor.Objets.Editions
                         If application IsNot Nothing Then application.Dispose()
                         application = WordApplication.NewInstance()
                         application.OpenApplication(OpenExternalApplicationOnEachElement)
+                        If ePrinter IsNot Nothing AndAlso Not String.IsNullOrEmpty(ePrinter.NewPrinter) Then application.ActivePrinter = ePrinter.NewPrinter
                     End If
                     If Not printElement(element, application) Then Exit For
                     position += 1
@@ -602,9 +606,9 @@ Namespace GallaTor.Objets.Editions
             _GroupesCharges.Clear()
         End Sub
 
-        ''' <summary>Stores a new history entry (none when the group keeps no history).</summary>
+        ''' <summary>Stores a new history entry (none when the group keeps no history or the history is switched off).</summary>
         Private Shared Function SaveEdition(ByVal edit As IEditHisto) As Boolean
-            If edit Is Nothing Then Return True
+            If edit Is Nothing OrElse Not GallaTor.Config.ApplicationContext.HistorisationEnabled Then Return True
             Dim entity As IEntitySaveSupport = TryCast(edit, IEntitySaveSupport)
             Return entity Is Nothing OrElse entity.SaveToDatabase()
         End Function

@@ -110,10 +110,12 @@ Namespace GallaTor.Objets.Editions
 
         ''' <summary>
         ''' Prints NombreExemplaires copies, first waiting (when WaitOnEmptyPrintPool) until Word has
-        ''' spooled its previous jobs, WaitDuration at a time and MaxWaitDuration at most.
+        ''' spooled its previous jobs, WaitDuration at a time and MaxWaitDuration at most; nothing
+        ''' when the printing is switched off (ApplicationContext.PrintingEnabled).
         ''' </summary>
         Public Sub PrintOut()
             Dim doc As WordDocument = RequireDocument()
+            If Not GallaTor.Config.ApplicationContext.PrintingEnabled Then Return
             If WaitOnEmptyPrintPool Then
                 Dim attente As Integer = 0
                 Do While _Application.BackgroundPrintingStatus > 0 AndAlso attente < MaxWaitDuration

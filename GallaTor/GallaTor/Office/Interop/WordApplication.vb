@@ -38,6 +38,13 @@ Namespace GallaTor.Office.Interop
             End Get
         End Property
 
+        ''' <summary>The printer Word prints on.</summary>
+        Public WriteOnly Property ActivePrinter As String
+            Set(value As String)
+                Application.ActivePrinter = value
+            End Set
+        End Property
+
         Public Function NewDocument() As WordDocument
             Return New WordDocument(Application.Documents.Add())
         End Function

@@ -1,0 +1,19 @@
+Imports Xunit.Abstractions
+Imports Xunit.Sdk
+
+<Assembly: TestFramework("Lordaren.Tests.LocalServersTestFramework", "Lordaren.Tests")>
+
+''' <summary>
+''' Runs every test with its servers redirected to this machine, as the programs' RedirectedHost
+''' setting does, before any test builds a context: no test names the servers written in
+''' ContexteExecutionBuilder.
+''' </summary>
+Public NotInheritable Class LocalServersTestFramework
+    Inherits XunitTestFramework
+
+    Public Sub New(messageSink As IMessageSink)
+        MyBase.New(messageSink)
+        GallaTor.Common.ServerInformation.RedirectedHost = "localhost"
+    End Sub
+
+End Class
