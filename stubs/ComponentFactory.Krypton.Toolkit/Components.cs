@@ -183,7 +183,7 @@ namespace ComponentFactory.Krypton.Toolkit
     /// <summary>The header's buttons; the header group shows each one added.</summary>
     public class ButtonSpecCollection : System.Collections.ObjectModel.Collection<ButtonSpecHeaderGroup>
     {
-        internal event EventHandler Changed;
+        internal event Action<ButtonSpecHeaderGroup> Added;
 
         public void AddRange(IEnumerable<ButtonSpecHeaderGroup> specs)
         {
@@ -193,7 +193,7 @@ namespace ComponentFactory.Krypton.Toolkit
         protected override void InsertItem(int index, ButtonSpecHeaderGroup item)
         {
             base.InsertItem(index, item);
-            Changed?.Invoke(this, EventArgs.Empty);
+            Added?.Invoke(item);
         }
     }
 

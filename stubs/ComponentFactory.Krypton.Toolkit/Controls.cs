@@ -214,28 +214,24 @@ namespace ComponentFactory.Krypton.Toolkit
             Controls.Add(Panel);
             Controls.Add(_header);
             Controls.Add(_secondary);
-            ButtonSpecs.Changed += (s, e) => ShowButtonSpecs();
+            ButtonSpecs.Added += ShowButtonSpec;
         }
 
-        /// <summary>Shows each button spec as a button at the right of the primary header, following its Visible and Enabled.</summary>
-        private void ShowButtonSpecs()
+        /// <summary>Shows a button spec as a button at the right of the primary header, following its Visible and Enabled.</summary>
+        private void ShowButtonSpec(ButtonSpecHeaderGroup spec)
         {
-            _header.Controls.Clear();
-            foreach (ButtonSpecHeaderGroup spec in ButtonSpecs)
+            Button button = new Button { Dock = DockStyle.Right, AutoSize = true, FlatStyle = FlatStyle.Flat, Name = spec.UniqueName };
+            EventHandler show = (s, e) =>
             {
-                Button button = new Button { Dock = DockStyle.Right, AutoSize = true, FlatStyle = FlatStyle.Flat, Name = spec.UniqueName };
-                EventHandler show = (s, e) =>
-                {
-                    button.Text = spec.Text;
-                    button.Image = spec.Image;
-                    button.Visible = spec.Visible;
-                    button.Enabled = spec.Enabled != ButtonEnabled.False;
-                };
-                show(null, EventArgs.Empty);
-                spec.Changed += show;
-                button.Click += (s, e) => spec.PerformClick();
-                _header.Controls.Add(button);
-            }
+                button.Text = spec.Text;
+                button.Image = spec.Image;
+                button.Visible = spec.Visible;
+                button.Enabled = spec.Enabled != ButtonEnabled.False;
+            };
+            show(null, EventArgs.Empty);
+            spec.Changed += show;
+            button.Click += (s, e) => spec.PerformClick();
+            _header.Controls.Add(button);
         }
 
         public KryptonGroupPanel Panel { get; }

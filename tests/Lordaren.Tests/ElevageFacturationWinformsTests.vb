@@ -17,10 +17,6 @@ Imports FF = Lordaren.Facturation.Winforms.Krypton
 <Collection("MajIC")>
 Public Class ElevageFacturationWinformsTests
 
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
-    End Function
-
     ''' <summary>True when the failure comes from a data worker of the databases, created without execution context.</summary>
     Private Shared Function ReachedAServer(ex As Exception) As Boolean
         Return ex.ToString().Contains("DataWorker.NewInstance")
@@ -29,7 +25,7 @@ Public Class ElevageFacturationWinformsTests
     ''' <summary>Runs the screen's Load handlers; a server they reach stops them there.</summary>
     Private Shared Sub Load(form As Form)
         Try
-            GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
+            Raise(form, "OnLoad")
         Catch ex As Reflection.TargetInvocationException When ReachedAServer(ex)
         End Try
     End Sub

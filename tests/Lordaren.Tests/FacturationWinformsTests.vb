@@ -29,13 +29,6 @@ Public Class FacturationWinformsTests
         Return New Organisme With {.IdOrganisme = "CAIAE", .LibelleCourt = "CAIA"}
     End Function
 
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
-    End Function
-
-    Private Shared Sub Click(button As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
-    End Sub
 
 #End Region
 
@@ -158,9 +151,9 @@ Public Class FacturationWinformsTests
         Dim shown = MessagesShown(
             Sub()
                 Using dialog As New Forms.Compta.CreerDemFact(FactureCollection.NewInstance(), New RefFacturationDivers("FATYFA", "P", "Prélèvement"), New Annee(2024), New Annee(2024), Organisme(), New NoEditionWorker())
-                    Click(Find(Of Button)(dialog, "Btn_Creer"))
+                    Raise(Find(Of Button)(dialog, "Btn_Creer"), "OnClick")
                     Find(Of LabeledTextBox)(dialog, "txtLibelleObjet").Text = "Cotisations 2024"
-                    Click(Find(Of Button)(dialog, "Btn_Creer"))
+                    Raise(Find(Of Button)(dialog, "Btn_Creer"), "OnClick")
                 End Using
             End Sub)
         Assert.Equal({"Création impossible | L'objet de la demande de facturation doit être renseigné.",

@@ -59,15 +59,6 @@ Public Class MenuDeadEndsTests
         instance.SetValue(Nothing, dic)
     End Sub
 
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
-    End Function
-
-    ''' <summary>Runs the control's handler of Load or Click as the window would (a hidden window takes no click).</summary>
-    Private Shared Sub Raise(target As Control, method As String)
-        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
-    End Sub
-
 #End Region
 
     ''' <summary>Each screen's organisation list holds the organisations the user is allowed.</summary>

@@ -15,17 +15,13 @@ Imports FC = Lordaren.Facturation.Winforms.Krypton.Forms.Compta
 <Collection("MajIC")>
 Public Class MiseFacturationRechNumComptaTests
 
-    Private Shared Function Find(Of T As Control)(form As Control, name As String) As T
-        Return DirectCast(form.Controls.Find(name, True).Single(), T)
-    End Function
-
     ''' <summary>Runs <paramref name="action"/> as a user whose registration (rights, organisations) is already read.</summary>
     Private Shared Sub AsRegisteredUser(action As Action)
         WinformsKryptonTests.AsUser(MenuDeadEndsTests.RegisteredLordarenUser(), action)
     End Sub
 
     Private Shared Sub Click(form As Control, name As String)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Find(Of Control)(form, name), {EventArgs.Empty})
+        Raise(Find(Of Control)(form, name), "OnClick")
     End Sub
 
     ''' <summary>

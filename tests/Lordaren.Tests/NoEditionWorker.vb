@@ -26,6 +26,16 @@ End Class
 ''' <summary>The screens' tests build each screen up to its first call to a server.</summary>
 Friend Module ScreenBuilding
 
+    ''' <summary>The control named <paramref name="name"/> among those of <paramref name="parent"/>, at any depth.</summary>
+    Friend Function Find(Of T As System.Windows.Forms.Control)(parent As System.Windows.Forms.Control, name As String) As T
+        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>Runs the control's handler of Load or Click (OnLoad, OnClick …) as the window would (a hidden window takes no click).</summary>
+    Friend Sub Raise(target As System.Windows.Forms.Control, method As String)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>The exception comes from the data layer: a worker of a database, or the SQL Server client it opens.</summary>
     Friend Function ReachedServer(ex As Exception) As Boolean
         Dim text As String = ex.ToString()

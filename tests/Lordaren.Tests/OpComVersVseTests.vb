@@ -48,7 +48,7 @@ Public Class OpComVersVseTests
             Dim shown As List(Of String) = ScreenBuilding.MessagesShown(
                 Sub()
                     Using form As New OpComVersVse()
-                        form.GetType().GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
+                        Raise(form, "OnLoad")
                         Run(form, "Rechercher")
                         Dim grid = CType(form.Controls.Find("dGrid_Fichiers", False).Single(), DataGridView)
                         CType(CType(grid.DataSource, BindingSource).DataSource, FichierOpComCollection).SelectAll()

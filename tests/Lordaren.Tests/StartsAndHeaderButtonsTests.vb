@@ -38,7 +38,7 @@ Public Class StartsAndHeaderButtonsTests
 
             spec.Enabled = ButtonEnabled.True
             ' The click as the button raises it (PerformClick also asks the window to take the focus).
-            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
+            Raise(button, "OnClick")
             Assert.Equal(1, clicks)
 
             spec.Visible = False
