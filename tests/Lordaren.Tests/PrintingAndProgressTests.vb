@@ -179,12 +179,6 @@ Public Class PrintingAndProgressTests
         Return titles
     End Function
 
-    Private Shared Sub SetContexte()
-        If LordarenSqlServerWorker.Contexte Is Nothing Then
-            LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
-        End If
-    End Sub
-
 #End Region
 
     <Fact>

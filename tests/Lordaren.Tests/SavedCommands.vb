@@ -11,9 +11,7 @@ Friend Module SavedCommands
 
     ''' <summary>Runs <paramref name="save"/> in the execution context of the programs and gives the journal's lines.</summary>
     Friend Function CommandsSent(save As Action) As String
-        If LordarenSqlServerWorker.Contexte Is Nothing Then
-            LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
-        End If
+        SetContexte()
         Dim journal As String = IO.Path.Combine(IO.Path.GetTempPath(), "saved-commands-" & Guid.NewGuid().ToString("N") & ".log")
         DataAccessSpy.FileName = journal
         Dim session As Guid = DataAccessSpy.BeginLogging("save", False)
@@ -28,5 +26,12 @@ Friend Module SavedCommands
         IO.File.Delete(journal)
         Return text
     End Function
+
+    ''' <summary>Gives the data layer the execution context of the programs, when no test has set one yet.</summary>
+    Friend Sub SetContexte()
+        If LordarenSqlServerWorker.Contexte Is Nothing Then
+            LordarenSqlServerWorker.Contexte = ContexteExecutionBuilder.GetContexte(SiteExecProg.Home, ModeExecProg.NORMAL, False, False)
+        End If
+    End Sub
 
 End Module
