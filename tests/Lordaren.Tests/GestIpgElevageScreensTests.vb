@@ -4,7 +4,7 @@ Imports FC = Lordaren.Facturation.Winforms.Krypton.Forms.CompteTiers
 Imports EF = Lordaren.Elevage.Winforms.Krypton.Forms
 
 ''' <summary>
-''' The livestock screens that GestIpg's menu opens (issue 13), up to their first call to a server.
+''' The livestock screens that GestIpg's menu opens, up to their first call to a server.
 ''' </summary>
 <Collection("MajIC")>
 Public Class GestIpgElevageScreensTests

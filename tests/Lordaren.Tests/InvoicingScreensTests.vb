@@ -8,7 +8,7 @@ Imports Lordaren.Facturation.Winforms.Krypton
 Imports Lordaren.Progs.Objets.Security
 
 ''' <summary>
-''' The invoicing requests, order batches and cattle movements check screens that GestIpg's menu opens (issue 13), up to their
+''' The invoicing requests, order batches and cattle movements check screens that GestIpg's menu opens, up to their
 ''' first call to a server.
 ''' </summary>
 <Collection("MajIC")>

@@ -9,8 +9,8 @@ Imports Lordaren.InterServices.Objets
 Imports Lordaren.Progs.Objets.Security
 
 ''' <summary>
-''' Issue 19, items 1 to 3: the organisation lists of the requests, order batches and movements check
-''' screens, the titles window of a request, and the movements of circulation documents.
+''' The requests, order batches and movements check screens list the organisations the user is allowed;
+''' a request's "Mise à jour des titres" opens its titles window; the stock of circulation documents records movements.
 ''' </summary>
 <Collection("MajIC")>
 Public Class MenuDeadEndsTests

@@ -10,7 +10,7 @@ Imports FC = Lordaren.Facturation.Winforms.Krypton.Forms.Compta
 
 ''' <summary>
 ''' The screens "Mise en facturation des cotisations" and "Recherche des n° compta." that GestIpg's menu
-''' opens (issue 17), through their job up to its first call to a server.
+''' opens, through their job up to its first call to a server.
 ''' </summary>
 <Collection("MajIC")>
 Public Class MiseFacturationRechNumComptaTests

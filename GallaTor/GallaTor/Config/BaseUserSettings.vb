@@ -15,6 +15,7 @@ Namespace GallaTor.Config
 			Dim fileName As String = TryCast(ApplicationContext.GetContextValue(fileNameContextKey), String)
 			If String.IsNullOrEmpty(fileName) Then
 				Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData, Environment.SpecialFolderOption.Create)
+				Directory.CreateDirectory(folder)
 				fileName = Path.Combine(folder, New ProgramInfo().Name & ".ini")
 			End If
 			_Ini = New IniFile(fileName, Not File.Exists(fileName))
