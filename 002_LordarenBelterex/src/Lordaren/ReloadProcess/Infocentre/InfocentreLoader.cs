@@ -957,8 +957,9 @@ public sealed partial class InfocentreLoader : IDisposable
 
     /// <summary>
     /// Runs one source query against the remote server chosen by the instruction's connection code
-    /// and loads every returned row. IOExceptions are retried up to MaxIOExceptionRetries times
-    /// with RetryWaitTime between attempts, and any other exception fails the instruction at once.
+    /// and loads every returned row. IOExceptions raised before any row is read are retried up to
+    /// MaxIOExceptionRetries times with RetryWaitTime between attempts, and any other exception
+    /// fails the instruction at once.
     /// </summary>
     private async Task<IcResult> MajInstructionSqlAsync(DapperDBWorker dbSql, Instruction instr, Table tbl, Element elem, UserId userId, CancellationToken cancellationToken)
     {
@@ -1035,6 +1036,7 @@ public sealed partial class InfocentreLoader : IDisposable
         {
             // boucle si IO exception
             int bContinue = 0;
+            bool readStarted = false;
             try
             {
                 if (dbSettings is null)
@@ -1047,11 +1049,15 @@ public sealed partial class InfocentreLoader : IDisposable
                     switch (elem.ModeRechargement)
                     {
                         case ModeRechargement.Transactionnel:
-                            icResult = ModeTrans_ReadInfocentre(dbSql, read.ExecuteReader(sqlCmdChargement), tbl, instr);
+                            var mirTransReader = read.ExecuteReader(sqlCmdChargement);
+                            readStarted = true;
+                            icResult = ModeTrans_ReadInfocentre(dbSql, mirTransReader, tbl, instr);
                             break;
 
                         case ModeRechargement.NonTransactionnel:
-                            icResult = ModeLot_ReadInfocentre(read.ExecuteReader(sqlCmdChargement), tbl, instr);
+                            var mirLotReader = read.ExecuteReader(sqlCmdChargement);
+                            readStarted = true;
+                            icResult = ModeLot_ReadInfocentre(mirLotReader, tbl, instr);
                             break;
 
                         case ModeRechargement.None:
@@ -1070,11 +1076,15 @@ public sealed partial class InfocentreLoader : IDisposable
                     switch (elem.ModeRechargement)
                     {
                         case ModeRechargement.Transactionnel:
-                            icResult = ModeTrans_ReadInfocentre(dbSql, infoDataWorker.ExecuteReader(sqlCmdChargement), tbl, instr);
+                            var icTransReader = infoDataWorker.ExecuteReader(sqlCmdChargement);
+                            readStarted = true;
+                            icResult = ModeTrans_ReadInfocentre(dbSql, icTransReader, tbl, instr);
                             break;
 
                         case ModeRechargement.NonTransactionnel:
-                            icResult = ModeLot_ReadInfocentre(infoDataWorker.ExecuteReader(sqlCmdChargement), tbl, instr);
+                            var icLotReader = infoDataWorker.ExecuteReader(sqlCmdChargement);
+                            readStarted = true;
+                            icResult = ModeLot_ReadInfocentre(icLotReader, tbl, instr);
                             break;
 
                         case ModeRechargement.None:
@@ -1085,7 +1095,7 @@ public sealed partial class InfocentreLoader : IDisposable
                 }
 
             }
-            catch (IOException ioEx)
+            catch (IOException ioEx) when (!readStarted)
             {
                 exEx = ioEx;
                 bContinue = 1;
