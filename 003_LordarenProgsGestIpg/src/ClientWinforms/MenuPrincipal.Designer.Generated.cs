@@ -280,15 +280,15 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_CotisationECB_Quarelia_Click(object sender, EventArgs e)
         {
-            // The using block disposes the extractor when the block exits, which is right after
-            // the non-blocking Show call returns.
-            using (var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.Quarelia.CotisationEcbQuareliaWinformsExtractor())
+            // The extractor is disposed when the extraction window closes, because the
+            // non-blocking Show call returns while the window is still open.
+            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.Quarelia.CotisationEcbQuareliaWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
             {
-                new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
-                {
-                    MdiParent = this,
-                }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-            }
+                MdiParent = this,
+            };
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
         /// <summary>
@@ -297,26 +297,26 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_CotisationECB_67_Click(object sender, EventArgs e)
         {
-            using (var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.CotisationEcbWinformsExtractor())
+            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.CotisationEcbWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
             {
-                new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
-                {
-                    MdiParent = this,
-                }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-            }
+                MdiParent = this,
+            };
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
         /// <summary>
         /// This opens the GaldeNia dairy control extraction.
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_GaldeNia_Click(object sender, EventArgs e)
         {
-            using (var cotisationEcbGaldeNiaExtractor = new Lordaren.Facturation.Process.Extractions.GaldeNia.ControleLaitierGaldeNiaWinformsExtractor())
+            var cotisationEcbGaldeNiaExtractor = new Lordaren.Facturation.Process.Extractions.GaldeNia.ControleLaitierGaldeNiaWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbGaldeNiaExtractor)
             {
-                new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbGaldeNiaExtractor)
-                {
-                    MdiParent = this,
-                }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-            }
+                MdiParent = this,
+            };
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbGaldeNiaExtractor.Dispose();
+            extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
         /// <summary>
@@ -324,13 +324,13 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_FenbeLor_Click(object sender, EventArgs e)
         {
-            using (var cotisationEcbFenbeLorExtractor = new Lordaren.Facturation.Process.Extractions.FenbeLor.ControleLaitierFenbeLorWinformsExtractor())
+            var cotisationEcbFenbeLorExtractor = new Lordaren.Facturation.Process.Extractions.FenbeLor.ControleLaitierFenbeLorWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbFenbeLorExtractor)
             {
-                new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbFenbeLorExtractor)
-                {
-                    MdiParent = this,
-                }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-            }
+                MdiParent = this,
+            };
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbFenbeLorExtractor.Dispose();
+            extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
         /// <summary>
@@ -338,13 +338,13 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_Quarelia_Click(object sender, EventArgs e)
         {
-            using (var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.Quarelia.ControleLaitierQuareliaWinformsExtractor())
+            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.Quarelia.ControleLaitierQuareliaWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
             {
-                new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
-                {
-                    MdiParent = this,
-                }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-            }
+                MdiParent = this,
+            };
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
         /// <summary>
@@ -353,13 +353,13 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_DalteRio_Click(object sender, EventArgs e)
         {
-            using (var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.ControleLaitier2008WinformsExtractor())
+            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.ControleLaitier2008WinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
             {
-                new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
-                {
-                    MdiParent = this,
-                }.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
-            }
+                MdiParent = this,
+            };
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
         /// <summary>
