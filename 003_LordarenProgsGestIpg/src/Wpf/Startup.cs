@@ -26,6 +26,7 @@ namespace Lordaren.Progs.GestIpg.Wpf
         public void OnStartup(StartupEventArgs e, Window mainWindow)
         {
             mainWindow = _Host.Services.GetRequiredService<MainWindow>() ;
+            mainWindow.Show() ;
         }
     }
 }
