@@ -62,7 +62,7 @@ namespace Lordaren.Elevage.Bellemex.Repositories
 
             // GetAllAsync loads every site of the table with no filter, each followed by its own
             // address query.
-            var models = await DB.QueryAsync(sql.SqlText, cancellationToken: cancellationToken);
+            var models = await DB.QueryAsync(RewriteSqlTableName(sql.SqlText), cancellationToken: cancellationToken);
 
             await CompleteLieuGeographiqueCollectionAsync(models, cancellationToken);
 
