@@ -152,10 +152,12 @@ public sealed class SerilogFactory : ILoggerFactory
 		if (!_configs.TryGetValue(baseConfigName, out var baseConfig))
 			throw new InvalidOperationException(CB_Serilog.SerilogFactory_RegisterFromExistingConfiguration_InvalidOperationException.ToFormatInvariant(baseConfigName));
 
-		// When the base has no cached logger yet, one is built here and not stored in the cache.
+		// When the base has no cached logger yet, one is built here and cached with its factory.
 		if (!_loggers.TryGetValue(baseConfigName, out var baseLogger))
 		{
 			baseLogger = baseConfig.CreateLogger();
+			_loggers.Add(baseConfigName, baseLogger);
+			_factories.Add(baseConfigName, new SerilogLoggerFactory(baseLogger));
 		}
 
 		// Starts at Verbose so the appended configuration and the base logger decide filtering.
