@@ -60,7 +60,14 @@ public static class SerilogStartupHelpers
 		// Replaces the Console default that Create built with the prepared configuration.
 		factory.RegisterDefaultConfiguration(logConfig);
 
-		services.AddSerilog(lc => lc = logConfig);
+		services.AddSerilog(lc =>
+		{
+			lc.MinimumLevel.Verbose()
+			.MinimumLevel.Override("Microsoft", SeriL.LogEventLevel.Warning)
+			.MinimumLevel.Override("System", SeriL.LogEventLevel.Warning);
+
+			additionnalLoggerConfiguration(lc, sink, minLevel);
+		});
 
 		services.AddSingleton<CorE.Logging.ILoggerFactory>(factory);
 
