@@ -71,9 +71,9 @@ public sealed class GestIpgRuntimeSettings : IGestIpgRuntimeSettings
 
 	public bool IsRunningHome => SiteExecution == SiteExecProg.Home;
 
-	public bool IsRunningCA67 => SiteExecution == SiteExecProg.Home;
+	public bool IsRunningCA67 => SiteExecution == SiteExecProg.CA67;
 
-	public bool IsRunningCA68 => SiteExecution == SiteExecProg.Home;
+	public bool IsRunningCA68 => SiteExecution == SiteExecProg.CA68;
 
 	/// <summary>
 	/// Copies the application model and the generic password from the start token; the user and
