@@ -57,7 +57,7 @@ public interface IGestIpgRuntimeSettings : IPermissionGranting
 	/// </summary>
 	public bool IsRunningHome => SiteExecution == SiteExecProg.Home;
 
-	public bool IsRunningCA67 => SiteExecution == SiteExecProg.Home;
+	public bool IsRunningCA67 => SiteExecution == SiteExecProg.CA67;
 
-	public bool IsRunningCA68 => SiteExecution == SiteExecProg.Home;
+	public bool IsRunningCA68 => SiteExecution == SiteExecProg.CA68;
 }
