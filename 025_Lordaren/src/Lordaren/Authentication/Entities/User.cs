@@ -147,8 +147,9 @@ namespace Lordaren.Authentication.Entities
 
             // Update replaces the whole role set: any role not passed in is dropped, and an empty
             // sequence leaves the user with no roles.
+            var newRoles = roles?.ToList();
             _roles.Clear();
-            AddToRoles(roles);
+            AddToRoles(newRoles);
         }
 
 
