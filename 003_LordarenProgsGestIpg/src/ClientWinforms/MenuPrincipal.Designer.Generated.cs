@@ -292,17 +292,16 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         }
 
         /// <summary>
-        /// This opens the DalteRio ECB contribution extraction. It uses the DalteRio namespace,
-        /// whatever the local variable is named.
+        /// This opens the DalteRio ECB contribution extraction.
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_CotisationECB_67_Click(object sender, EventArgs e)
         {
-            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.CotisationEcbWinformsExtractor();
-            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
+            var cotisationEcbDalteRioExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.CotisationEcbWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbDalteRioExtractor)
             {
                 MdiParent = this,
             };
-            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbDalteRioExtractor.Dispose();
             extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
         /// <summary>
@@ -310,12 +309,12 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_GaldeNia_Click(object sender, EventArgs e)
         {
-            var cotisationEcbGaldeNiaExtractor = new Lordaren.Facturation.Process.Extractions.GaldeNia.ControleLaitierGaldeNiaWinformsExtractor();
-            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbGaldeNiaExtractor)
+            var controleLaitierGaldeNiaExtractor = new Lordaren.Facturation.Process.Extractions.GaldeNia.ControleLaitierGaldeNiaWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(controleLaitierGaldeNiaExtractor)
             {
                 MdiParent = this,
             };
-            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbGaldeNiaExtractor.Dispose();
+            extractCommandes.FormClosed += (formSender, formArgs) => controleLaitierGaldeNiaExtractor.Dispose();
             extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
@@ -324,12 +323,12 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_FenbeLor_Click(object sender, EventArgs e)
         {
-            var cotisationEcbFenbeLorExtractor = new Lordaren.Facturation.Process.Extractions.FenbeLor.ControleLaitierFenbeLorWinformsExtractor();
-            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbFenbeLorExtractor)
+            var controleLaitierFenbeLorExtractor = new Lordaren.Facturation.Process.Extractions.FenbeLor.ControleLaitierFenbeLorWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(controleLaitierFenbeLorExtractor)
             {
                 MdiParent = this,
             };
-            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbFenbeLorExtractor.Dispose();
+            extractCommandes.FormClosed += (formSender, formArgs) => controleLaitierFenbeLorExtractor.Dispose();
             extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
@@ -338,12 +337,12 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_Quarelia_Click(object sender, EventArgs e)
         {
-            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.Quarelia.ControleLaitierQuareliaWinformsExtractor();
-            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
+            var controleLaitierQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.Quarelia.ControleLaitierQuareliaWinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(controleLaitierQuareliaExtractor)
             {
                 MdiParent = this,
             };
-            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.FormClosed += (formSender, formArgs) => controleLaitierQuareliaExtractor.Dispose();
             extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
@@ -353,12 +352,12 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private void Mnu_Fact_GestMat_Extractions_ContLaitier_DalteRio_Click(object sender, EventArgs e)
         {
-            var cotisationEcbQuareliaExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.ControleLaitier2008WinformsExtractor();
-            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(cotisationEcbQuareliaExtractor)
+            var controleLaitierDalteRioExtractor = new Lordaren.Facturation.Process.Extractions.DalteRio.ControleLaitier2008WinformsExtractor();
+            var extractCommandes = new Lordaren.Facturation.Winforms.Krypton.Forms.Commandes.ExtractCommandes(controleLaitierDalteRioExtractor)
             {
                 MdiParent = this,
             };
-            extractCommandes.FormClosed += (formSender, formArgs) => cotisationEcbQuareliaExtractor.Dispose();
+            extractCommandes.FormClosed += (formSender, formArgs) => controleLaitierDalteRioExtractor.Dispose();
             extractCommandes.Show(GallaTor.Winforms.Core.InitialFormPosition.MdiCentered);
         }
 
