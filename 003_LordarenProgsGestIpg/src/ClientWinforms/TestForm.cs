@@ -702,8 +702,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
             cot.RecalculTotaux();
 
-            // Called before the null check just below, so a contribution without a CVO summary
-            // throws here.
+            // BilanCvo is never null: a contribution without a stored CVO summary gets a new one.
             cot.BilanCvo.ForceModified();
 
             // The grid lists the contribution's CVO summary and then the invoice's, leaving out
