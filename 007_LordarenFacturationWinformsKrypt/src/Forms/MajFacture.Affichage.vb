@@ -73,7 +73,7 @@ Partial Public NotInheritable Class MajFacture
 
 #Region " Constantes "
 
-    ' ListItemType and ItemInfo stand in MajFacture.3.vb.
+    ' ListItemType and ItemInfo stand in MajFacture.EditionsPaiements.vb.
 
 #End Region
 
