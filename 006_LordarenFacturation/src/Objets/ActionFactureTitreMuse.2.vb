@@ -1,2 +1,0 @@
-Namespace Objets
-End Namespace
