@@ -542,11 +542,11 @@ Namespace Elevage.Editions
                 ' The data state captured before building the view is given back afterwards.
                 Dim previousState As Guid = LockDateStateValue()
 
-                Dim result As EditHistoViewElevageCollection = EditHistoViewElevageCollection.NewInstance(Me)
-
-                UnlockDataStateValue(previousState)
-
-                Return result
+                Try
+                    Return EditHistoViewElevageCollection.NewInstance(Me)
+                Finally
+                    UnlockDataStateValue(previousState)
+                End Try
             End Get
         End Property
 
