@@ -97,8 +97,8 @@ Namespace Elevage.Editions.Etats
         End Function
         ''' <summary>
         ''' Both layouts are 700 wide: 5 × 140 or 10 × 70. Each page holds 37 rows per column, so
-        ''' NumComplet fits 185 tags and NumOrdre fits 370. Example: 200 tags in NumComplet give 200
-        ''' \ 185 + 1 = 2 pages.
+        ''' NumComplet fits 185 tags and NumOrdre fits 370. Example: 200 tags in NumComplet give
+        ''' (200 + 184) \ 185 = 2 pages.
         ''' </summary>
         Protected Overrides Function InternalCalculNombrePages(ByVal e As EtatPrintPageEventArgs) As Integer
             Select Case TypeListe
@@ -117,7 +117,7 @@ Namespace Elevage.Editions.Etats
                     Throw New InvalidOperationException("Le type de liste Ovins/Caprins n'est pas reconnu.")
             End Select
 
-            Return _Reperes.Count \ (_MaxLigneParPage * _MaxColonneParPage) + 1
+            Return (_Reperes.Count + _MaxLigneParPage * _MaxColonneParPage - 1) \ (_MaxLigneParPage * _MaxColonneParPage)
         End Function
 
         ''' <summary>
