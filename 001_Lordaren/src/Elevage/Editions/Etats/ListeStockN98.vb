@@ -81,8 +81,8 @@ Namespace Elevage.Editions.Etats
             Return True
         End Function
         Protected Overrides Function InternalCalculNombrePages(ByVal e As EtatPrintPageEventArgs) As Integer
-            ' 56 tags fit on a page. Example: 120 tags give 120 \ 56 + 1 = 3 pages.
-            Return _ListeBoucles.Count \ (_IMaxLigneParPage * _IMaxColonneParPage * 1) + 1
+            ' 56 tags fit on a page. Example: 120 tags give (120 + 55) \ 56 = 3 pages.
+            Return (_ListeBoucles.Count + _IMaxLigneParPage * _IMaxColonneParPage - 1) \ (_IMaxLigneParPage * _IMaxColonneParPage * 1)
         End Function
 
         Protected Overrides Sub OnDocumentBeginPrint(ByVal e As PrintEventArgs)
