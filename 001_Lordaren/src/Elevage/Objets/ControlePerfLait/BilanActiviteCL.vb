@@ -191,6 +191,14 @@ Namespace Elevage.Objets.ControlePerfLait
             Get
                 ' Reloads by the same three values Load takes: controller, period and activity
                 ' type.
+                If Me.Secteur Is Nothing Then
+                    Return EdeDataWorker.NewInstance().GetDataRow( _
+                        CommandType.StoredProcedure, _
+                        "stats.sp_get_CL_BILAN_ACTIVITE", _
+                        New SqlParameter("@Controleur", Me._Controleur), _
+                        New SqlParameter("@AnneeMois", Me.AnneeMois), _
+                        New SqlParameter("@TypeActivite", Me.TypeActivite))
+                End If
                 Return ReadData(Me.Secteur, Me.AnneeMois, Me.TypeActivite)
             End Get
         End Property
@@ -275,6 +283,7 @@ Namespace Elevage.Objets.ControlePerfLait
                     ' Nothing when the assigned code names no existing zone, and in that case it
                     ' also resets that assignment's code to 0.
                     Me._Zone = If(affZone Is Nothing, ZoneCL.EmptyZone, affZone.Zone)
+                    If Me._Zone Is Nothing Then Me._Zone = ZoneCL.EmptyZone
                 End If
                 Return Me._Zone
             End Get
