@@ -921,10 +921,13 @@ Namespace Elevage.Objets.ControlePerfLait
             ' An empty or Nothing collection changes nothing and triggers no recomputation.
             If bilans IsNot Nothing AndAlso bilans.Count <> 0 Then
                 _BLockRecalcul = True
-                For Each bil As BilanActiviteCL In bilans
-                    Me.Add(bil)
-                Next
-                _BLockRecalcul = False
+                Try
+                    For Each bil As BilanActiviteCL In bilans
+                        Me.Add(bil)
+                    Next
+                Finally
+                    _BLockRecalcul = False
+                End Try
                 Me.Recalcul()
             End If
         End Sub
