@@ -298,6 +298,9 @@ Namespace Elevage.Objets.ControlePerfLait
 
         Public Shared Function Load(ByVal id As Integer) As RefTpsTravailJour
             Dim dRow As DataRow = ReadData(id)
+            If (dRow Is Nothing) Then
+                Return Nothing
+            End If
             Return New RefTpsTravailJour(dRow, 1)
         End Function
 
