@@ -374,6 +374,7 @@ Namespace Elevage.Objets.ControlePerfViande
 			Classement = dRow("Classement").ToString()
 			Engraissement = dRow("Engraissement").ToString()
 			Poids = CDec(dRow("Poids"))
+			Montant = If(Not dRow.IsNull("Montant"), CDec(dRow("Montant")), 0D)
 			' A null herd country or herd number becomes an empty string.
 			PaysCheptel = If(Not dRow.IsNull("CpCheptel"), dRow("CpCheptel").ToString(), String.Empty)
 			NumeroCheptel = If(Not dRow.IsNull("NumCheptel"), dRow("NumCheptel").ToString(), String.Empty)
