@@ -44,6 +44,7 @@ Namespace Elevage.Objets.DictionarySpecialized
         ''' <remarks>Do not use explicitly except by deserialization routines.</remarks>
         Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             MyBase.New(info, context)
+            _Code = info.GetString("Code")
         End Sub
 #End Region
 
@@ -58,6 +59,7 @@ Namespace Elevage.Objets.DictionarySpecialized
         <System.Security.SecurityCritical()>
         Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             MyBase.GetObjectData(info, context)
+            info.AddValue("Code", _Code)
         End Sub
 
 #End Region
