@@ -340,7 +340,7 @@ Namespace Elevage.Objets.OpCom
             Dim newFileName As String = _Fichier.FullName
 
             ' Remplacer l'extension actuelle par ".old"
-            newFileName = newFileName.Replace(_Fichier.Extension, ".old")
+            newFileName = Path.ChangeExtension(newFileName, ".old")
 
             ' Archivage du contenu
             File.Move(_Fichier.FullName, newFileName)
