@@ -214,6 +214,7 @@ Namespace Elevage.Objets.References
 
             result = ExecuteNonQuery(CommandType.StoredProcedure, _
                                      "ref.Action_EQUA_ETABLISSEMENT", _
+                                     prm_mode, _
                                      prm_codeEtab, _
                                      prm_cheptel, _
                                      prm_code, _
@@ -480,7 +481,11 @@ Namespace Elevage.Objets.References
 
         Public ReadOnly Property LienHttpSiteWeb() As Uri
             Get
-                Return If(String.IsNullOrEmpty(_SiteWeb), Nothing, New Uri(_SiteWeb))
+                If String.IsNullOrEmpty(_SiteWeb) Then Return Nothing
+                Dim lien As Uri = Nothing
+                If Uri.TryCreate(_SiteWeb, UriKind.Absolute, lien) Then Return lien
+                Uri.TryCreate("http://" & _SiteWeb, UriKind.Absolute, lien)
+                Return lien
             End Get
         End Property
 
