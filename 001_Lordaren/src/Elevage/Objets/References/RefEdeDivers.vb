@@ -300,7 +300,9 @@ Public NotInheritable Class RefEdeDiversCollection
         ''' </summary>
         Public Shared Shadows Function Load(ByVal codeRef As String) As RefEdeDiversDictionary
             ' Chargement des couples Id + caption => structure Dictionary
-            Return New RefEdeDiversDictionary(RefEdeDiversCollection.Load(codeRef))
+            Dim coll As RefEdeDiversCollection = RefEdeDiversCollection.Load(codeRef)
+            If coll Is Nothing Then Return Nothing
+            Return New RefEdeDiversDictionary(coll)
         End Function
 
 #End Region
