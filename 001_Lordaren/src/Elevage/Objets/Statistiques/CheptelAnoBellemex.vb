@@ -178,7 +178,7 @@ Namespace Elevage.Objets.Statistiques
                 _Cheptel = CType(.ReadObject(), IdentifiantCheptel)
                 _CodeEntBellemex = .ReadOptimizedString()
                 _IdEntBellemex = .ReadOptimizedString()
-                _Synchro = .ReadByte()
+                _Synchro = CByte(.ReadOptimizedInt16())
                 _CodeAnomalie = CType(.ReadOptimizedInt32(), TiersBellemexCheckResultType)
                 _LibelleAnomalie = .ReadOptimizedString()
                 _DtAnomalie = .ReadOptimizedDateTime()
