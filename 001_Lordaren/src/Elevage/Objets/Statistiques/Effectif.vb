@@ -155,7 +155,7 @@ Namespace Elevage.Objets.Statistiques
         Public ReadOnly Property IdentifiantTiers() As String Implements GallaTor.UI.Core.ITiersInformation.IdentifiantTiers
             Get
                 ' Returns only the number part of the herd identifier.
-                Return Me._NumeroCheptel.Numero
+                Return If(Me._NumeroCheptel IsNot Nothing, Me._NumeroCheptel.Numero, String.Empty)
             End Get
         End Property
 
@@ -336,6 +336,8 @@ Namespace Elevage.Objets.Statistiques
                     ' changement des informations de Cheptel
                     Me._Cheptel = Cheptel.Load(New IdentifiantCheptel(newValue))
                     Me._NumeroCheptel = If(Me._Cheptel Is Nothing, Nothing, Me._Cheptel.NumeroCheptel)
+                    Me._AdhesionsCfg = Nothing
+                    Me._Loaded_AdhesionsCfg = False
 
                     Me.OnPropertyChanged("Cheptel", "CheptelNomEleveur")
                 End If
