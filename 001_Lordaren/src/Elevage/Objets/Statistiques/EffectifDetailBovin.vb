@@ -118,6 +118,7 @@ Public NotInheritable Class EffectifDetailBovin
         ' CdCategorie. A DBNull identity column becomes an empty string through ToString.
         _CdEffectif = CInt(dRow("CdEffectif"))
         _NumBovin = New Belterex.IdentifiantBovin(dRow("CpBovin").ToString(), dRow("NumBovin").ToString())
+        _Loaded_Bovin = False
         _CauseEntree = dRow("CauseEntree").ToString()
         _CdCategorie = CInt(dRow("CdCategorie"))
         ' The category object is resolved from the code just read, so this line must stay after
