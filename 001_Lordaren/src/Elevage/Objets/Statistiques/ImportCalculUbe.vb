@@ -361,8 +361,8 @@ Namespace Elevage.Objets.Statistiques
             ' The user is asked to choose the driver on every load.
             iRetourMsgbox = GallaTor.UI.Core.UserMessage.MessageQuestion(GallaTor.UI.Core.MessageQuestionType.YesNo, _
                                                                            "Pilote à utiliser", _
-                                                                           "Pour la connexion au fichier Excel, voulez-vous utiliser le pilote Microsoft.ACE.OLEDB.12.0 ?\n\n" & _
-                                                                           "OUI : Pilote Microsoft.ACE.OLEDB.12.0\n\n" & _
+                                                                           "Pour la connexion au fichier Excel, voulez-vous utiliser le pilote Microsoft.ACE.OLEDB.12.0 ?" & Environment.NewLine & Environment.NewLine & _
+                                                                           "OUI : Pilote Microsoft.ACE.OLEDB.12.0" & Environment.NewLine & Environment.NewLine & _
                                                                            "NON : Microsoft.Jet.OLEDB.4.0")
             ' Only an explicit No selects Jet; any other response falls through to ACE.
             If (iRetourMsgbox = GallaTor.UI.Core.UserMessageResponse.No) Then
