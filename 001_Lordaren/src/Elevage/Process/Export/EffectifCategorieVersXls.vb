@@ -203,7 +203,7 @@ Namespace Elevage.Process.Export
 					For Each xlsBookSheetTableau As Worksheet In xlsBookTableau.Worksheets
 						' Removes the sheets that come with a new workbook, named Feuil… in a
 						' French Excel. Alerts are off so the delete asks no confirmation.
-						If xlsBookSheetTableau.Name.Substring(0, 5) = "Feuil" Then
+						If xlsBookSheetTableau.Name.Substring(0, 5) = "Feuil" AndAlso xlsBookTableau.Worksheets.Count > 1 Then
 							xls.DisplayAlerts = False
 							xlsBookSheetTableau.Delete
 							xls.DisplayAlerts = True
@@ -229,6 +229,7 @@ Namespace Elevage.Process.Export
 					If File.Exists(_XlsFileName) Then
 						File.Delete(_XlsFileName)
 					End If
+					xls.DisplayAlerts = False
 					Try
 						' If saving with the explicit format argument fails, the workbook is saved
 						' again in Excel's default format.
