@@ -91,7 +91,7 @@ Namespace Facturation.Process.Export
                     workSheet.Cells(numLigne, 8).Value2 = "'" & facts.CodePostal
                     workSheet.Cells(numLigne, 9).Value2 = facts.Commune
                     workSheet.Cells(numLigne, 10).Value2 = facts.MontantTotal
-                    workSheet.Cells(numLigne, 10).NumberFormat = "#,##0.00 $"
+                    workSheet.Cells(numLigne, 10).NumberFormat = "#,##0.00 €"
                     workSheet.Cells(numLigne, 11).Value2 = facts.LibelleStatutCourt
                     workSheet.Cells(numLigne, 12).Value2 = facts.LibelleModePaiement
                     workSheet.Cells(numLigne, 14).Value2 = "'" & facts.LibelleNumeroTitre
