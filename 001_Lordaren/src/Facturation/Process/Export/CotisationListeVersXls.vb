@@ -176,8 +176,8 @@ Namespace Facturation.Process.Export
           Dim cotisation As Cotisation = o.ComplementCotisation
           Dim typeCotisation As TypeCotisation = Nothing
 
-          ' This guard only protects this assignment. The writes below need a ComplementCotisation
-          ' and a TypeCotisation on every invoice, or they throw.
+          ' This guard protects this assignment. The writes below that need a ComplementCotisation
+          ' or a TypeCotisation leave their cells empty when it is missing.
           If cotisation IsNot Nothing Then
             typeCotisation = cotisation.TypeCotisation
           End If
@@ -187,10 +187,12 @@ Namespace Facturation.Process.Export
           Me.ProgressBarSetValue(rowIndex)
           rowIndex += 1
 
-          xlsWorkSheet.Cells(rowIndex, 1).Value2 = typeCotisation.Libelle
-          ' The leading apostrophe makes Excel store the value as text, so leading zeros survive
-          ' and no number conversion happens.
-          xlsWorkSheet.Cells(rowIndex, 2).Value2 = "'" & typeCotisation.Campagne.Notation4Chiffres
+          If typeCotisation IsNot Nothing Then
+            xlsWorkSheet.Cells(rowIndex, 1).Value2 = typeCotisation.Libelle
+            ' The leading apostrophe makes Excel store the value as text, so leading zeros survive
+            ' and no number conversion happens.
+            xlsWorkSheet.Cells(rowIndex, 2).Value2 = "'" & typeCotisation.Campagne.Notation4Chiffres
+          End If
           xlsWorkSheet.Cells(rowIndex, 3).Value2 = "'" & o.LibelleNumeroOrdre
           xlsWorkSheet.Cells(rowIndex, 4).Value2 = o.NumeroTiers.Numero
           xlsWorkSheet.Cells(rowIndex, 5).Value2 = o.Destinataire1
@@ -213,7 +215,9 @@ Namespace Facturation.Process.Export
           xlsWorkSheet.Cells(rowIndex, 18).Value2 = iadresse.Commune
 
           xlsWorkSheet.Cells(rowIndex, 19).Value2 = If(o.Annule = True, "Oui", "Non")
-          xlsWorkSheet.Cells(rowIndex, 20).Value2 = o.ComplementCotisation.NombreBovins
+          If cotisation IsNot Nothing Then
+            xlsWorkSheet.Cells(rowIndex, 20).Value2 = o.ComplementCotisation.NombreBovins
+          End If
 
           xlsWorkSheet.Cells(rowIndex, 21).Value2 = o.Net.HT
           xlsWorkSheet.Cells(rowIndex, 21).NumberFormat = "#,##0.00 $"
