@@ -481,10 +481,10 @@ ErrorExit:
                                 art.Selectionne = (chepAsda Is Nothing OrElse chepAsda.AsdaVerte)
                             Case "SQAJ"
                                 art.NombreElement = nbBovs
-                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaJaune And Not chepAsda.AsdaVerte)
+                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaJaune AndAlso Not chepAsda.AsdaVerte)
                             Case "SQAX"
                                 art.NombreElement = nbBovs
-                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaVerte And chepAsda.AsdaJaune)
+                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaVerte AndAlso chepAsda.AsdaJaune)
                             Case "FIAS", "FIFD", "FIGD", "FIED", "FIXE", "FIIP", "FIEB", "FIBG"
                                 art.NombreElement = x.QuantiteFixe
                                 art.Selectionne = True
@@ -888,7 +888,7 @@ ErrorExit:
                         Dim art As CotisationArticle = cot.ArticlesTous(x.CodeModeDecompte)
                         If art.HasSousArticles Then
                             For Each c As CotisationArticle In art.SousArticles
-                                If c.TarifArticle.Remisable AndAlso cot.TypeFacture = "P" Then art.TauxRemise = cot.Prestation.TauxRemisePrelAuto
+                                If c.TarifArticle.Remisable AndAlso cot.TypeFacture = "P" Then c.TauxRemise = cot.Prestation.TauxRemisePrelAuto
                             Next
                         Else
                             If art.TarifArticle.Remisable AndAlso cot.TypeFacture = "P" Then art.TauxRemise = cot.Prestation.TauxRemisePrelAuto
@@ -912,10 +912,10 @@ ErrorExit:
                                 art.Selectionne = (chepAsda Is Nothing OrElse chepAsda.AsdaVerte)
                             Case "SQAJ"
                                 art.NombreElement = nbBovs
-                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaJaune And Not chepAsda.AsdaVerte)
+                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaJaune AndAlso Not chepAsda.AsdaVerte)
                             Case "SQAX"
                                 art.NombreElement = nbBovs
-                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaVerte And chepAsda.AsdaJaune)
+                                art.Selectionne = (chepAsda IsNot Nothing AndAlso chepAsda.AsdaVerte AndAlso chepAsda.AsdaJaune)
                             ' Here the fixed fees follow AvecForfaitElevageBovin. That flag is
                             ' False when the herd has no follow-up or the organism is a GDS, so
                             ' those fees are not billed in either case.
