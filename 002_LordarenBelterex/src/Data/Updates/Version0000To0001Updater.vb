@@ -144,7 +144,7 @@ Namespace Lordaren.Belterex.Data.Updates
       ' '[vide]', the value Action_MAJIC_PROG stored. Passing NULL matches no row.
       MyBase.EnqueueWithInfo("CREATE PROCEDURE progs.sp_get_MAJIC_PROG" & Environment.NewLine &
 "       @CdElement int," & Environment.NewLine &
-"       @CdProg int," & Environment.NewLine &
+"       @CdProg char(2)," & Environment.NewLine &
 "       @NomUtil varchar(20)" & Environment.NewLine &
 "AS" & Environment.NewLine &
 "BEGIN" & Environment.NewLine &
