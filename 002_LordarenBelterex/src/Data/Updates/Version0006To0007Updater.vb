@@ -122,11 +122,12 @@ Namespace Lordaren.Belterex.Data.Updates
             "     SET stats.ETAT_STOCK_N98.StockEnCommande = StockCommande.NbN98Commande" & vbNewLine &
             "     FROM" & vbNewLine &
             "       (SELECT belterex.CMO.NuEnt AS Cheptel," & vbNewLine &
-            "               belterex.LCM.NbCom AS NbN98Commande" & vbNewLine &
+            "               Sum(belterex.LCM.NbCom) AS NbN98Commande" & vbNewLine &
             "        FROM belterex.LCM" & vbNewLine &
             "        INNER JOIN belterex.CMO ON belterex.LCM.NuCom = belterex.CMO.NuCom" & vbNewLine &
             "        WHERE ((belterex.LCM.TypLigCom='4')" & vbNewLine &
             "           AND (belterex.CMO.TDaLiv Is Null))" & vbNewLine &
+            "        GROUP BY belterex.CMO.NuEnt" & vbNewLine &
             "       ) AS StockCommande" & vbNewLine &
             "       INNER JOIN stats.ETAT_STOCK_N98" & vbNewLine &
             "       ON StockCommande.Cheptel = stats.ETAT_STOCK_N98.Cheptel;" & vbNewLine &
