@@ -476,11 +476,12 @@ BEGIN
      SET stats.ETAT_STOCK_N98.StockEnCommande = StockCommande.NbN98Commande
      FROM
        (SELECT belterex.CMO.NuEnt AS Cheptel,
-               belterex.LCM.NbCom AS NbN98Commande
+               Sum(belterex.LCM.NbCom) AS NbN98Commande
         FROM belterex.LCM
         INNER JOIN belterex.CMO ON ((belterex.LCM.NuCom = belterex.CMO.NuCom) AND (belterex.LCM.Departement = belterex.CMO.Departement))
         WHERE ((belterex.LCM.TypLigCom='4')
            AND (belterex.CMO.TDaLiv Is Null))
+        GROUP BY belterex.CMO.NuEnt
        ) AS StockCommande
        INNER JOIN stats.ETAT_STOCK_N98
        ON StockCommande.Cheptel = stats.ETAT_STOCK_N98.Cheptel;
