@@ -182,12 +182,13 @@ Namespace Lordaren.Belterex.Data.Updates
                       "     SET e.StockEnCommande = StockCommande.NbN98Commande" & Environment.NewLine &
                       "     FROM" & Environment.NewLine &
                       "       (SELECT c.NuEnt AS Cheptel," & Environment.NewLine &
-                      "               l.NbCom AS NbN98Commande" & Environment.NewLine &
+                      "               SUM(l.NbCom) AS NbN98Commande" & Environment.NewLine &
                       "        FROM belterex.LCM l" & Environment.NewLine &
                       "        INNER JOIN belterex.CMO c" & Environment.NewLine &
                       "        ON ((l.NuCom = c.NuCom) AND (l.Departement = c.Departement))" & Environment.NewLine &
                       "        WHERE ((l.TypLigCom='4')" & Environment.NewLine &
                       "           AND (c.TDaLiv Is Null))" & Environment.NewLine &
+                      "        GROUP BY c.NuEnt" & Environment.NewLine &
                       "       ) AS StockCommande" & Environment.NewLine &
                       "       INNER JOIN stats.ETAT_STOCK_N98 e" & Environment.NewLine &
                       "       ON StockCommande.Cheptel = e.Cheptel;" & Environment.NewLine &
