@@ -1621,7 +1621,7 @@ Namespace Lordaren.Belterex.Data.Updates
                             "     IF (@Utilise is NULL) SET @Utilise=0;" & vbNewLine &
                             "     IF (@IAPrem is NULL) SET @IAPrem=0;" & vbNewLine &
                             "     IF (@IAPrem > 1) SET @IAPrem=1;" & vbNewLine &
-                            "     IF (@TDFinSail is not NULL) SET @TDFinSail=@TDEven;" & vbNewLine &
+                            "     IF (@TDFinSail is NULL) SET @TDFinSail=@TDEven;" & vbNewLine &
                             vbNewLine &
                             "     DECLARE @NbEvt int;" & vbNewLine &
                             "     SELECT @NbEvt = (SELECT COUNT(*) FROM belterex.EVTREPRO" & vbNewLine &
