@@ -867,8 +867,8 @@ Namespace Lordaren.Belterex.Data.Updates
                 "  tmpIdentiteAge /* Filtre Age */" + Environment.NewLine +
                 "  AS (SELECT bo.*" + Environment.NewLine +
                 "      FROM belterex.BOV bo" + Environment.NewLine +
-                "      INNER JOIN tmpMouvementDate ON (bo.NumBovin = tmpMouvementDate.Bovin) AND (bo.CpBovin = tmpMouvementDate.CpBovin)" + Environment.NewLine +
-                "      WHERE (((@TestAgeMinMois=1) AND (bo.DtNaissance<=@DtLimiteAgeMin))" + Environment.NewLine +
+                "      WHERE EXISTS (SELECT 1 FROM tmpMouvementDate WHERE (bo.NumBovin = tmpMouvementDate.Bovin) AND (bo.CpBovin = tmpMouvementDate.CpBovin))" + Environment.NewLine +
+                "        AND (((@TestAgeMinMois=1) AND (bo.DtNaissance<=@DtLimiteAgeMin))" + Environment.NewLine +
                 "             OR" + Environment.NewLine +
                 "             (@TestAgeMinMois=0))" + Environment.NewLine +
                 "     )," + Environment.NewLine +
