@@ -552,12 +552,13 @@ Namespace Lordaren.Belterex.Data.Updates
                              "     SET e.StockEnCommande = StockCommande.NbN98Commande" + Environment.NewLine +
                              "     FROM" + Environment.NewLine +
                              "       (SELECT c.NuEnt AS Cheptel," + Environment.NewLine +
-                             "               l.NbCom AS NbN98Commande" + Environment.NewLine +
+                             "               Sum(l.NbCom) AS NbN98Commande" + Environment.NewLine +
                              "        FROM belterex.LCM l" + Environment.NewLine +
                              "        INNER JOIN belterex.CMO c" + Environment.NewLine +
                              "        ON ((l.NuCom = c.NuCom) AND (l.Departement = c.Departement))" + Environment.NewLine +
                              "        WHERE ((l.TypLigCom='4')" + Environment.NewLine +
                              "           AND (c.TDaLiv Is Null))" + Environment.NewLine +
+                             "        GROUP BY c.NuEnt" + Environment.NewLine +
                              "       ) AS StockCommande" + Environment.NewLine +
                              "       INNER JOIN stats.ETAT_STOCK_N98 e" + Environment.NewLine +
                              "       ON StockCommande.Cheptel = e.Cheptel;" + Environment.NewLine + Environment.NewLine +
@@ -570,7 +571,7 @@ Namespace Lordaren.Belterex.Data.Updates
                              "     FROM" + Environment.NewLine +
                              "       (SELECT s.Cheptel," + Environment.NewLine +
                              "               Count(s.Bovin) AS NbN98Plus2ans" + Environment.NewLine +
-                             "        FROM belterex.V_STOCK_N98_DISPO s" + Environment.NewLine +
+                             "        FROM belterex.V_STOCK_ELEVEUR_DISPO s" + Environment.NewLine +
                              "        WHERE s.TDAttribution<=DATEADD(year,-2,@DtFicSKB)" + Environment.NewLine +
                              "        GROUP BY s.Cheptel" + Environment.NewLine +
                              "       ) AS StockPlus2ans" + Environment.NewLine +
@@ -739,7 +740,7 @@ Namespace Lordaren.Belterex.Data.Updates
                              "                         DMAJ," + Environment.NewLine +
                              "                         Departement)" + Environment.NewLine +
                              "                      VALUES" + Environment.NewLine +
-                             "                        (@CodeFab, @CodeEspece, @TypPdt, @RepPdt1, @RepPdt2," + Environment.NewLine +
+                             "                        (@CodeFab, @CodeEspece, @TypPdt, ISNULL(@RepPdt1,'NULL'), @RepPdt2," + Environment.NewLine +
                              "                         CONVERT(CHAR(4),@AnneeNais)," + Environment.NewLine +
                              "                         CONVERT(CHAR(4),@AnneeRebouc)," + Environment.NewLine +
                              "                         @NbBov," + Environment.NewLine +
