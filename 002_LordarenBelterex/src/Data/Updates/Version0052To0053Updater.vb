@@ -49,7 +49,7 @@ Namespace Lordaren.Belterex.Data.Updates
                          "              WHERE innerChep.TypeTiers='1'" & Environment.NewLine &
                          "              GROUP BY innerChep.NumeroTiers) AS MaxDet" & Environment.NewLine &
                          "        INNER JOIN INTER_SERVICES.dbo.TIERS Chept" & Environment.NewLine &
-                         "        ON (MaxDet.NumeroTiers = Chept.NumeroTiers) AND (MaxDet.MaxDeDtDebActivite = Chept.DtDebActivite));")
+                         "        ON (MaxDet.NumeroTiers = Chept.NumeroTiers) AND (MaxDet.MaxDeDtDebActivite = Chept.DtDebActivite) AND (Chept.TypeTiers='1'));")
          ' Returns the same 24 columns, with the same names and order, as
          ' V_CheptelAsTiers_DernierDet. Gaps are padded with NULLs and constants (TypeTiers 16,
          ' Pays 'FRANCE'), so the two result sets line up column for column. SCHEMABINDING
