@@ -163,7 +163,7 @@ Friend NotInheritable Class Version0070To0071Updater
                     "END")
 
     ' A row applies on @DtRech when it started on or before that date and has no end date or ends
-    ' after it. Rows with no DATEFIN therefore match every date from their start. The result has
+    ' on or after it. Rows with no DATEFIN therefore match every date from their start. The result has
     ' one row per agent for the center when the periods do not overlap.
     EnqueueWithInfo("CREATE PROCEDURE belterex.sp_getcol_CL_RFTXACTI_OclDtRech" & System.Environment.NewLine &
                     "       @NUMOCL char(4)," & System.Environment.NewLine &
@@ -173,7 +173,7 @@ Friend NotInheritable Class Version0070To0071Updater
                     "  SELECT *" & System.Environment.NewLine &
                     "  FROM belterex.CL_RFTXACTI" & System.Environment.NewLine &
                     "  WHERE ((NUMOCL=@NUMOCL)" & System.Environment.NewLine &
-                    "     AND (DATEDEB<=@DtRech) AND ((DATEFIN IS NULL) OR (DATEFIN>@DtRech)))" & System.Environment.NewLine &
+                    "     AND (DATEDEB<=@DtRech) AND ((DATEFIN IS NULL) OR (DATEFIN>=@DtRech)))" & System.Environment.NewLine &
                     "  ORDER BY NAGENT ASC;" & System.Environment.NewLine &
                     "END")
 
@@ -209,7 +209,7 @@ Friend NotInheritable Class Version0070To0071Updater
                     "  FROM belterex.CL_RFTXACTI" & System.Environment.NewLine &
                     "  WHERE ((NUMOCL=@NUMOCL)" & System.Environment.NewLine &
                     "     AND (NAGENT=@NAGENT)" & System.Environment.NewLine &
-                    "     AND (DATEDEB<=@DtRech) AND ((DATEFIN IS NULL) OR (DATEFIN>@DtRech)));" & System.Environment.NewLine &
+                    "     AND (DATEDEB<=@DtRech) AND ((DATEFIN IS NULL) OR (DATEFIN>=@DtRech)));" & System.Environment.NewLine &
                     "END")
 
     ' Fetches one rate by its full primary key.
