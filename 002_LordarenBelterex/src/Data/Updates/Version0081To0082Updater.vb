@@ -50,6 +50,7 @@ Namespace Lordaren.Belterex.Data.Updates
                                "BEGIN" & System.Environment.NewLine &
                                "  SELECT *" & System.Environment.NewLine &
                                "  FROM belterex.FG" & System.Environment.NewLine &
+                               "  WHERE ((CpMere=@CpMere) AND (NumMere=@NumMere))" & System.Environment.NewLine &
                                "  ORDER BY DtFinGestation ASC" & System.Environment.NewLine &
                                "END")
             ' With the key now on CpMere, NumMere, this returns at most one row per mother.
