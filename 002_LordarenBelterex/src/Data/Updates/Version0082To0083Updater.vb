@@ -217,12 +217,13 @@ Namespace Lordaren.Belterex.Data.Updates
                                "     SET e.StockEnCommande = StockCommande.NbN98Commande" & System.Environment.NewLine &
                                "     FROM" & System.Environment.NewLine &
                                "       (SELECT c.NuEnt AS Cheptel," & System.Environment.NewLine &
-                               "               l.NbCom AS NbN98Commande" & System.Environment.NewLine &
+                               "               Sum(l.NbCom) AS NbN98Commande" & System.Environment.NewLine &
                                "        FROM belterex.LCM l" & System.Environment.NewLine &
                                "        INNER JOIN belterex.CMO c" & System.Environment.NewLine &
                                "        ON ((l.NuCom = c.NuCom) AND (l.Departement = c.Departement))" & System.Environment.NewLine &
                                "        WHERE ((l.TypLigCom='4')" & System.Environment.NewLine &
                                "           AND (c.TDaLiv Is Null))" & System.Environment.NewLine &
+                               "        GROUP BY c.NuEnt" & System.Environment.NewLine &
                                "       ) AS StockCommande" & System.Environment.NewLine &
                                "       INNER JOIN stats.ETAT_STOCK_N98 e" & System.Environment.NewLine &
                                "       ON StockCommande.Cheptel = e.Cheptel;" & System.Environment.NewLine &
