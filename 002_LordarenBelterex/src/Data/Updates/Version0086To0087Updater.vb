@@ -57,7 +57,8 @@ Namespace Lordaren.Belterex.Data.Updates
                               "AS" & Environment.NewLine & _
                               "BEGIN" & Environment.NewLine & _
                               "  SELECT *" & Environment.NewLine & _
-                              "  FROM belterex.FG" & Environment.NewLine & _
+                              "  FROM belterex.V_RVG_FG" & Environment.NewLine & _
+                              "  WHERE ((CpMere=@CpMere) AND (NumMere=@NumMere))" & Environment.NewLine & _
                               "  ORDER BY DtFinGestation ASC" & Environment.NewLine & _
                               "END")
             ' Returns the mother's rows at her latest DtFinGestation, and two rows sharing that
