@@ -122,7 +122,7 @@ Namespace Lordaren.Belterex.Data.Updates
                                 "     FROM belterex.ADR a" & Environment.NewLine & _
                                 "     INNER JOIN belterex.PCO p" & Environment.NewLine & _
                                 "     ON p.Cheptel = a.Cheptel" & Environment.NewLine & _
-                                "     WHERE a.Departement<>'68';" & Environment.NewLine & Environment.NewLine & _
+                                "     WHERE a.Departement<>'67';" & Environment.NewLine & Environment.NewLine & _
                                 "     UPDATE c" & Environment.NewLine & _
                                 "     SET c.COSICO='0'" & Environment.NewLine & _
                                 "     FROM belterex.CHEPCO c" & Environment.NewLine & _
