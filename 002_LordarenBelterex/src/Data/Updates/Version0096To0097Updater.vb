@@ -230,7 +230,11 @@ Namespace Lordaren.Belterex.Data.Updates
                                       "         RepartitionTotal.TotalPartFDSEA," & Environment.NewLine & _
                                       "         RepartitionTotal.TotalPartEDE," & Environment.NewLine & _
                                       "         RepartitionTotal.TotalPartCaisseSolidarite," & Environment.NewLine & _
-                                      "         RepartitionTotal.TotalRemiseCotForfaitaire" & Environment.NewLine & _
+                                      "         RepartitionTotal.TotalRemiseCotForfaitaire," & Environment.NewLine & _
+                                      "         RepartitionTotal.TotalForfaitElevage," & Environment.NewLine & _
+                                      "         RepartitionTotal.TotalFMS," & Environment.NewLine & _
+                                      "         RepartitionTotal.TotalCSSA," & Environment.NewLine & _
+                                      "         RepartitionTotal.TotalFNB" & Environment.NewLine & _
                                       "  FROM INTER_SERVICES.dbo.V_FAC_BORDEREAU bord" & Environment.NewLine & _
                                       "  INNER JOIN" & Environment.NewLine & _
                                       "  (SELECT paiement.CdBordereau," & Environment.NewLine & _
