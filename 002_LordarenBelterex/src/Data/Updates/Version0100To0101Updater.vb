@@ -118,15 +118,15 @@ BEGIN
 
     IF (CHARINDEX ('Month',@StringDate) > 0)
        SET @StringDate = REPLACE(@StringDate, 'Month',
-                         DATENAME(MM, @Datetime));
+                         CHAR(1));
 
     IF (CHARINDEX ('MON',@StringDate COLLATE SQL_Latin1_General_CP1_CS_AS)>0)
        SET @StringDate = REPLACE(@StringDate, 'MON',
-                         LEFT(UPPER(DATENAME(MM, @Datetime)),3));
+                         CHAR(2));
 
     IF (CHARINDEX ('Mon',@StringDate) > 0)
        SET @StringDate = REPLACE(@StringDate, 'Mon',
-                                     LEFT(DATENAME(MM, @Datetime),3));
+                                     CHAR(3));
 
     IF (CHARINDEX ('MM',@StringDate) > 0)
        SET @StringDate = REPLACE(@StringDate, 'MM',
@@ -143,6 +143,11 @@ BEGIN
     IF (CHARINDEX ('D',@StringDate) > 0)
        SET @StringDate = REPLACE(@StringDate, 'D',
                                      DATENAME(DD, @Datetime));
+
+    SET @StringDate = REPLACE(REPLACE(REPLACE(@StringDate COLLATE Latin1_General_BIN,
+                      CHAR(1), DATENAME(MM, @Datetime)),
+                      CHAR(2), LEFT(UPPER(DATENAME(MM, @Datetime)),3)),
+                      CHAR(3), LEFT(DATENAME(MM, @Datetime),3));
 	RETURN @StringDate;
 END")
 
