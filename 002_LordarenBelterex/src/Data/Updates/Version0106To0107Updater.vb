@@ -36,8 +36,8 @@ Friend NotInheritable Class Version0106To0107Updater
         EnqueueCreateColumn("belterex", "DETENTEUR", "Numagrin", "varchar(9)", True)
         EnqueueCreateIndex("belterex.DETENTEUR", "DETENTEUR_idx2", "Numagrin", "INDEX")
 
-        ' Only the inner query filters TypeTiers='1'; the outer join matches on number and date
-        ' alone. Several rows sharing the latest DtDebActivite all come back.
+        ' Both the inner query and the outer join filter TypeTiers='1'. Several rows sharing the
+        ' latest DtDebActivite all come back.
         EnqueueWithInfo(
 "ALTER VIEW belterex.V_CheptelAsTiers_DernierDet
 AS
@@ -73,7 +73,7 @@ AS
               WHERE innerChep.TypeTiers='1'
               GROUP BY innerChep.NumeroTiers) AS MaxDet
         INNER JOIN INTER_SERVICES.dbo.TIERS Chept
-        ON (MaxDet.NumeroTiers = Chept.NumeroTiers) AND (MaxDet.MaxDeDtDebActivite = Chept.DtDebActivite));")
+        ON (MaxDet.NumeroTiers = Chept.NumeroTiers) AND (MaxDet.MaxDeDtDebActivite = Chept.DtDebActivite) AND (Chept.TypeTiers='1'));")
 
         ' The column list follows V_CheptelAsTiers_DernierDet, with Numagrin NULL. RTRIM trims
         ' only the right side, so a NULL SICIVI with NORASO 'X' gives ' X'.
@@ -321,9 +321,8 @@ END")
     End Sub
 
     Private Sub CreationVues()
-        ' The latest DateDebut is taken over SIREN and AGRIN rows together, but the outer join
-        ' matches every type on that date. If AGRIN starts later than SIREN, only the AGRIN rows
-        ' come back and the holder has no SIREN in this view.
+        ' The latest DateDebut is taken separately for SIREN and AGRIN rows, and the outer join
+        ' matches on the type too, so the holder keeps its latest row of each type.
         EnqueueWithInfo(
 "CREATE VIEW belterex.V_Detenteur_Dernier_NUMDET
 WITH SCHEMABINDING
@@ -337,6 +336,7 @@ AS
   FROM belterex.NUMDET n
   INNER JOIN (SELECT NumFiltre.Pays,
                      NumFiltre.Detenteur,
+                     NumFiltre.TypeNum,
                      MAX(NumFiltre.DateDebut) AS MaxDeDateDebut
               FROM (SELECT a.Pays,
                            a.Detenteur,
@@ -345,13 +345,14 @@ AS
                            a.DateDebut
                     FROM belterex.NUMDET a
                     WHERE a.TypeNum='SIREN' OR a.TypeNum='AGRIN') AS NumFiltre
-              GROUP BY NumFiltre.Pays, NumFiltre.Detenteur) AS MaxNumFiltre
+              GROUP BY NumFiltre.Pays, NumFiltre.Detenteur, NumFiltre.TypeNum) AS MaxNumFiltre
   ON (n.DateDebut = MaxNumFiltre.MaxDeDateDebut)
       AND (n.Detenteur = MaxNumFiltre.Detenteur)
-      AND (n.Pays = MaxNumFiltre.Pays);")
+      AND (n.Pays = MaxNumFiltre.Pays)
+      AND (n.TypeNum = MaxNumFiltre.TypeNum);")
 
-        ' The latest DateDebut is taken over SIRET and AGRIT rows together, and every type on that
-        ' date is returned. A farm whose AGRIT started after its SIRET has no SIRET row here.
+        ' The latest DateDebut is taken separately for SIRET and AGRIT rows, and the outer join
+        ' matches on the type too, so the farm keeps its latest row of each type.
         EnqueueWithInfo(
 "CREATE VIEW belterex.V_Cheptel_Dernier_NUMEXP
 WITH SCHEMABINDING
@@ -365,6 +366,7 @@ AS
   FROM belterex.NUMEXP n
   INNER JOIN (SELECT NumFiltre.Pays,
                      NumFiltre.Cheptel,
+                     NumFiltre.TypeNum,
                      MAX(NumFiltre.DateDebut) AS MaxDeDateDebut
               FROM (SELECT a.Pays,
                            a.Cheptel,
@@ -373,10 +375,11 @@ AS
                            a.DateDebut
                     FROM belterex.NUMEXP a
                     WHERE a.TypeNum='SIRET' OR a.TypeNum='AGRIT') AS NumFiltre
-              GROUP BY NumFiltre.Pays, NumFiltre.Cheptel) AS MaxNumFiltre
+              GROUP BY NumFiltre.Pays, NumFiltre.Cheptel, NumFiltre.TypeNum) AS MaxNumFiltre
   ON (n.DateDebut = MaxNumFiltre.MaxDeDateDebut)
       AND (n.Cheptel = MaxNumFiltre.Cheptel)
-      AND (n.Pays = MaxNumFiltre.Pays);")
+      AND (n.Pays = MaxNumFiltre.Pays)
+      AND (n.TypeNum = MaxNumFiltre.TypeNum);")
 
         ' V_Detenteur_Dernier_NUMDET now gives the latest SIREN per holder.
         EnqueueDropView("belterex.V_Detenteur_Dernier_SIREN", True)
