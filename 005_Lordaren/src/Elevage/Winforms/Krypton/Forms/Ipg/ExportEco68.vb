@@ -95,6 +95,7 @@ Partial Public NotInheritable Class ExportEco68
             ' Counts distinct herd and animal pairs. It is the deduplicated total shown at the
             ' end.
             Dim cptBoubl = 0
+            Dim cptRow = 0
             For Each r As DataRow In records
                 Dim rcd As BovinRecord = Me.BuildRecord(r)
                 ' Dates are held as "yyyy.MM.dd" strings, so ordinal string comparison follows
@@ -134,7 +135,8 @@ Partial Public NotInheritable Class ExportEco68
                     cptBoubl += 1
                     dictCsv.Add(k, rcd)
                 End If
-                Me.ProgressBarSetValue(cptBoubl)
+                cptRow += 1
+                Me.ProgressBarSetValue(cptRow)
             Next
             Me.ProgressBarReset()
             Me.StatusClearInfo()
