@@ -286,7 +286,7 @@ Public NotInheritable Class VerifCheptelsBellemex
     Protected Overrides Sub OnCompteElements(ByVal e As EventArgs)
         MyBase.OnCompteElements(e)
 
-        If Me._Cheptels.Count = 0 Then
+        If Me._Cheptels Is Nothing OrElse Me._Cheptels.Count = 0 Then
             Me.StatusSetInfo(FormIcons.Information, "Nb cheptels : {0}", 0)
         Else
             Me.StatusSetInfo(FormIcons.Information, "Nb cheptels : {0}", Me._Cheptels.Count)
