@@ -100,7 +100,7 @@ Public NotInheritable Class ImportationCalculUbe
         Catch ex As TypeLoadException
             ' Exit Sub skips the cursor reset at the end, so it is done here.
             CursorSetDefaut()
-            UserMessage.MessageCritical("Format de fichier incorrect !", "Certaines données du fichier Excel d'importation sont absentes ou non valides pour l'importation.\n\nERREUR INTERNE :\n" +
+            UserMessage.MessageCritical("Format de fichier incorrect !", "Certaines données du fichier Excel d'importation sont absentes ou non valides pour l'importation." + Environment.NewLine + Environment.NewLine + "ERREUR INTERNE :" + Environment.NewLine +
                             ex.InnerException.Message)
             Exit Sub
         End Try
