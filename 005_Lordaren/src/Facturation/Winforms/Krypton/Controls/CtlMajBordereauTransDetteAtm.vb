@@ -354,6 +354,7 @@ Public NotInheritable Class CtlMajBordereauTransDetteAtm
                 ' ResetBindings(False) refreshes the displayed values without rereading the
                 ' schema.
                 dBindBordereauATM.ResetBindings(False)
+                MajCtl()
             End If
         End If
         ParentCursorSetDefaut()
