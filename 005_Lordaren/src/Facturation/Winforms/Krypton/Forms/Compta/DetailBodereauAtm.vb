@@ -358,10 +358,10 @@ Public NotInheritable Class DetailBodereauAtm
         If Not _Bord Is Nothing AndAlso Not _Bord.HasValidation Then
             Dim Elt As BaseBilanCvoElementAtm = CType(dBindElementsDispo.Current, BaseBilanCvoElementAtm)
             If Not Elt Is Nothing Then
-                _ElementsSelect.Add(Elt)
                 ' An element already marked as remitted is moved without calling ReverserAtm.
                 ' Otherwise it moves only if ReverserAtm accepts this slip.
                 If Elt.EstReverseAtm OrElse Elt.ReverserAtm(_Bord) Then
+                    _ElementsSelect.Add(Elt)
                     AddToDirtyElements(Elt)
                     ' Je retire de la liste des dispo en gérant la mise à jour directe sans binding
                     For I As Integer = 0 To _ElementsDispo.Count - 1
