@@ -330,9 +330,9 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
                 Me.CompteElements()
             End If
 
-            Me.CursorSetDefaut()
-
         End If
+
+        Me.CursorSetDefaut()
 
     End Sub
 
@@ -368,7 +368,7 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
                 ' returns to the available list only if its Tag appears in the filter. The
                 ' "NOTHING" filter is kept when no type is selected, so no item goes back to the
                 ' available list.
-                If filter.Contains(entity.Tag.ToString()) Then
+                If ("¤" & filter).Contains("¤" & entity.Tag.ToString() & "¤") Then
                     _ElementsDispo.Add(entity)
                 End If
 
@@ -439,7 +439,7 @@ Public NotInheritable Class DetailBodereauTransDetteAtm
                 For Each bilCotis In _ElementsSelect
                     ' Reuses the Tag filter from RetirerElement, so only items matching the
                     ' current type and title filter reappear as available.
-                    If filter.Contains(bilCotis.Tag.ToString()) Then
+                    If ("¤" & filter).Contains("¤" & bilCotis.Tag.ToString() & "¤") Then
                         _ElementsDispo.Add(bilCotis)
                     End If
                 Next
