@@ -228,6 +228,7 @@ Namespace Facturation.Winforms.Krypton.Forms.CompteTiers
 
                 fMajCotisation.LectureSeule = True  ' On active le mode Lecture seule
                 CType(fMajCotisation, GallaTor.Winforms.Krypton.IShowWinform).ShowDialog(InitialFormPosition.CenterScreen, Me)
+                fMajCotisation.Dispose()
 
             ElseIf currentFact.HasCommande Then
 
@@ -241,10 +242,11 @@ Namespace Facturation.Winforms.Krypton.Forms.CompteTiers
 
                 fMajCommande.LectureSeule = True  ' On active le mode Lecture seule
                 CType(fMajCommande, GallaTor.Winforms.Krypton.IShowWinform).ShowDialog(InitialFormPosition.CenterScreen, Me)
+                fMajCommande.Dispose()
 
             Else
 
-                ' Only this branch disposes the form it opens.
+                ' This branch disposes the form it opens through a Using block.
                 Using fMajFacture As IMajFactureForm = _FMajLoader.NewMajFactureForm(currentFact)
                     If fMajFacture Is Nothing Then
                         UserMessage.MessageCritical("Affichage impossible",
