@@ -111,20 +111,22 @@ Public NotInheritable Class ExtrListBouclesBovElec
 
     MyBase.ConnectBaseFormEvents(_UIWorker.Publipostage)
     AddHandler _UIWorker.Publipostage.RecordPrinted, AddressOf HandleRecordPrinted
-
-    ' Remplir la liste d'impression avec les éléments sélectionnés
-    For Each stat As BilanBoucBovinElec In _Resultats
-      If stat.Selected = True Then
-        ' Only ticked rows are handed to the worker for printing.
-        _UIWorker.Ajouter(stat)
-      End If
-    Next
-    ' Lancer l'impression
-    _UIWorker.Publipostage.Print(False)
-    MyBase.DisconnectBaseFormEvents(_UIWorker.Publipostage)
-    ' Handlers are added on every click, so they must be removed here. Otherwise each later print
-    ' would run them once more per earlier click.
-    RemoveHandler _UIWorker.Publipostage.RecordPrinted, AddressOf HandleRecordPrinted
+    Try
+      ' Remplir la liste d'impression avec les éléments sélectionnés
+      For Each stat As BilanBoucBovinElec In _Resultats
+        If stat.Selected = True Then
+          ' Only ticked rows are handed to the worker for printing.
+          _UIWorker.Ajouter(stat)
+        End If
+      Next
+      ' Lancer l'impression
+      _UIWorker.Publipostage.Print(False)
+    Finally
+      MyBase.DisconnectBaseFormEvents(_UIWorker.Publipostage)
+      ' Handlers are added on every click, so they must be removed here. Otherwise each later print
+      ' would run them once more per earlier click.
+      RemoveHandler _UIWorker.Publipostage.RecordPrinted, AddressOf HandleRecordPrinted
+    End Try
 
     MyBase.CursorSetDefaut()
     MyBase.CompteElements()
