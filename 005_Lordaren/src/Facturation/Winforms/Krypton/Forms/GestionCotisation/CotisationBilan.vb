@@ -168,8 +168,13 @@ Public NotInheritable Class CotisationBilan
 					Dim Export As New CotisationListeVersXls(NomFichierExcel, ColFact)
 					' While connected, the export's events feed this form's status bar.
 					ConnectBaseFormEvents(Export)
-					Export.CreateFile()
-					DisconnectBaseFormEvents(Export)
+					Try
+						Export.CreateFile()
+					Finally
+						DisconnectBaseFormEvents(Export)
+						ResetAllStatusInfo()
+						CursorSetDefaut()
+					End Try
 					GallaTor.UI.Core.UserMessage.MessageInformation("Export vers Excel terminé !", "L'export des factures vers le fichier '{0}' est terminé.", NomFichierExcel)
 				End If
 			End With
