@@ -155,8 +155,13 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
                 ' in this form's status bar.
                 Me.ConnectBaseFormEvents(excel)
 
-                excel.CreateFile()
-                Me.DisconnectBaseFormEvents(excel)
+                Try
+                    excel.CreateFile()
+                Finally
+                    Me.DisconnectBaseFormEvents(excel)
+                    Me.ResetAllStatusInfo()
+                    Me.CursorSetDefaut()
+                End Try
                 UserMessage.MessageInformation("Export vers Excel terminé !", "L'export des factures vers le fichier '{0}' est terminé.", fileXlsName)
             End If
 
