@@ -394,6 +394,7 @@ Public NotInheritable Class ExtractCotisation
 
 ClearList_Exit:
         txtLibelleZone.Text = String.Empty
+        _CotExtraites = Nothing
         dBindCotisations.DataSource = GetType(Objets.Facture)
         CompteElements()
     End Sub
@@ -406,6 +407,7 @@ ClearList_Exit:
         ' branch, where the binding source holds rows.
         If (dBindCotisations.Count = 0) Then
             StatusSetInfo(GallaTor.UI.Core.FormIcons.Information, "Nb cotisations : {0}  -  Nb cotisations sélect. : {1}", 0, 0)
+            btnSupprimer.Enabled = False
         Else
             StatusSetInfo(GallaTor.UI.Core.FormIcons.Information, "Nb cotisations : {0}  -  Nb cotisations sélect. : {1}", _
                           _CotExtraites.Count,
