@@ -179,8 +179,8 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
         _Bordereaux(idx).Reload()
         dBindBordereaux.ResetBindings(False)
         CompteElements()
-        CursorSetDefaut()
       End If
+      CursorSetDefaut()
     End Sub
 
     Private Sub ctlAnnee_AnneeChanged(sender As Object, e As EventArgs) Handles ctlAnnee.AnneeChanged
