@@ -58,28 +58,27 @@ Partial Public NotInheritable Class MajCotisation
         Next
 
         If bVisible Then
-            Using it As New KryptonListItem()
-                ii.CodeModeDecompte = codeModeDecompte
-                ii.Type = eType
-                ii.Description = description
-                ii.AvecTarif = bAvecTarif
-                ii.DisableFacturer = bDisableFacturer
-                ii.TypePanel = pan
-                ii.EstCVO = estCVO
+            Dim it As New KryptonListItem()
+            ii.CodeModeDecompte = codeModeDecompte
+            ii.Type = eType
+            ii.Description = description
+            ii.AvecTarif = bAvecTarif
+            ii.DisableFacturer = bDisableFacturer
+            ii.TypePanel = pan
+            ii.EstCVO = estCVO
 
-                it.ShortText = shortText
-                it.Tag = ii
+            it.ShortText = shortText
+            it.Tag = ii
 
-                ' The item goes in at the index equal to its ListItemType value, so the list
-                ' follows the enum order. It is appended when the list is shorter than that value.
-                ' For example, a type valued 3 with 2 items present lands at index 2, while the
-                ' same type with 5 items present is inserted at index 3.
-                If ListBox_Rubriques.Items.Count < CInt(eType) Then
-                    ListBox_Rubriques.Items.Add(it)
-                Else
-                    ListBox_Rubriques.Items.Insert(CInt(eType), it)
-                End If
-            End Using
+            ' The item goes in at the index equal to its ListItemType value, so the list
+            ' follows the enum order. It is appended when the list is shorter than that value.
+            ' For example, a type valued 3 with 2 items present lands at index 2, while the
+            ' same type with 5 items present is inserted at index 3.
+            If ListBox_Rubriques.Items.Count < CInt(eType) Then
+                ListBox_Rubriques.Items.Add(it)
+            Else
+                ListBox_Rubriques.Items.Insert(CInt(eType), it)
+            End If
         End If
 
     End Sub
@@ -173,76 +172,78 @@ Partial Public NotInheritable Class MajCotisation
 
     Private Sub MajAfficheOnglets()
         ' A call made while a refresh is already running is dropped rather than nested. The flag
-        ' is cleared only after the last tab step.
+        ' is cleared once the tab steps end, even if one of them fails.
         If Not _MajAfficheOngletsRunning Then
             _MajAfficheOngletsRunning = True
+            Try
+                ' Mise à jour de l'article
+                MajAffiche_Article()
+                ' Mise à jour de l'adresse
+                MajAffiche_AdresseTiers()
+                ' Mise à jour de l'annulation
+                MajAffiche_Annulation()
+                ' Mise à jour des éditions et suivis
+                MajAffiche_Editions()
+                ' BOVINS - Mise à jour du livre et des mouvements
+                MajAffiche_LivreBovins()
+                ' BOVINS - Mise à jour des notifications Inter-Pro
+                MajAffiche_StatNotifs()
+                ' BOVINS - Mise à jour de la remise sur stock de N98
+                MajAffiche_RemiseStockN98()
+                ' BOVINS - Mise à jour de la CVO
+                MajAffiche_CvoBovins()
+                ' BOVINS - Mise à jour du forfait CVO pour tous services
+                MajAffiche_CvoForfaitBovin()
+                ' BOVINS - Mise à jour des remises
+                MajAffiche_Remise()
+                ' OVINS ET CAPRINS - Mise à jour du forfait E-levage
+                MajAffiche_ForfaitELevageOC()
+                ' OVINS - Mise à jour de la CVO
+                MajAffiche_CvoOvins()
+                ' CAPRINS - Mise à jour de la CVO
+                MajAffiche_CvoCaprins()
+                ' OVINS ET CAPRINS - Mise à jour du forfait CVO pour tous services
+                MajAffiche_CvoForfaitOC()
+                ' BOVINS/OVINS/CAPRINS - Mise à jour du forfait cvo 2015 pour tous services
+                MajAffiche_CvoForfait_2015()
+                ' BOVINS - Mise à jour du suivi APCA
+                MajAffiche_SuiviAPCA()
+                ' BOVINS/OVINS/CAPRINS - Mise à jour du forfait Notifications Electroniques 
+                MajAffiche_ForfaitNotifElect()
 
-            ' Mise à jour de l'article
-            MajAffiche_Article()
-            ' Mise à jour de l'adresse
-            MajAffiche_AdresseTiers()
-            ' Mise à jour de l'annulation
-            MajAffiche_Annulation()
-            ' Mise à jour des éditions et suivis
-            MajAffiche_Editions()
-            ' BOVINS - Mise à jour du livre et des mouvements
-            MajAffiche_LivreBovins()
-            ' BOVINS - Mise à jour des notifications Inter-Pro
-            MajAffiche_StatNotifs()
-            ' BOVINS - Mise à jour de la remise sur stock de N98
-            MajAffiche_RemiseStockN98()
-            ' BOVINS - Mise à jour de la CVO
-            MajAffiche_CvoBovins()
-            ' BOVINS - Mise à jour du forfait CVO pour tous services
-            MajAffiche_CvoForfaitBovin()
-            ' BOVINS - Mise à jour des remises
-            MajAffiche_Remise()
-            ' OVINS ET CAPRINS - Mise à jour du forfait E-levage
-            MajAffiche_ForfaitELevageOC()
-            ' OVINS - Mise à jour de la CVO
-            MajAffiche_CvoOvins()
-            ' CAPRINS - Mise à jour de la CVO
-            MajAffiche_CvoCaprins()
-            ' OVINS ET CAPRINS - Mise à jour du forfait CVO pour tous services
-            MajAffiche_CvoForfaitOC()
-            ' BOVINS/OVINS/CAPRINS - Mise à jour du forfait cvo 2015 pour tous services
-            MajAffiche_CvoForfait_2015()
-            ' BOVINS - Mise à jour du suivi APCA
-            MajAffiche_SuiviAPCA()
-            ' BOVINS/OVINS/CAPRINS - Mise à jour du forfait Notifications Electroniques 
-            MajAffiche_ForfaitNotifElect()
+                ' BOVINS - Mise à jour de la cotisation CPB   
+                MajAffiche_CotisationCPB()
+                ' BOVINS - Mise à jour des naissances CPB 
+                MajAffiche_NaissancesCpb()
 
-            ' BOVINS - Mise à jour de la cotisation CPB   
-            MajAffiche_CotisationCPB()
-            ' BOVINS - Mise à jour des naissances CPB 
-            MajAffiche_NaissancesCpb()
+                ' OVINS ET CAPRINS - Mise à jour pour documentation circulaire
+                MajAffiche_DocCircOC()
+                'BOVINS - Mise à jour du forfait TOUT Elevage
+                MajAffiche_ForfaitELevageBovin()
 
-            ' OVINS ET CAPRINS - Mise à jour pour documentation circulaire
-            MajAffiche_DocCircOC()
-            'BOVINS - Mise à jour du forfait TOUT Elevage
-            MajAffiche_ForfaitELevageBovin()
+                ' VOLAILLES - Mise à jour du forfait E-levage
+                MajAffiche_ForfaitElevageVolaille()
+                ' VOLAILLES - Mise à jour du CVO
+                MajAffiche_CvoVolailles()
+                ' VOLAILLES - Mise à jour de la caisse de coup dur
+                MajAffiche_CaisseCoupDurVolaille()
 
-            ' VOLAILLES - Mise à jour du forfait E-levage
-            MajAffiche_ForfaitElevageVolaille()
-            ' VOLAILLES - Mise à jour du CVO
-            MajAffiche_CvoVolailles()
-            ' VOLAILLES - Mise à jour de la caisse de coup dur
-            MajAffiche_CaisseCoupDurVolaille()
+                ' OVINS ET CAPRINS - Mise à jour du recensement
+                MajAffiche_RecensementOC()
+                ' BOVINS - Mise à jour des renouvellements de boucles naisseurs
+                MajAffiche_FacturationBouclesNaisBovin()
+                ' BOVINS - Mise à jour des notifications papier C98 (réappro boucles)
+                MajAffiche_FacturationBouclesN98()
+                ' BOVINS - Mise à jour des notifications papier C10 (mutations)
+                MajAffiche_FacturationBouclesN10()
+                ' BOVINS - Mise à jour des notifications R2 
+                MajAffiche_FacturationBouclesR2()
+                MajAffiche_FacturationBouclesR2Conv()
+                MajAffiche_FacturationBouclesR2Elec()
 
-            ' OVINS ET CAPRINS - Mise à jour du recensement
-            MajAffiche_RecensementOC()
-            ' BOVINS - Mise à jour des renouvellements de boucles naisseurs
-            MajAffiche_FacturationBouclesNaisBovin()
-            ' BOVINS - Mise à jour des notifications papier C98 (réappro boucles)
-            MajAffiche_FacturationBouclesN98()
-            ' BOVINS - Mise à jour des notifications papier C10 (mutations)
-            MajAffiche_FacturationBouclesN10()
-            ' BOVINS - Mise à jour des notifications R2 
-            MajAffiche_FacturationBouclesR2()
-            MajAffiche_FacturationBouclesR2Conv()
-            MajAffiche_FacturationBouclesR2Elec()
-
-            _MajAfficheOngletsRunning = False
+            Finally
+                _MajAfficheOngletsRunning = False
+            End Try
         End If
     End Sub
 
@@ -483,7 +484,7 @@ Partial Public NotInheritable Class MajCotisation
     ''' not have been sent.
     ''' </summary>
     Private Sub MajAffiche_Annulation()
-        If _Cotisation IsNot Nothing Then
+        If _Cotisation IsNot Nothing AndAlso _Cotisation.Facture IsNot Nothing Then
             Dim bAllowToEdit As Boolean
             If _Cotisation.HasDetteCvoTransfereAtm Then
                 bAllowToEdit = ((Not _Cotisation.Facture.HasPaiementsWithoutDiminutions) Or _Cotisation.Facture.HasIncidentPaiement) And
@@ -660,7 +661,7 @@ Partial Public NotInheritable Class MajCotisation
                                "ATTENTION",
                                "Une lettre d'anomalie chèque a déjà été éditée le {0}. Etes-vous sûr de vouloir éditer une nouvelle lettre d'anomalie chèque ?",
                                _Cotisation.Facture.EditionLettreAnomalie.DernierSuivi.DateHeureEdition.ToShortDateString()
-                               ) = UserMessageResponse.Annuler Then
+                               ) <> UserMessageResponse.Oui Then
                 Exit Sub
             End If
         End If
