@@ -46,12 +46,15 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
             If MyModele.Publipostage Is Nothing Then Exit Sub
 
             ' The form's events are connected only around AjouterElement and Print. If Print
-            ' throws, the disconnect and ResetPublipostage below are not reached.
+            ' throws, the disconnect and ResetPublipostage below still run.
             MyBase.ConnectBaseFormEvents(MyModele.Publipostage)
-            MyModele.AjouterElement(MyFact)
-            MyModele.Print()
-            MyBase.DisconnectBaseFormEvents(MyModele.Publipostage)
-            MyModele.ResetPublipostage()
+            Try
+                MyModele.AjouterElement(MyFact)
+                MyModele.Print()
+            Finally
+                MyBase.DisconnectBaseFormEvents(MyModele.Publipostage)
+                MyModele.ResetPublipostage()
+            End Try
 
             ' After the print, the related editions are invalidated and the invoice is regenerated
             ' before the bindings are reset, so the grid picks up the new edition.
