@@ -416,8 +416,11 @@ Partial Public NotInheritable Class MajCotisation
 				' Forcage delete pour les elements manquant
 				Dim oldDeleteOnListRemove = detailsVolailles.DeleteOnListRemove
 				detailsVolailles.DeleteOnListRemove = True
-				detailsVolailles.UpdateElement(e.CurrentDetailCotisationVolaille, e.Action)
-				detailsVolailles.DeleteOnListRemove = oldDeleteOnListRemove
+				Try
+					detailsVolailles.UpdateElement(e.CurrentDetailCotisationVolaille, e.Action)
+				Finally
+					detailsVolailles.DeleteOnListRemove = oldDeleteOnListRemove
+				End Try
 
 				' Mise à jour du nombre de casse coup dur sur la cotisation
 				RecalculCaisseCoupDurVolaille()
@@ -471,10 +474,10 @@ Partial Public NotInheritable Class MajCotisation
 					' Articles are regenerated only after the new detail lines have been saved.
 					_cotisation.RegenererArticles()
 					
-					CursorSetDefaut()
 
 				End If
 			End If
+			CursorSetDefaut()
 		End If
 	End Sub
 	Private Sub MajAffiche_CvoVolailles()
