@@ -74,7 +74,7 @@ Namespace Facturation.Winforms.Krypton.Forms.GestionCotisation
     Private Sub btnRechargerRecensementOC_Click(sender As Object, e As EventArgs) Handles btnRechargerRecensementOC.Click
 
       ' The herd number is used in the error message, because the herd itself could not be loaded.
-      If _Cotisation Is Nothing OrElse _Cotisation.Tiers Is Nothing Then Exit Sub
+      If _Cotisation Is Nothing Then Exit Sub
 
       Dim lCheptel As Cheptel = _Cotisation.Tiers
       If lCheptel Is Nothing Then
