@@ -684,6 +684,7 @@ Public NotInheritable Class MajTypeCotisation
 
       ' Validation des saisies
       Me.dBindTypeCotisArticle.EndEdit()
+      Me.dBindDetailsCoupDurVolailles.EndEdit()
       ' The article row being edited is committed before the parent, so a row added in the grid is
       ' part of Articles when the save runs.
       Me.dBindTypeCotisation.EndEdit()
