@@ -201,11 +201,10 @@ Public NotInheritable Class RetraitCvoCotisation
             Me.ResetAllStatusInfo()
             Me.dBindCotisations.ResetBindings(False)
 
-        End If
+            ' The grid is refreshed from the database and every selection is cleared.
+            Me.LoadCotisations()
 
-        ' This reload runs even when the user answers No. The grid is refreshed from the database
-        ' and every selection is cleared.
-        Me.LoadCotisations()
+        End If
 
     End Sub
 
@@ -240,7 +239,7 @@ Public NotInheritable Class RetraitCvoCotisation
         ' Drop the loaded fees after any filter change, so a new search is needed. Select all and
         ' select none do nothing until then.
         _Cotisations = Nothing
-        dBindCotisations.DataSource = GetType(Facture)
+        dBindCotisations.DataSource = GetType(Cotisation)
         Me.CompteElements()
     End Sub
     ''' <summary>
