@@ -465,6 +465,7 @@ Public NotInheritable Class ValideArticlesFacultatifs
                         End If
 
                         cot.SaveToDatabase()
+                        cot.Reload()
 
                         ' Moving the position selects the scanned row so staff see the refreshed
                         ' line; -1 means it is not in the list and the position is left alone.
