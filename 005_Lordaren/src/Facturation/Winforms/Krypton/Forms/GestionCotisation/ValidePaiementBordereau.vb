@@ -107,6 +107,7 @@ Public NotInheritable Class ValidePaiementBordereau
             'ON bloque une validation en espèce pour la compta de l'quarelia
             If c.OrganismePrestation.Comptabilite.EstComptabiliteCAQuarelia AndAlso _ModePaiement = "E" Then
                 GallaTor.UI.Core.UserMessage.MessageCritical("Validation d'espèces non autorisée", "Depuis le 01/01/2013, le service comptable de la chambre d'agriculture n'accepte plus de paiement en espèces. Ces paiements doivent être remplacés par des chèques avant transmission au service comptable.")
+                Btn_ChangerMode_Click(Me, New EventArgs)
                 Exit Sub
             End If
 
@@ -361,12 +362,12 @@ label_cleartype:
                 ' Other versions must match Net.Ttc with Montant1.
                 If ci.CodeBarreVersion = CodeBarreCotisationVersion.Version2 Then
                     If fact.Total.Ttc <> ci.Montant1 And fact.Total.Ttc <> ci.Montant3 Then
-                        ci.ErrorMessage = "Les montants stockés dans code barre saisi ({0:C2} et {1:C2}) ne peuvent être rapprochés du montant actuel ({3:C2}) de la cotisation n°{2:D5}.".ToFormat(ci.Montant1, ci.Montant2, ci.FactureNumeroOrdre, fact.Total.Ttc)
+                        ci.ErrorMessage = "Les montants stockés dans code barre saisi ({0:C2} et {1:C2}) ne peuvent être rapprochés du montant actuel ({3:C2}) de la cotisation n°{2:D5}.".ToFormat(ci.Montant1, ci.Montant3, ci.FactureNumeroOrdre, fact.Total.Ttc)
                         GoTo erreur
                     End If
                 Else
                     If fact.Net.Ttc <> ci.Montant1 Then
-                        ci.ErrorMessage = "Le montant stocké dans code barre saisi ({0:C2}) ne correspond pas au montant actuel ({2:C2}) de la cotisation n°{1:D5}.".ToFormat(ci.Montant1, ci.FactureNumeroOrdre, fact.Total.Ttc)
+                        ci.ErrorMessage = "Le montant stocké dans code barre saisi ({0:C2}) ne correspond pas au montant actuel ({2:C2}) de la cotisation n°{1:D5}.".ToFormat(ci.Montant1, ci.FactureNumeroOrdre, fact.Net.Ttc)
                         GoTo erreur
                     End If
                 End If
@@ -440,13 +441,13 @@ erreur:
                 'On est arrivé à la fin ou au début de liste
                 If sens = DirectionRecherche.Down Then
                     GallaTor.UI.Core.UserMessage.MessageInformation("Aucune correspondance trouvée.",
-                                                                      "Fin de liste atteinte !\n\nAucune {1}cotisation avec un nom contenant '{0}' n'a été trouvée.".ToFormatInvariant(texte, autre))
+                                                                      ("Fin de liste atteinte !" & Environment.NewLine & Environment.NewLine & "Aucune {1}cotisation avec un nom contenant '{0}' n'a été trouvée.").ToFormatInvariant(texte, autre))
                     ' When no match is found, the position moves to the last row going down, or
                     ' the first row going up.
                     dBindFactures.Position = dBindFactures.Count - 1
                 Else
                     GallaTor.UI.Core.UserMessage.MessageInformation("Aucune correspondance trouvée.",
-                                                                      "Début de liste atteint !\n\nAucune {1}cotisation avec un nom contenant '{0}' n'a été trouvée".ToFormatInvariant(texte, autre))
+                                                                      ("Début de liste atteint !" & Environment.NewLine & Environment.NewLine & "Aucune {1}cotisation avec un nom contenant '{0}' n'a été trouvée").ToFormatInvariant(texte, autre))
                     dBindFactures.Position = 0
                 End If
                 Exit Sub
