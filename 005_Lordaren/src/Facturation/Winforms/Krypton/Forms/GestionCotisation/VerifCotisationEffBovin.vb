@@ -393,10 +393,9 @@ Public NotInheritable Class VerifCotisationEffBovin
   Private Shared Function CreateMenuItem(ByVal command As KryptonCommand) As KryptonContextMenuItem
     If (command Is Nothing) Then Throw New ArgumentNullException("command")
 
-    Using item As New KryptonContextMenuItem(command.Text)
-      item.KryptonCommand = command
-      Return item
-    End Using
+    Dim item As New KryptonContextMenuItem(command.Text)
+    item.KryptonCommand = command
+    Return item
   End Function
 
   ''' <summary>
@@ -406,37 +405,32 @@ Public NotInheritable Class VerifCotisationEffBovin
   Private Sub ResetMenuContextuel()
     dGridCotisations.ResetMenuContextuel()
     If (rd_CheptVide.Checked) Then
-      Using newitems As New KryptonContextMenuItems
-        Using newitemsRemettreEltsBovins As New KryptonContextMenuItems
-          Using cdAnnule As KryptonContextMenuItem = CreateMenuItem(cdAnnuleCotis), cdOteAnnul As KryptonContextMenuItem = CreateMenuItem(cdOteAnnulationCotis), cdRemoveEltsBovins As KryptonContextMenuItem = CreateMenuItem(cdRemettreEltsBovins), cdRetirerElts As KryptonContextMenuItem = CreateMenuItem(cdRetirerEltsBovins)
+      Dim newitems As New KryptonContextMenuItems
+      Dim newitemsRemettreEltsBovins As New KryptonContextMenuItems
+      Dim cdAnnule As KryptonContextMenuItem = CreateMenuItem(cdAnnuleCotis), cdOteAnnul As KryptonContextMenuItem = CreateMenuItem(cdOteAnnulationCotis), cdRemoveEltsBovins As KryptonContextMenuItem = CreateMenuItem(cdRemettreEltsBovins), cdRetirerElts As KryptonContextMenuItem = CreateMenuItem(cdRetirerEltsBovins)
 
-            newitems.Items.Add(cdAnnule)
-            newitems.Items.Add(cdOteAnnul)
+      newitems.Items.Add(cdAnnule)
+      newitems.Items.Add(cdOteAnnul)
 
-            Me.dGridCotisations.ContextAddHeading("Annulation")
-            Me.dGridCotisations.ContextAddMenuItems(newitems)
+      Me.dGridCotisations.ContextAddHeading("Annulation")
+      Me.dGridCotisations.ContextAddMenuItems(newitems)
 
-            newitemsRemettreEltsBovins.Items.Add(cdRetirerElts)
-            newitemsRemettreEltsBovins.Items.Add(cdRemoveEltsBovins)
+      newitemsRemettreEltsBovins.Items.Add(cdRetirerElts)
+      newitemsRemettreEltsBovins.Items.Add(cdRemoveEltsBovins)
 
-            Me.dGridCotisations.ContextAddHeading("Eléments 'Bovins'")
-            Me.dGridCotisations.ContextAddMenuItems(newitemsRemettreEltsBovins)
-          End Using
-        End Using
-      End Using
+      Me.dGridCotisations.ContextAddHeading("Eléments 'Bovins'")
+      Me.dGridCotisations.ContextAddMenuItems(newitemsRemettreEltsBovins)
     End If
 
     If (rd_TxNotifElecNotEnough.Checked) Then
-      Using newitems As New KryptonContextMenuItems
-        Using cdRemiseElec As KryptonContextMenuItem = CreateMenuItem(cdRemise), cdNoRemiseElec As KryptonContextMenuItem = CreateMenuItem(cdNoRemise)
+      Dim newitems As New KryptonContextMenuItems
+      Dim cdRemiseElec As KryptonContextMenuItem = CreateMenuItem(cdRemise), cdNoRemiseElec As KryptonContextMenuItem = CreateMenuItem(cdNoRemise)
 
-          newitems.Items.Add(cdRemiseElec)
-          newitems.Items.Add(cdNoRemiseElec)
+      newitems.Items.Add(cdRemiseElec)
+      newitems.Items.Add(cdNoRemiseElec)
 
-          Me.dGridCotisations.ContextAddHeading("Remise Notification Electronique")
-          Me.dGridCotisations.ContextAddMenuItems(newitems)
-        End Using
-      End Using
+      Me.dGridCotisations.ContextAddHeading("Remise Notification Electronique")
+      Me.dGridCotisations.ContextAddMenuItems(newitems)
     End If
   End Sub
 
