@@ -46,7 +46,7 @@ Namespace Editions.Etats
         ''' <summary>
         ''' Cover header with logos, organisation title and report title, boxed in grey when
         ''' bEncadre is set. Adds a red warning when any tariff is an old one. Returns initPosY +
-        ''' HauteurEntetePageGarde.
+        ''' HauteurEntetePageGarde, plus 60 when the warning is printed.
         ''' </summary>
         Protected Function PrintEntetePageGarde(initPosY As Single, titre As String, bEncadre As Boolean,
           tarifications As IEnumerable(Of TarifArticleForStats),
@@ -147,13 +147,13 @@ Namespace Editions.Etats
 
             End Using
 
-            Return posY + HauteurEntetePageGarde
+            Return posY + HauteurEntetePageGarde + If(nbAnciensTarifs > 0, 60.0F, 0.0F)
         End Function
 
         ''' <summary>
         ''' Cover header for a document with a fiscal year. The piece title and year sit beside the
         ''' logo, above a grey band holding the piece details. Returns initPosY +
-        ''' HauteurEntetePageGarde.
+        ''' HauteurEntetePageGarde, plus 60 when the warning is printed.
         ''' </summary>
         Protected Function PrintEntetePageGarde(initPosY As Single, titPiece As String, titDetailPiece As String, exercice As Annee,
                                                 tarifications As IEnumerable(Of TarifArticleForStats),
@@ -251,7 +251,7 @@ Namespace Editions.Etats
 
             End Using
 
-            Return posY + HauteurEntetePageGarde
+            Return posY + HauteurEntetePageGarde + If(nbAnciensTarifs > 0, 60.0F, 0.0F)
 
         End Function
 
@@ -477,9 +477,9 @@ Namespace Editions.Etats
                     nextOffset += 1
 
                     ' The tariff just drawn is counted before this check, so the returned offset
-                    ' starts the next page. The 70 units are one tariff block (20 + 20 + 30)
-                    ' without its separator.
-                    If yPos + 70 > hauteurPage Then
+                    ' starts the next page. The next tariff block, separator included, must
+                    ' fit above the footer.
+                    If yPos + GetHauteurTarification(TarificationPrintMode.Facturation) > hauteurPage - HauteurPiedPage Then
                         'On dépasse les limites de la page ! On passe à la page suivante. 
                         Exit For
                     End If
@@ -563,8 +563,8 @@ Namespace Editions.Etats
                     yPos += 30
                     nextOffet += 1
 
-                    ' The 55 units are one payment block (25 + 30) without its separator.
-                    If yPos + 55 > hauteurPage Then
+                    ' The next payment block, separator included, must fit above the footer.
+                    If yPos + GetHauteurTarification(TarificationPrintMode.LotPaiements) > hauteurPage - HauteurPiedPage Then
                         'On dépasse les limites de la page ! On passe à la page suivante. 
                         Exit For
                     End If
