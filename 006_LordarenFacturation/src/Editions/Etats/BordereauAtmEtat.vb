@@ -208,7 +208,11 @@ Namespace Editions.Etats
                 End If
             End If
             ' Cover pages and element pages never share a page, hence the plain sum.
-            nbPages = nbPagesDetail + nbPagesBordereau + nbPagesFacture + nbPagesCheptel
+            If _OnlyPageDeGarde Then
+                nbPages = nbPagesDetail
+            Else
+                nbPages = nbPagesDetail + nbPagesBordereau + nbPagesFacture + nbPagesCheptel
+            End If
             Return nbPages
         End Function
 
@@ -511,9 +515,9 @@ Namespace Editions.Etats
                     yPos = PrintBilanCVO_Mode3(corner, x - 100.0F, 20, 10, detail.Annee.Notation4Chiffres, detail)
                 End If
                 yPos += 10
-                ' Stops when the next 130-high table would cross the bottom margin. Entries
+                ' Stops when the next 130-high table would cross the footer. Entries
                 ' already dequeued have been printed.
-                If (yPos + hDetail) > y Then Exit Do
+                If (yPos + hDetail) > (y - HauteurPiedPage) Then Exit Do
             Loop
         End Sub
 
