@@ -177,7 +177,7 @@ Public NotInheritable Class BordereauEtat
             End If
         Next
 
-        Return nbPagesSuppTarifs + nbPages
+        Return If(_OnlyPageDeGarde, nbPagesSuppTarifs, nbPagesSuppTarifs + nbPages)
     End Function
 
     Private Shared Function CalculateNbLignesForCotisation(fact As Facture) As Int32
@@ -440,9 +440,9 @@ Public NotInheritable Class BordereauEtat
         For i As Int32 = _FactureOffset To _Factures.Count - 1
             Dim fact As Facture = _Factures(i)
             Dim nbLignesObligato As Int32 = CalculateNbLignesForCotisation(fact)
-            ' An invoice is never split across pages. The page stops before the one that would
-            ' pass the limit, and _FactureOffset keeps it for the next page.
-            If nbLigneTotaleImpr + nbLignesObligato > _MaxLigneParPagePaysage Then
+            ' An invoice is never split across pages. Unless it is the first on the page, the page
+            ' stops before the one that would pass the limit, and _FactureOffset keeps it for the next page.
+            If i > _FactureOffset AndAlso nbLigneTotaleImpr + nbLignesObligato > _MaxLigneParPagePaysage Then
                 Exit For
             End If
 
