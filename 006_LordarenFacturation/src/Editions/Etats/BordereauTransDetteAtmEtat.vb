@@ -83,7 +83,7 @@ Namespace Editions.Etats
 
             ' Only the cotisations still in the queue when this runs are counted. An empty queue
             ' gives 1 page, the cover.
-            If _Cotisations.Count > 0 Then
+            If _Cotisations.Count > 0 AndAlso Not _OnlyPageDeGarde Then
                 nbPagesDetail = 1
                 hLignesDispo = hPageDetail
                 For Each elem In _Cotisations
