@@ -150,7 +150,7 @@ Namespace Editions.Etats
 				End If
 			Next
 
-			Return nbPagesGarde + nbPagesDetail
+			Return If(_OnlyPageDeGarde, nbPagesGarde, nbPagesGarde + nbPagesDetail)
 		End Function
 		Protected Overrides Sub OnDocumentBeginPrint(e As Printing.PrintEventArgs)
 			' Resetting both offsets lets a second print or preview of the same object start again
@@ -242,9 +242,9 @@ Namespace Editions.Etats
 
 			PrintBasDePage(e)
 
-			' With cover-only printing, the document stops after this page. Otherwise, the next
-			' page is either another cover page or the first detail page.
-			e.HasMorePages = Not _OnlyPageDeGarde
+			' With cover-only printing, the document stops once every tariff line is printed.
+			' Otherwise, the next page is either another cover page or the first detail page.
+			e.HasMorePages = Not _OnlyPageDeGarde OrElse _TarifsOffset < _Tarifications.Count
 		End Sub
 		Private Function PrintPageDeGarde_CaractGenerale(yPos As Single, e As EtatPrintPageEventArgs) As Single
 			Dim pageWidth As Single = CSng(e.MarginBounds.Width)
@@ -391,15 +391,15 @@ Namespace Editions.Etats
 
 			Dim yRestant As Single = e.MarginBounds.Height - _HEntetePage - HauteurPiedPage
 
-			' Invoices are printed from the saved offset until one no longer fits. The offset only
-			' advances for invoices actually drawn.
+			' Invoices are printed from the saved offset until one no longer fits, except the first
+			' of a page, which is always drawn. The offset only advances for invoices actually drawn.
 			For i As Integer = _FactureOffset To _Factures.Count - 1
 				Dim fact As Facture = _Factures(i)
 
 				hFact = CalculateNbLignesForFacture(fact) * _HLigne
 
 				yRestant -= hFact
-				If yRestant < 0 Then
+				If yRestant < 0 AndAlso i > _FactureOffset Then
 					Exit For
 				End If
 
@@ -509,7 +509,7 @@ Namespace Editions.Etats
 				' 190 before it.
 				If fact.TypeFacture = "P" AndAlso fact.AdhesionPrelevement IsNot Nothing Then
 					With fact.AdhesionPrelevement
-						DrawString("Prélèvement sur le compte {0}\nn° {1}\nIBAN : {2}\nBIC : {3}".ToFormatInvariant(.NomBanque, .RibComplet, .IbanFormatted, .Bic), fontArial6G, Brushes.Black, New RectangleF(275, yPos, e.MarginBounds.Width - 195 - 275, 60), TxtAlignTopLeft)
+						DrawString(("Prélèvement sur le compte {0}" & vbCrLf & "n° {1}" & vbCrLf & "IBAN : {2}" & vbCrLf & "BIC : {3}").ToFormatInvariant(.NomBanque, .RibComplet, .IbanFormatted, .Bic), fontArial6G, Brushes.Black, New RectangleF(275, yPos, e.MarginBounds.Width - 195 - 275, 60), TxtAlignTopLeft)
 					End With
 				End If
 
