@@ -300,13 +300,10 @@ Namespace Editions.Etats
             If currentLine = 0 Then
                'hauteur restante pour poser les factures = hauteur totale - entête - total TTC - bas de page
                posY = totHeight - _HLigne - _HLigne - _HLigne - HauteurPiedPage
-               'si bloc reponse: retire sa hauteur à la hauteur restante
-               If _AvecBlocReponse Then posY -= _LColLibelle
                'si 1ère page: retire la hauteur d'entête Organisme et Tiers
                If currentPage = 1 Then
-                  ' Must match the 300 added by PrintEnteteAdresse. With a reply slip, 240
-                  ' (_LColLibelle) was also taken off above, which equals PrintBlocReponse's 80
-                  ' gap plus its 160 box.
+                  ' Must match the 300 added by PrintEnteteAdresse. The reply slip and notice
+                  ' heights are kept only for the last row, as in PrintTableauFactures.
                   posY -= _HEntetePage1
                End If
             End If
@@ -316,7 +313,7 @@ Namespace Editions.Etats
             posY -= _HLigne
 
             '3. Passe à la ligne suivante
-            If posY - _HLigne < 0.0F Then
+            If i > 1 AndAlso posY - _HLigne - If(i = 2, HauteurBlocsFin(), 0.0F) < 0.0F Then
                'pas la place pour une facture de plus, saut de page
                currentLine = 0
                currentPage += 1
@@ -538,9 +535,9 @@ Namespace Editions.Etats
                         'test si la page est plein
                         While _OrganismeFactures.Count > 0
                            'Si la page est pleine alors on sort de la boucle
-                           If (posY + _HLigne + _HLigne + _HLigne + HauteurPiedPage) > totMargeH Then Exit While
+                           If (posY + _HLigne + _HLigne + _HLigne + HauteurPiedPage + If(_OrganismeFactures.Count = 1, HauteurBlocsFin(), 0.0F)) > totMargeH Then Exit While
                            ' The room check above keeps space for this row, two more lines and the
-                           ' footer.
+                           ' footer, plus the closing blocks for the last row.
                            posY += _HLigne
                            ' The invoice is dequeued only after the room check above has passed. A
                            ' row that does not fit stays in the queue and is printed first on the
@@ -562,7 +559,7 @@ Namespace Editions.Etats
                            If f.HasTitre Then
                               DrawString(f.LibelleTypeFacture, titrePolice, Brushes.Black, New RectangleF(0, posY, 90, _HLigne), TxtAlignMiddleCenter)
                            Else
-                              DrawString(String.Format("{0}\n{1}", f.LibelleTypeFacture, f.LibelleNumeroOrdreComplet), titrePolice, Brushes.Black, New RectangleF(0, posY, 90, _HLigne), TxtAlignMiddleCenter)
+                              DrawString(String.Format("{0}" + Environment.NewLine + "{1}", f.LibelleTypeFacture, f.LibelleNumeroOrdreComplet), titrePolice, Brushes.Black, New RectangleF(0, posY, 90, _HLigne), TxtAlignMiddleCenter)
 
                            End If
 
@@ -570,15 +567,15 @@ Namespace Editions.Etats
                            If String.IsNullOrEmpty(f.LibelleAnneeMoisCL) Then
                               DrawString(f.LibelleTypePrestation, titrePolice, Brushes.Black, New RectangleF(_XColLibelle, posY, _LColLibelle, _HLigne), TxtAlignMiddleCenter)
                            Else
-                              DrawString(String.Format("{0}\n{1}", f.LibelleTypePrestation, f.LibelleAnneeMoisCL), titrePolice, Brushes.Black, New RectangleF(_XColLibelle, posY, _LColLibelle, _HLigne), TxtAlignMiddleCenter)
+                              DrawString(String.Format("{0}" + Environment.NewLine + "{1}", f.LibelleTypePrestation, f.LibelleAnneeMoisCL), titrePolice, Brushes.Black, New RectangleF(_XColLibelle, posY, _LColLibelle, _HLigne), TxtAlignMiddleCenter)
                            End If
 
                            DrawString(f.MontantTotal.ToCurrencyString(), titrePolice, Brushes.Black, New RectangleF(_XColTotalTTC, posY, 80, _HLigne), TxtAlignMiddleRight)
                            If f.HasTitre Then
-                              DrawString(String.Format("n° {0}\n{1}", f.LibelleNumeroTitre, f.DateTitre.ToShortDateString), titrePolice, Brushes.Black, New RectangleF(_XColTitre, posY, 80, _HLigne), TxtAlignMiddleCenter)
+                              DrawString(String.Format("n° {0}" + Environment.NewLine + "{1}", f.LibelleNumeroTitre, f.DateTitre.ToShortDateString), titrePolice, Brushes.Black, New RectangleF(_XColTitre, posY, 80, _HLigne), TxtAlignMiddleCenter)
                            End If
                            If f.HasRelance Then
-                              DrawString(String.Format("{0}\n{1}", f.DateDerniereRelance.ToShortDateString, f.LibelleTypeDerniereRelance), titrePolice, Brushes.Black, New RectangleF(_XColRelance, posY, _LColRelance, _HLigne), TxtAlignMiddleCenter)
+                              DrawString(String.Format("{0}" + Environment.NewLine + "{1}", f.DateDerniereRelance.ToShortDateString, f.LibelleTypeDerniereRelance), titrePolice, Brushes.Black, New RectangleF(_XColRelance, posY, _LColRelance, _HLigne), TxtAlignMiddleCenter)
                            End If
                            DrawString(f.RestePayer.ToCurrencyString(), totalPlice, Brushes.Black, New RectangleF(_XColResteAPayer, posY, 80, _HLigne), TxtAlignMiddleRight)
                            ' Only rows actually drawn are added. The sum runs across all pages of
@@ -602,6 +599,14 @@ Namespace Editions.Etats
 
          Return posY
 
+      End Function
+
+      ''' <summary>Hauteur des blocs imprimés après le total (bloc réponse 80 + 160, information passeport 80 + 80)</summary>
+      Private Function HauteurBlocsFin() As Single
+         Dim h As Single = 0.0F
+         If _AvecBlocReponse Then h += _LColLibelle
+         If _Mode = ModeleListeFactureImpaye.BloquePasseportIpg Then h += 160.0F
+         Return h
       End Function
 
       Private Function PrintTotal(initPosY As Single, e As EtatPrintPageEventArgs) As Single
@@ -628,10 +633,10 @@ Namespace Editions.Etats
                ' The IBAN/BIC line is added only when an IBAN is set for today's accounting
                ' options.
                If String.IsNullOrEmpty(opts.Iban) Then
-                  txt = "Somme à règler par chèque à l'ordre de : {0}\nOu par virement sur le compte {1} n°{2}"
+                  txt = "Somme à règler par chèque à l'ordre de : {0}" + Environment.NewLine + "Ou par virement sur le compte {1} n°{2}"
                   DrawString(txt.ToFormatInvariant(opts.OrdreCheque, opts.DomiciliationRib, opts.ReleveIdentiteBancaire), totalPlice, Brushes.Black, New RectangleF(0, posY, _XColResteAPayer, 60), TxtAlignMiddleLeft)
                Else
-                  txt = "Somme à règler par chèque à l'ordre de : {0}\nOu par virement sur le compte {1} n°{2}\nIBAN : {3}    -    BIC : {4}"
+                  txt = "Somme à règler par chèque à l'ordre de : {0}" + Environment.NewLine + "Ou par virement sur le compte {1} n°{2}" + Environment.NewLine + "IBAN : {3}    -    BIC : {4}"
                   DrawString(txt.ToFormatInvariant(opts.OrdreCheque, opts.DomiciliationRib, opts.ReleveIdentiteBancaire, opts.Iban, opts.Bic), totalPlice, Brushes.Black, New RectangleF(0, posY, _XColResteAPayer, 60), TxtAlignMiddleLeft)
                End If
 
