@@ -117,9 +117,12 @@ Namespace Editions.Etats
 
 			' These spacings mirror the offsets added in PrintPageDeGarde and
 			' PrintPageDeGarde_CaractGenerale, so a spacing changed there must be changed here too
-			' or the page count will drift from the printed pages.
-			Dim hauteurFixePageGarde As Single = HauteurEntetePageGarde + 30 + 50 + _HCaractGeneralSansTableau +
-												 GetHauteurTableauImputationComptables(Me._Imputations) + 10 + 30 +
+			' or the page count will drift from the printed pages. The 35 is the pricing title (30)
+			' and the frame's inner 10, less the 5 of separator that a page's first row does not
+			' have. The old-tariff warning adds 60 below the header of every cover page.
+			Dim hAvertissement As Single = If(Me._Tarifications.Any(Function(t) t.EstAncienTarif), 60.0F, 0.0F)
+			Dim hauteurFixePageGarde As Single = HauteurEntetePageGarde + hAvertissement + 30 + 50 + _HCaractGeneralSansTableau +
+												 GetHauteurTableauImputationComptables(Me._Imputations) + 10 + 20 + 35 +
 												 MyBase.HauteurPiedPage
 
 			' Initialisation des hauteurs
@@ -127,8 +130,8 @@ Namespace Editions.Etats
 			                                               GetHauteurTarification(TarificationPrintMode.LotPaiements)))
 			' Later cover pages carry only the header and the pricing table, without the general
 			' block, so they hold more pricing rows than the first one.
-			Dim nombreLignePageNormale As Integer = CInt(Math.Floor((e.MarginBounds.Height - HauteurEntetePageGarde -
-			                                         30 - MyBase.HauteurPiedPage) /
+			Dim nombreLignePageNormale As Integer = CInt(Math.Floor((e.MarginBounds.Height - HauteurEntetePageGarde - hAvertissement -
+			                                         30 - 35 - MyBase.HauteurPiedPage) /
 			                                        GetHauteurTarification(TarificationPrintMode.LotPaiements)))
 
 			' Page(s) de garde
