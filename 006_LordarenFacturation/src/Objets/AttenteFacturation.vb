@@ -58,7 +58,7 @@ Public NotInheritable Class AttenteFacturation
          ' field, or every field after a mismatch is read wrongly.
          .WriteOptimized(_CdPrestation)
          .WriteOptimized(_NbFactures)
-         .WriteObject(_TypeFacture)
+         .WriteOptimized(_TypeFacture)
          .WriteOptimized(_LibTypeFacture)
          .WriteOptimized(_CdAnnee)
          .WriteObject(_Annee)
