@@ -679,6 +679,7 @@ Namespace Objets
                 Me._BilanCvo = Nothing
                 Me._Brut = New Montant
                 Me._Remise = New Montant
+                Me._MontantUnitRemiseHT = 0
                 Me._Net = New Montant
 
                 ' The mode comes from the parent date and document type stored by
@@ -738,7 +739,7 @@ Namespace Objets
                     ' by a cent. With unit 1.001, quantity 5 and TauxRemise 0.5: Brut.HT is 5.01,
                     ' the unit discount 0.5005 rounds to 0.501 and Remise.HT to 2.51, the net unit
                     ' 0.501 gives Net.HT 2.51, while 5.01 - 2.51 is 2.50.
-                    Me._MontantUnitTotalHT = Math.Round(Me._TarifArticle.MontantUnitHT * (1 - Me._TauxRemise), 3, MidpointRounding.AwayFromZero)
+                    Me._MontantUnitTotalHT = Math.Round(Me._TarifArticle.MontantUnitHT * (1 - If(Me._TarifArticle.Remisable And Me._TauxRemise > 0, Me._TauxRemise, 0D)), 3, MidpointRounding.AwayFromZero)
                     Me._Net.HT = Math.Round(Me._MontantUnitTotalHT * Me._NbElements, 2, MidpointRounding.AwayFromZero)
                     Me._Net.Tva = Math.Round(Me._Net.HT * Me.TarifArticle.TauxTva, 2, MidpointRounding.AwayFromZero)
                     Me._Net.Ttc = Math.Round(Me._Net.HT + Me._Net.Tva, 2, MidpointRounding.AwayFromZero)
@@ -747,6 +748,7 @@ Namespace Objets
 
             Else
 
+                Me._BilanCvo = Nothing
                 Me._MontantUnitBrutHT = 0
                 Me._Brut = New Montant
 
@@ -933,9 +935,10 @@ Namespace Objets
             <SuppressMessage("Microsoft.Performance", "CA1808:AvoidCallsThatBoxValueTypes")> _
             Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
-                If obj Is Nothing Then Return False
+                Dim other As BilanCvoArticle = TryCast(obj, BilanCvoArticle)
+                If other Is Nothing Then Return False
 
-                Return Me.GetHashCode().Equals(obj.GetHashCode())
+                Return Me._IdArticle = other._IdArticle AndAlso String.Equals(Me.TypeCvo, other.TypeCvo) AndAlso Me._HasCvo = other._HasCvo AndAlso Object.Equals(Me.CvoTotal, other.CvoTotal)
 
             End Function
 
@@ -1179,9 +1182,9 @@ Namespace Objets
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
             Dim art2 As BaseArticle = TryCast(obj, BaseArticle)
-            If obj Is Nothing Then Return False
+            If art2 Is Nothing Then Return False
 
-            If Object.Equals(art2.GetType(), obj.GetType()) Then Return False
+            If Not Object.Equals(Me.GetType(), art2.GetType()) Then Return False
 
             Dim idCourant As Integer = DirectCast(Me.DatabasePrimaryKeyValue, Integer)
             Return idCourant <> 0 And idCourant = art2.IdArticle
