@@ -52,8 +52,9 @@ Namespace Objets
         ''' 	<param name="obj">Objet à comparer à l'instance</param>
         ''' 	<returns>True si l'objet en paramètre est égal à l'instance courante</returns>
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            If obj Is Nothing Then Return False
-            Return (Me.GetHashCode = obj.GetHashCode)
+            If Not TypeOf obj Is BaseMontant(Of T) Then Return False
+            Dim other As BaseMontant(Of T) = DirectCast(obj, BaseMontant(Of T))
+            Return (Me.HT = other.HT AndAlso Me.Tva = other.Tva AndAlso Me.Ttc = other.Ttc)
         End Function
 
         '''	<summary>
