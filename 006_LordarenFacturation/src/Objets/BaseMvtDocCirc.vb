@@ -101,7 +101,7 @@ Namespace Objets
         ''' </summary>
         Public Property CodeTypeOperation() As String
             Get
-                Return _TypeOperation.ValRef
+                Return If(_TypeOperation Is Nothing, String.Empty, _TypeOperation.ValRef)
             End Get
             Set(ByVal value As String)
                 ' An empty or unknown code clears the type to Nothing instead of throwing.
