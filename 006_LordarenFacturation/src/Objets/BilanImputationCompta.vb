@@ -130,9 +130,14 @@ Namespace Objets
                 Return False
             End If
 
-            ' Equality is hash equality. It depends on both codes and on the current SommeHT, not
+            Dim other As BilanImputationCompta = TryCast(obj, BilanImputationCompta)
+            If other Is Nothing Then
+                Return False
+            End If
+
+            ' Equality depends on both codes and on the current SommeHT, not
             ' on the VAT or the CVO flag.
-            Return Me.GetHashCode() = obj.GetHashCode()
+            Return Me.CodeCompteBudgetaire = other.CodeCompteBudgetaire AndAlso Me.CodeCompteAnalytique = other.CodeCompteAnalytique AndAlso Me.SommeHT = other.SommeHT
         End Function
 
         Public Overrides Function GetHashCode() As Integer
@@ -370,14 +375,14 @@ Namespace Objets
 
             For Each factureDeLaQuery As Facture In queryResult
                 For Each bic As BilanImputationCompta In factureDeLaQuery.ImputationsComptables.Values
-                    ' The first invoice's own bilan for a key becomes the stored entry, and later
-                    ' invoices are added into it. That bilan inside the first invoice's
-                    ' ImputationsComptables ends up holding the totals.
+                    ' A copy of the first invoice's bilan for a key becomes the stored entry, and
+                    ' later invoices are added into it. The bilans inside the invoices'
+                    ' ImputationsComptables keep their own sums.
                     If Me.ContainsKey(bic.IdUniqueNumeroCompteAnalytique) Then
                         Dim key As String = bic.IdUniqueNumeroCompteAnalytique
                         Me.Item(key) += bic
                     Else
-                        Me.Add(bic.IdUniqueNumeroCompteAnalytique, bic)
+                        Me.Add(bic.IdUniqueNumeroCompteAnalytique, bic.Copy())
                     End If
                 Next bic
             Next
