@@ -643,12 +643,10 @@ Namespace Objets
 					OnPropertyChanging("BordereauTransDetteAtm", "CodeBordereauTransDetteAtm")
 
 					' The slip is loaded by its code. When none is found, the object and Organisme
-					' become Nothing but the code keeps its previous value.
+					' become Nothing and the code becomes 0, the value OnValidating treats as missing.
 					_BordereauTransDetteATM = BordereauTransDetteAtm.Load(value)
 					Organisme = If(_BordereauTransDetteATM Is Nothing, Nothing, BordereauTransDetteAtm.Organisme)
-					If (_BordereauTransDetteATM IsNot Nothing) Then
-						_CdBordereauTransDetteATM = value
-					End If
+					_CdBordereauTransDetteATM = If(_BordereauTransDetteATM Is Nothing, 0, value)
 
 					OnPropertyChanged("BordereauTransDetteAtm", "CodeBordereauTransDetteAtm")
 				End If
