@@ -261,7 +261,7 @@ Namespace Objets
             Get
                 ' A blank code never counts as used, and no query is made for it. Otherwise
                 ' Organisme must be set, or IsUsed throws.
-                Return Not String.IsNullOrEmpty(_IDCategorie.Trim) _
+                Return Not String.IsNullOrEmpty(IdCategorie) _
                     AndAlso IsUsed(Organisme, Me)
             End Get
         End Property
