@@ -1570,6 +1570,7 @@ Namespace Objets
 
         Public ReadOnly Property LibelleNombreFeuillets() As String
             Get
+                LoadRelatedStatistiques()
                 If _NbFeuillets > 0 Then Return _NbFeuillets.ToNumberString(0)
                 Return String.Empty
             End Get
@@ -1595,7 +1596,7 @@ Namespace Objets
                 ElseIf cmdeCarnets = 0 And cmdeCarnets2012 > 0 Then
                     Return cmdeCarnets2012.ToNumberString(0)
                 Else
-                    Return "{0:N0} anc.\n{1:N0}".ToFormatInvariant(cmdeCarnets, cmdeCarnets2012)
+                    Return ("{0:N0} anc." & Environment.NewLine & "{1:N0}").ToFormatInvariant(cmdeCarnets, cmdeCarnets2012)
                 End If
             End Get
         End Property
