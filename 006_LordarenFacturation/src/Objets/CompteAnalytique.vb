@@ -259,7 +259,7 @@ Namespace Objets
             MyBase.OnValidating(e)
 
             ' Vérifier la validité de l'objet 
-            If CodeComptabilite Is Nothing Then
+            If String.IsNullOrEmpty(CodeComptabilite) Then
                 ' Checks run in order and stop at the first failure, so only one warning is shown
                 ' per validation.
                 UserMessage.MessageWarning(WarnTitleSaisieIncomplete, "Le code comptabilite de ce compte est obligatoire !")
@@ -317,7 +317,10 @@ Namespace Objets
                 UserMessage.MessageCritical(WarnTitleSuppressionImpossible, "Le compte Analytique '{0} ({1})' ne peut être supprimé car il est utilisé dans des tarifications !", Me.LibelleComplet, Me.IdCompteAnalytique)
                 Return False
             Else
-                Return MyBase.Delete()
+                Dim id As Integer = Me.IdCompteAnalytique
+                Dim deleted As Boolean = MyBase.Delete()
+                If deleted Then ResetDictionary(id)
+                Return deleted
             End If
 
         End Function
@@ -419,9 +422,9 @@ Namespace Objets
                 If Not Object.Equals(_NumCompte, value) Then
                     ' LibelleComplet is built from the number, so its change notification is
                     ' raised here too.
-                    OnPropertyChanging("Libelle", "LibelleComplet")
+                    OnPropertyChanging("NumeroCompte", "LibelleComplet")
                     _NumCompte = value
-                    OnPropertyChanged("Libelle", "LibelleComplet")
+                    OnPropertyChanged("NumeroCompte", "LibelleComplet")
                 End If
             End Set
         End Property
