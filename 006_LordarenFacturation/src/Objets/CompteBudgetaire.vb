@@ -120,7 +120,7 @@ Namespace Objets
             ' Checks run in a fixed order and stop at the first failure, so the user sees one
             ' message at a time. The two database checks come last, so incomplete or inconsistent
             ' input never reaches those stored procedures.
-            If Me.CodeComptabilite Is Nothing Then
+            If String.IsNullOrEmpty(Me.CodeComptabilite) Then
                 UserMessage.MessageWarning(WarnTitleSaisieIncomplete, "Le code comptabilite de ce compte est obligatoire !")
                 e.Validated = False
             ElseIf String.IsNullOrEmpty(_NumCompte) Then
