@@ -350,7 +350,7 @@ Namespace Objets
             If Not db.ExecuteNonQuery(CommandType.Text,
                                       "UPDATE dbo.FAC_FACTURE SET CdOrganisme='ATMRU', TypeFacture='F', NumOrdre=@NumOrdre, DtValeur=@DtValeur, CdPrestation=@CdPrestation WHERE IdFacture=@IdFacture;",
                                       New SqlParameter("@IdFacture", factAtm.IdFacture),
-                                      New SqlParameter("@NumOrdre", CInt(numFact) + 1),
+                                      New SqlParameter("@NumOrdre", If(IsDBNull(numFact), 0, CInt(numFact)) + 1),
                                       New SqlParameter("@DtValeur", Me.DateValeur),
                                       New SqlParameter("@CdPrestation", typeCot.CodePrestation)).Success Then Return False
 
