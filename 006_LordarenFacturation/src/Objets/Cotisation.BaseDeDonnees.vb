@@ -260,7 +260,7 @@ Namespace Objets
                If Not idw.ExecuteNonQuery(CommandType.Text, "UPDATE dbo.FAC_FACTURE SET Observations=@Observations WHERE IdFacture=@IdFacture;",
                                           New Microsoft.Data.SqlClient.SqlParameter("@Observations", If(referenceFacture, String.Empty)),
                                           New Microsoft.Data.SqlClient.SqlParameter("@IdFacture", Me.Facture.IdFacture)).Success Then
-                  Return False
+                  GoTo ERROR_EXIT
                End If
                idw.CommitTransaction(idTransaction)
                Return True
@@ -559,7 +559,9 @@ ERROR_EXIT:
             Return False
          End If
 
-         Me.Facture.SaveToDatabase()
+         If Not Me.Facture.SaveToDatabase() Then
+            Return False
+         End If
 
          Me._BilanCvo = New BilanCvoCotisation(Me)
          If Me._BilanCvo.HasCvo Then
