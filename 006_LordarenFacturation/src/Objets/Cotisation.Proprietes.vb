@@ -435,9 +435,9 @@ Partial Public Class Cotisation
             ' without a null check here, unlike NombreFranchiseRemboursementN98, so it must be
             ' assigned first.
             If Not Object.Equals(_AvecRemboursementN98, value) Then
-                OnPropertyChanging("AvecRemiseN98")
+                OnPropertyChanging("AvecRemboursementN98")
                 _AvecRemboursementN98 = value
-                OnPropertyChanged("AvecRemiseN98")
+                OnPropertyChanged("AvecRemboursementN98")
                 MajArticleFromCotisation("REBO")
             End If
         End Set
