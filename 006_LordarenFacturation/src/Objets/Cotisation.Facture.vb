@@ -972,6 +972,8 @@ Namespace Objets
 
 				ElseIf Not Me._NumeroTiers.IsValid Then
 					Me._Tiers = Nothing
+					Me._Loaded_Tiers = True
+					Me.OnPropertyChangedWithKeepDatastate("Tiers", "AdresseCourrierFormatted", "AdresseFacturationFormatted", "CiviliteTiers", "NomTiers", "NomCompletTiers", "CommuneTiers", "IdentifiantTiers")
 					Exit Sub
 
 				Else
