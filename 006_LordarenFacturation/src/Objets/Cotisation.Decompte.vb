@@ -52,6 +52,7 @@ Partial Public Class Cotisation
         Dim NbGpmBovins = 0
         Dim NbGpmOvincaprins = 0
         Dim NbGpmVolailles = 0
+        Try
         For Each art In _DicArticlesTous.Values
             ' An empty filter processes every line. With a filter, other lines keep their previous
             ' selection and quantity and are left out of the species count, so the species group
@@ -355,8 +356,8 @@ Partial Public Class Cotisation
                     art.Selectionne = _AvecFactVeauxCpb
                     art.NombreElement = CDec(_NbVeauxCpb)
                 ' An unknown counting mode aborts the whole refresh. Throwing here or in the
-                ' reference lookup below leaves _MajArticlesEnCours True and the handler detached,
-                ' so later calls return at the guard.
+                ' reference lookup below clears _MajArticlesEnCours and reattaches the handler
+                ' before the exception propagates.
                 Case Else
                     'Dans tous les cas si pas reconnu c'est un problème
                     Throw New InvalidOperationException(
@@ -382,6 +383,11 @@ Partial Public Class Cotisation
                     NbGpmVolailles += 1
             End Select
         Next
+        Catch
+            AddHandler _DicArticlesTous.CotisationArticleUpdated, AddressOf HandleCotisationArticleUpdated
+            _MajArticlesEnCours = False
+            Throw
+        End Try
 
         ' Only selected lines of processed modes feed this count. Example: two bovine lines and
         ' one ovine-caprine line give "M", and one bovine line alone gives "B". Any mix that
