@@ -533,6 +533,7 @@ Public NotInheritable Class CotisationArticle
             Else
                 ' An empty sub-collection sums to 0.
                 Return (From a In Me.SousArticles _
+                        Where a.Selectionne _
                         Select a.Net.HT).Sum
             End If
         End Get
@@ -549,6 +550,7 @@ Public NotInheritable Class CotisationArticle
                 Return MyBase.Net.Tva
             Else
                 Return (From a In Me.SousArticles _
+                        Where a.Selectionne _
                         Select a.Net.Tva).Sum
             End If
         End Get
@@ -565,6 +567,7 @@ Public NotInheritable Class CotisationArticle
                 Return MyBase.Net.Ttc
             Else
                 Return (From a In Me.SousArticles _
+                        Where a.Selectionne _
                         Select a.Net.Ttc).Sum
             End If
         End Get
