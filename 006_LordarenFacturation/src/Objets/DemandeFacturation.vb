@@ -397,7 +397,7 @@ Namespace Objets
 			'Regroupement des factures par TIERS/CHEPTEL/ADHERENT (suivant ModeRegroupementFact). 
 			Dim dHash As New Dictionary(Of String, FactureCollection)
 			Dim sKey As String
-			For Each fact In Me._Factures
+			For Each fact In Me.Factures
 				Select Case Me._ModeRegroupementFactures
 					Case "COMP"
 						sKey = fact.Tiers.CodeBellemex
@@ -745,7 +745,7 @@ Namespace Objets
 						Return
 					End If
 
-					If Me._DtEcheance >= Me._DtReglement Then
+					If Me._DtEcheance <> Nothing And Me._DtReglement <> Nothing And Me._DtEcheance >= Me._DtReglement Then
 						UserMessage.MessageWarning(Me.WarnTitleSaisieNonValide, "Une date d'échange pour une demande de facturation de type 'Prél. auto.' ne peut être supérieure ou égale à la date de règlement !")
 						e.Validated = False
 						Return
@@ -1036,7 +1036,7 @@ Namespace Objets
 		Public ReadOnly Property LibelleModeRegroupementFactures() As String
 			Get
 				Dim d As ModeRegroupementFacturesDictionary = ModeRegroupementFacturesDictionary.NewInstance
-				If d.ContainsKey(Me._ModeRegroupementFactures) = False Then
+				If Me._ModeRegroupementFactures Is Nothing OrElse d.ContainsKey(Me._ModeRegroupementFactures) = False Then
 					Return String.Empty
 				End If
 				Return d.Item(Me._ModeRegroupementFactures).LibRef
@@ -1346,6 +1346,7 @@ Namespace Objets
 			End If
 
 			_IsLoadingStats = True
+			Try
 
 			'Mise à jour de l'attribut _NbFactures
 			If Object.Equals(Me._NbFactures, Me._Factures.Count) = False Then
@@ -1469,6 +1470,9 @@ Namespace Objets
 			' method again.
 			Me._IsLoadingStats = False
 			Me._Loaded_Stats = True
+			Finally
+				Me._IsLoadingStats = False
+			End Try
 		End Sub
 
 		''' <summary>
