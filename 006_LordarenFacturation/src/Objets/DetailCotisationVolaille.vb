@@ -208,12 +208,13 @@ Namespace Objets
         ''' <returns>Vaut True si l'objet spécifié est égal à l'instance courante, sinon vaut False</returns>
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
-            ' Two details are equal when their GetHashCode values match. Nothing is never equal to
-            ' an instance.
+            ' Two details are equal when they have the same type, key and stored fields. Nothing is
+            ' never equal to an instance.
             If (obj Is Nothing) Then
                 Equals = False
             Else
-                Equals = (Me.GetHashCode() = obj.GetHashCode())
+                Dim other As DetailCotisationVolaille = TryCast(obj, DetailCotisationVolaille)
+                Equals = (other IsNot Nothing AndAlso Me.IdDetailCotisationVolaille = other.IdDetailCotisationVolaille AndAlso Me._CdCotisation = other._CdCotisation AndAlso String.Equals(Me._CdTypeVolaille, other._CdTypeVolaille) AndAlso Me._DtDebPeriode = other._DtDebPeriode AndAlso Me._DtFinPeriode = other._DtFinPeriode AndAlso Me._Quantite = other._Quantite AndAlso Me._CdCategorieAtmVolaille = other._CdCategorieAtmVolaille)
             End If
 
         End Function
@@ -699,9 +700,9 @@ Namespace Objets
 
                 If (det2.DateDebutPeriode < det1.DateDebutPeriode) Then _
                     det1.DateDebutPeriode = det2.DateDebutPeriode
-                ' Date.MinValue is the smallest date, so any dated end from the other side
-                ' replaces an open-ended end.
-                If (det2.DateFinPeriode > det1.DateFinPeriode) Then _
+                ' Date.MinValue marks an open-ended end, so an open-ended end on either side
+                ' keeps the merged period open-ended.
+                If (det1.DateFinPeriode <> Date.MinValue AndAlso (det2.DateFinPeriode = Date.MinValue OrElse det2.DateFinPeriode > det1.DateFinPeriode)) Then _
                     det1.DateFinPeriode = det2.DateFinPeriode
             End With
 
@@ -734,7 +735,7 @@ Namespace Objets
 
                 If (det2.DateDebutPeriode < det1.DateDebutPeriode) Then _
                     det1.DateDebutPeriode = det2.DateDebutPeriode
-                If (det2.DateFinPeriode > det1.DateFinPeriode) Then _
+                If (det1.DateFinPeriode <> Date.MinValue AndAlso (det2.DateFinPeriode = Date.MinValue OrElse det2.DateFinPeriode > det1.DateFinPeriode)) Then _
                     det1.DateFinPeriode = det2.DateFinPeriode
             End With
 
