@@ -76,6 +76,11 @@ Namespace Objets
         Private Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
 
             MyBase.New(info, context)
+            For Each entry As SerializationEntry In info
+                If entry.Name = "_QuantiteCaisseCoupDur" Then
+                    Me._QuantiteCaisseCoupDur = Convert.ToDecimal(entry.Value)
+                End If
+            Next
 
         End Sub
 
@@ -89,6 +94,7 @@ Namespace Objets
         Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
 
             MyBase.GetObjectData(info, context)
+            info.AddValue("_QuantiteCaisseCoupDur", Me._QuantiteCaisseCoupDur)
 
         End Sub
 
@@ -101,8 +107,8 @@ Namespace Objets
         ''' </summary>
         Public Property QuantiteCaisseCoupDur() As Decimal
             Get
-                ' This value is not loaded from the stored procedure. No override in this class
-                ' serializes it.
+                ' This value is not loaded from the stored procedure. It is serialized by
+                ' GetObjectData.
                 Return Me._QuantiteCaisseCoupDur
             End Get
             Set(ByVal value As Decimal)
