@@ -158,9 +158,18 @@ Namespace Objets
 		''' <param name="obj">Object</param>
 		Public Overrides Function Equals(ByVal obj As Object) As Boolean
 			If obj Is Nothing Then Return False
-			' Equality is decided by hash code alone. Any two instances whose fields give the same
-			' XOR result compare equal, even with different values.
-			Return GetHashCode() = obj.GetHashCode()
+			Dim other As EtatCompteEleveur = TryCast(obj, EtatCompteEleveur)
+			If other Is Nothing Then Return False
+			' Equality compares the organisation code and every count and sum.
+			Return String.Equals(_CdOrganisme, other._CdOrganisme) AndAlso _
+						NombreFactureAttente = other.NombreFactureAttente AndAlso _
+						NombreFacturePaye = other.NombreFacturePaye AndAlso _
+						NombreFactureImpaye = other.NombreFactureImpaye AndAlso _
+						NombreFactureAnnule = other.NombreFactureAnnule AndAlso _
+						SommeAttente = other.SommeAttente AndAlso _
+						SommePaye = other.SommePaye AndAlso _
+						SommeImpaye = other.SommeImpaye AndAlso _
+						SommeAnnule = other.SommeAnnule
 		End Function
 
 		''' <summary>Obtient un code de hachage pour cet instance.</summary>
