@@ -99,12 +99,12 @@ Namespace Objets
 
 		Public Property CodeAnnee As String
 			Get
-				Return _Annee.Notation2Chiffres
+				Return If(_Annee Is Nothing, String.Empty, _Annee.Notation2Chiffres)
 			End Get
 			Set(value As String)
 				' The two-digit notations are compared, and a new Annee is built from the value.
 				' The year notifications are the same as in the Annee setter.
-				If Not Object.Equals(_Annee.Notation2Chiffres, value) Then
+				If Not Object.Equals(CodeAnnee, value) Then
 					MyBase.OnPropertyChanging(New String() {"Annee", "CodeAnnee", "LibelleAnnee"})
 					_Annee = New Annee(value)
 					MyBase.OnPropertyChanged(New String() {"Annee", "CodeAnnee", "LibelleAnnee"})
