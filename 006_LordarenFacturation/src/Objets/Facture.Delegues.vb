@@ -713,7 +713,10 @@ Namespace Objets
         Public ReadOnly Property LibelleLotPaiementsComplet As String
             Get
                 LoadRelatedLotPaiements()
-                Return _LotPaiements.LibelleNumeroLotComplet
+                If _LotPaiements IsNot Nothing Then
+                    Return _LotPaiements.LibelleNumeroLotComplet
+                End If
+                Return String.Empty
             End Get
         End Property
 
