@@ -79,6 +79,7 @@ Namespace Objets
             Dim lockArticles As Guid = Me.Articles.LockListChangedEvent
             Dim lockPaiements As Guid = Me.Paiements.LockListChangedEvent
             Dim lockStats As Guid = Me._stats.LockStatsSaving
+            Try
             '
             Me.NumeroTiers = cde.NumeroTiers
             Me.Prestation = cde.Prestation
@@ -115,7 +116,7 @@ Namespace Objets
             '
             Dim dBellemexParArticle As New Dictionary(Of Integer, String)
             For Each art As Article In Me.Articles
-                dBellemexParArticle.Add(art.CodeTarifArticle, art.BellemexCleRdo)
+                dBellemexParArticle(art.CodeTarifArticle) = art.BellemexCleRdo
             Next
             '
             Me.Articles.DeleteOnListRemove = True
@@ -171,10 +172,12 @@ Namespace Objets
                 Me.OterMiseFacturation()
             End If
             '
+            Finally
             Me.Articles.UnlockListChangedEvent(lockArticles)
             Me.Paiements.UnlockListChangedEvent(lockPaiements)
             '
             Me._stats.UnlockStatsSaving(lockStats)
+            End Try
             '
             Me.RecalculTotaux()
             Return True
@@ -375,7 +378,7 @@ Namespace Objets
                     Me._Loaded_LotPaiements = True
                     Me.OnPropertyChanged("CodeLotPaiements", "LotPaiements", "OrdreLotPaiements")
                 End If
-            ElseIf Not Me._CdLotPaiements = lot.IdLotPaiements Then
+            ElseIf Not Me._CdLotPaiements = lot.IdLotPaiements OrElse Not Me._OrdreLotPaiements = ordreDansLot Then
                 Me.OnPropertyChanging("CodeLotPaiements", "LotPaiements", "OrdreLotPaiements")
                 Me._LotPaiements = lot
                 Me._CdLotPaiements = lot.IdLotPaiements
