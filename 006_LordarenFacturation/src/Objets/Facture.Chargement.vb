@@ -145,7 +145,7 @@ Partial Public Class Facture
                 ' removed from the dictionary so the next loop does not create it twice.
                 For Each dimin As Diminution In Diminutions
                     MyBase.OnPropertyChanging("Diminutions")
-                    If Not String.IsNullOrEmpty(dimin.EspeceCvo) Then
+                    If Not String.IsNullOrEmpty(dimin.EspeceCvo) AndAlso dicoEspeces.ContainsKey(dimin.EspeceCvo) Then
                         dimin.MajDiminution(dicoEspeces(dimin.EspeceCvo))
                         dimin.Commentaire = "Transfert CVO à l'ATM"
                         dicoEspeces.Remove(dimin.EspeceCvo)
