@@ -217,8 +217,9 @@ Namespace Objets
 
             For Each p As Paiement In Me.Paiements
                 ' A "SERV" payment without an incident stops the method. No "OCTA" payment is
-                ' recorded and the totals are not recalculated.
+                ' recorded, but the totals are recalculated to include the discount payment.
                 If (Not p.HasIncidentPaiement And (p.Origine = "SERV")) Then
+                    Me.RecalculTotaux()
                     Return
                 End If
             Next
