@@ -102,9 +102,9 @@ Namespace Objets
 		End Function
 
 		Public Shared Operator =(ByVal fact1 As FactureRegroupementMuse, ByVal fact2 As FactureRegroupementMuse) As Boolean
-			' A Nothing left operand is unequal to everything, including Nothing.
+			' A Nothing left operand is equal only to Nothing.
 			If fact1 Is Nothing Then
-				Return False
+				Return fact2 Is Nothing
 			Else
 				Return Object.Equals(fact1, fact2)
 			End If
@@ -112,7 +112,7 @@ Namespace Objets
 
 		Public Shared Operator <>(ByVal fact1 As FactureRegroupementMuse, ByVal fact2 As FactureRegroupementMuse) As Boolean
 			If fact1 Is Nothing Then
-				Return True
+				Return fact2 IsNot Nothing
 			Else
 				Return Not Object.Equals(fact1, fact2)
 			End If
