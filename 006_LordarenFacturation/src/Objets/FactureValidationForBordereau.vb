@@ -188,10 +188,10 @@ Namespace Objets
 				.Origine = "SERV"
 			End With
 
-			' If a payment already carries a validation, it is selected and newPaye is dropped. No
-			' ValidatedForBordereau event is raised, so the collection counter is not changed.
+			' If a payment already carries a validation and no slip, it is selected and newPaye is
+			' dropped. No ValidatedForBordereau event is raised, so the collection counter is not changed.
 			For Each pr As Paiement In Me.Paiements
-				If pr.HasValidation Then
+				If pr.HasValidation And Not pr.HasBordereau Then
 					_IdxPaiementValide = Me.Paiements.FindObjectIndexByGuid(pr.ObjectId)
 					Me.OnPropertyChangedValidation()
 					Return
