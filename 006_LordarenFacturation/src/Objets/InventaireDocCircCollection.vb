@@ -94,8 +94,8 @@ Namespace Objets
       Dim obj As Object = wrk.ExecuteScalar(handler, CommandType.StoredProcedure, "dbo.sp_Give_StockRestant_V_INVENTAIRE_DOC_CIRC")
       'Déconecte le worker à l'event handler de chargement des données
       BaseDataEntityCollection(Of InventaireDocCirc).DisconnectDataProcessingEvents(wrk, handler)
-      ' A Nothing result from the scalar call gives a stock of 0.
-      If obj Is Nothing Then
+      ' A Nothing or database NULL result from the scalar call gives a stock of 0.
+      If obj Is Nothing OrElse obj Is DBNull.Value Then
         Return 0D
       Else
         Return CDec(obj)
