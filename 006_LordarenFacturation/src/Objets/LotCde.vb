@@ -126,6 +126,8 @@ Namespace Objets
 
                 _Loaded_Commandes = .ReadBoolean
                 _Commandes = CType(.ReadObject(), CommandeCollection)
+                If _Commandes IsNot Nothing Then _
+                    AddHandler _Commandes.ListChanged, AddressOf Me.HandleSubCollectionsListChanged
             End With
         End Sub
 #End Region
