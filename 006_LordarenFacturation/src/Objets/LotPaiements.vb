@@ -148,9 +148,11 @@ Namespace Objets
             ' Nothing for a DateTime is DateTime.MinValue, so a lot never sent to accounting holds
             ' MinValue. Delete and HasValidation test against that value.
             _DtCompta = If(Not dRow.IsNull("DtCompta"), CDate(dRow("DtCompta")), Nothing)
-            ' When the column is null, _Libelle keeps whatever value it already had.
+            ' When the column is null, _Libelle is reset to Nothing.
             If Not dRow.IsNull("Libelle") Then
                 _Libelle = dRow("Libelle").ToString
+            Else
+                _Libelle = Nothing
             End If
 
             ' Forces the invoices to be read again lazily after every fill or reload.
@@ -541,7 +543,9 @@ Namespace Objets
             ' current relative order. The lot points to a new collection holding the same
             ' invoices.
             sourceTriee.Fill(True, False, Factures.OrderBy(Function(fact) fact.OrdreLotPaiements))
+            RemoveHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
             _Factures = sourceTriee
+            AddHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
 
             OnPropertyChangedWithKeepDatastate("Factures")
         End Sub
@@ -555,7 +559,9 @@ Namespace Objets
             ' OrderByDescending is stable as well, so equal orders keep their current relative
             ' order.
             sourceTriee.Fill(True, False, Factures.OrderByDescending(Function(fact) fact.OrdreLotPaiements))
+            RemoveHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
             _Factures = sourceTriee
+            AddHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
 
             OnPropertyChangedWithKeepDatastate("Factures")
         End Sub
