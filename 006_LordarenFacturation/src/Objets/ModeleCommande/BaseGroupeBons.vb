@@ -99,6 +99,7 @@ Public MustInherit Class BaseGroupeBons : Inherits BaseXmlRessourceFile
     Private Sub LoadBons()
         If Not Me._Loaded Then
             If Me.XmlDocument IsNot Nothing Then
+                Me._Bons.Clear()
                 ' Définition de l'organisme et de la prestation
                 Dim racines = From roots As XElement In Me.XmlDocument...<ROOT>
                               Select roots
@@ -196,6 +197,7 @@ Public MustInherit Class BaseGroupeBons : Inherits BaseXmlRessourceFile
 
                 ' Demande que l'objet soit à nouveau chargé.
                 Me._Loaded = False
+                If Me.XmlDocument IsNot Nothing Then Me.LoadBons()
             End If
         End If
     End Sub
