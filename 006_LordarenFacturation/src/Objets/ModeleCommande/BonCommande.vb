@@ -216,8 +216,11 @@ Public Class BonCommande
 	Public Sub MajArticleSpecifique(cde As Commande)
 		If Not Me._MajArticleSpecifiqueRunning Then
 			Me._MajArticleSpecifiqueRunning = True
-			Me.InternalMajArticleSpecifique(cde)
-			Me._MajArticleSpecifiqueRunning = False
+			Try
+				Me.InternalMajArticleSpecifique(cde)
+			Finally
+				Me._MajArticleSpecifiqueRunning = False
+			End Try
 		End If
 	End Sub
 	''' <summary>
