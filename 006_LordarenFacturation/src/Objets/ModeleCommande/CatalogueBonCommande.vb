@@ -19,18 +19,20 @@ Public NotInheritable Class CatalogueBonCommande
     ''' Forces a full rescan; needed because LoadAllBons does nothing once the flag is set.
     ''' </summary>
     Public Sub ReloadAllBons()
-        _DicAllBons = Nothing
-        _LoadedGroupBons = False
-        LoadAllBons()
+        SyncLock _Mylock
+            _LoadedGroupBons = False
+            LoadAllBons()
+        End SyncLock
     End Sub
     ''' <summary>
     ''' The body runs once; later calls return at once until ReloadAllBons clears the flag. The
     ''' Finally sets the flag even when the scan fails, so a failed scan is not retried on its own.
     ''' </summary>
     Private Sub LoadAllBons()
+        SyncLock _Mylock
         If Not _LoadedGroupBons Then
             ' init
-            _DicAllBons = New BonCommandeDictionary()
+            Dim dic As New BonCommandeDictionary()
             Try
                 Dim assemblyList As New Dictionary(Of String, Reflection.Assembly)
                 For Each assembly As Reflection.Assembly In AppDomain.CurrentDomain.GetAssemblies()
@@ -73,7 +75,7 @@ Public NotInheritable Class CatalogueBonCommande
                                     ' When two groups declare the same OrganismeUniqueId, the
                                     ' first one met keeps the key and the later ones are dropped
                                     ' without notice.
-                                    If Not _DicAllBons.ContainsKey(bon.OrganismeUniqueId) Then _DicAllBons.Add(bon.OrganismeUniqueId, bon)
+                                    If Not dic.ContainsKey(bon.OrganismeUniqueId) Then dic.Add(bon.OrganismeUniqueId, bon)
                                 Next
                             End If
                         End If
@@ -82,18 +84,20 @@ Public NotInheritable Class CatalogueBonCommande
             Catch argEx As ArgumentException
                 ' Only these three exception types are caught, and each leaves an empty catalogue;
                 ' any other exception reaches the caller.
-                _DicAllBons = New BonCommandeDictionary()
+                dic = New BonCommandeDictionary()
                 Call UserMessage.MessageException(argEx)
             Catch nsEx As NotSupportedException
-                _DicAllBons = New BonCommandeDictionary()
+                dic = New BonCommandeDictionary()
                 Call UserMessage.MessageException(nsEx)
             Catch ambEx As Reflection.AmbiguousMatchException
-                _DicAllBons = New BonCommandeDictionary()
+                dic = New BonCommandeDictionary()
                 Call UserMessage.MessageException(ambEx)
             Finally
+                _DicAllBons = dic
                 _LoadedGroupBons = True
             End Try
         End If
+        End SyncLock
     End Sub
 
     Public Shared Function NewInstance() As CatalogueBonCommande
@@ -126,7 +130,8 @@ Public NotInheritable Class CatalogueBonCommande
         Call LoadAllBons()
         If (_DicAllBons Is Nothing) Then Throw New InvalidOperationException("Le dictionnaire des bons de commande n'est pas correctement initialisé.")
         ' ---
-        Return If(_DicAllBons.ContainsKey(organismeUniqueId), _DicAllBons(organismeUniqueId), Nothing)
+        Dim dic As BonCommandeDictionary = _DicAllBons
+        Return If(dic.ContainsKey(organismeUniqueId), dic(organismeUniqueId), Nothing)
     End Function
 
     Public Function BonExists(prest As Prestation, an As Annee, dtValeur As Date) As Boolean
