@@ -80,8 +80,8 @@ Public Class BonCotisation
     Public ReadOnly Property OrganismeUniqueId As String
         Get
             ' Gives an empty string unless the organisme has an IdOrganisme and UniqueId is
-            ' non-empty. The organisme id itself never appears in the result.
-            Return If(Organisme IsNot Nothing AndAlso Not String.IsNullOrEmpty(Organisme.IdOrganisme) AndAlso Not String.IsNullOrEmpty(UniqueId), _UniqueId, String.Empty)
+            ' non-empty. The result combines the organisme id with the unique id.
+            Return If(Organisme IsNot Nothing AndAlso Not String.IsNullOrEmpty(Organisme.IdOrganisme) AndAlso Not String.IsNullOrEmpty(UniqueId), Organisme.IdOrganisme & "_" & _UniqueId, String.Empty)
         End Get
     End Property
 End Class
