@@ -646,7 +646,7 @@ Namespace Objets
                 Return Nothing
             Else
                 ' The key uses the trimmed code, so " P1" and "P1" share one cache entry. The
-                ' database load below still receives the code untrimmed.
+                ' database load below also receives the trimmed code.
                 Dim t_key As String = BuildKey(orga, codePrestation)
                 If DictionaryFromCode.ContainsKey(t_key) Then
                     Return DictionaryFromCode(t_key)
@@ -672,7 +672,7 @@ Namespace Objets
         End Function
 
         Private Shared Sub UpdateDictionary(ByVal orga As Organisme, ByVal codePrestation As String, ByVal tkey As String)
-            Dim p As Prestation = Prestation.Load(orga, codePrestation)
+            Dim p As Prestation = Prestation.Load(orga, codePrestation.Trim)
             If p IsNot Nothing Then
                 DictionaryFromCode.Add(tkey, p)
             End If
