@@ -224,7 +224,9 @@ Namespace Objets
                            ByVal handler As EventHandler(Of DataProcessingEventArgs) _
                        ) As RefFacturationDiversDictionary
 
-                Return New RefFacturationDiversDictionary(RefFacturationDiversCollection.Load(codeRef, handler))
+                Dim col As RefFacturationDiversCollection = RefFacturationDiversCollection.Load(codeRef, handler)
+                If (col Is Nothing) Then Return Nothing
+                Return New RefFacturationDiversDictionary(col)
 
             End Function
 
