@@ -345,6 +345,8 @@ Namespace Objets
                 If optionsComptabilite.EstComptabiliteMuse Or optionsComptabilite.EstComptabiliteQualiac Then
                     If String.IsNullOrEmpty(_TypeSecteurTVA) Then
                         GallaTor.UI.Core.UserMessage.MessageWarning(WarnTitleSaisieIncomplete, "Pour une comptabilité MUSE/QUALIAC, le type de secteur TVA est obligatoire !")
+                        e.Validated = False
+                        Exit Sub
                     End If
                 End If
             End If
@@ -376,7 +378,10 @@ Namespace Objets
                 Return False
             End If
 
-            Return MyBase.Delete()
+            Dim idTva As Integer = Me.IdSecteurTva
+            Dim deleted As Boolean = MyBase.Delete()
+            If deleted Then ResetDictionary(idTva)
+            Return deleted
 
         End Function
 
