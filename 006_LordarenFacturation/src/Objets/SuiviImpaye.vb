@@ -73,7 +73,7 @@ Namespace Objets
             If writer Is Nothing Then Throw New ArgumentNullException("writer")
             MyBase.InternalSerializeOwnedData(writer, context)
             writer.WriteObject(Me._Tiers)
-            writer.WriteObject(Me._TotalImpayeTTC)
+            writer.WriteOptimized(Me._TotalImpayeTTC)
             writer.WriteObject(Me._Factures)
             ' The deserializer reads these fields in this exact order, so any field added here
             ' must be added at the same place in InternalDeserializeOwnedData.
@@ -146,9 +146,8 @@ Namespace Objets
 
         Public ReadOnly Property DenominationTiers() As String Implements GallaTor.UI.Core.ITiersInformation.DenominationTiers
             Get
-                ' Returns the short name through DenominationCourteTiers, the same value as
-                ' DenominationCourteTiers.
-                If Me._Tiers IsNot Nothing Then Return Me._Tiers.DenominationCourteTiers()
+                ' Returns the full name of the holding through DenominationTiers.
+                If Me._Tiers IsNot Nothing Then Return Me._Tiers.DenominationTiers()
                 Return String.Empty
             End Get
         End Property
