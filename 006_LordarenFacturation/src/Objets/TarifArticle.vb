@@ -626,7 +626,7 @@ Namespace Objets
         ' The category is trimmed and padded with underscores to five characters, then the trimmed
         ' reference follows. Example: "AB" and "123" give "AB___123". A category of five
         ' characters or more is not shortened.
-        _return &= _CdCategorie.Trim.PadRight(5, "_"c) & _CdReference.Trim
+        _return &= Me.CodeCategorie.PadRight(5, "_"c) & Me.CodeReference
         Return _return
       End Get
     End Property
