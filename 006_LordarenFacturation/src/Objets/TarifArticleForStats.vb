@@ -166,7 +166,12 @@ Namespace Objets
         Return False
       End If
 
-      Return Me.GetHashCode = obj.GetHashCode
+      Dim other As TarifArticleForStats = TryCast(obj, TarifArticleForStats)
+      If other Is Nothing Then
+        Return False
+      End If
+
+      Return Me.GroupingUid = other.GroupingUid AndAlso Me.Nombre = other.Nombre AndAlso Object.Equals(Me.Total, other.Total)
     End Function
 
     Public Overrides Function GetHashCode() As Integer
