@@ -1306,46 +1306,48 @@ Namespace Objets
                         Else
 
                             Dim facturesNonATM As IEnumerable(Of FacturePaiementMuse) = Me.Factures.Where(Function(f) Not f.Organisme.EstAtm)
-                            ' Share of the adjustment per non-ATM invoice, cut down to whole
-                            ' cents. Example: 0.10 over 3 invoices gives 0.0333, truncated to 0.03
-                            ' each, which leaves 0.01 for the centime loop below.
-                            Dim ajustementStandard As Decimal = Decimal.Truncate(Math.Abs(resteAjustement / facturesNonATM.Count()) * 100D) / 100D
-                            For Each fact As FacturePaiementMuse In facturesNonATM
-                                fact.SetAjustementTitreMuse(ajustementStandard, True, True)
-                                resteAjustement -= ajustementStandard
-                            Next
-
-                            If (resteAjustement <> 0D) Then
-                                Dim centimeAAjouter As Decimal
-
-                                If (ajustementTitreSuiteMuse < 0D) Then
-                                    centimeAAjouter = -0.01D
-                                Else
-                                    centimeAAjouter = 0.01D
-                                End If
-
-                                ' Hands out the leftover one cent at a time, starting again from
-                                ' the first non-ATM invoice, until the remainder reaches exactly
-                                ' zero. Example: a remainder of 0.02 over 3 invoices adds 0.01 to
-                                ' the first two only.
-                                Do While resteAjustement <> 0D
-                                    For Each fact As FacturePaiementMuse In facturesNonATM
-                                        ' The per-centime calls pass False as the last argument.
-                                        ' Each invoice's totals are recomputed once, in the loop
-                                        ' after this one.
-                                        fact.SetAjustementTitreMuse(fact.AjustementSuiteTitre + centimeAAjouter, True, False)
-
-                                        resteAjustement -= centimeAAjouter
-
-                                        If (resteAjustement = 0D) Then
-                                            Exit Do
-                                        End If
-                                    Next
-                                Loop
-
+                            If (facturesNonATM.Any()) Then
+                                ' Share of the adjustment per non-ATM invoice, cut down to whole
+                                ' cents. Example: 0.10 over 3 invoices gives 0.0333, truncated to 0.03
+                                ' each, which leaves 0.01 for the centime loop below.
+                                Dim ajustementStandard As Decimal = Decimal.Truncate(Math.Abs(resteAjustement / facturesNonATM.Count()) * 100D) / 100D
                                 For Each fact As FacturePaiementMuse In facturesNonATM
-                                    fact.RecalculTotaux()
+                                    fact.SetAjustementTitreMuse(ajustementStandard, True, True)
+                                    resteAjustement -= ajustementStandard
                                 Next
+
+                                If (resteAjustement <> 0D) Then
+                                    Dim centimeAAjouter As Decimal
+
+                                    If (ajustementTitreSuiteMuse < 0D) Then
+                                        centimeAAjouter = -0.01D
+                                    Else
+                                        centimeAAjouter = 0.01D
+                                    End If
+
+                                    ' Hands out the leftover one cent at a time, starting again from
+                                    ' the first non-ATM invoice, until the remainder reaches exactly
+                                    ' zero. Example: a remainder of 0.02 over 3 invoices adds 0.01 to
+                                    ' the first two only.
+                                    Do While resteAjustement <> 0D
+                                        For Each fact As FacturePaiementMuse In facturesNonATM
+                                            ' The per-centime calls pass False as the last argument.
+                                            ' Each invoice's totals are recomputed once, in the loop
+                                            ' after this one.
+                                            fact.SetAjustementTitreMuse(fact.AjustementSuiteTitre + centimeAAjouter, True, False)
+
+                                            resteAjustement -= centimeAAjouter
+
+                                            If (resteAjustement = 0D) Then
+                                                Exit Do
+                                            End If
+                                        Next
+                                    Loop
+
+                                    For Each fact As FacturePaiementMuse In facturesNonATM
+                                        fact.RecalculTotaux()
+                                    Next
+                                End If
                             End If
                         End If
                     End If
