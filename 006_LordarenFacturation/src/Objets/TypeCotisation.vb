@@ -646,8 +646,9 @@ Public NotInheritable Class TypeCotisation
                 e.Validated = False
                 Return
             End If
+        End If
             '--Si l'espece est un ovin caprin (differentes caractéristiques possibles propres aux ovins ou caprins)
-        ElseIf (Me._Espece.ValRef = "OC" Or Me._Espece.ValRef = "MI") Then
+        If (Me._Espece.ValRef = "OC" Or Me._Espece.ValRef = "MI") Then
             flgEspeceValide = True
             ' Date.MinValue is what a null DtRechActifOC column is read as, so an OC type stored
             ' without that date cannot be saved again until one is set.
@@ -1134,7 +1135,9 @@ Public NotInheritable Class TypeCotisation
             ' dropped and the old code stays.
             If (Not Object.Equals(Me._CdPrestation, value)) Then
                 If Prestation.GetPrestation(value) IsNot Nothing Then
+                    MyBase.OnPropertyChanging("Prestation", "CodePrestation")
                     Me._CdPrestation = value
+                    MyBase.OnPropertyChanged("Prestation", "CodePrestation")
                 End If
             End If
         End Set
