@@ -415,9 +415,9 @@ Public NotInheritable Class TypeCotisationArticle
 				Else
 					Dim ModeDecompteDico As DictionarySpecialized.CotisationModeDecompteDictionary = DictionarySpecialized.CotisationModeDecompteDictionary.NewInstance
 					If ModeDecompteDico.ContainsKey(value) Then
-						OnPropertyChanging("ModeDecompte", "ModeDecompteEstFixe", "ModeDecompteEstCvo")
+						OnPropertyChanging("ModeDecompte", "ModeDecompteEstFixe", "ModeDecompteEstCvo", "ModeDecompteAvecTarifsMultiples")
 						_ModeDecompte = ModeDecompteDico.Item(value)
-						OnPropertyChanged("ModeDecompte", "ModeDecompteEstFixe", "ModeDecompteEstCvo")
+						OnPropertyChanged("ModeDecompte", "ModeDecompteEstFixe", "ModeDecompteEstCvo", "ModeDecompteAvecTarifsMultiples")
 					End If
 				End If
 			End If
