@@ -116,7 +116,9 @@ Namespace Objets
             ' empty string through DBNull.ToString, and validation then rejects it.
             SetObjectDatabasePrimaryKeyValue(CInt(dRow("IdTypeCotisationDetailCoupDurVolaille")))
             'Note : les ID à 0 ne doivent pas être résolus à un type coupure, ni à un type balnc
-            _CdTypeCotisation = CInt(dRow("CdTypeCotisation"))
+            Dim cd As Integer = CInt(dRow("CdTypeCotisation"))
+            If cd <> _CdTypeCotisation Then _Loaded_TypeCotisation = False
+            _CdTypeCotisation = cd
 
             _TypeVolaille = dRow("TypeVolaille").ToString
         End Sub
