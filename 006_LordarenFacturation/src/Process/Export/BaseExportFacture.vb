@@ -27,7 +27,7 @@ Namespace Process.Export
                         If part.Length > 0 Then
                             ' ligne+part < maxlength ?
 
-                            If ligne.Length + 1 + part.Length > maxLength Then
+                            If ligne.Length > 0 AndAlso ligne.Length + 1 + part.Length > maxLength Then
                                 ' Example with maxLength 10 and a space: "aa bbb cccc dd" gives
                                 ' "aa bbb", because 6 + 1 + 4 = 11 is over 10. Then "cccc dd"
                                 ' follows.
