@@ -109,9 +109,8 @@ Namespace Process.Export
                     wb = Nothing
                 End If
 
+                Return chargementOk
             End Using
-
-            Return True
 
         End Function
     End Class
