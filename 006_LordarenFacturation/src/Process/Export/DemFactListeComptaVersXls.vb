@@ -108,6 +108,7 @@ Namespace Process.Export
                     wb = Nothing
                 End If
 
+                If Not chargementOk Then Return False
             End Using
 
             Return True
