@@ -121,7 +121,13 @@ Namespace Process.Export
 
             If dicoTarifsAvecEcarts.Count = 0 Then Return True
 
-            For Each t In dicoTarifsAvecEcarts.Values
+            For Each kv In dicoTarifsAvecEcarts
+
+                Dim t = kv.Value
+                If t Is Nothing Then
+                    UserMessage.MessageWarning("Incohérence dans un tarif !", "Le contrôle du tarif (code '{0}') a généré l'anomalie suivante : {1}{2}", kv.Key, Environment.NewLine, "Aucun tarif n'est rattaché à l'article.")
+                    Continue For
+                End If
 
                 Dim msg As String
                 ' Tag carries the error kind set during the loop above. The Tag is read here to
@@ -289,13 +295,13 @@ Namespace Process.Export
                 Try
                     pCvo = ParamCvo.NewInstance
                 Catch ex As Exception
-                    UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures n'a pas pu se faire suite à une erreur dans la récupération des paramètres généraux pour la C.I.E. Cette erreur est :\n\n{0}", ex.Message)
+                    UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures n'a pas pu se faire suite à une erreur dans la récupération des paramètres généraux pour la C.I.E. Cette erreur est :" & Environment.NewLine & Environment.NewLine & "{0}", ex.Message)
                     Return False
                 End Try
             End If
 
             Dim factures = lotExport.FacturesLot
-            Dim titreCommande = GetTitreCommande(lotExport)
+            Dim titreCommande = NettoyerChampCsv(GetTitreCommande(lotExport))
 
             ' A title over 50 characters is cut to its first 50 only if the user agrees. For
             ' example, a 62-character title keeps 50 characters, and answering No aborts the
@@ -357,7 +363,7 @@ Namespace Process.Export
                                     Try
                                         first_line = WriteToStream(strW, first_line, GetLignes_MentionsATM(art, fact, titreCommande, pCvo))
                                     Catch ex As Exception
-                                        UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures pour le tiers <{0}> n'a pas pu se faire suite à une erreur dans la génération de la ligne d'article. Cette erreur est :\n\n{1}", fact.Tiers.NumeroTiers, ex.Message)
+                                        UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures pour le tiers <{0}> n'a pas pu se faire suite à une erreur dans la génération de la ligne d'article. Cette erreur est :" & Environment.NewLine & Environment.NewLine & "{1}", fact.Tiers.NumeroTiers, ex.Message)
                                         Return False
                                     End Try
                                     ' The marker is set only after the mention lines were written
@@ -371,7 +377,7 @@ Namespace Process.Export
                                 ' stored or every line would be treated as the first.
                                 first_line = WriteToStream(strW, first_line, GetLigneArticle(lotExport, fact, art, titreCommande, pCvo))
                             Catch ex As Exception
-                                UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures pour le tiers <{0}> n'a pas pu se faire suite à une erreur dans la génération de la ligne d'article. Cette erreur est :\n\n{1}", fact.Tiers.NumeroTiers, ex.Message)
+                                UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures pour le tiers <{0}> n'a pas pu se faire suite à une erreur dans la génération de la ligne d'article. Cette erreur est :" & Environment.NewLine & Environment.NewLine & "{1}", fact.Tiers.NumeroTiers, ex.Message)
                                 Return False
                             End Try
 
@@ -382,7 +388,7 @@ Namespace Process.Export
                                     Try
                                         first_line = WriteToStream(strW, first_line, GetLignes_MentionsATM(art, fact, titreCommande, pCvo))
                                     Catch ex As Exception
-                                        UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures pour le tiers <{0}> n'a pas pu se faire suite à une erreur dans la génération de la ligne d'article. Cette erreur est :\n\n{1}", fact.Tiers.NumeroTiers, ex.Message)
+                                        UserMessage.MessageCritical("Erreur dans l'extraction du fichier BELLEMEX", "L'export des factures pour le tiers <{0}> n'a pas pu se faire suite à une erreur dans la génération de la ligne d'article. Cette erreur est :" & Environment.NewLine & Environment.NewLine & "{1}", fact.Tiers.NumeroTiers, ex.Message)
                                         Return False
                                     End Try
                                     fact.Tag = "Commentaire CIE OK"
@@ -428,7 +434,7 @@ Namespace Process.Export
             Dim ta = art.TarifArticle
             ' Only the first three pieces are written, into fields 23 to 25. Any further pieces
             ' are dropped.
-            Dim quCommentaires = SplitComment(art.Observations, 50, 3, " "c)
+            Dim quCommentaires = SplitComment(NettoyerChampCsv(art.Observations), 50, 3, " "c)
             Dim tiers = fact.Tiers
             Dim org = fact.Organisme
             Dim compta = org.Comptabilite
@@ -759,6 +765,14 @@ Namespace Process.Export
             End If
 
             Return isFirstLine
+        End Function
+
+        ''' <summary>
+        ''' Replaces the field separator and line breaks by spaces, keeping the text length.
+        ''' </summary>
+        Private Shared Function NettoyerChampCsv(valeur As String) As String
+            If valeur Is Nothing Then Return Nothing
+            Return valeur.Replace(";"c, " "c).Replace(ControlChars.Cr, " "c).Replace(ControlChars.Lf, " "c)
         End Function
 
 #End Region
