@@ -322,6 +322,10 @@ Namespace Process.Export
                 Return True
             Else
                 For Each tarifFac As TarifArticle In errors.Values
+                    If tarifFac Is Nothing Then
+                        GallaTor.UI.Core.UserMessage.MessageWarning("Incohérence dans un tarif !", "Un article n'a aucun tarif rattaché.")
+                        Continue For
+                    End If
                     Dim msg As String
                     Select Case CType(tarifFac.Tag, TarifError)
                         Case TarifError.BellemexNotFound
