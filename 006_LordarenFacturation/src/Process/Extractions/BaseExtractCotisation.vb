@@ -26,31 +26,37 @@ Namespace Process.Extractions
         Protected Overridable Sub OnBeginExecQuery(ByVal e As BeginExecQueryEventArgs)
             ' The specific event is raised before the combined one, and both carry the same args
             ' object. An override that skips the base call suppresses both events.
+            Me._IsExecutingQuery = True
             RaiseEvent BeginExecQuery(Me, e)
             OnDataProcessingEventOccured(New DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EclaExecQueryBegin, e))
         End Sub
 
         Protected Overridable Sub OnEndExecQuery(ByVal e As EndExecQueryEventArgs)
+            Me._IsExecutingQuery = False
             RaiseEvent EndExecQuery(Me, e)
             OnDataProcessingEventOccured(New DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EclaExecQueryEnd, e))
         End Sub
 
         Protected Overridable Sub OnExecQueryError(ByVal e As ExecQueryErrorEventArgs)
+            Me._IsExecutingQuery = False
             RaiseEvent ExecQueryError(Me, e)
             OnDataProcessingEventOccured(New DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EclaExecQueryError, e))
         End Sub
 
         Protected Overridable Sub OnBeginLoadData(ByVal e As BeginLoadDataEventArgs)
+            Me._IsDataLoading = True
             RaiseEvent BeginLoadData(Me, e)
             OnDataProcessingEventOccured(New DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EclaLoadDataBegin, e))
         End Sub
 
         Protected Overridable Sub OnDataLoading(ByVal e As DataLoadingEventArgs)
+            Me._IsDataLoading = True
             RaiseEvent DataLoading(Me, e)
             OnDataProcessingEventOccured(New DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EclaLoadData, e))
         End Sub
 
         Protected Overridable Sub OnEndLoadData(ByVal e As EndLoadDataEventArgs)
+            Me._IsDataLoading = False
             RaiseEvent EndLoadData(Me, e)
             OnDataProcessingEventOccured(New DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EclaLoadDataEnd, e))
         End Sub
