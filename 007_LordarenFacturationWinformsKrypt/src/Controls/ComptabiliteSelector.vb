@@ -140,7 +140,7 @@ Namespace Controls
       End Set
     End Property
 
-    <Browsable(True), Category("Apparence"), DefaultValue(BackStyleType.ClasseBase), Bindable(False)>
+    <Browsable(True), Category("Apparence"), DefaultValue(ComptabiliteSelectorLoadMode.NonDefini), Bindable(False)>
     Public Property LoadMode() As ComptabiliteSelectorLoadMode
       Get
         Return _LoadMode
