@@ -199,7 +199,7 @@ Namespace Controls
 		Private Sub LoadTypeCotisation()
 			Dim refEspece = CType(cmbEspece.SelectedModel, Objets.RefFacturationDivers)
 
-			If (refEspece Is Nothing) Or (ctlCampagne.Annee Is Nothing) Then
+			If (_Organisme Is Nothing) Or (refEspece Is Nothing) Or (ctlCampagne.Annee Is Nothing) Then
 				cmbTypeCotisation.Clear()
 				Exit Sub
 			End If
@@ -472,6 +472,14 @@ Namespace Controls
 				' Only on creation is the bordereau read back from the event args, so a handler
 				' may replace the instance the control goes on with.
 				_Bordereau = ev.CurrentBordereau
+			Else
+				ParentResetAllStatusInfo()
+				ParentCursorSetDefaut()
+
+				UserMessage.MessageCritical("Erreur d'enregistrement du bordereau",
+											"L'enregistrement du bordereau a échoué.")
+				Reset()
+				Exit Sub
 			End If
 
 			' on recharge le bordereau
