@@ -122,6 +122,9 @@ Public Class CtlFactureMajBordereauEncaissement
 			Return True
 		End If
 
+		Dim dtPrecedente = _Bordereau.DateEncaissementCompta
+		Dim userPrecedent = _Bordereau.UserEncaissementCompta
+
 		If bArchiver Then
 			_Bordereau.DateEncaissementCompta = Date.Now
 			_Bordereau.UserEncaissementCompta = CurrentUser.NomUtilisateur
@@ -132,9 +135,14 @@ Public Class CtlFactureMajBordereauEncaissement
 			_Bordereau.UserEncaissementCompta = String.Empty
 		End If
 
-		' BordereauUpdated is raised whether or not the save succeeded; only the return value
-		' carries the outcome, and the click handlers ignore it.
+		' BordereauUpdated is raised only when the save succeeded; otherwise the previous archive
+		' stamp is put back and False returned.
 		Dim bSaved = _Bordereau.SaveToDatabase()
+		If Not bSaved Then
+			_Bordereau.DateEncaissementCompta = dtPrecedente
+			_Bordereau.UserEncaissementCompta = userPrecedent
+			Return False
+		End If
 		OnBordereauUpdated(New BordereauUpdatedEventArgs(_Bordereau, ActionRealiseSurObjet.Modification))
 
 		Return bSaved
