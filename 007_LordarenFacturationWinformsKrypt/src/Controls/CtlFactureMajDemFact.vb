@@ -502,7 +502,7 @@ Public NotInheritable Class CtlFactureMajDemFact
 
         If result IsNot Nothing AndAlso result.Passed Then
             UserMessage.MessageInformation("Création de l'export BELLEMEX terminé.",
-                                            "L'export BELLEMEX a été généré avec succès.\nLe fichier est disponible sous {0}.",
+                                            "L'export BELLEMEX a été généré avec succès." & Environment.NewLine & "Le fichier est disponible sous {0}.",
                                             result.ZipFile.FullName)
             ' The transmission is recorded only if the user confirms.
             If UserMessage.MessageQuestion(MessageQuestionType.YesNo,
@@ -676,7 +676,7 @@ Public NotInheritable Class CtlFactureMajDemFact
         Me.ParentCursorSetHourglass()
 
         ' Validation needs a chosen due date for "P" requests and ValiderDemande returning True.
-        If Me.UpdateEcheances() And Me._DemFact.ValiderDemande Then
+        If Me.UpdateEcheances() AndAlso Me._DemFact.ValiderDemande Then
 
             strMess = "Enregristrement de la validation de la demande de facturation {0} en cours ...".ToFormatInvariant(Me._DemFact.LibelleNumeroDemandeComplet)
             Me.ParentStatusSetInfo(FormIcons.Disquette, strMess)
