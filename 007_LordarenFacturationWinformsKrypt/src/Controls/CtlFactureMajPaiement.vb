@@ -256,6 +256,7 @@ Friend NotInheritable Class CtlFactureMajPaiement
 
             Me.Txt_MontantPaye.ReadOnly = False
             Me.DtPick_DtPaiement.ReadOnly = False
+            Me.cmbTypePaiement.ListeEnabled = True
 
         Else ' modification
             Me.Btn_AjouterArticle.Enabled = False
