@@ -438,7 +438,7 @@ Public NotInheritable Class CtlFindFactTiers
         'Affichage du message "Facture Non trouvée"
         If Facture Is Nothing Then
             Call UserMessage.MessageCritical("Facture non trouvée", _
-                               "La facture n°{0} de l'organisme <{1}> pour l'année {2} n'existe pas.", txtNumFact.Text, ctlOrganisme.Organisme, ctlAnnee.Annee.Notation4Chiffres)
+                               "La facture n°{0} de l'organisme <{1}> pour l'année {2} n'existe pas.", txtNumFact.Text, ctlOrganisme.Organisme, If(ctlAnnee.Annee IsNot Nothing, CObj(ctlAnnee.Annee.Notation4Chiffres), String.Empty))
             ' Clearing the text raises TextChanged, which disables the search button until a new
             ' number is typed.
             txtNumFact.Text = String.Empty
