@@ -83,9 +83,11 @@ Public NotInheritable Class CtlMajLotCde
 
         LoadLotCde = False
 
-        ' For Nothing this returns False with _Lot cleared, but the binding and the display stay
-        ' as they were.
-        If lot Is Nothing Then Exit Function
+        ' For Nothing this returns False with the control reset and empty.
+        If lot Is Nothing Then
+            Reset()
+            Exit Function
+        End If
 
         ' Par sécurité, on travaille sur une copie du lot à modifier
         _Lot = lot.Copy()
@@ -287,11 +289,13 @@ Public NotInheritable Class CtlMajLotCde
     End Sub
 
     Private Sub Btn_Modifier_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_Modifier.Click
+        If _Lot IsNot Nothing AndAlso _Lot.Validate() = False Then Exit Sub
         Call Modififier(True)
         Reset()
     End Sub
 
     Private Sub Btn_Creer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_Creer.Click
+        If _Lot IsNot Nothing AndAlso _Lot.Validate() = False Then Exit Sub
         Call Creer(True)
         Reset()
     End Sub
@@ -307,6 +311,7 @@ Public NotInheritable Class CtlMajLotCde
     End Sub
 
     Private Sub btnCreerImprimer_Click(sender As Object, e As EventArgs) Handles btnCreerImprimer.Click
+        If _Lot Is Nothing OrElse _Lot.Validate() = False Then Exit Sub
         ' Créer sans fermer pour permettre une mise à jour dans l'objet _Lot
         Call Creer(False)
         ' Si un enregistrement créé, on imprime
@@ -315,8 +320,10 @@ Public NotInheritable Class CtlMajLotCde
             _Lot.Reload() ' Récupérer l'ID affecté
             ' Et on imprime...
             Imprimer()
+        Else
+            Exit Sub
         End If
-        ' This runs after the print step whatever the save outcome. It only raises Close while
+        ' This runs after the print step once the save succeeded. It only raises Close while
         ' _Lot is still set, so it must stay before Reset.
         CloseParent()
         Reset()
