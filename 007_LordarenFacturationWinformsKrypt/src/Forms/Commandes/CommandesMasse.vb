@@ -424,9 +424,9 @@ EndTraitementCdes:
 
         ' On va vérifier que ce tiers n'existe pas encore
         For Each elt As Tiers In _Tiers
-            ' Duplicates are detected by object reference only. A separately loaded Tiers with the
-            ' same number is not matched.
-            If elt Is ti Then
+            ' Duplicates are detected by tiers number, so a separately loaded Tiers with the same
+            ' number is matched.
+            If Object.Equals(elt.NumeroTiers, ti.NumeroTiers) Then
                 UserMessage.MessageCritical("Tiers déjà sélectionné", "Le tiers '{0}' est déjà présent dans la liste.", ti.FormattedNumeroTiers)
                 Return False
             End If
