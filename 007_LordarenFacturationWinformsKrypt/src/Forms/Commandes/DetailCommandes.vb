@@ -195,6 +195,7 @@ Public NotInheritable Class DetailCommandes
 #Region " DblClick sur un Commande "
     Private Sub dGrid_Commandes_DoubleClick(sender As Object, e As EventArgs) Handles dGrid_Commandes.DoubleClick
         Dim com = DirectCast(Me.dBindCommandes.Current, Objets.Commande)
+        If com Is Nothing Then Exit Sub
 
         Me.CursorSetHourglass()
         ' The editor works on a copy. The list changes only through CommandeUpdated.
