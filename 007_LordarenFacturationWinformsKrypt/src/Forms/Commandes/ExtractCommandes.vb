@@ -107,19 +107,30 @@ Public NotInheritable Class ExtractCommandes
            Not _PrsExtract.Prestation Is Nothing AndAlso _
            Not ctlAnnee.Annee Is Nothing Then
 
+            ' "0" is prepended so an empty box gives 0 (e.g. "" -> "0" -> 0, "25" -> "025" -> 25).
+            ' Any text other than digits makes CInt throw, and the search is then not started.
+            Dim intMaxElev As Integer
+            Try
+                intMaxElev = CInt("0" & Txt_MaxElev.Text)
+            Catch ex As InvalidCastException
+                GallaTor.UI.Core.UserMessage.MessageWarning("Saisie non valide", "Nombre maximum d'éleveurs invalide : {0}", Txt_MaxElev.Text)
+                Return
+            Catch ex As OverflowException
+                GallaTor.UI.Core.UserMessage.MessageWarning("Saisie non valide", "Nombre maximum d'éleveurs invalide : {0}", Txt_MaxElev.Text)
+                Return
+            End Try
+
             ' On affiche un CurseurSablier
             CursorSetHourglass()
 
             ' ### D --- Connecter les évènements
             ConnectBaseFormEvents(_PrsExtract)
 
-            ' "0" is prepended so an empty box gives 0 (e.g. "" -> "0" -> 0, "25" -> "025" -> 25).
-            ' Any text other than digits makes CInt throw.
             _PrsExtract.Rechercher( _
                         ctlAnnee.Annee, _
                         ctlPeriode.Periode, _
                         ctlDepartement.Departement, _
-                        CInt("0" & Txt_MaxElev.Text), _
+                        intMaxElev, _
                         Ck_ElevHCP.Checked, _
                         Ck_ElevCPL.Checked, _
                         Ck_ElevCPV.Checked, _
