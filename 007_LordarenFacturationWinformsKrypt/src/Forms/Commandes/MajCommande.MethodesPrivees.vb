@@ -222,7 +222,7 @@ Namespace Forms.Commandes
                         Exit Sub
 
                     Case UserMessageResponse.Yes
-                        Valider(AfterValidateAction.LoadForModif)
+                        If Not Valider(AfterValidateAction.LoadForModif) Then Exit Sub
 
                     Case Else
                         _Commande.Facture.Reload()
@@ -238,6 +238,7 @@ Namespace Forms.Commandes
             End Using
 
             ' The invoice dialog may have changed the order, so the form is rebuilt afterwards.
+            GotoModifMode()
             Reset()
         End Sub
 
@@ -592,6 +593,7 @@ Namespace Forms.Commandes
         End Sub
 
         Private Function CommandeValidator() As Boolean
+            If _Bon Is Nothing Then Return True
             Return _Bon.ValidateCommande(_Commande)
         End Function
 
