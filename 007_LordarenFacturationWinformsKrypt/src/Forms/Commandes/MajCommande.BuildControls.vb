@@ -61,7 +61,7 @@ Namespace Forms.Commandes
                 lblDateValeur.MinDate = New Date(1900, 1, 1)
                 lblDateValeur.MaxDate = New Date(2999, 12, 31)
                 If _Commande.DateValeur > Date.Now Then _Commande.DateValeur = Date.Now
-                If _Commande.DateValeur < Date.Now Then _Commande.DateValeur = Date.Now
+                If _Commande.DateValeur < lblDateValeur.MinDate Then _Commande.DateValeur = lblDateValeur.MinDate
 
                 ResumeLayout(True)
 
