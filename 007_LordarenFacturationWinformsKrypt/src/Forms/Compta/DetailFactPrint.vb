@@ -237,7 +237,7 @@ Public NotInheritable Class DetailFactPrint
 
             ShowChoosePrinter(evtArgs)
 
-            evtArgs.InitialisePrintProgressHandling(_Factures.SelectedItems.Count)
+            evtArgs.InitialisePrintProgressHandling(Math.Min(_Factures.SelectedItems.Count, nbMaxLot))
           End If
 
           ' An invoice without a template is deselected and not printed.
