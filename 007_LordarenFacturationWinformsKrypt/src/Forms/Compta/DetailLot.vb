@@ -485,9 +485,11 @@ Namespace Forms.Compta
                             Me.dBindFactures.RemoveCurrent()
                             ' Met à jour les détails de la demande de facturation.
                             _DemFacturation.RecalculateBilan()
-                            ' The result of this save is ignored. The grid row is already gone
-                            ' whatever it returns.
-                            _DemFacturation.SaveToDatabase()
+                            ' The grid row is already gone whatever this save returns. A failure
+                            ' is reported to the user.
+                            If Not _DemFacturation.SaveToDatabase() Then
+                                UserMessage.MessageCritical("Erreur d'enregistrement", "La demande de facturation recalculée n'a pas pu être enregistrée.")
+                            End If
                             ' The bilans are refreshed only after RecalculateBilan, so the totals
                             ' shown match the batch without the removed invoice.
                             Me.UpdateBilans(_DemFacturation.ImputationsComptables, _DemFacturation.Tarifications)
@@ -512,7 +514,9 @@ Namespace Forms.Compta
                             Me.dBindFactures.RemoveCurrent()
                             ' Met à jour les détails du bordereau.
                             _Bord.CalculerTotaux()
-                            _Bord.SaveToDatabase()
+                            If Not _Bord.SaveToDatabase() Then
+                                UserMessage.MessageCritical("Erreur d'enregistrement", "Le bordereau recalculé n'a pas pu être enregistré.")
+                            End If
                             Me.UpdateBilans(_Bord.ImputationsComptables, _Bord.Tarifications)
                             MyBase.CompteElements()
                         End If
