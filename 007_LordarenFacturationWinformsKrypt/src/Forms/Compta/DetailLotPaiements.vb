@@ -371,10 +371,12 @@ Namespace Forms.Compta
             fact.Reload()
 
             _Lot.Factures.Add(fact)
+            dBindFacturesEnCours.RemoveCurrent()
             _FacturesRattachables = FactureCollection.NewInstance(From fa In _FacturesRattachables
                                                                   Order By fa.NumeroTiers)
+            _FacturesRattachables.DeleteOnListRemove = False
+            dBindFacturesEnCours.DataSource = _FacturesRattachables
             _Lot.TrierFactures()
-            dBindFacturesEnCours.RemoveCurrent()
             dBind_Lot.ResetBindings(False)
             Me.CompteElements()
         End Sub
@@ -396,6 +398,8 @@ Namespace Forms.Compta
                 _FacturesRattachables.Add(fact)
                 _FacturesRattachables = FactureCollection.NewInstance(From fa In _FacturesRattachables
                                                                       Order By fa.NumeroTiers)
+                _FacturesRattachables.DeleteOnListRemove = False
+                dBindFacturesEnCours.DataSource = _FacturesRattachables
             End If
         End Sub
 
