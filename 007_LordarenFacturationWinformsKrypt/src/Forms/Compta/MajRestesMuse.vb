@@ -444,143 +444,144 @@ Public NotInheritable Class MajRestesMuse
             Dim LignesPayeParTiers As New Dictionary(Of String, String)
             Dim LignesImpayeParTiers As New Dictionary(Of String, String)
 
-            Dim dw As InterServicesDataWorker = InterServicesDataWorker.NewInstance
-            Dim tTrans As Guid = dw.BeginTransaction
+            Using dw As InterServicesDataWorker = InterServicesDataWorker.NewInstance
+                Dim tTrans As Guid = dw.BeginTransaction
 
-            For Each TitrMuse As Facturation.Objets.TitreMuse In _ColTitresToWork.SelectedItems
-                ' This counts every selected title, including those whose AppliquerAction or
-                ' SaveToDatabase returned False. The mail reports it as titles selected.
-                NbTitresMAJ += 1
-                Me.StatusSetInfo(FormIcons.Processing, "Validation du titre {0} en cours ...", TitrMuse.Lettrage)
-                Me.ProgressBarSetValue(NbTitresMAJ)
-                ' A title's invoices reach the summary only when both AppliquerAction and
-                ' SaveToDatabase return True.
-                If TitrMuse.AppliquerAction Then
-                    'Enregistrement de l'action de mise à jour uniquement sur MUSE
-                    If TitrMuse.SaveToDatabase Then
-                        For Each FacturePaye As FacturePaiementMuse In TitrMuse.Factures
-                            If TitrMuse.CodeAction = ActionTitreMuse.MettrePaye Then
-                                NbFacturesPayees += 1
-                                If LignesPayeParTiers.ContainsKey(FacturePaye.NumeroTiersComplet) Then
-                                    LignesPayeParTiers(FacturePaye.NumeroTiersComplet) &= BuildHTMLRow(TitrMuse, FacturePaye, HtmlRowStyle.Paye)
-                                Else
-                                    LignesPayeParTiers.Add(FacturePaye.NumeroTiersComplet, BuildHTMLRow(TitrMuse, FacturePaye, HtmlRowStyle.Paye))
+                For Each TitrMuse As Facturation.Objets.TitreMuse In _ColTitresToWork.SelectedItems
+                    ' This counts every selected title, including those whose AppliquerAction or
+                    ' SaveToDatabase returned False. The mail reports it as titles selected.
+                    NbTitresMAJ += 1
+                    Me.StatusSetInfo(FormIcons.Processing, "Validation du titre {0} en cours ...", TitrMuse.Lettrage)
+                    Me.ProgressBarSetValue(NbTitresMAJ)
+                    ' A title's invoices reach the summary only when both AppliquerAction and
+                    ' SaveToDatabase return True.
+                    If TitrMuse.AppliquerAction Then
+                        'Enregistrement de l'action de mise à jour uniquement sur MUSE
+                        If TitrMuse.SaveToDatabase Then
+                            For Each FacturePaye As FacturePaiementMuse In TitrMuse.Factures
+                                If TitrMuse.CodeAction = ActionTitreMuse.MettrePaye Then
+                                    NbFacturesPayees += 1
+                                    If LignesPayeParTiers.ContainsKey(FacturePaye.NumeroTiersComplet) Then
+                                        LignesPayeParTiers(FacturePaye.NumeroTiersComplet) &= BuildHTMLRow(TitrMuse, FacturePaye, HtmlRowStyle.Paye)
+                                    Else
+                                        LignesPayeParTiers.Add(FacturePaye.NumeroTiersComplet, BuildHTMLRow(TitrMuse, FacturePaye, HtmlRowStyle.Paye))
+                                    End If
+                                ElseIf TitrMuse.CodeAction = ActionTitreMuse.MettreImpaye Or TitrMuse.CodeAction = ActionTitreMuse.MajEtatRecouvrement Then
+                                    Dim StyleARetenir As HtmlRowStyle
+                                    ' On multi-invoice titles, invoices whose organisme is ATM are
+                                    ' still listed in the unpaid table, marked Ignore, but are not
+                                    ' counted in NbFacturesImpayees. The operator is And, so both
+                                    ' sides are always evaluated.
+                                    If FacturePaye.Organisme.EstAtm And TitrMuse.HasMultipleFactures Then
+                                        StyleARetenir = HtmlRowStyle.Ignore
+                                    Else
+                                        NbFacturesImpayees += 1
+                                        StyleARetenir = HtmlRowStyle.Impaye
+                                    End If
+                                    If LignesImpayeParTiers.ContainsKey(FacturePaye.NumeroTiersComplet) Then
+                                        LignesImpayeParTiers(FacturePaye.NumeroTiersComplet) &= BuildHTMLRow(TitrMuse, FacturePaye, StyleARetenir)
+                                    Else
+                                        LignesImpayeParTiers.Add(FacturePaye.NumeroTiersComplet, BuildHTMLRow(TitrMuse, FacturePaye, StyleARetenir))
+                                    End If
                                 End If
-                            ElseIf TitrMuse.CodeAction = ActionTitreMuse.MettreImpaye Or TitrMuse.CodeAction = ActionTitreMuse.MajEtatRecouvrement Then
-                                Dim StyleARetenir As HtmlRowStyle
-                                ' On multi-invoice titles, invoices whose organisme is ATM are
-                                ' still listed in the unpaid table, marked Ignore, but are not
-                                ' counted in NbFacturesImpayees. The operator is And, so both
-                                ' sides are always evaluated.
-                                If FacturePaye.Organisme.EstAtm And TitrMuse.HasMultipleFactures Then
-                                    StyleARetenir = HtmlRowStyle.Ignore
-                                Else
-                                    NbFacturesImpayees += 1
-                                    StyleARetenir = HtmlRowStyle.Impaye
-                                End If
-                                If LignesImpayeParTiers.ContainsKey(FacturePaye.NumeroTiersComplet) Then
-                                    LignesImpayeParTiers(FacturePaye.NumeroTiersComplet) &= BuildHTMLRow(TitrMuse, FacturePaye, StyleARetenir)
-                                Else
-                                    LignesImpayeParTiers.Add(FacturePaye.NumeroTiersComplet, BuildHTMLRow(TitrMuse, FacturePaye, StyleARetenir))
-                                End If
-                            End If
-                        Next
+                            Next
+                        End If
                     End If
-                End If
-            Next
-
-            ' Retrait des titres traités de la collection en cours. Les titres traités sont ceux sans modif flaguée Selected.
-            Me.dBindTitres.DataSource = GetType(TitreMuse)
-            ' Every selected title leaves the list, whatever its action or save returned. The grid
-            ' is detached on the line above so it does not stay bound to the old list while the
-            ' new one is built.
-            _ColTitresToWork = TitreMuseCollection.NewInstance(From tmu As TitreMuse In _ColTitresToWork Where Not tmu.Selected)
-            Me.dBindTitres.DataSource = _ColTitresToWork
-
-            ' Constitution des templates HTML pour les envois de mail récapitulatifs.
-            Dim User As LordarenUser = DirectCast(Me.CurrentUser, LordarenUser)
-            Dim LignesMailContentMessagesTitresPayes As New Text.StringBuilder
-            Dim LignesMailContentMessagesTitresImpayes As New Text.StringBuilder
-            LignesMailContentMessagesTitresPayes.Append("<TABLE border=""1""><TR><TD>Action</TD><TD>Flagué<BR>IPG</TD><TD>N° titre</TD><TD>N° Tiers</TD>" & _
-                                                      "<TD>Nom Tiers</TD><TD>Libelle</TD><TD>Total TTC</TD><TD>Reste à payer</TD><TD>Dt. Relance</TD><TD>Type relance</TD></TR>")
-            LignesMailContentMessagesTitresImpayes.Append("<TABLE border=""1""><TR><TD>Action</TD><TD>Flagué<BR>IPG</TD><TD>N° titre</TD><TD>N° Tiers</TD>" & _
-                                                        "<TD>Nom Tiers</TD><TD>Libelle</TD><TD>Total TTC</TD><TD>Reste à payer</TD><TD>Dt. Relance</TD><TD>Type relance</TD></TR>")
-            ' Rows are grouped by NumeroTiersComplet and emitted in tiers-number order, so one
-            ' tiers' invoices stay together.
-            For Each cleel As KeyValuePair(Of String, String) In From lcle As KeyValuePair(Of String, String) In LignesPayeParTiers Order By lcle.Key
-                LignesMailContentMessagesTitresPayes.Append(cleel.Value)
-            Next
-            LignesMailContentMessagesTitresPayes.Append("</TABLE>")
-            For Each cleel As KeyValuePair(Of String, String) In From lcle As KeyValuePair(Of String, String) In LignesImpayeParTiers Order By lcle.Key
-                LignesMailContentMessagesTitresImpayes.Append(cleel.Value)
-            Next
-            LignesMailContentMessagesTitresImpayes.Append("</TABLE>")
-
-            ' Envois du mail récapitulatif.
-            Dim DestinataireMail As String = RefParamDivers.GetTexteParam("MAJ_RESTE_MAIL_DEST")
-            Dim DestinataireReel As String
-            ' In test mode the summary goes to the designer's address instead of the
-            ' MAJ_RESTE_MAIL_DEST parameter.
-            If GallaTor.Config.ApplicationContext.ModeTest Then
-                DestinataireReel = User.ContexteExecution.MailConcepteur
-            Else
-                DestinataireReel = DestinataireMail
-            End If
-
-            Dim msgtext As String = "L'utilisateur '" & User.NomPrenom & "' vient de passer avec succès une mise à jour de l'état des restes MUSE." & _
-                    "<BR/>" & "Comptabilité traitée : " & Me.ctlComptabilite.Comptabilite.Libelle & "<BR/>" & _
-                    GallaTor.Extensions.StringExtensions.ToFormatInvariant("Nb. titres sélectionnés : {0:N0}", NbTitresMAJ) & "<BR/>" & _
-                    GallaTor.Extensions.StringExtensions.ToFormatInvariant("Nb. factures constatées payés : {0:N0}", NbFacturesPayees) & "<BR/>" & _
-                    GallaTor.Extensions.StringExtensions.ToFormatInvariant("Nb. factures constatées impayés : {0:N0}", NbFacturesImpayees) & "<BR/>" & _
-                    "<BR/>" & "<BR/>" & "Détail des pièces soldées :" & "<BR/>" & LignesMailContentMessagesTitresPayes.ToString & "<BR/>" & "<BR/>" & _
-                    "Détail des pièces restant impayées :" & "<BR/>" & LignesMailContentMessagesTitresImpayes.ToString
-
-            ' The Muse file is attached by path, so it must still exist when validating. Only
-            ' SmtpException is caught below.
-            Using MailMessage As New System.Net.Mail.MailMessage("automate@services.example", DestinataireReel, "Information de mise à jour de l'état des restes.", "<HTML><BODY>" & msgtext & "</BODY></HTML>"), _
-                MailAttch As New System.Net.Mail.Attachment(Me.ctlFichierMuse.Fichier.FullName)
-
-                MailMessage.IsBodyHtml = True
-                MailMessage.Attachments.Add(MailAttch)
-
-                Try
-                    Using client As System.Net.Mail.SmtpClient = User.ContexteExecution.GetSmtpClient
-                        client.Send(MailMessage)
-                    End Using
-                Catch ex As System.Net.Mail.SmtpException
-                    UserMessage.MessageException(ex)
-                    dw.RollbackTransaction(tTrans)
-                    Me.ProgressBarReset()
-                    Me.StatusClearInfo()
-                    Me.CursorSetDefaut()
-                    Me.CompteElements()
-                    Exit Sub
-                End Try
-            End Using
-
-            ' Validation de la mise à jour de l'état des syncros de la comptabilité.
-            Dim comm As Comptabilite = Me.ctlComptabilite.Comptabilite
-            Dim srv As String = "MUSE"
-            Dim dat As DateTime = DateTime.Now
-            Dim usr As String = User.NomUtilisateur
-            ' Every ledger of the group gets the same server, timestamp and user.
-            If Not String.IsNullOrEmpty(comm.Groupe) Then
-                For Each k As Comptabilite In ComptabiliteCollection.Load(comm.Groupe)
-                    k.SetLastSync(srv, dat, usr)
                 Next
-            Else
-                comm.SetLastSync(srv, dat, usr)
-            End If
 
-            ' This is committed only after the mail has been sent and the sync dates set.
-            dw.CommitTransaction(tTrans)
+                ' Retrait des titres traités de la collection en cours. Les titres traités sont ceux sans modif flaguée Selected.
+                Me.dBindTitres.DataSource = GetType(TitreMuse)
+                ' Every selected title leaves the list, whatever its action or save returned. The grid
+                ' is detached on the line above so it does not stay bound to the old list while the
+                ' new one is built.
+                _ColTitresToWork = TitreMuseCollection.NewInstance(From tmu As TitreMuse In _ColTitresToWork Where Not tmu.Selected)
+                Me.dBindTitres.DataSource = _ColTitresToWork
 
-            UserMessage.MessageInformation("MISE A JOUR TERMINEE", "La mise à jour de l'état des restes s'est faite correctement." & System.Environment.NewLine & "Un email d'information a été envoyé à l'adresse <" & DestinataireReel & "> pour signaler le traitement.")
+                ' Constitution des templates HTML pour les envois de mail récapitulatifs.
+                Dim User As LordarenUser = DirectCast(Me.CurrentUser, LordarenUser)
+                Dim LignesMailContentMessagesTitresPayes As New Text.StringBuilder
+                Dim LignesMailContentMessagesTitresImpayes As New Text.StringBuilder
+                LignesMailContentMessagesTitresPayes.Append("<TABLE border=""1""><TR><TD>Action</TD><TD>Flagué<BR>IPG</TD><TD>N° titre</TD><TD>N° Tiers</TD>" & _
+                                                          "<TD>Nom Tiers</TD><TD>Libelle</TD><TD>Total TTC</TD><TD>Reste à payer</TD><TD>Dt. Relance</TD><TD>Type relance</TD></TR>")
+                LignesMailContentMessagesTitresImpayes.Append("<TABLE border=""1""><TR><TD>Action</TD><TD>Flagué<BR>IPG</TD><TD>N° titre</TD><TD>N° Tiers</TD>" & _
+                                                            "<TD>Nom Tiers</TD><TD>Libelle</TD><TD>Total TTC</TD><TD>Reste à payer</TD><TD>Dt. Relance</TD><TD>Type relance</TD></TR>")
+                ' Rows are grouped by NumeroTiersComplet and emitted in tiers-number order, so one
+                ' tiers' invoices stay together.
+                For Each cleel As KeyValuePair(Of String, String) In From lcle As KeyValuePair(Of String, String) In LignesPayeParTiers Order By lcle.Key
+                    LignesMailContentMessagesTitresPayes.Append(cleel.Value)
+                Next
+                LignesMailContentMessagesTitresPayes.Append("</TABLE>")
+                For Each cleel As KeyValuePair(Of String, String) In From lcle As KeyValuePair(Of String, String) In LignesImpayeParTiers Order By lcle.Key
+                    LignesMailContentMessagesTitresImpayes.Append(cleel.Value)
+                Next
+                LignesMailContentMessagesTitresImpayes.Append("</TABLE>")
 
-            Me.ProgressBarReset()
-            Me.StatusClearInfo()
-            Me.CursorSetDefaut()
-            Me.CompteElements()
+                ' Envois du mail récapitulatif.
+                Dim DestinataireMail As String = RefParamDivers.GetTexteParam("MAJ_RESTE_MAIL_DEST")
+                Dim DestinataireReel As String
+                ' In test mode the summary goes to the designer's address instead of the
+                ' MAJ_RESTE_MAIL_DEST parameter.
+                If GallaTor.Config.ApplicationContext.ModeTest Then
+                    DestinataireReel = User.ContexteExecution.MailConcepteur
+                Else
+                    DestinataireReel = DestinataireMail
+                End If
+
+                Dim msgtext As String = "L'utilisateur '" & User.NomPrenom & "' vient de passer avec succès une mise à jour de l'état des restes MUSE." & _
+                        "<BR/>" & "Comptabilité traitée : " & Me.ctlComptabilite.Comptabilite.Libelle & "<BR/>" & _
+                        GallaTor.Extensions.StringExtensions.ToFormatInvariant("Nb. titres sélectionnés : {0:N0}", NbTitresMAJ) & "<BR/>" & _
+                        GallaTor.Extensions.StringExtensions.ToFormatInvariant("Nb. factures constatées payés : {0:N0}", NbFacturesPayees) & "<BR/>" & _
+                        GallaTor.Extensions.StringExtensions.ToFormatInvariant("Nb. factures constatées impayés : {0:N0}", NbFacturesImpayees) & "<BR/>" & _
+                        "<BR/>" & "<BR/>" & "Détail des pièces soldées :" & "<BR/>" & LignesMailContentMessagesTitresPayes.ToString & "<BR/>" & "<BR/>" & _
+                        "Détail des pièces restant impayées :" & "<BR/>" & LignesMailContentMessagesTitresImpayes.ToString
+
+                ' The Muse file is attached by path, so it must still exist when validating. Only
+                ' SmtpException is caught below.
+                Using MailMessage As New System.Net.Mail.MailMessage("automate@services.example", DestinataireReel, "Information de mise à jour de l'état des restes.", "<HTML><BODY>" & msgtext & "</BODY></HTML>"), _
+                    MailAttch As New System.Net.Mail.Attachment(Me.ctlFichierMuse.Fichier.FullName)
+
+                    MailMessage.IsBodyHtml = True
+                    MailMessage.Attachments.Add(MailAttch)
+
+                    Try
+                        Using client As System.Net.Mail.SmtpClient = User.ContexteExecution.GetSmtpClient
+                            client.Send(MailMessage)
+                        End Using
+                    Catch ex As System.Net.Mail.SmtpException
+                        UserMessage.MessageException(ex)
+                        dw.RollbackTransaction(tTrans)
+                        Me.ProgressBarReset()
+                        Me.StatusClearInfo()
+                        Me.CursorSetDefaut()
+                        Me.CompteElements()
+                        Exit Sub
+                    End Try
+                End Using
+
+                ' Validation de la mise à jour de l'état des syncros de la comptabilité.
+                Dim comm As Comptabilite = Me.ctlComptabilite.Comptabilite
+                Dim srv As String = "MUSE"
+                Dim dat As DateTime = DateTime.Now
+                Dim usr As String = User.NomUtilisateur
+                ' Every ledger of the group gets the same server, timestamp and user.
+                If Not String.IsNullOrEmpty(comm.Groupe) Then
+                    For Each k As Comptabilite In ComptabiliteCollection.Load(comm.Groupe)
+                        k.SetLastSync(srv, dat, usr)
+                    Next
+                Else
+                    comm.SetLastSync(srv, dat, usr)
+                End If
+
+                ' This is committed only after the mail has been sent and the sync dates set.
+                dw.CommitTransaction(tTrans)
+
+                UserMessage.MessageInformation("MISE A JOUR TERMINEE", "La mise à jour de l'état des restes s'est faite correctement." & System.Environment.NewLine & "Un email d'information a été envoyé à l'adresse <" & DestinataireReel & "> pour signaler le traitement.")
+
+                Me.ProgressBarReset()
+                Me.StatusClearInfo()
+                Me.CursorSetDefaut()
+                Me.CompteElements()
+            End Using
         End If
     End Sub
 
