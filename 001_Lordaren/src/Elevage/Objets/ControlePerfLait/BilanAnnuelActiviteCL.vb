@@ -243,6 +243,7 @@ Namespace Elevage.Objets.ControlePerfLait
                 If _Zone Is Nothing OrElse _Zone.IdZoneCL = 0 Then
                     Dim agentZone As AgentZoneCL = AgentZoneCL.Load(NumeroSecteur)
                     _Zone = If(agentZone Is Nothing, ZoneCL.EmptyZone, agentZone.Zone)
+                    If _Zone Is Nothing Then _Zone = ZoneCL.EmptyZone
                 End If
                 Return _Zone
             End Get
@@ -902,13 +903,14 @@ Namespace Elevage.Objets.ControlePerfLait
             ' report unchanged.
             Dim bilans As BilanActiviteCLCollection = BilanActiviteCLCollection.Load(Me.Controleur, Me.Annee)
             If bilans IsNot Nothing Then
-                ' If an Add throws inside this loop, the flag stays True and later Recalcul calls
-                ' do nothing.
                 _BLockRecalcul = True
-                For Each b As BilanActiviteCL In bilans
-                    Me.Add(b)
-                Next
-                _BLockRecalcul = False
+                Try
+                    For Each b As BilanActiviteCL In bilans
+                        Me.Add(b)
+                    Next
+                Finally
+                    _BLockRecalcul = False
+                End Try
                 ' A single recomputation after the whole batch, once the lock is released.
                 Me.Recalcul()
             End If
