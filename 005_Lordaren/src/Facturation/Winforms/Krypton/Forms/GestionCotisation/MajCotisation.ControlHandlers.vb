@@ -302,7 +302,7 @@ Partial Public NotInheritable Class MajCotisation
         ' Transfert effectué...
         If _Cotisation.CanScinderCvo = False Then
             ' The refusal reason from MotifRefusScinderCvo fills the {0} placeholder.
-            GallaTor.UI.Core.UserMessage.MessageCritical("Opération non effectuée", "Le statut de cette cotisation ne permet pas le transfert de la C.V.O.\n\nMotif :\n\n{0}", _Cotisation.MotifRefusScinderCvo)
+            GallaTor.UI.Core.UserMessage.MessageCritical("Opération non effectuée", "Le statut de cette cotisation ne permet pas le transfert de la C.V.O." & Environment.NewLine & Environment.NewLine & "Motif :" & Environment.NewLine & Environment.NewLine & "{0}", _Cotisation.MotifRefusScinderCvo)
         ElseIf _Cotisation.ScinderCvo() Then
             GallaTor.UI.Core.UserMessage.MessageInformation("Transfert effectué", "Le transfert de la C.V.O s'est déroulé correctement.")
         Else
