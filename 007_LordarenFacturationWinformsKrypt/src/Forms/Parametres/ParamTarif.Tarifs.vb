@@ -204,7 +204,7 @@ Partial Public NotInheritable Class ParamTarif
         ' AndAlso means the question is only asked for a zero amount. Only an explicit No rejects
         ' the tarif; any other answer lets it through.
         If ta.MontantUnitHT = 0 AndAlso
-            UserMessage.MessageQuestion(MessageQuestionType.Warning, "Montant à vérifier", "Le montant unitaire HT de ce tarif est à 0,00 €.\n\nEtes-vous sûr de vouloir valider ce tarif avec un montant égal à zéro ? ") = UserMessageResponse.No Then
+            UserMessage.MessageQuestion(MessageQuestionType.Warning, "Montant à vérifier", "Le montant unitaire HT de ce tarif est à 0,00 €." & Environment.NewLine & Environment.NewLine & "Etes-vous sûr de vouloir valider ce tarif avec un montant égal à zéro ? ") = UserMessageResponse.No Then
             CheckTarif = False
         End If
 
