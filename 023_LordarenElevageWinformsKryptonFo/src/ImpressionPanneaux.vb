@@ -122,7 +122,7 @@ Public Class ImpressionPanneaux
       RemoveHandler pub.RecordPrinted, AddressOf Handle_RecordPrinted
       Me.DisconnectBaseFormEvents(pub)
 
-      UserMessage.MessageInformation("Impression des panneaux terminée", "L'impression des panneaux est terminée.\nNombre de panneaux traités : {0}\nNombre de panneaux imprimés : {1}", pub.NombreElementProcessed, pub.NombreElementPrinted)
+      UserMessage.MessageInformation("Impression des panneaux terminée", "L'impression des panneaux est terminée." & Environment.NewLine & "Nombre de panneaux traités : {0}" & Environment.NewLine & "Nombre de panneaux imprimés : {1}", pub.NombreElementProcessed, pub.NombreElementPrinted)
 
     End Using
     modelType = Nothing
@@ -162,7 +162,7 @@ Public Class ImpressionPanneaux
       RemoveHandler pub.RecordPrinted, AddressOf Handle_RecordPrinted
       Me.DisconnectBaseFormEvents(pub)
 
-      UserMessage.MessageInformation("Enregistrement des panneaux terminée", "L'enregistrement des panneaux est terminée.\nNombre de panneaux traités : {0}\nNombre de panneaux enregistrés : {1}\nDossier de stockage des panneaux : {2}", pub.NombreElementProcessed, pub.NombreElementPrinted, rootPanneau.FullName)
+      UserMessage.MessageInformation("Enregistrement des panneaux terminée", "L'enregistrement des panneaux est terminée." & Environment.NewLine & "Nombre de panneaux traités : {0}" & Environment.NewLine & "Nombre de panneaux enregistrés : {1}" & Environment.NewLine & "Dossier de stockage des panneaux : {2}", pub.NombreElementProcessed, pub.NombreElementPrinted, rootPanneau.FullName)
 
     End Using
     modelType = Nothing
