@@ -220,11 +220,11 @@ Namespace Facturation.Process.Export
           End If
 
           xlsWorkSheet.Cells(rowIndex, 21).Value2 = o.Net.HT
-          xlsWorkSheet.Cells(rowIndex, 21).NumberFormat = "#,##0.00 $"
+          xlsWorkSheet.Cells(rowIndex, 21).NumberFormat = "#,##0.00 €"
           xlsWorkSheet.Cells(rowIndex, 22).Value2 = o.Net.Tva
-          xlsWorkSheet.Cells(rowIndex, 22).NumberFormat = "#,##0.00 $"
+          xlsWorkSheet.Cells(rowIndex, 22).NumberFormat = "#,##0.00 €"
           xlsWorkSheet.Cells(rowIndex, 23).Value2 = o.Net.Ttc
-          xlsWorkSheet.Cells(rowIndex, 23).NumberFormat = "#,##0.00 $"
+          xlsWorkSheet.Cells(rowIndex, 23).NumberFormat = "#,##0.00 €"
 
           xlsWorkSheet.Cells(rowIndex, 24).Value2 = o.LibelleStatutCourt
           xlsWorkSheet.Cells(rowIndex, 25).Value2 = o.LibelleModePaiement
@@ -246,11 +246,11 @@ Namespace Facturation.Process.Export
 
             xlsWorkSheet.Cells(rowIndex, intIndex3).Value2 = a.NombreElement
             xlsWorkSheet.Cells(rowIndex, intIndex3 + 1).Value2 = a.Net.HT
-            xlsWorkSheet.Cells(rowIndex, intIndex3 + 1).NumberFormat = "#,##0.00 $"
+            xlsWorkSheet.Cells(rowIndex, intIndex3 + 1).NumberFormat = "#,##0.00 €"
             xlsWorkSheet.Cells(rowIndex, intIndex3 + 2).Value2 = a.Net.Tva
-            xlsWorkSheet.Cells(rowIndex, intIndex3 + 2).NumberFormat = "#,##0.00 $"
+            xlsWorkSheet.Cells(rowIndex, intIndex3 + 2).NumberFormat = "#,##0.00 €"
             xlsWorkSheet.Cells(rowIndex, intIndex3 + 3).Value2 = a.Net.Ttc
-            xlsWorkSheet.Cells(rowIndex, intIndex3 + 3).NumberFormat = "#,##0.00 $"
+            xlsWorkSheet.Cells(rowIndex, intIndex3 + 3).NumberFormat = "#,##0.00 €"
           Next
 
         Next
