@@ -168,23 +168,23 @@ ECHEC:
                             feuille.Cells(num_ligne, 7).Value2 = "'" & detent.CodePostal
                             feuille.Cells(num_ligne, 8).Value2 = detent.Commune
                             feuille.Cells(num_ligne, 9).Value2 = fact.Total.HT
-                            feuille.Cells(num_ligne, 9).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 9).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 10).Value2 = fact.Total.Tva
-                            feuille.Cells(num_ligne, 10).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 10).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 11).Value2 = fact.Total.Ttc
-                            feuille.Cells(num_ligne, 11).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 11).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 12).Value2 = credit.HT
-                            feuille.Cells(num_ligne, 12).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 12).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 13).Value2 = credit.Tva
-                            feuille.Cells(num_ligne, 13).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 13).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 14).Value2 = credit.Ttc
-                            feuille.Cells(num_ligne, 14).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 14).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 15).Value2 = debit.HT
-                            feuille.Cells(num_ligne, 15).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 15).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 16).Value2 = debit.Tva
-                            feuille.Cells(num_ligne, 16).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 16).NumberFormat = "# ##0.00 €"
                             feuille.Cells(num_ligne, 17).Value2 = debit.Ttc
-                            feuille.Cells(num_ligne, 17).NumberFormat = "# ##0.00 $"
+                            feuille.Cells(num_ligne, 17).NumberFormat = "# ##0.00 €"
 
                             Dim cessation_activite As String = String.Empty
                             Dim especes_actives As New Generic.HashSet(Of String)
