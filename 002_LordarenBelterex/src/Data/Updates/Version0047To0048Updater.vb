@@ -332,7 +332,7 @@ Friend NotInheritable Class Version0047To0048Updater
                            "                         DMAJ," & System.Environment.NewLine &
                            "                         Departement)" & System.Environment.NewLine &
                            "                      VALUES" & System.Environment.NewLine &
-                           "                        (@CodeFab, @CodeEspece, @TypPdt, @RepPdt1, @RepPdt2," & System.Environment.NewLine &
+                           "                        (@CodeFab, @CodeEspece, @TypPdt, ISNULL(@RepPdt1,'NULL'), @RepPdt2," & System.Environment.NewLine &
                            "                         CONVERT(CHAR(4),@AnneeNais)," & System.Environment.NewLine &
                            "                         CONVERT(CHAR(4),@AnneeRebouc)," & System.Environment.NewLine &
                            "                         @NbBov," & System.Environment.NewLine &
