@@ -343,7 +343,7 @@ Namespace Lordaren.Belterex.Data.Updates
                              "    (SELECT t.CpBovin," & Environment.NewLine &
                              "            t.NumBovin," & Environment.NewLine &
                              "            COUNT(g.Bovin) AS NbVeaux" & Environment.NewLine &
-                             "     FROM stats.TAUREAUX_POTENTIELS t" & Environment.NewLine &
+                             "     FROM (SELECT DISTINCT CpBovin, NumBovin FROM stats.TAUREAUX_POTENTIELS) t" & Environment.NewLine &
                              "     INNER JOIN belterex.GEN g ON (t.NumBovin = g.NumPere) AND (t.CpBovin = g.CPNumPere)" & Environment.NewLine &
                              "     GROUP BY t.CpBovin, t.NumBovin) vx" & Environment.NewLine &
                              "  ON (tx.CpBovin=vx.CpBovin) AND (tx.NumBovin=vx.NumBovin);" & Environment.NewLine &
@@ -356,7 +356,7 @@ Namespace Lordaren.Belterex.Data.Updates
                              "    (SELECT t.CpBovin," & Environment.NewLine &
                              "            t.NumBovin," & Environment.NewLine &
                              "            COUNT(b.NumBovin) AS NbVeaux" & Environment.NewLine &
-                             "     FROM stats.TAUREAUX_POTENTIELS t" & Environment.NewLine &
+                             "     FROM (SELECT DISTINCT CpBovin, NumBovin FROM stats.TAUREAUX_POTENTIELS) t" & Environment.NewLine &
                              "     INNER JOIN belterex.BOV b ON (t.CpBovin = b.CpPere) AND (t.NumBovin = b.NumPere)" & Environment.NewLine &
                              "     GROUP BY t.CpBovin, t.NumBovin) vx" & Environment.NewLine &
                              "  ON (tx.CpBovin=vx.CpBovin) AND (tx.NumBovin=vx.NumBovin);" & Environment.NewLine &
