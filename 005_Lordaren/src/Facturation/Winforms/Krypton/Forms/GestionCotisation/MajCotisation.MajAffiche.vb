@@ -673,14 +673,15 @@ Partial Public NotInheritable Class MajCotisation
             bon.LoadPublipostageRenvoiCheque(fact)
             If bon.Publipostage IsNot Nothing Then
                 ConnectBaseFormEvents(bon.Publipostage)
-
-                bon.AjouterElement(fact)
-                bon.Print()
-
-                DisconnectBaseFormEvents(bon.Publipostage)
-                ' The form model's mailing is reset after printing, so the next print loads it
-                ' again.
-                bon.ResetPublipostage()
+                Try
+                    bon.AjouterElement(fact)
+                    bon.Print()
+                Finally
+                    DisconnectBaseFormEvents(bon.Publipostage)
+                    ' The form model's mailing is reset after printing, so the next print loads it
+                    ' again.
+                    bon.ResetPublipostage()
+                End Try
 
                 fact.InvalidateRelatedEditions()
 
