@@ -238,22 +238,21 @@ Partial Public NotInheritable Class MajFacture
         Next
 
         If bVisible Then
-            Using NewItem As New ComponentFactory.Krypton.Toolkit.KryptonListItem
-                itItem.Type = eType
-                itItem.Description = description
-                NewItem.ShortText = shortText
-                ' The image index is the enum value (0 to 5), one image of ImageList1 each.
-                NewItem.Image = ImageList1.Images(eType)
-                NewItem.Tag = itItem
-                ' The enum value is both the test and the insertion index. While fewer items exist
-                ' than eType, the item is appended, so a first fill in enum order gives the list
-                ' in enum order.
-                If ListBox_Rubriques.Items.Count < eType Then
-                    ListBox_Rubriques.Items.Add(NewItem)
-                Else
-                    ListBox_Rubriques.Items.Insert(eType, NewItem)
-                End If
-            End Using
+            Dim NewItem As New ComponentFactory.Krypton.Toolkit.KryptonListItem
+            itItem.Type = eType
+            itItem.Description = description
+            NewItem.ShortText = shortText
+            ' The image index is the enum value (0 to 5), one image of ImageList1 each.
+            NewItem.Image = ImageList1.Images(eType)
+            NewItem.Tag = itItem
+            ' The enum value is both the test and the insertion index. While fewer items exist
+            ' than eType, the item is appended, so a first fill in enum order gives the list
+            ' in enum order.
+            If ListBox_Rubriques.Items.Count < eType Then
+                ListBox_Rubriques.Items.Add(NewItem)
+            Else
+                ListBox_Rubriques.Items.Insert(eType, NewItem)
+            End If
         End If
     End Sub
 
