@@ -159,6 +159,7 @@ Public NotInheritable Class FactTiers
             ' The handler is removed once the modal dialog returns, so the dialog's event no
             ' longer points back at this form.
             RemoveHandler fMajCotisation.CotisationUpdated, AddressOf fMajCotisation_CotisationUpdated
+            fMajCotisation.Dispose()
          ElseIf fact.HasCommande Then
             Dim cde As Commande = fact.Commande.Copy
             Dim fMajCommande = _FMajLoader.NewMajCommandeForm(cde)
@@ -169,6 +170,7 @@ Public NotInheritable Class FactTiers
             AddHandler fMajCommande.CommandeUpdated, AddressOf fMajCommande_CommandeUpdated
             fMajCommande.ShowDialog(InitialFormPosition.CenterOnParent, Me)
             RemoveHandler fMajCommande.CommandeUpdated, AddressOf fMajCommande_CommandeUpdated
+            fMajCommande.Dispose()
          Else
             ' The facture form is disposed by Using. A Nothing result is still checked inside, and
             ' Using does not call Dispose on Nothing.
