@@ -185,7 +185,7 @@ Public NotInheritable Class RetraitCvoCotisation
                     Me.StatusSetInfo(FormIcons.Processing, "Retrait de la C.V.O ... Cheptel {0}", ct.NumeroTiers)
                     ' Retrait de la CVO
                     If Not ct.CanScinderCvo Then
-                        UserMessage.MessageCritical("Opération non effectuée", "Le statut de la cotisation du cheptel {0} ne permet pas le transfert de la C.V.O.\n\nMotif :\n\n{1}", ct.NumeroTiers, ct.MotifRefusScinderCvo)
+                        UserMessage.MessageCritical("Opération non effectuée", "Le statut de la cotisation du cheptel {0} ne permet pas le transfert de la C.V.O." & Environment.NewLine & Environment.NewLine & "Motif :" & Environment.NewLine & Environment.NewLine & "{1}", ct.NumeroTiers, ct.MotifRefusScinderCvo)
                     ElseIf Not ct.ScinderCvo() Then
                         UserMessage.MessageCritical("Opération non effectuée", "Le transfert de la C.V.O n'a pas été effectué correctement pour le cheptel {0}.", ct.NumeroTiers)
                     Else
