@@ -157,7 +157,10 @@ Namespace Objets
                 Return False
             End If
 
-            Return MyBase.Delete
+            Dim id As Integer = Me.IdCompteBudgetaire
+            Dim deleted As Boolean = MyBase.Delete
+            If deleted Then ResetDictionary(id)
+            Return deleted
         End Function
 
         Public Overrides ReadOnly Property IdentiteEntiteMetier() As String
