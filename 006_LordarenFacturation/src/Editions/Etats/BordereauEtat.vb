@@ -136,17 +136,22 @@ Public NotInheritable Class BordereauEtat
 
         ' Mirrors the first cover page layout: header, the 30-point gap, the frame's top offset,
         ' the general block, the allocation table, the 10-point frame margin, a gap and the
-        ' footer. Keep it in step with PrintPageDeGarde.
+        ' footer. Keep it in step with PrintPageDeGarde. The 35 is the tariff title (30) and the
+        ' frame's inner 10, less the 5 of separator that a page's first tariff does not have. The
+        ' old-tariff warning adds 60 below the header of every cover page.
+        Dim hAvertissement As Single = If(_Tarifications.Any(Function(t) t.EstAncienTarif), 60.0!, 0.0!)
         Dim hPremierePage As Single = HauteurEntetePageGarde _
+                                    + hAvertissement _
                                     + 30.0! _
                                     + _HEntetePagePaysage _
                                     + _HCaractGeneralSansTableau _
                                     + GetHauteurTableauImputationComptables(_Imputations) _
                                     + 10.0! _
-                                    + 30.0! _
+                                    + 20.0! _
+                                    + 35.0! _
                                     + Me.HauteurPiedPage
         Dim nbTarifsPremiere As Int32 = CInt(Math.Floor((e.MarginBounds.Height - hPremierePage) / GetHauteurTarification(TarificationPrintMode.Bordereau)))
-        Dim nbTarifsParPage As Int32 = CInt(Math.Floor((e.MarginBounds.Height - HauteurEntetePageGarde - 30.0! - Me.HauteurPiedPage) / GetHauteurTarification(TarificationPrintMode.Bordereau)))
+        Dim nbTarifsParPage As Int32 = CInt(Math.Floor((e.MarginBounds.Height - HauteurEntetePageGarde - hAvertissement - 30.0! - 35.0! - Me.HauteurPiedPage) / GetHauteurTarification(TarificationPrintMode.Bordereau)))
         Dim nbPagesSuppTarifs As Int32
         ' Example: 30 tariffs, 10 fit on the first page and 15 on each later page. That leaves 20,
         ' and 20 Mod 15 <> 0, so there are 1 + 1 + 1 = 3 cover pages.

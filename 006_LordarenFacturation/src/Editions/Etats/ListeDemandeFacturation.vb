@@ -107,14 +107,18 @@ Namespace Editions.Etats
 			Dim nbPagesDetail As Integer = 1
 
 			' Fixed height of the first cover page without its tariff lines. It mirrors the blocks
-			' drawn by PrintPageDeGarde, so keep the two in step when the cover layout changes.
-			Dim hauteurRestantePageGarde As Single = HauteurEntetePageGarde + _HLigne + _HEntetePage + _HCaractGeneralSansTableau + GetHauteurTableauImputationComptables(_Imputations) + 10.0F + _HLigne + HauteurPiedPage
+			' drawn by PrintPageDeGarde, so keep the two in step when the cover layout changes. After
+			' the gap of 20, the tariff title (30) and the frame's inner 10, less the 10 of separator
+			' that a page's first tariff does not have, take 30. The old-tariff warning adds 60 below
+			' the header of every cover page.
+			Dim hAvertissement As Single = If(_Tarifications.Any(Function(t) t.EstAncienTarif), 60.0F, 0.0F)
+			Dim hauteurRestantePageGarde As Single = HauteurEntetePageGarde + hAvertissement + _HLigne + _HEntetePage + _HCaractGeneralSansTableau + GetHauteurTableauImputationComptables(_Imputations) + 10.0F + 20.0F + _HLigne + HauteurPiedPage
 			' Floor gives the number of whole tariff lines that fit. For example, 1000 of height
 			' minus 700 fixed, with 30 per line, gives 10 lines.
 			Dim nbLignesTarifMaxPageGarde As Integer = CInt(Math.Floor((e.MarginBounds.Height - hauteurRestantePageGarde) / GetHauteurTarification(TarificationPrintMode.Facturation)))
 			' Continuation cover pages only carry the header, one line and the footer, so they
 			' hold more tariff lines than the first one.
-			Dim nbLignesTarifMaxPages As Integer = CInt(Math.Floor((e.MarginBounds.Height - HauteurEntetePageGarde - _HLigne - HauteurPiedPage) / GetHauteurTarification(TarificationPrintMode.Facturation)))
+			Dim nbLignesTarifMaxPages As Integer = CInt(Math.Floor((e.MarginBounds.Height - HauteurEntetePageGarde - hAvertissement - _HLigne - 30.0F - HauteurPiedPage) / GetHauteurTarification(TarificationPrintMode.Facturation)))
 
 			' Calcul du nombre de pages pour les tarifs n'ayant pas été imprimés sur la page de garde
 			If _Tarifications.Count <= nbLignesTarifMaxPageGarde Then
