@@ -114,6 +114,7 @@ Namespace Objets
                 _Libelle = .ReadOptimizedString
                 _Loaded_Factures = .ReadBoolean
                 _Factures = DirectCast(.ReadObject(), FactureCollection)
+                If _Factures IsNot Nothing Then AddHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
             End With
 
         End Sub
