@@ -169,6 +169,7 @@ Namespace Objets
 
 				_Loaded_Factures = .ReadBoolean()
 				_Factures = CType(.ReadObject(), FactureCollection)
+				If _Factures IsNot Nothing Then AddHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
 
 				_Loaded_Stats = .ReadBoolean()
 				_FacturesRegroupementMuse = CType(.ReadObject(), FactureCollection)
