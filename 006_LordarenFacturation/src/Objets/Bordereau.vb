@@ -189,9 +189,11 @@ Namespace Objets
 
                 _Loaded_Paiements = .ReadBoolean
                 _Paiements = CType(.ReadObject, PaiementCollection)
+                If _Paiements IsNot Nothing Then AddHandler _Paiements.ListChanged, AddressOf HandleSubCollectionsListChanged
 
                 _Loaded_Factures = .ReadBoolean
                 _Factures = CType(.ReadObject, FactureCollection)
+                If _Factures IsNot Nothing Then AddHandler _Factures.ListChanged, AddressOf HandleSubCollectionsListChanged
 
                 _Loaded_Stats = .ReadBoolean
                 _FacturesRegroupementMuse = CType(.ReadObject, FactureCollection)
@@ -486,9 +488,8 @@ Namespace Objets
 
             ' Regrouper par cheptels
             Dim dicoCheptels As New Dictionary(Of String, FactureCollection)
-            ' This reads the field rather than the Factures property, so no lazy load happens
-            ' here. Invoices must already be loaded.
-            For Each f As Facture In _Factures
+            ' The Factures property loads the invoices if they were not read yet.
+            For Each f As Facture In Me.Factures
 
                 Dim headCheptel As String = f.NumeroCheptel
                 Dim colF As FactureCollection = Nothing
