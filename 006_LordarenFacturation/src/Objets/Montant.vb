@@ -169,11 +169,11 @@ Namespace Objets
 #Region " Méthodes "
 
         Public Overrides Function Equals(obj As Object) As Boolean
-            If obj Is Nothing Then Return False
+            Dim other As MontantCvo = TryCast(obj, MontantCvo)
+            If other Is Nothing Then Return False
 
-            ' Equality is hash-code equality, so any object with the same hash code compares
-            ' equal.
-            Return GetHashCode() = obj.GetHashCode()
+            ' Equal amounts, UBE total and raw piece count.
+            Return MyBase.Equals(other) AndAlso TotalUbe = other.TotalUbe AndAlso _NbPieces = other._NbPieces
         End Function
 
         Public Overrides Function GetHashCode() As Integer
