@@ -133,8 +133,9 @@ Namespace Belterex
         ''' Egalité
         ''' </summary>
         Public Overloads Overrides Function Equals(ByVal obj As Object) As Boolean
-            If obj Is Nothing Then Return False
-            Return GetHashCode() = obj.GetHashCode()
+            Dim other As IdentifiantBovin = TryCast(obj, IdentifiantBovin)
+            If other Is Nothing Then Return False
+            Return String.Equals(_CodePays, other._CodePays) AndAlso String.Equals(_NumeroNational, other._NumeroNational)
         End Function
 
         ''' <summary>
