@@ -1,0 +1,51 @@
+Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports Lordaren.Facturation.Objets
+
+Public Class FactureObjetsTests
+
+    Private Shared Function Detail(cotisation As Integer, categorie As Integer, quantite As Decimal, debut As Date, fin As Date) As DetailCotisationVolaille
+        Return New DetailCotisationVolaille With {
+            .CodeCotisation = cotisation,
+            .CodeCategorieAtmVolaille = categorie,
+            .CodeTypeVolaille = "POUL",
+            .Quantite = quantite,
+            .DateDebutPeriode = debut,
+            .DateFinPeriode = fin}
+    End Function
+
+    ' Poultry details of a contribution: two different details are not equal, and merging a
+    ' period without an end date into a dated one leaves the merged period open-ended.
+    <Fact>
+    Public Sub PoultryDetailsCompareByValueAndMergeKeepsAnOpenEnd()
+        Dim a = Detail(1, 2, 10D, #1/1/2024#, #3/31/2024#)
+        Dim b = Detail(2, 1, 10D, #1/1/2024#, #3/31/2024#)
+        Assert.False(a.Equals(b))
+        Assert.True(a <> b)
+        Assert.True(a = Detail(1, 2, 10D, #1/1/2024#, #3/31/2024#))
+
+        Dim dated = Detail(1, 2, 10D, #1/1/2024#, #3/31/2024#)
+        Dim merged = dated + Detail(1, 2, 5D, #2/1/2024#, Date.MinValue)
+        Assert.Equal(15D, merged.Quantite)
+        Assert.Equal(#1/1/2024#, merged.DateDebutPeriode)
+        Assert.Equal(Date.MinValue, merged.DateFinPeriode)
+    End Sub
+
+    ' The crisis-fund quantity of a poultry detail list survives a serialization round trip.
+    <Fact>
+    Public Sub PoultryDetailListKeepsItsCrisisQuantityThroughSerialization()
+        Dim original As DetailCotisationVolailleCollection = DetailCotisationVolailleCollection.NewInstance()
+        original.QuantiteCaisseCoupDur = 2500D
+
+        Dim restored As DetailCotisationVolailleCollection
+        Using stream As New MemoryStream()
+            Dim formatter As New BinaryFormatter()
+            formatter.Serialize(stream, original)
+            stream.Position = 0
+            restored = DirectCast(formatter.Deserialize(stream), DetailCotisationVolailleCollection)
+        End Using
+
+        Assert.Equal(2500D, restored.QuantiteCaisseCoupDur)
+    End Sub
+
+End Class
