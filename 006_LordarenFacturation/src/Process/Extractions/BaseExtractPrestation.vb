@@ -37,6 +37,7 @@ Namespace Process.Extractions
 		End Sub
 
 		Protected Overridable Sub OnBeginExecQuery(ByVal e As GallaTor.Data.BeginExecQueryEventArgs)
+			_IsExecutingQuery = True
 			RaiseEvent BeginExecQuery(Me, e)
 
 			' After the typed event, the same arguments are wrapped and raised again through
@@ -45,26 +46,31 @@ Namespace Process.Extractions
 			OnDataProcessingEventOccured(New GallaTor.Data.DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.BeginExecQuery, e))
 		End Sub
 		Protected Overridable Sub OnEndExecQuery(ByVal e As GallaTor.Data.EndExecQueryEventArgs)
+			_IsExecutingQuery = False
 			RaiseEvent EndExecQuery(Me, e)
 
 			OnDataProcessingEventOccured(New GallaTor.Data.DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EndExecQuery, e))
 		End Sub
 		Protected Overridable Sub OnExecQueryError(ByVal e As GallaTor.Data.ExecQueryErrorEventArgs)
+			_IsExecutingQuery = False
 			RaiseEvent ExecQueryError(Me, e)
 
 			OnDataProcessingEventOccured(New GallaTor.Data.DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.ExecQueryError, e))
 		End Sub
 		Protected Overridable Sub OnBeginLoadData(ByVal e As GallaTor.Data.BeginLoadDataEventArgs)
+			_IsDataLoading = True
 			RaiseEvent BeginLoadData(Me, e)
 
 			OnDataProcessingEventOccured(New GallaTor.Data.DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.BeginLoadData, e))
 		End Sub
 		Protected Overridable Sub OnDataLoading(ByVal e As GallaTor.Data.DataLoadingEventArgs)
+			_IsDataLoading = True
 			RaiseEvent DataLoading(Me, e)
 
 			OnDataProcessingEventOccured(New GallaTor.Data.DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.DataLoading, e))
 		End Sub
 		Protected Overridable Sub OnEndLoadData(ByVal e As GallaTor.Data.EndLoadDataEventArgs)
+			_IsDataLoading = False
 			RaiseEvent EndLoadData(Me, e)
 
 			OnDataProcessingEventOccured(New GallaTor.Data.DataProcessingEventArgs(GallaTor.Objets.Core.DataProcessingEventType.EndLoadData, e))
