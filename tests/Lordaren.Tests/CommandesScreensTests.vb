@@ -63,4 +63,27 @@ Public Class CommandesScreensTests
         Assert.EndsWith("La catégorie de lot de commande n'est pas définie !", shown(0))
     End Sub
 
+    ''' <summary>An archiving of a slip that is refused at the save (here, no year) leaves the slip as it was and is not announced.</summary>
+    <Fact>
+    Public Sub SlipArchivingThatIsNotSavedLeavesTheSlipUnarchived()
+        Dim bord As New Bordereau()
+        Dim announced As Integer = 0
+        Dim saved As Boolean = True
+        Dim shown = MessagesShown(
+            Sub()
+                WithUser(Sub()
+                             Using ctl As New Controls.CtlFactureMajBordereauEncaissement()
+                                 AddHandler ctl.BordereauUpdated, Sub(s, e) announced += 1
+                                 GetType(Controls.CtlFactureMajBordereauEncaissement).GetField("_Bordereau", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(ctl, bord)
+                                 saved = CBool(GetType(Controls.CtlFactureMajBordereauEncaissement).GetMethod("ArchivageBordereau", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ctl, {True}))
+                             End Using
+                         End Sub)
+            End Sub)
+        Assert.False(saved)
+        Assert.False(bord.HasEncaissementCompta)
+        Assert.Equal(0, announced)
+        Assert.Single(shown)
+        Assert.StartsWith("Bordereau de paiements : saisie incomplète", shown(0))
+    End Sub
+
 End Class
