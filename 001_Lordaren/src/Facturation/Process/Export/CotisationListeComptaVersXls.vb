@@ -24,6 +24,7 @@ Namespace Facturation.Process.Export
         ''' </summary>
         Public Function CreateFile() As Boolean
 
+            Dim fichierEcrit As Boolean = False
             Using excel As New NetOffice.ExcelApi.Application
                 Dim myworkbook As NetOffice.ExcelApi.Workbook = Nothing
                 Dim workSheet As NetOffice.ExcelApi.Worksheet = Nothing
@@ -115,6 +116,7 @@ Namespace Facturation.Process.Export
                 excel.Columns.AutoFit()
 
                 myworkbook.SaveAs(_NomFichier)
+                fichierEcrit = True
 
                 MyBase.ProgressBarReset()
                 MyBase.StatusClearInfo()
@@ -130,7 +132,7 @@ FIN:
                 End If
             End Using
 
-            Return True
+            Return fichierEcrit
         End Function
     End Class
 End Namespace
