@@ -36,10 +36,11 @@ Namespace Facturation.Process.Export
 
     ''' <summary>
     ''' Rows 1 and 2 hold the headers and invoices start at row 3. Columns 1 to 27 are fixed and
-    ''' tariff blocks start at column 28. This returns True on every path that reaches the end,
-    ''' including after the load error messages below.
+    ''' tariff blocks start at column 28. This returns True once the workbook is saved, False
+    ''' after the load error messages below.
     ''' </summary>
     Public Function CreateFile() As Boolean
+      Dim fichierEcrit As Boolean = False
       Using xlsApp As New NetOffice.ExcelApi.Application()
         Dim xlsWorkBook As NetOffice.ExcelApi.Workbook = Nothing
         Dim xlsWorkSheet As NetOffice.ExcelApi.Worksheet = Nothing
@@ -272,6 +273,7 @@ Namespace Facturation.Process.Export
 
         ' Enregistrer le classeur avec le nom donné 
         xlsWorkBook.SaveAs(_NomFichier, NetOffice.ExcelApi.Enums.XlFileFormat.xlOpenXMLStrictWorkbook)
+        fichierEcrit = True
 
         Me.ProgressBarReset()
         Me.StatusClearInfo()
@@ -291,7 +293,7 @@ Liberation:
 
       End Using
 
-      Return True
+      Return fichierEcrit
     End Function
 
 #End Region
