@@ -191,15 +191,10 @@ Namespace Elevage.Objets.ControlePerfLait
             Get
                 ' Reloads by the same three values Load takes: controller, period and activity
                 ' type.
-                If Me.Secteur Is Nothing Then
-                    Return EdeDataWorker.NewInstance().GetDataRow( _
-                        CommandType.StoredProcedure, _
-                        "stats.sp_get_CL_BILAN_ACTIVITE", _
-                        New SqlParameter("@Controleur", Me._Controleur), _
-                        New SqlParameter("@AnneeMois", Me.AnneeMois), _
-                        New SqlParameter("@TypeActivite", Me.TypeActivite))
-                End If
-                Return ReadData(Me.Secteur, Me.AnneeMois, Me.TypeActivite)
+                ' An unknown sector leaves Secteur empty: the controller number read from the row
+                ' is used then.
+                Return ReadData(If(Me.Secteur Is Nothing, Me._Controleur, Me.Secteur.NumeroControleur), _
+                                Me.AnneeMois, Me.TypeActivite)
             End Get
         End Property
 
@@ -406,18 +401,16 @@ Namespace Elevage.Objets.ControlePerfLait
         ''' <summary>
         ''' Lit dans la base et retourne les données décrivant une activité.
         ''' </summary>
-        ''' <param name="controleur">Un <see cref="Lordaren.Elevage.Objets.Belterex.Secteur">Secteur</see> 
-        ''' correspondant au contrôleur.</param>
+        ''' <param name="numeroControleur">Le numéro du contrôleur.</param>
         ''' <param name="anneeMois">La période traitée.</param>
         ''' <param name="typeActivite">Le libellé de l'activité.</param>
-        Private Shared Function ReadData(ByVal controleur As Lordaren.Elevage.Objets.Belterex.Secteur, _
+        Private Shared Function ReadData(ByVal numeroControleur As String, _
                                          ByVal anneeMois As String, ByVal typeActivite As String) As DataRow
-            ' Keyed on the Secteur's controller number, not on the sector number derived by
-            ' NumeroSecteur.
+            ' Keyed on the controller number, not on the sector number derived by NumeroSecteur.
             Return EdeDataWorker.NewInstance().GetDataRow( _
                 CommandType.StoredProcedure, _
                 "stats.sp_get_CL_BILAN_ACTIVITE", _
-                New SqlParameter("@Controleur", controleur.NumeroControleur), _
+                New SqlParameter("@Controleur", numeroControleur), _
                 New SqlParameter("@AnneeMois", anneeMois), _
                 New SqlParameter("@TypeActivite", typeActivite))
         End Function
@@ -432,10 +425,10 @@ Namespace Elevage.Objets.ControlePerfLait
         ''' <param name="typeActivite">Le libellé de l'activité.</param>
         Public Shared Function Load(ByVal controleur As Lordaren.Elevage.Objets.Belterex.Secteur, _
                                     ByVal anneeMois As String, ByVal typeActivite As String) As BilanActiviteCL
-            ' Checked here because ReadData dereferences the controller.
+            ' Checked here because the controller's number is read.
             If controleur Is Nothing Then Throw New ArgumentNullException("controleur")
 
-            Dim row As DataRow = ReadData(controleur, anneeMois, typeActivite)
+            Dim row As DataRow = ReadData(controleur.NumeroControleur, anneeMois, typeActivite)
             ' Load returns Nothing when no row matches the three keys.
             If row IsNot Nothing Then
                 Return New BilanActiviteCL(row, 1)
