@@ -147,7 +147,7 @@ Namespace Editions.Etats
 
             End Using
 
-            Return posY + HauteurEntetePageGarde + If(nbAnciensTarifs > 0, 60.0F, 0.0F)
+            Return posY + HauteurEntetePageGarde + HauteurAvertissementAnciensTarifs(tarifications)
         End Function
 
         ''' <summary>
@@ -251,7 +251,7 @@ Namespace Editions.Etats
 
             End Using
 
-            Return posY + HauteurEntetePageGarde + If(nbAnciensTarifs > 0, 60.0F, 0.0F)
+            Return posY + HauteurEntetePageGarde + HauteurAvertissementAnciensTarifs(tarifications)
 
         End Function
 
@@ -344,6 +344,14 @@ Namespace Editions.Etats
 #End Region
 
 #Region "Tarifications"
+
+        ''' <summary>
+        ''' Height of the red old-tariff warning that the cover header prints below itself: 60 when
+        ''' any tariff is an old one, else 0.
+        ''' </summary>
+        Protected Shared Function HauteurAvertissementAnciensTarifs(tarifications As IEnumerable(Of TarifArticleForStats)) As Single
+            Return If(tarifications IsNot Nothing AndAlso tarifications.Any(Function(t) t.EstAncienTarif), 60.0F, 0.0F)
+        End Function
 
         ''' <summary>
         ''' These are per-tariff heights including the separator. Invoicing is 10 + 20 + 20 + 30 =

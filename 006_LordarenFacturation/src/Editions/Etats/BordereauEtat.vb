@@ -139,7 +139,7 @@ Public NotInheritable Class BordereauEtat
         ' footer. Keep it in step with PrintPageDeGarde. The 35 is the tariff title (30) and the
         ' frame's inner 10, less the 5 of separator that a page's first tariff does not have. The
         ' old-tariff warning adds 60 below the header of every cover page.
-        Dim hAvertissement As Single = If(_Tarifications.Any(Function(t) t.EstAncienTarif), 60.0!, 0.0!)
+        Dim hAvertissement As Single = HauteurAvertissementAnciensTarifs(_Tarifications)
         Dim hPremierePage As Single = HauteurEntetePageGarde _
                                     + hAvertissement _
                                     + 30.0! _

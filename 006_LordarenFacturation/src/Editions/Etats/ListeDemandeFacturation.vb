@@ -111,7 +111,7 @@ Namespace Editions.Etats
 			' the gap of 20, the tariff title (30) and the frame's inner 10, less the 10 of separator
 			' that a page's first tariff does not have, take 30. The old-tariff warning adds 60 below
 			' the header of every cover page.
-			Dim hAvertissement As Single = If(_Tarifications.Any(Function(t) t.EstAncienTarif), 60.0F, 0.0F)
+			Dim hAvertissement As Single = HauteurAvertissementAnciensTarifs(_Tarifications)
 			Dim hauteurRestantePageGarde As Single = HauteurEntetePageGarde + hAvertissement + _HLigne + _HEntetePage + _HCaractGeneralSansTableau + GetHauteurTableauImputationComptables(_Imputations) + 10.0F + 20.0F + _HLigne + HauteurPiedPage
 			' Floor gives the number of whole tariff lines that fit. For example, 1000 of height
 			' minus 700 fixed, with 30 per line, gives 10 lines.

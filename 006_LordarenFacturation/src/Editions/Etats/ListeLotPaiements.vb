@@ -120,7 +120,7 @@ Namespace Editions.Etats
 			' or the page count will drift from the printed pages. The 35 is the pricing title (30)
 			' and the frame's inner 10, less the 5 of separator that a page's first row does not
 			' have. The old-tariff warning adds 60 below the header of every cover page.
-			Dim hAvertissement As Single = If(Me._Tarifications.Any(Function(t) t.EstAncienTarif), 60.0F, 0.0F)
+			Dim hAvertissement As Single = HauteurAvertissementAnciensTarifs(Me._Tarifications)
 			Dim hauteurFixePageGarde As Single = HauteurEntetePageGarde + hAvertissement + 30 + 50 + _HCaractGeneralSansTableau +
 												 GetHauteurTableauImputationComptables(Me._Imputations) + 10 + 20 + 35 +
 												 MyBase.HauteurPiedPage
