@@ -6,9 +6,9 @@ Namespace Process.Export
     Public MustInherit Class BaseExportFacture
 
         ''' <summary>
-        ''' Splits the trimmed comment on splitChar and packs the non-blank pieces into lines of at
-        ''' most maxLength characters. It returns at most maxSplit lines. A null or empty comment
-        ''' gives an empty queue.
+        ''' Splits the trimmed comment on splitChar and on line breaks, and packs the non-blank pieces
+        ''' into lines of at most maxLength characters. It returns at most maxSplit lines. A null or
+        ''' empty comment gives an empty queue.
         ''' </summary>
         Protected Shared Function SplitComment(tComment As String, maxLength As Integer, maxSplit As Integer, splitChar As Char) As Queue(Of String)
 
@@ -16,7 +16,7 @@ Namespace Process.Export
 
             If Not String.IsNullOrEmpty(tComment) Then
                 tComment = tComment.Trim()
-                Dim parts = tComment.Split(splitChar)
+                Dim parts = tComment.Split(splitChar, ControlChars.Cr, ControlChars.Lf)
                 Dim ligne As String = String.Empty
 
                 For Each part In parts

@@ -1085,7 +1085,7 @@ erreur:
                 ' The observations are split into at most 3 chunks of 50 characters. The three
                 ' comment fields below dequeue them in order, and any field left without a chunk
                 ' is blank.
-                Dim splitCommentaires As Queue(Of String) = BaseExportFacture.SplitComment(If(art.Observations, String.Empty).Replace(ControlChars.Cr, " "c).Replace(ControlChars.Lf, " "c), 50, 3, " "c)
+                Dim splitCommentaires As Queue(Of String) = BaseExportFacture.SplitComment(art.Observations, 50, 3, " "c)
 
                 Dim tiers As InterServices.Objets.Tiers = fact.Tiers
 
