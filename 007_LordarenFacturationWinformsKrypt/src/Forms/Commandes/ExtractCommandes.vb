@@ -112,10 +112,7 @@ Public NotInheritable Class ExtractCommandes
             Dim intMaxElev As Integer
             Try
                 intMaxElev = CInt("0" & Txt_MaxElev.Text)
-            Catch ex As InvalidCastException
-                GallaTor.UI.Core.UserMessage.MessageWarning("Saisie non valide", "Nombre maximum d'éleveurs invalide : {0}", Txt_MaxElev.Text)
-                Return
-            Catch ex As OverflowException
+            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
                 GallaTor.UI.Core.UserMessage.MessageWarning("Saisie non valide", "Nombre maximum d'éleveurs invalide : {0}", Txt_MaxElev.Text)
                 Return
             End Try
