@@ -23,4 +23,17 @@ Public Class FacturationExportTests
         Assert.Equal({mot1, mot2, mot3}, lignes.ToArray())
     End Sub
 
+    ''' <summary>
+    ''' A line break typed in an observation separates words like a space, so no comment field of
+    ''' the one-line export record holds a line break.
+    ''' </summary>
+    <Fact>
+    Public Sub ObservationLineBreaksSeparateWordsLikeSpaces()
+        Dim splitComment As MethodInfo = GetType(BaseExportFacture).GetMethod("SplitComment", BindingFlags.NonPublic Or BindingFlags.Static)
+
+        Dim lignes = DirectCast(splitComment.Invoke(Nothing, {"Vaccination" & vbCrLf & "Prophylaxie" & vbLf & "Deplacement", 50, 3, " "c}), Queue(Of String))
+
+        Assert.Equal({"Vaccination Prophylaxie Deplacement"}, lignes.ToArray())
+    End Sub
+
 End Class
