@@ -10,6 +10,9 @@ using Lordaren.InterServices.Objets;
 using Lordaren.Progs.GestIpg.ClientWinforms;
 using Lordaren.Progs.Objets.Security;
 
+// Mono's runtime can crash the test host when test classes load types on several threads at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Lordaren.Tests;
 
 /// <summary>

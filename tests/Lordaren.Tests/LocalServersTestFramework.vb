@@ -2,6 +2,8 @@ Imports Xunit.Abstractions
 Imports Xunit.Sdk
 
 <Assembly: TestFramework("Lordaren.Tests.LocalServersTestFramework", "Lordaren.Tests")>
+' Mono's runtime can crash the test host when test classes load types on several threads at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Runs every test with its servers redirected to this machine, as the programs' RedirectedHost

@@ -37,19 +37,23 @@ Public Class WinformsKryptonTests
 
     <Fact>
     Public Sub TiersSelectorFollowsTheAllowedTypes()
-        Using selector As New TiersSelector()
-            selector.AllowedTiers = TiersFilterMode.EntreprisesAgricoles
-            Assert.Equal(TypeTiersEnum.EntrepriseBellemex, selector.TypeSelectedTiers)
+        ' No user of the rights system: the selector starts on no type instead of asking the server.
+        AsUser(New GenericPrincipal(New GenericIdentity("x"), {}),
+               Sub()
+                   Using selector As New TiersSelector()
+                       selector.AllowedTiers = TiersFilterMode.EntreprisesAgricoles
+                       Assert.Equal(TypeTiersEnum.EntrepriseBellemex, selector.TypeSelectedTiers)
 
-            selector.AllowedTiers = TiersFilterMode.Cheptel
-            Assert.Equal(TypeTiersEnum.Cheptel, selector.TypeSelectedTiers)
-            Assert.False(selector.NumeroTiersComplete)
+                       selector.AllowedTiers = TiersFilterMode.Cheptel
+                       Assert.Equal(TypeTiersEnum.Cheptel, selector.TypeSelectedTiers)
+                       Assert.False(selector.NumeroTiersComplete)
 
-            ' With no type allowed, the selector falls back to the unknown type, always complete.
-            selector.AllowedTiers = TiersFilterMode.None
-            Assert.Equal(TypeTiersEnum.None, selector.TypeSelectedTiers)
-            Assert.True(selector.NumeroTiersComplete)
-        End Using
+                       ' With no type allowed, the selector falls back to the unknown type, always complete.
+                       selector.AllowedTiers = TiersFilterMode.None
+                       Assert.Equal(TypeTiersEnum.None, selector.TypeSelectedTiers)
+                       Assert.True(selector.NumeroTiersComplete)
+                   End Using
+               End Sub)
     End Sub
 
     <Fact>
