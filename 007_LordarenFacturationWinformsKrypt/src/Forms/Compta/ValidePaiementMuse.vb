@@ -245,7 +245,7 @@ Public NotInheritable Class ValidePaiementMuse
         ' Maj
         Me.ResetActions()
         Me._ValidFactures = Objets.FacturePaiementMuseCollection.Load(Me.ctlAnnee.Annee, Me.ctlOrganisme.Organisme, statutMode, AddressOf HandleBaseFormEvents)
-        If selectionMuse Then
+        If selectionMuse AndAlso Me._ValidFactures IsNot Nothing Then
             ' Replaces the loaded collection with the IPG subset sorted by NumeroCheptel. Printing
             ' and counting then use only this subset.
             Me._ValidFactures = Objets.FacturePaiementMuseCollection.NewInstance(_ValidFactures.Where(Function(f) f.IsIpg).OrderBy(Function(f) f.NumeroCheptel))
