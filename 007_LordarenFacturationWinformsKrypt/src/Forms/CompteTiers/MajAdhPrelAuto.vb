@@ -91,9 +91,8 @@ Public NotInheritable Class MajAdhPrelAuto
         Else
             ' Abandon des changements
             Me.Reload()
+            Me.Close()
         End If
-
-        Me.Close()
     End Sub
 
     Private Sub Btn_Annuler_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Btn_Annuler.Click
