@@ -104,6 +104,8 @@ Friend Class SaisieMasseAdhPrelAuto
         AddHandler Me._ModeleAutorisation.PropertyChanged, AddressOf Me.HandlePropertyChanged
         ' Kept so later start date changes can be detected by comparison.
         Me._CurrentDtDebutAutorisation = Me._ModeleAutorisation.DateDebutAutorisation
+        Me.txtDtCloture.MinDate = Me._CurrentDtDebutAutorisation
+        Me.DtPick_DtFinAut.MinDate = Me._CurrentDtDebutAutorisation
         Me.dBindModeleAutorisation.DataSource = Me._ModeleAutorisation
         Me._Categories = CategoriePrestationCollection.Load(Me._ModeleAutorisation.Organisme, True)
         Me.LoadDetenteurs()
@@ -142,7 +144,9 @@ Friend Class SaisieMasseAdhPrelAuto
     ''' </summary>
     Private Sub btnFermer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFermer.Click
         Select Case Me.CheckSaveState
-            Case UserMessageResponse.Yes : Me.Save()
+            Case UserMessageResponse.Yes
+                Me.Save()
+                Exit Sub
             Case Else : Me.Reload()
         End Select
 
@@ -309,7 +313,7 @@ Friend Class SaisieMasseAdhPrelAuto
                     End If
                 Case AdhPrelGroupMode.ModificationGroupe
                     adh.Selected = True
-                    If adh.DataState = DataState.Existing Then
+                    If adh.DataState <> DataState.Existing Then
                         add = False
                     ElseIf Not adh.IsSameGroupe(Me._ModeleAutorisation) Then
                         ' Cas d'un type  d'adhésion qui n'appartient pas au groupe à modifier
@@ -317,7 +321,7 @@ Friend Class SaisieMasseAdhPrelAuto
                     End If
                 Case AdhPrelGroupMode.ClotureGroupe
                     adh.Selected = True
-                    If adh.DataState = DataState.Existing Then
+                    If adh.DataState <> DataState.Existing Then
                         add = False
                     ElseIf Not adh.EstActif Then
                         ' Cas d'un type d'adhésion où la demande d'autorisation a été clôturée
