@@ -87,6 +87,7 @@ Public NotInheritable Class TiersAdhPrelAuto
         If (adh.DataState = DataState.Deleted) Then
           If adh.SaveToDatabase() Then
             _ColAdhPrelAuto.RemoveAt(itemIndex)
+            CompteElements()
           End If
           AvertissementBellemex()
           MajButtons()
@@ -135,9 +136,9 @@ Public NotInheritable Class TiersAdhPrelAuto
     ' This repeats the enabling rule from MajButtons. It applies only when the selected
     ' authorisation is not already all-services and that category exists for its organisme.
     If adh IsNot Nothing AndAlso Not CategoriePrestation.IsToutesPrestations(adh.CategoriePrestation) AndAlso CategoriePrestation.CategorieToutesPrestationsExists(adh.Organisme) Then
-      ' Only the tiers number and bank details are copied. The copy starts today and may close the
-      ' other active authorisations.
-      Dim newAdh As New AdhesionPrelAuto With {.NumeroTiers = adh.NumeroTiers}
+      ' Only the organisme, tiers number and bank details are copied. The copy starts today and may
+      ' close the other active authorisations.
+      Dim newAdh As New AdhesionPrelAuto(adh.Organisme) With {.NumeroTiers = adh.NumeroTiers}
       newAdh.CategoriePrestation = CategoriePrestation.GetCategorieToutesPrestations(adh.Organisme)
       newAdh.CodeBanque = adh.CodeBanque
       newAdh.CodeGuichet = adh.CodeGuichet
