@@ -194,9 +194,9 @@ Namespace Forms.Maintenance
                 End If
 
                 ' Ajout du cleRDO pour les factures FAC de CVO
-                Dim cleRDO As String = factureCIE.Articles(0).BellemexCleRdo
+                Dim cleRDO As String = If(factureCIE.Articles.Count > 0, factureCIE.Articles(0).BellemexCleRdo, Nothing)
                 ' This reads the first article of the CIE invoice, so a CIE invoice with no
-                ' articles fails here. A key "ABC" becomes "ABC_CVO" on every FAC article.
+                ' articles gives no key. A key "ABC" becomes "ABC_CVO" on every FAC article.
                 If Not String.IsNullOrEmpty(cleRDO) Then
                     Dim cleRDO_CVO As String = cleRDO & "_CVO"
                     For Each a As Article In factureFAC.Articles
