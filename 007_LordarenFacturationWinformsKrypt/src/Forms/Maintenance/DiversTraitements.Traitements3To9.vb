@@ -83,7 +83,7 @@ Namespace Forms.Maintenance
                                                                             .NumeroTiers = autorisation.NumeroTiers,
                                                                             .CategoriePrestation = categorieTraLev,
                                                                             .DateDebutAutorisation = #1/1/2009#,
-                                                                            .DateFinAutorisation = #1/2/2009#,
+                                                                            .DateFinAutorisation = #12/31/2009#,
                                                                             .CodeBanque = autorisation.CodeBanque,
                                                                             .CodeGuichet = autorisation.CodeGuichet,
                                                                             .NumCompte = autorisation.NumCompte,
@@ -93,7 +93,7 @@ Namespace Forms.Maintenance
                                                                            }
 
                     ' The new record starts on 1 January 2009. Visual Basic date literals read
-                    ' month/day/year, so #1/2/2009# sets its end to 2 January 2009.
+                    ' month/day/year, so #12/31/2009# sets its end to 31 December 2009.
                     If Not nouvelleAutorisation.Validate() Then GoTo StopError
 
                     autorisationsTraitees.Add(nouvelleAutorisation)
