@@ -165,8 +165,10 @@ Namespace Forms.Maintenance
                 newBdtx.DateEmission = oldBdtx.DateEmission
                 newBdtx.Organisme = Organisme.GetOrganisme("CARAE")
                 ' The slip's type must be among the types collected from the selected invoices,
-                ' otherwise this lookup throws.
-                newBdtx.TypeCotisation = typeCotisations(oldBdtx.CodeTypeCotisation)
+                ' otherwise the whole run is cancelled.
+                Dim bdtxType As TypeCotisation = Nothing
+                If Not typeCotisations.TryGetValue(oldBdtx.CodeTypeCotisation, bdtxType) Then GoTo Exit_Function
+                newBdtx.TypeCotisation = bdtxType
                 newBdtx.ModeTri = oldBdtx.ModeTri
 
                 For Each paie In paiements.Values
