@@ -182,7 +182,7 @@ Partial Public NotInheritable Class DiversTraitements
         Dim qr As QueryResult = Nothing
         ' An empty result takes the rollback path, so the user sees the cancellation warning, not
         ' an information message.
-        If dt.Rows.Count = 0 Then
+        If (dt Is Nothing) OrElse (dt.Rows.Count = 0) Then
             GoTo SortiSurProbleme
         End If
 
