@@ -344,6 +344,7 @@ ERREUR:
       StatusSetInfo(FormIcons.Disquette, "Validation des mises à jour détectées")
       If Not colAdhPrelAuto.SaveToDatabase() Then
         UserMessage.MessageCritical("Erreur de sauvegarde", "Une erreur s'est produite lors de la sauvegarde. Le processus de maintenance va s'arrêter.")
+        GoTo ERREUR
       End If
 
       Traitement19_VerfificationAdhPrelActives = True
@@ -428,13 +429,16 @@ ERREUR:
       ' Closures of CARAE rows are saved before the new CAIAE rows are inserted.
       If Not colAdhPrelAuto.SaveToDatabase() Then
         UserMessage.MessageCritical("Erreur de sauvegarde", "Une erreur s'est produite lors de la sauvegarde. Le processus de maintenance va s'arrêter.")
+        GoTo ERREUR
       End If
       If Not colAdhPrelAutoCaiae.SaveToDatabase() Then
         UserMessage.MessageCritical("Erreur de sauvegarde", "Une erreur s'est produite lors de la sauvegarde. Le processus de maintenance va s'arrêter.")
+        GoTo ERREUR
       End If
 
       Traitement19_BasculementAdhPrelActives = True
 
+ERREUR:
       ResetAllStatusInfo()
       CursorSetDefaut()
 
