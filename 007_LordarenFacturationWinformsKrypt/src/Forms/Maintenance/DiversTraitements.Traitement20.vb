@@ -44,6 +44,7 @@ Namespace Forms.Maintenance
                 ' Je supprime les paiements actuels
                 If db.ExecuteNonQuery(CommandType.Text, "DELETE FROM dbo.FAC_PAIEMENT WHERE CdFacture={0};".ToFormatInvariant(factId)).Success = False Then
                     db.RollbackTransaction(tranId)
+                    Return
                 End If
 
                 ' Je traite les cas particulier
@@ -51,6 +52,7 @@ Namespace Forms.Maintenance
                     ' This must run before Facture.Load, so that deductions removed here are not
                     ' part of the loaded invoice.
                     db.RollbackTransaction(tranId)
+                    Return
                 End If
 
                 ' Je charge la facture
@@ -90,6 +92,7 @@ Namespace Forms.Maintenance
                     If diminution.SaveToDatabase() = False Then
                         ' Erreur : j'annule la transaction
                         db.RollbackTransaction(tranId)
+                        Return
                     End If
                 Next
 
@@ -170,6 +173,7 @@ Namespace Forms.Maintenance
                 If fact.SaveToDatabase() = False Then
                     ' Erreur : j'annule la transaction
                     db.RollbackTransaction(tranId)
+                    Return
                 End If
 
                 ' Je resynchronise
@@ -184,6 +188,7 @@ Namespace Forms.Maintenance
                     If titre.SaveToDatabase() = False Then
                         ' Erreur : j'annule la transaction
                         db.RollbackTransaction(tranId)
+                        Return
                     End If
 
                     ' Je reprends la maj par Muse
@@ -193,6 +198,7 @@ Namespace Forms.Maintenance
                     If titre.SaveToDatabase() = False Then
                         ' Erreur : j'annule la transaction
                         db.RollbackTransaction(tranId)
+                        Return
                     End If
                 End If
             Catch ex As Exception
@@ -200,6 +206,7 @@ Namespace Forms.Maintenance
                 ' invoice's transaction is rolled back.
                 UserMessage.MessageException(ex)
                 db.RollbackTransaction(tranId)
+                Return
             End Try
 
             ' Je valide la transaction
