@@ -402,7 +402,7 @@ Namespace Forms.Maintenance
                 ' The key is taken from the first article of the old invoice and written,
                 ' suffixed, on every article of the new invoice. For example, "K1" becomes
                 ' "K1_CVO". A null or empty key leaves the new articles unchanged.
-                Dim ancCleRdo As String = ancFact.Articles(0).BellemexCleRdo
+                Dim ancCleRdo As String = If(ancFact.Articles.Count > 0, ancFact.Articles(0).BellemexCleRdo, Nothing)
                 If Not String.IsNullOrEmpty(ancCleRdo) Then
                     Dim newCleRdo As String = ancCleRdo & "_CVO"
                     For Each art As Article In newFact.Articles
