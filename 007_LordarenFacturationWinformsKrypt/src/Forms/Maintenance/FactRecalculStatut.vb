@@ -10,6 +10,7 @@ Namespace Forms.Maintenance
 Public NotInheritable Class FactRecalculStatut
 
   Private _Factures As FactureCollection
+  Private _TraitementEnCours As Boolean
 
   Private Sub For_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     ctlAnnee.FillAnnees(2000, True)
@@ -20,6 +21,10 @@ Public NotInheritable Class FactRecalculStatut
     Me.Close()
   End Sub
 
+  Private Sub For_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    If _TraitementEnCours Then e.Cancel = True
+  End Sub
+
   Private Sub btnLoadFactures_Click(sender As Object, e As EventArgs) Handles btnLoadFactures.Click
     LoadFactures()
     CompteElements()
@@ -27,6 +32,7 @@ Public NotInheritable Class FactRecalculStatut
 
   Private Sub Btn_LanceTraitement_Click(sender As Object, e As EventArgs) Handles Btn_LanceTraitement.Click
 
+    If _TraitementEnCours Then Exit Sub
     If _Factures Is Nothing OrElse _Factures.Count = 0 Then Exit Sub
 
     CursorSetHourglass()
@@ -37,6 +43,10 @@ Public NotInheritable Class FactRecalculStatut
     ' 2, 3.
     Dim Compteur As Integer = 1
 
+    _TraitementEnCours = True
+    Btn_LanceTraitement.Enabled = False
+    Btn_Fermer.Enabled = False
+    Try
     For Each F As Facture In _Factures
       StatusSetInfo(FormIcons.Processing, "Mise à jour - Facture n°{0} ...", F.IdFacture)
       ProgressBarSetValue(Compteur)
@@ -48,6 +58,11 @@ Public NotInheritable Class FactRecalculStatut
       F.SaveToDatabase()
       Compteur += 1
     Next
+    Finally
+      _TraitementEnCours = False
+      Btn_Fermer.Enabled = True
+      CompteElements()
+    End Try
 
     ResetAllStatusInfo()
     UserMessage.MessageInformation("Mise à jour terminée !", "" &
