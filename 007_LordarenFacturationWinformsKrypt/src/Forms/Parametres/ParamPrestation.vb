@@ -296,7 +296,7 @@ Public NotInheritable Class ParamPrestation
 			Me.Btn_ModifierPrest.Enabled = False
 			Me.Btn_SupprimerPrest.Enabled = False
 
-			Me.Btn_NewPrest.Enabled = (Me._Prestations IsNot Nothing) AndAlso (Me._Prestations.Count > 0)
+			Me.Btn_NewPrest.Enabled = (Me._Prestations IsNot Nothing)
 
 			Me.lblIdPrest.Text = "ID: N/A"
 		Else
