@@ -10,6 +10,25 @@ Namespace Forms.Parametres
 Partial Public NotInheritable Class [ParamTarif]
     Inherits GallaTor.Winforms.Krypton.Forms.BaseForm
 
+    Private _StrikeoutBaseFontCategorie As Font
+    Private _StrikeoutFontCategorie As Font
+    Private _StrikeoutBaseFontReference As Font
+    Private _StrikeoutFontReference As Font
+
+    Private Shared Function GetStrikeoutFont(baseFont As Font, ByRef cachedBase As Font, ByRef cachedFont As Font) As Font
+        If cachedFont Is Nothing OrElse Not baseFont.Equals(cachedBase) Then
+            If cachedFont IsNot Nothing Then cachedFont.Dispose()
+            cachedBase = baseFont
+            cachedFont = New Font(baseFont, FontStyle.Strikeout)
+        End If
+        Return cachedFont
+    End Function
+
+    Private Sub ParamTarif_StrikeoutFonts_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If Me._StrikeoutFontCategorie IsNot Nothing Then Me._StrikeoutFontCategorie.Dispose()
+        If Me._StrikeoutFontReference IsNot Nothing Then Me._StrikeoutFontReference.Dispose()
+    End Sub
+
 #Region "Impression de la liste des tarifs"
 
     Private Sub Btn_Imprimer_Click(sender As Object, e As System.EventArgs) Handles Btn_Imprimer.Click
@@ -19,9 +38,12 @@ Partial Public NotInheritable Class [ParamTarif]
         Dim _categoryList As New StringComboItemCollection From {
             {CategorieArticle.AllCategorieArticle.IdCategorie, CategorieArticle.AllCategorieArticle.LibelleCategorie, CategorieArticle.AllCategorieArticle}
         }
-        For Each _item As CategorieArticle In CategorieArticleCollection.Load(Me.ctlOrg_Organisme.Organisme)
-            _categoryList.Add(_item.IdCategorie, _item.LibelleCategorie, _item)
-        Next
+        Dim _orgCategories As CategorieArticleCollection = CategorieArticleCollection.Load(Me.ctlOrg_Organisme.Organisme)
+        If _orgCategories IsNot Nothing Then
+            For Each _item As CategorieArticle In _orgCategories
+                _categoryList.Add(_item.IdCategorie, _item.LibelleCategorie, _item)
+            Next
+        End If
         Using _Print As New Editions.PrintEtatParamListeTarifs(_Params, "Facturation - Impression des tarifs", _categoryList)
             _Print.ShowDialog(InitialFormPosition.CenterOnOwner, Me)
         End Using
@@ -163,7 +185,7 @@ Partial Public NotInheritable Class [ParamTarif]
     ''' <remarks></remarks>
     Private Sub dBind_Categorie_CurrentChanged(sender As Object, e As System.EventArgs) Handles dBind_Categorie.CurrentChanged
         Me.Reset_ModifCategorie()
-        Me.Btn_NewReference.Enabled = Me._Categories.Count > 0
+        Me.Btn_NewReference.Enabled = Me._Categories IsNot Nothing AndAlso Me._Categories.Count > 0
         Me.LoadReferences()
         ' The last edited tariff does not keep its account codes across a category change. They
         ' are cleared and the billing rhythm is set back to "P".
@@ -224,7 +246,7 @@ Partial Public NotInheritable Class [ParamTarif]
             ' Strikeout and red never apply together: strikeout needs a used category, red needs
             ' an unused one.
             If Not Me._CurrentDrawingCategorieActive And Me._CurrentDrawingCategorieIsUsed Then 'Aucune référence active mais la catégorie a été utilisée
-                Dim _fnt As New Font(e.CellStyle.Font, FontStyle.Strikeout)
+                Dim _fnt As Font = GetStrikeoutFont(e.CellStyle.Font, Me._StrikeoutBaseFontCategorie, Me._StrikeoutFontCategorie)
                 e.CellStyle.Font = _fnt
             End If
             If Not Me._CurrentDrawingCategorieIsUsed Then
@@ -456,7 +478,7 @@ Partial Public NotInheritable Class [ParamTarif]
                 Me._CurrentDrawingReference = _ref
             End If
             If Not Me._CurrentDrawingReferenceActive And Me._CurrentDrawingReferenceIsUsed Then 'Aucun tarif actif mais la référence a été utilisée
-                Dim _fnt As New Font(e.CellStyle.Font, FontStyle.Strikeout)
+                Dim _fnt As Font = GetStrikeoutFont(e.CellStyle.Font, Me._StrikeoutBaseFontReference, Me._StrikeoutFontReference)
                 e.CellStyle.Font = _fnt
             End If
             If Not Me._CurrentDrawingReferenceIsUsed Then
@@ -531,7 +553,7 @@ Partial Public NotInheritable Class [ParamTarif]
             Me.Btn_ModifierReference.Enabled = False
             Me.Btn_SupprimerReference.Enabled = False
             ' A new reference can be started only when the organisation has categories.
-            Me.Btn_NewReference.Enabled = Me._Categories.Count > 0
+            Me.Btn_NewReference.Enabled = Me._Categories IsNot Nothing AndAlso Me._Categories.Count > 0
         Else
             Dim _cat As ReferenceArticle = DirectCast(Me.dBind_ModifReference.Current, ReferenceArticle)
             Me.Txt_IDReference.TextEnabled = Not (Me._Reference_Mode = ModeMajObjet.Modif) ' Id non modifiable en mode MODIF
@@ -570,7 +592,7 @@ Partial Public NotInheritable Class [ParamTarif]
             Return
         End If
         If _newReference.SaveToDatabase Then Me.LoadReferences()
-        Me.Reset_ModifCategorie()
+        Me.Reset_ModifReference()
         ' This rebinds the category list while keeping the same row selected.
         RedrawCurrentCategorie()
     End Sub
