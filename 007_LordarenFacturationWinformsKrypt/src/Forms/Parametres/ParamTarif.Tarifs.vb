@@ -383,6 +383,10 @@ Partial Public NotInheritable Class ParamTarif
             Return
         End If
 
+        tarif.CodeIdSecteurTva = CInt(cmbSecteurTva.SelectedValue)
+        tarif.CodeCompteBudgetaire = CInt(cmbCompteBugetaire.SelectedValue)
+        tarif.CodeCompteAnalytique = CInt(cmbSectionAnalytique.SelectedValue)
+
         If Not CheckTarif(tarif) Then Return
         If Not tarif.Validate Then Return
 
