@@ -203,6 +203,7 @@ Public NotInheritable Class MajICPanel : Inherits GallaTor.Winforms.Core.BaseUse
 
     Overloads Sub Refresh()
 
+        If _Element Is Nothing Then Return
         Select Case _Element.TypePanel
             Case TypePanel.Fichier
                 Ck.Visible = True
@@ -210,6 +211,7 @@ Public NotInheritable Class MajICPanel : Inherits GallaTor.Winforms.Core.BaseUse
                 LblInfoMaj.Visible = True
 
                 LblTitre.Visible = False
+                LblNom.Visible = True
                 LblNom.Text = _Element.Titre
                 ToolTip1.SetToolTip(LblNom, _Element.Description)
 
@@ -274,7 +276,7 @@ Public NotInheritable Class MajICPanel : Inherits GallaTor.Winforms.Core.BaseUse
 
     Private Sub Ck_CheckedChanged(sender As Object, e As EventArgs) Handles Ck.CheckedChanged
 
-        If _CurProgAffiche Is Nothing Then Return
+        If _CurProgAffiche Is Nothing OrElse Ck.CheckState = CheckState.Indeterminate Then Return
         Dim sCurUser = (New LordarenUser).NomUtilisateur
         Dim index = -1
         For Each oCurProg In _Element.Programmations
