@@ -190,9 +190,10 @@ Public NotInheritable Class MajElement
                                               "Les caractéristiques de cet élément ont été modifiées." & Environment.NewLine & "Voulez-vous valider ces modifications ?")
             If rep = UserMessageResponse.Yes Then
                 btnValider_Click(btnCancel, EventArgs.Empty)
+                Exit Sub
             End If
         End If
-        ' Reload and the cancel notification run whatever the user answered above.
+        ' Reload and the cancel notification run unless the user chose to save above.
         _Element.Reload()
 
         OnElementUpdated(New ElementUpdatedEventArgs(_Element, ActionRealiseSurObjet.AnnulationValidationObjet))
