@@ -242,7 +242,7 @@ Public NotInheritable Class MajTable : Inherits BaseForm
 
                     ' Yes takes the same path as Valider, so TableUpdated is raised only if
                     ' Validate passes.
-                    If rep = UserMessageResponse.Yes Then btnValider_Click(btnClose, EventArgs.Empty)
+                    If rep = UserMessageResponse.Yes Then btnValider_Click(btnClose, EventArgs.Empty) : Return
 
                 Else
 
@@ -252,7 +252,7 @@ Public NotInheritable Class MajTable : Inherits BaseForm
                     "Cette table est sur le point d'être créée." + Environment.NewLine +
                     "Voulez-vous valider la création de cette table ?")
 
-                    If rep = UserMessageResponse.Yes Then btnValider_Click(btnClose, EventArgs.Empty)
+                    If rep = UserMessageResponse.Yes Then btnValider_Click(btnClose, EventArgs.Empty) : Return
 
                 End If
 
