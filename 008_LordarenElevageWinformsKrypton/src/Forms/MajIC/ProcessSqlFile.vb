@@ -61,6 +61,7 @@ Public NotInheritable Class ProcessSqlFile
         Else
 
             Me._IC = New Lordaren.Elevage.Process.MajIC.InfocentreLoader()
+            Me._Initialized = False
             ' The progress handlers call DoEvents during ExecuteSqlFile, so clicks can still be
             ' processed. Disabling these controls stops a second run or a Close from starting
             ' mid-replay.
@@ -75,6 +76,9 @@ Public NotInheritable Class ProcessSqlFile
                 GallaTor.UI.Core.UserMessage.MessageCritical("Traitement terminé", "Le traitement de récupération du fichier <{0}> s'est terminé en erreur. La récupération n'a pas été faite.",
                                                        Me.ctlSqlFile.NomFichier)
             End If
+
+            Me._IC.Dispose()
+            Me._IC = Nothing
 
             ' Controls are restored whether ExecuteSqlFile returned True or False.
             Me.Btn_Quitter.Enabled = True
@@ -102,8 +106,8 @@ Public NotInheritable Class ProcessSqlFile
         System.Windows.Forms.Application.DoEvents()
     End Sub
     Private Sub _IC_LotSqlProcessUpdated(sender As Object, e As Lordaren.Core.Process.LotSqlProcessEventArgs) Handles _IC.LotSqlProcessUpdated
-        ' The bar is sized from NombreTotalLots of the first update only. The flag is never
-        ' cleared, so later updates only move the bar's value.
+        ' The bar is sized from NombreTotalLots of the first update of each run. The flag is
+        ' cleared before each run, so later updates in a run only move the bar's value.
         If Not Me._Initialized Then
             '1ère fois qu'on met à jour, on ini la barre de progression
             Me.ProgressBarInitialize(e.NombreTotalLots)
