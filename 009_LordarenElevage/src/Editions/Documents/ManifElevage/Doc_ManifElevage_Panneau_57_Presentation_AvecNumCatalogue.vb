@@ -38,12 +38,11 @@ Namespace Editions.Documents.ManifElevage
 
 			' On écrit que les veaux de la race
 			Dim bp = e.DataEntity
-			' This uses the same filter as Doc_ManifElevage_Panneau_57_Presentation, so both
-			' templates accept the same animals. They differ only by template file and the N
-			' field.
+			' This uses the filter of Doc_ManifElevage_Panneau_57_Presentation without its limit
+			' to an empty NumeroOrdre, so the animals that have a catalogue number print here too.
 			If bp.RaceSujet IsNot Nothing AndAlso bp.RaceSujet.CodeRace = "57" AndAlso
 				  ((bp.CodeCategorie <> "VL" And bp.CodeCategorie <> "GL") Or
-				  bp.TypePerformanceLaitiere = "XX") AndAlso String.IsNullOrEmpty(bp.NumeroOrdre) Then
+				  bp.TypePerformanceLaitiere = "XX") Then
 
 
 				' Courant
