@@ -240,6 +240,7 @@ Namespace Objets.ManifElevage
       ' The hourglass is set only after the dialog has closed with a file, so the cursor stays
       ' normal while the user picks a location.
       OnUICursorSetHourglass(EventArgs.Empty)
+      Try
 
       '--- Export selon choix
       Select Case tyEx
@@ -250,13 +251,15 @@ Namespace Objets.ManifElevage
         Case TypeExport.OtherFormat : ProcessExportOtherFormat(grp, fichier)
         Case Else : Exit Sub
       End Select
+      Finally
 
-      ' Reached only when the chosen ProcessExport returns normally; the cursor and status are
-      ' restored only on that path.
+      ' Reached whether the chosen ProcessExport returns normally or throws; the cursor and status
+      ' are restored on every path.
       OnUICursorSetDefaut(EventArgs.Empty)
 
       '--- Nettoie la barre de statut
       OnUIStatusClearInfo(EventArgs.Empty)
+      End Try
     End Sub
 
     ''' <summary>
