@@ -179,7 +179,7 @@ Namespace Objets.ManifElevage
 
         Public Overrides ReadOnly Property IdentiteEntiteMetier() As String
             Get
-                Return Me._NumeroChepDet.ToString
+                Return If(Me._NumeroChepDet Is Nothing, String.Empty, Me._NumeroChepDet.ToString)
             End Get
         End Property
 
