@@ -367,7 +367,7 @@ Namespace Objets.ManifElevage
 				Me._LibTypePerfLait = String.Empty
 			End If
 
-			Me._TypePerfLait = If(dRow.IsNull("TypePerfLait") = False, dRow.Item("TypePerfLait").ToString, String.Empty)
+			Me._TypePerfLait = If(dRow.IsNull("TypePerfLait") = False, dRow.Item("TypePerfLait").ToString.Trim, String.Empty)
 			Me._PerfLaitNumLact = If(dRow.IsNull("PerfLaitNumLact") = False, CShort(dRow.Item("PerfLaitNumLact")), CShort(0))
 			Me._PerfLaitDureeLact = If(dRow.IsNull("PerfLaitDureeLact") = False, CShort(dRow.Item("PerfLaitDureeLact")), CShort(0))
 			Me._PerfLaitProd305j = If(dRow.IsNull("PerfLaitProd305j") = False, CInt(dRow.Item("PerfLaitProd305j")), 0)
@@ -748,9 +748,9 @@ Namespace Objets.ManifElevage
 			End Get
 			Set(value As String)
 				If Object.Equals(Me._Nom, value) = False Then
-					Me.OnPropertyChanging("Nom")
+					Me.OnPropertyChanging("NomBovin")
 					Me._Nom = value
-					Me.OnPropertyChanged("Nom")
+					Me.OnPropertyChanged("NomBovin")
 				End If
 			End Set
 		End Property
