@@ -316,7 +316,6 @@ Namespace Objets.ManifElevage
                                         numLact = lactEnCours.NumLactation
                                     End If
 
-                                    numLact = lactEnCours.NumLactation
                                     dureeLact = lactEnCours.Duree
 
                                 End If
