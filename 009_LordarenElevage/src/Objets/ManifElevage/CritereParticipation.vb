@@ -211,7 +211,8 @@ Namespace Objets.ManifElevage
                 UserMessage.MessageWarning(WarnTitleSaisieNonValide, "L'âge minimum ne peut être supérieur à l'âge maximum !")
                 e.Validated = False
             ElseIf Race Is Nothing And Categorie Is Nothing And _NumLact = 0 And _AgeMinimum = 0 And _AgeMaximum = 0 And _TbMinimum = 0 _
-                                    And _TaMinimum = 0 And _LaitMinimum = 0 Then
+                                    And _TaMinimum = 0 And _LaitMinimum = 0 And _AgePremVelageMinimum = 0 And _AgePremVelageMaximum = 0 _
+                                    And _LaitMeilleurControleMin = 0 Then
                 UserMessage.MessageWarning(WarnTitleSaisieIncomplete, "Au moins une condition doit être renseignée pour constituer un critère valide !")
                 e.Validated = False
             ElseIf _AgePremVelageMinimum <> 0 And _AgePremVelageMaximum <> 0 And _AgePremVelageMinimum > _AgePremVelageMaximum Then
