@@ -152,8 +152,8 @@ Inherits BaseExportManifElevage
         Dim manifestation As Evenement = grp.Manifestation
         'Exportation de la manifestation sous Excel
         Using application As GallaTor.Office.Interop.ExcelApplication = GallaTor.Office.Interop.ExcelApplication.NewInstance()
-            application.OpenApplication(False)
             If (application IsNot Nothing) Then
+                application.OpenApplication(False)
                 'Création d'un nouveau classeur
                 Using classeur As GallaTor.Office.Interop.ExcelWorkbook = application.NewWorkbook()
                     If (classeur IsNot Nothing) Then
@@ -167,7 +167,7 @@ Inherits BaseExportManifElevage
                         ' For the all-animals group every animal entered in the event is loaded;
                         ' otherwise only the animals of grp are loaded.
                         If (grp.IsAllGroup) Then bovins = BovinPresenteCollection.Load(manifestation) Else bovins = BovinPresenteCollection.Load(grp)
-                        If (bovins Is Nothing Or bovins.Count = 0) Then
+                        If (bovins Is Nothing OrElse bovins.Count = 0) Then
                             ' An empty selection is reported with the same error message as a
                             ' failed start, and no file is saved.
                             GallaTor.UI.Core.UserMessage.MessageInformation("ERREUR !", "Le fichier Excel des bovins pour le jury n'a pas été généré suite à une erreur !")
@@ -181,9 +181,9 @@ Inherits BaseExportManifElevage
                             ' the animals on rows 3–4, the second heading on row 5 and the animals
                             ' on rows 6–7.
                             Dim numSection As String = String.Empty
-                            ' The second Order By sorts the whole sequence again; it does not add
-                            ' a key to the first one.
-                            For Each bovin As BovinPresente In From b As BovinPresente In bovins Order By b.NumeroSection Order By b.NumeroOrdre
+                            ' Animals are sorted by section, then by order number within each
+                            ' section.
+                            For Each bovin As BovinPresente In From b As BovinPresente In bovins Order By b.NumeroSection, b.NumeroOrdre
                                 'libellé des colonnes
                                 If (compteur = 1) Then
                                     ' The header row is written only on the first pass, while
@@ -263,7 +263,7 @@ Inherits BaseExportManifElevage
                                 ' is never left blank.
                                 range.Value = If(bovin.NumeroLactationEnCours > 0, bovin.NumeroLactationEnCours, 0S)
                                 range = feuille.GetRange(compteur, 4)
-                                range.Value = If(bovin.DateDernierVelage <> DateTime.MinValue, bovin.DateDernierVelage.Date, DateTime.MinValue)
+                                If (bovin.DateDernierVelage <> DateTime.MinValue) Then range.Value = bovin.DateDernierVelage.Date
                                 range = feuille.GetRange(compteur, 5)
                                 ' Names are title-cased and then trimmed. A null or empty name
                                 ' leaves the cell blank.
@@ -349,7 +349,7 @@ Inherits BaseExportManifElevage
             ' Quit runs after the workbook's Using block has ended, on every path that finishes
             ' normally. If an exception is thrown, Quit is skipped and only the Using disposal
             ' runs.
-            application.Quit()
+            If (application IsNot Nothing) Then application.Quit()
         End Using
     End Sub
 
