@@ -154,8 +154,8 @@ Inherits BaseExportManifElevage
         Dim manifestation As Evenement = grp.Manifestation
         'Exportation de la manifestation sous Excel
         Using application As GallaTor.Office.Interop.ExcelApplication = GallaTor.Office.Interop.ExcelApplication.NewInstance()
-            application.OpenApplication(False)
             If (application IsNot Nothing) Then
+                application.OpenApplication(False)
                 'Création d'un nouveau classeur
                 Using classeur As GallaTor.Office.Interop.ExcelWorkbook = application.NewWorkbook()
                     If (classeur IsNot Nothing) Then
@@ -169,7 +169,7 @@ Inherits BaseExportManifElevage
                         ' For the all-animals group every animal of the event is loaded; otherwise
                         ' only the animals of grp are loaded.
                         If (grp.IsAllGroup) Then bovins = BovinPresenteCollection.Load(manifestation) Else bovins = BovinPresenteCollection.Load(grp)
-                        If (bovins Is Nothing Or bovins.Count = 0) Then
+                        If (bovins Is Nothing OrElse bovins.Count = 0) Then
                             ' An empty selection is reported with the same error message as a
                             ' failed start, and no file is saved.
                             GallaTor.UI.Core.UserMessage.MessageInformation("ERREUR !", "Le fichier Excel des bovins n'a pas été généré suite à une erreur !")
@@ -362,9 +362,9 @@ Inherits BaseExportManifElevage
                 GallaTor.UI.Core.UserMessage.MessageInformation("ERREUR !", "Le fichier Excel des bovins n'a pas été généré suite à une erreur !")
             End If
             ' Quit runs after the workbook's Using block has ended, on every path that finishes
-            ' normally. If an exception is thrown, Quit is skipped and only the Using disposal
-            ' runs.
-            application.Quit()
+            ' normally with an application instance. If an exception is thrown, Quit is skipped and
+            ' only the Using disposal runs.
+            If (application IsNot Nothing) Then application.Quit()
         End Using
     End Sub
 
