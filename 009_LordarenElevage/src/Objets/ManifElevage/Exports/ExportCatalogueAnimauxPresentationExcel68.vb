@@ -122,7 +122,7 @@ Namespace Objets.ManifElevage.Exports
                             ' The group covering the whole show loads every animal presented at
                             ' the show. Any other group loads only its own animals.
                             Dim bovins = If(grp.IsAllGroup, BovinPresenteCollection.Load(evt), BovinPresenteCollection.Load(grp))
-                            If Not (bovins Is Nothing Or bovins.Count = 0) Then
+                            If Not (bovins Is Nothing OrElse bovins.Count = 0) Then
 
                                 ' Sorting by section first keeps every animal of a section
                                 ' together, so the heading below is written only once per section.
