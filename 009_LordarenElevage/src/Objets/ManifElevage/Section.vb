@@ -583,11 +583,14 @@ Namespace Objets.ManifElevage
     End Sub
 
     Public Sub Renumeroter()
-      ' Every item is renumbered and saved, not just the moved one. Example: with four items,
+      ' Every real section is renumbered and saved, not just the moved one. Example: with four items,
       ' moving the third to the top gives them 1, 2, 3, 4 in their new order.
       Dim delta As New SectionCollection
+      Dim numOrdre As Integer = 0
       For idxItems As Integer = 0 To Items.Count - 1
-        Items(idxItems).NumOrdre = idxItems + 1
+        If Items(idxItems).IsAllSection Then Continue For
+        numOrdre += 1
+        Items(idxItems).NumOrdre = numOrdre
         delta.Add(Items(idxItems))
       Next
       delta.SaveToDatabase()
