@@ -168,8 +168,8 @@ Friend NotInheritable Class Doc_ListeTaureauxAdn
             End If
 
             ' Ajout des lignes de tableau pour les potentialités de vente
-            If coll_NS.Count > 1 Then
-                .TableauAjouterLignesDessous("Tab2", 3, coll_NS.Count - 1)
+            If coll_NS.Count + coll_SansRg.Count > 1 Then
+                .TableauAjouterLignesDessous("Tab2", 3, coll_NS.Count + coll_SansRg.Count - 1)
             End If
 
             ' On remplit le tableau 1 avec les données disponibles
@@ -190,7 +190,7 @@ Friend NotInheritable Class Doc_ListeTaureauxAdn
 
             ' On remplis le tableau 2 avec les données disponibles
             indexL = 0
-            For Each taureauPoten In coll_NS
+            For Each taureauPoten In coll_NS.Concat(coll_SansRg)
                 .TableauSetValeurCellule("Tab2", 3 + indexL, 1, taureauPoten.NumBovinFormatted)
                 .TableauSetValeurCellule("Tab2", 3 + indexL, 2, taureauPoten.Nom)
                 .TableauSetValeurCellule("Tab2", 3 + indexL, 3, taureauPoten.DateNaissance.ToShortDateString)
@@ -213,7 +213,7 @@ Friend NotInheritable Class Doc_ListeTaureauxAdn
             ' 2025-06-30, and edited 2022-05-10 gives 2021-07-01 to 2022-06-30.
             If dateEdition.Year = 2023 Or dateEdition.Year = 2024 Or dateEdition.Year = 2025 Then
                 If dateEdition.Month <= 8 Then
-                    dateDebut = New DateTime(dateEdition.Year - 1, 7, 1)
+                    dateDebut = New DateTime(dateEdition.Year - 1, If(dateEdition.Year = 2023, 7, 9), 1)
                     dateFin = New DateTime(dateEdition.Year, 8, 31)
                 Else
                     dateDebut = New DateTime(dateEdition.Year, 9, 1)
