@@ -160,7 +160,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
                     Else
                         ' Observations are appended in brackets unless they are empty. Category
                         ' CLAIT always gets the plain label.
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + intIndex, 2, "{0}\n({1})".ToFormatInvariant(objArticle.TarifArticleLibelle, objArticle.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + intIndex, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(objArticle.TarifArticleLibelle, objArticle.Observations))
                     End If
 
                     ' Indique le tarif unitaire.
