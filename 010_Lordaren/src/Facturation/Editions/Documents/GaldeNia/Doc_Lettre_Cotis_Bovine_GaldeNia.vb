@@ -268,12 +268,12 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			' paragraphs. Exactly four blocks of three form fields are filled below, so anything
 			' past the twelfth entry is dropped and unused slots are set to empty strings.
 			Dim lDroite As New Queue(Of String)
-			lDroite.Enqueue("{0}.\tVotre tableau de bord I.P.G pour l’année 2015.".ToFormatInvariant(i))
+			lDroite.Enqueue(("{0}." & vbTab & "Votre tableau de bord I.P.G pour l’année 2015.").ToFormatInvariant(i))
 			lDroite.Enqueue("Ce document reprend les principaux critères qualité I.P.G calculés pour votre cheptel.")
 			lDroite.Enqueue("Nous vous rappelons qu’une identification déficiente peut avoir des conséquences financières importantes dans le cadre de la conditionnalité des aides PAC, en cas de contrôle.")
 			i += 1
 			If dernierEditionLivreBovin IsNot Nothing Then
-				lDroite.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2015.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2015.").ToFormatInvariant(i))
 				lDroite.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2015 (01/01 au 31/12).")
 				lDroite.Enqueue("Depuis 2011, nous vous proposons de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au 01.23.45.67.89.")
 				i += 1
@@ -302,7 +302,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 					' amount including tax is at least 50. Below that, no payment block is added
 					' and i is not advanced.
 					If facture.Net.Ttc >= 50 Then
-						lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est possible !".ToFormatInvariant(i))
+						lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est possible !").ToFormatInvariant(i))
 						lDroite.Enqueue("Pour payer cette cotisation, nous vous proposons depuis 2010 de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
 						' The contact deadline is seven days before the payment due date. For
 						' example, a due date of 15/03 prints 08/03.
@@ -310,7 +310,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 						i += 1
 					End If
 				Else
-					lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(i))
+					lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(i))
 					lDroite.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Maison Rurale Exemple.")
 					lDroite.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 					i += 1
@@ -320,7 +320,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 
 			' Either tag flag adds the block. The plain Or evaluates both.
 			If cotisation.AvecFactBouclesN10 Or cotisation.AvecFactBouclesR2Elec Then
-				lDroite.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2015.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2015.").ToFormatInvariant(i))
 				lDroite.Enqueue("Comme prévu, l'appel de cotisation 2016 comporte cette année la refacturation du surcoût des boucles éléctroniques que vous avez commandé en 2015.")
 				lDroite.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2015.")
 			End If
@@ -490,12 +490,12 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			Dim i As Int32 = 2
 			' Up to four blocks, filling all twelve right-column fields.
 			Dim lDroite As New Queue(Of String)
-			lDroite.Enqueue("{0}.\tVotre tableau de bord I.P.G pour l’année 2016.".ToFormatInvariant(i))
+			lDroite.Enqueue(("{0}." & vbTab & "Votre tableau de bord I.P.G pour l’année 2016.").ToFormatInvariant(i))
 			lDroite.Enqueue("Ce document reprend les principaux critères qualité I.P.G calculés pour votre cheptel.")
 			lDroite.Enqueue("Nous vous rappelons qu’une identification déficiente peut avoir des conséquences financières importantes dans le cadre de la conditionnalité des aides PAC, en cas de contrôle.")
 			i += 1
 			If dernierEditionLivreBovin IsNot Nothing Then
-				lDroite.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2016.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2016.").ToFormatInvariant(i))
 				lDroite.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2016 (01/01 au 31/12).")
 				lDroite.Enqueue("Depuis 2011, nous vous proposons de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au 01.23.45.67.89.")
 				i += 1
@@ -515,13 +515,13 @@ Namespace Facturation.Editions.Documents.GaldeNia
 				' Offered only at 50 or more including tax, seven days before the due date.
 				If permAdhPrelev Then
 					If facture.Net.Ttc >= 50 Then
-						lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est possible !".ToFormatInvariant(i))
+						lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est possible !").ToFormatInvariant(i))
 						lDroite.Enqueue("Pour payer cette cotisation, nous vous proposons depuis 2010 de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
 						lDroite.Enqueue("Si vous êtes intéressé, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}. Vous recevrez ensuite les documents nécessaires à la mise en place de ce prélèvement automatique.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 						i += 1
 					End If
 				Else
-					lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(i))
+					lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(i))
 					lDroite.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Maison Rurale Exemple.")
 					lDroite.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 					i += 1
@@ -530,7 +530,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 
 
 			If cotisation.AvecFactBouclesN10 Or cotisation.AvecFactBouclesR2Elec Then
-				lDroite.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2016.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2016.").ToFormatInvariant(i))
 				lDroite.Enqueue("Comme prévu, l'appel de cotisation 2017 comporte cette année la refacturation du surcoût des boucles éléctroniques que vous avez commandées en 2016.")
 				lDroite.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2016.")
 			End If
@@ -682,12 +682,12 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			Dim i As Int32 = 2
 			' Up to four blocks, filling all twelve right-column fields.
 			Dim lDroite As New Queue(Of String)
-			lDroite.Enqueue("{0}.\tVotre tableau de bord I.P.G pour l’année 2017.".ToFormatInvariant(i))
+			lDroite.Enqueue(("{0}." & vbTab & "Votre tableau de bord I.P.G pour l’année 2017.").ToFormatInvariant(i))
 			lDroite.Enqueue("Ce document reprend les principaux critères qualité I.P.G calculés pour votre cheptel.")
 			lDroite.Enqueue("Nous vous rappelons qu’une identification déficiente peut avoir des conséquences financières importantes dans le cadre de la conditionnalité des aides PAC, en cas de contrôle.")
 			i += 1
 			If dernierEditionLivreBovin IsNot Nothing Then
-				lDroite.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2017.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2017.").ToFormatInvariant(i))
 				lDroite.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2017 (01/01 au 31/12).")
 				lDroite.Enqueue("Nous vous proposons également de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au 01.23.45.67.89.")
 				i += 1
@@ -707,13 +707,13 @@ Namespace Facturation.Editions.Documents.GaldeNia
 				' Offered only at 50 or more including tax, seven days before the due date.
 				If permAdhPrelev Then
 					If facture.Net.Ttc >= 50 Then
-						lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est possible !".ToFormatInvariant(i))
+						lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est possible !").ToFormatInvariant(i))
 						lDroite.Enqueue("Pour payer cette cotisation, nous vous proposons de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
 						lDroite.Enqueue("Si vous êtes intéressé, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}. Vous recevrez ensuite les documents nécessaires à la mise en place de ce prélèvement automatique.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 						i += 1
 					End If
 				Else
-					lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(i))
+					lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(i))
 					lDroite.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Maison Rurale Exemple.")
 					lDroite.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 					i += 1
@@ -722,7 +722,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 
 
 			If cotisation.AvecFactBouclesN10 Or cotisation.AvecFactBouclesR2Elec Then
-				lDroite.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2017.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2017.").ToFormatInvariant(i))
 				lDroite.Enqueue("Comme prévu, l'appel de cotisation 2018 comporte cette année la refacturation du surcoût des boucles éléctroniques que vous avez commandées en 2017.")
 				lDroite.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2017.")
 			End If
@@ -854,12 +854,12 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			Dim i As Int32 = 2
 			' Up to four blocks, filling all twelve right-column fields.
 			Dim lDroite As New Queue(Of String)
-			lDroite.Enqueue("{0}.\tVotre tableau de bord I.P.G pour l’année 2018.".ToFormatInvariant(i))
+			lDroite.Enqueue(("{0}." & vbTab & "Votre tableau de bord I.P.G pour l’année 2018.").ToFormatInvariant(i))
 			lDroite.Enqueue("Ce document reprend les principaux critères qualité I.P.G calculés pour votre cheptel.")
 			lDroite.Enqueue("Nous vous rappelons qu’une identification déficiente peut avoir des conséquences financières importantes dans le cadre de la conditionnalité des aides PAC, en cas de contrôle.")
 			i += 1
 			If dernierEditionLivreBovin IsNot Nothing Then
-				lDroite.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2018.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2018.").ToFormatInvariant(i))
 				lDroite.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2018 (01/01 au 31/12).")
 				lDroite.Enqueue("Nous vous proposons également de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au 01.23.45.67.89.")
 				i += 1
@@ -879,13 +879,13 @@ Namespace Facturation.Editions.Documents.GaldeNia
 				' Offered only at 50 or more including tax, seven days before the due date.
 				If permAdhPrelev Then
 					If facture.Net.Ttc >= 50 Then
-						lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est possible !".ToFormatInvariant(i))
+						lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est possible !").ToFormatInvariant(i))
 						lDroite.Enqueue("Pour payer cette cotisation, nous vous proposons de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
 						lDroite.Enqueue("Si vous êtes intéressé, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}. Vous recevrez ensuite les documents nécessaires à la mise en place de ce prélèvement automatique.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 						i += 1
 					End If
 				Else
-					lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(i))
+					lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(i))
 					lDroite.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Maison Rurale Exemple.")
 					lDroite.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 					i += 1
@@ -894,7 +894,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 
 
 			If cotisation.AvecFactBouclesN10 Or cotisation.AvecFactBouclesR2Elec Then
-				lDroite.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2018.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2018.").ToFormatInvariant(i))
 				lDroite.Enqueue("L'appel de cotisation 2019 comporte également la refacturation du surcoût des boucles éléctroniques que vous avez commandées en 2018.")
 				lDroite.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2018.")
 			End If
@@ -1028,7 +1028,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			' With no IPG block this year, the livre des bovins block, when present, is the first
 			' entry and takes number 2. Otherwise the payment block takes number 2.
 			If dernierEditionLivreBovin IsNot Nothing Then
-				lDroite.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2019.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2019.").ToFormatInvariant(i))
 				lDroite.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2019 (01/01 au 31/12).")
 				lDroite.Enqueue("Nous vous proposons également de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au 01.23.45.67.89.")
 				i += 1
@@ -1048,14 +1048,14 @@ Namespace Facturation.Editions.Documents.GaldeNia
 				' Offered only at 50 or more including tax, seven days before the due date.
 				If permAdhPrelev Then
 					If facture.Net.Ttc >= 50 Then
-						lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est possible !".ToFormatInvariant(i))
+						lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est possible !").ToFormatInvariant(i))
 						' The offer no longer mentions a discount this year.
 						lDroite.Enqueue("Pour payer cette cotisation, nous vous proposons de souscrire au prélèvement automatique.")
 						lDroite.Enqueue("Si vous êtes intéressé, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}. Vous recevrez ensuite les documents nécessaires à la mise en place de ce prélèvement automatique.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 						i += 1
 					End If
 				Else
-					lDroite.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(i))
+					lDroite.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(i))
 					lDroite.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Maison Rurale Exemple.")
 					lDroite.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement, vous pouvez nous contacter au 01.23.45.67.89 avant le {0}.".ToFormatInvariant(facture.DateLimitePaiement.AddDays(-7).ToShortDateString))
 					i += 1
@@ -1064,7 +1064,7 @@ Namespace Facturation.Editions.Documents.GaldeNia
 
 
 			If cotisation.AvecFactBouclesN10 Or cotisation.AvecFactBouclesR2Elec Then
-				lDroite.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2019.".ToFormatInvariant(i))
+				lDroite.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2019.").ToFormatInvariant(i))
 				lDroite.Enqueue("L'appel de cotisation 2020 comporte également la refacturation du surcoût des boucles éléctroniques que vous avez commandées en 2019.")
 				lDroite.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2019.")
 			End If
