@@ -350,8 +350,8 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                 _SansPesee = .ReadBoolean()
                 _TypeProtocolePeseeCalcule = DirectCast(.ReadObject(), TypageProtocolePeseeCL)
                 _TypeProtocolePeseeFacture = DirectCast(.ReadObject(), TypageProtocolePeseeCL)
-                _NbConseilCalcule = .ReadOptimizedDecimal()
-                _NbConseilFacture = .ReadOptimizedDecimal
+                _NbConseilCalcule = DirectCast(.ReadObject(), Decimal)
+                _NbConseilFacture = DirectCast(.ReadObject(), Decimal)
                 _TypeConseilCalcule = DirectCast(.ReadObject(), TypageConseilCL)
                 _TypeConseilFacture = DirectCast(.ReadObject(), TypageConseilCL)
                 _SubventionFamCalcule = DirectCast(.ReadObject(), TypeSubventionFam)
@@ -360,7 +360,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                 _NbLocationPreleveurRobot = .ReadOptimizedDecimal()
                 Commentaire = .ReadOptimizedString()
                 _CetomirFinPeriode = DirectCast(.ReadObject(), OptionAboCL)
-                _AvecCetomir = .ReadBoolean()
+                _AvecCetomir = DirectCast(.ReadObject(), Boolean)
             End With
         End Sub
 #End Region
@@ -1664,9 +1664,9 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                 Case "DateControle"
                     OnPropertyChanging("DatePassage{0}".ToFormatInvariant(numPassage))
                     OnPropertyChanging("LibelleDatePassage{0}".ToFormatInvariant(numPassage))
-                Case "TypeContrat"
-                    OnPropertyChanging("ContratPassage{0}".ToFormatInvariant(numPassage))
-                    OnPropertyChanging("LibelleContratPassage{0}".ToFormatInvariant(numPassage))
+                Case "TypeProtocole"
+                    OnPropertyChanging("ProtocolePassage{0}".ToFormatInvariant(numPassage))
+                    OnPropertyChanging("LibelleProtocolePassage{0}".ToFormatInvariant(numPassage))
                 Case "NombreVachesPresentes"
                     OnPropertyChanging("NombreVPPassage{0}".ToFormatInvariant(numPassage))
                     OnPropertyChanging("LibelleNombreVPPassage{0}".ToFormatInvariant(numPassage))
@@ -1701,9 +1701,9 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                 Case "DateControle"
                     OnPropertyChanged("DatePassage{0}".ToFormatInvariant(numPassage))
                     OnPropertyChanged("LibelleDatePassage{0}".ToFormatInvariant(numPassage))
-                Case "TypeContrat"
-                    OnPropertyChanged("ContratPassage{0}".ToFormatInvariant(numPassage))
-                    OnPropertyChanged("LibelleContratPassage{0}".ToFormatInvariant(numPassage))
+                Case "TypeProtocole"
+                    OnPropertyChanged("ProtocolePassage{0}".ToFormatInvariant(numPassage))
+                    OnPropertyChanged("LibelleProtocolePassage{0}".ToFormatInvariant(numPassage))
                 Case "NombreVachesPresentes"
                     OnPropertyChanged("NombreVPPassage{0}".ToFormatInvariant(numPassage))
                     OnPropertyChanged("LibelleNombreVPPassage{0}".ToFormatInvariant(numPassage))
