@@ -97,14 +97,16 @@ Public NotInheritable Class BonIpgBovinsGaldeNia
         If cheptel IsNot Nothing Then
             Dim sTitreSaisie = "Commande - Saisie incomplète [ID: {0}]".ToFormatInvariant(cde.IdCommande)
 
-            ' When the herd has no active cattle production, the user's answer is returned as is.
-            ' A Yes skips both the manual-mode prompt and the base validation.
+            ' When the herd has no active cattle production, a No ends validation.
+            ' A Yes goes on to the manual-mode prompt and the base validation.
             If cheptel.GetProductionActive("B") Is Nothing Then
-                Return GallaTor.UI.Core.UserMessage.MessageQuestion(
+                If GallaTor.UI.Core.UserMessage.MessageQuestion(
                         GallaTor.UI.Core.MessageQuestionType.YesNoWarning,
                         sTitreSaisie,
                         "Le cheptel qui passe commande n'est pas actif au niveau de l'espèce bovine." & Environment.NewLine &
-                        "Voulez-vous quand-même facturer ce cheptel ?") = GallaTor.UI.Core.UserMessageResponse.Yes
+                        "Voulez-vous quand-même facturer ce cheptel ?") <> GallaTor.UI.Core.UserMessageResponse.Yes Then
+                    Return False
+                End If
             End If
         End If
 
