@@ -1050,9 +1050,8 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
         End Sub
 
         ''' <summary>
-        ''' Returns False when the user answers No. The method returns at the first question asked.
-        ''' An inactive herd therefore gets only the herd question, and a Yes there accepts the
-        ''' order without the urgent or manual question and without the base validation.
+        ''' Returns False when the user answers No. A No to the herd question ends the method at
+        ''' once. A Yes there goes on to the urgent or manual question, or to the base validation.
         ''' </summary>
         Public Overrides Function ValidateCommande(cde As Commande) As Boolean
 
@@ -1076,7 +1075,7 @@ Namespace Facturation.Objets.ModeleCommande.GaldeNia
                     Dim rep = UI.Core.UserMessage.MessageQuestion(UI.Core.MessageQuestionType.YesNo, titreMsg, "Le cheptel qui passe commande n'est pas actif au niveau de l'espèce ovine et caprine." & Environment.NewLine &
                                                                   "Voulez-vous quand-même facturer ce cheptel ?") = UI.Core.UserMessageResponse.Yes
 
-                    Return rep
+                    If Not rep Then Return False
                 End If
 
             End If
