@@ -549,7 +549,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     cdeVachesFacturees.CodeCommande = -1
                     cdeVachesFacturees.NombreElement = item.NombreVachesFacturees
                     cdeVachesFacturees.Observations = If(item.PrinonoExemptCotisationBase, item.LibelleListeControles & " - Cheptel exempt de cotisation", item.LibelleListeControles)
-                    cdeVachesFacturees.Observations = If(item.PrinonoDemiCotisationBase, item.LibelleListeControles & " - Cheptel 1/2 cotisation", item.LibelleListeControles)
+                    cdeVachesFacturees.Observations = If(item.PrinonoDemiCotisationBase, item.LibelleListeControles & " - Cheptel 1/2 cotisation", cdeVachesFacturees.Observations)
 
                     Dim cheptelLPRandARGRobot As Boolean = False
 
@@ -586,7 +586,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 Continue For
                             End If
                     End Select
-                    cdeVachesFacturees.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", cdeVachesFacturees.Tag.ToString())
+                    If cdeVachesFacturees.Tag IsNot Nothing Then cdeVachesFacturees.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", cdeVachesFacturees.Tag.ToString())
 
                     cdeConseilsFactures.CodeCommande = -1
                     cdeConseilsFactures.NombreElement = item.NombreConseilFacture
