@@ -34,8 +34,8 @@ Namespace Lordaren.InterServices.Data.Updates
       ' Destinataire1 is widened to 38 characters, the same size as the @EntDestinataire1
       ' parameter of octave.sp_Sync_ENTERPRISE_ADRESSE below.
       MyBase.Enqueue("ALTER TABLE octave.ENTERPRISE_ADRESSE ALTER COLUMN EntDestinataire1 varchar(38);")
-      ' EntPays becomes varchar(38), while the sync procedure still declares @EntPays as
-      ' varchar(16).
+      ' EntPays becomes varchar(38), the same size as the @EntPays parameter of the sync
+      ' procedure.
       MyBase.Enqueue("ALTER TABLE octave.ENTERPRISE_ADRESSE ALTER COLUMN EntPays varchar(38);")
       ' EntPaysLibelle becomes varchar(38) and is exposed by the view as Pays. The sync procedure
       ' declares @EntPaysLibelle as varchar(250), so the column length decides what can be stored.
@@ -120,7 +120,7 @@ Namespace Lordaren.InterServices.Data.Updates
                              "  	@EntCommune varchar(16)," + Environment.NewLine +
                              "  	@EntCommuneLibelle varchar(250)," + Environment.NewLine +
                              "  	@EntInsee varchar(5)," + Environment.NewLine +
-                             "  	@EntPays varchar(16)," + Environment.NewLine +
+                             "  	@EntPays varchar(38)," + Environment.NewLine +
                              "  	@EntPaysLibelle varchar(250)," + Environment.NewLine +
                              "  	@EntCedex varchar(20)," + Environment.NewLine +
                              "  	@EntCodeCedex varchar(16)," + Environment.NewLine +
