@@ -158,7 +158,7 @@ Namespace Lordaren.InterServices.Data.Updates
                     "         0," & Environment.NewLine &
                     "         NULL," & Environment.NewLine &
                     "         0," & Environment.NewLine &
-                    "         dbo.V_FAC_ARTICLE_TOTAL.FactureTTC AS ResteAPayer" & Environment.NewLine &
+                    "         0 AS ResteAPayer" & Environment.NewLine &
                     "  FROM (dbo.FAC_FACTURE LEFT JOIN dbo.V_FAC_ARTICLE_TOTAL ON dbo.FAC_FACTURE.IdFacture = dbo.V_FAC_ARTICLE_TOTAL.CdFacture) LEFT JOIN dbo.V_FAC_PAIEMENT_TOTAL ON dbo.FAC_FACTURE.IdFacture = dbo.V_FAC_PAIEMENT_TOTAL.CdFacture" & Environment.NewLine &
                     "  WHERE ((dbo.V_FAC_PAIEMENT_TOTAL.NbPaiements Is Null) AND (dbo.V_FAC_ARTICLE_TOTAL.NbArticles Is Null)))" & Environment.NewLine &
                     "  UNION" & Environment.NewLine &
