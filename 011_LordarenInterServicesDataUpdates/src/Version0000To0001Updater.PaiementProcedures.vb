@@ -376,7 +376,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             Environment.NewLine &
                             "     IF (@MODE='I')" & Environment.NewLine &
                             "     BEGIN" & Environment.NewLine &
-                            "            INSERT INTO ref.FAC_EDI_TYPEEDITION" & Environment.NewLine &
+                            "            INSERT INTO dbo.FAC_EDI_TYPEEDITION" & Environment.NewLine &
                             "                   (IdEdition," & Environment.NewLine &
                             "                    Libelle)" & Environment.NewLine &
                             "            VALUES" & Environment.NewLine &
