@@ -182,7 +182,7 @@ Friend NotInheritable Class Version0005To0006Updater
                        "     SELECT *" & Environment.NewLine &
                        "     FROM dbo.FAC_ADH_PREL_AUTO p" & Environment.NewLine &
                        "     WHERE ((p.CdCatPrest=@CdCatPrest) AND (p.CdOrganisme=@CdOrganisme)" & Environment.NewLine &
-                       "         AND (((p.DtDebutAutorisation<=@DtRech) AND (p.DtFinAutorisation>@DtRech))" & Environment.NewLine &
+                       "         AND (((p.DtDebutAutorisation<=@DtRech) AND (p.DtFinAutorisation>=@DtRech))" & Environment.NewLine &
                        "             OR" & Environment.NewLine &
                        "             ((p.DtDebutAutorisation<=@DtRech) AND (p.DtFinAutorisation Is Null))" & Environment.NewLine &
                        "            ))" & Environment.NewLine &
