@@ -516,7 +516,7 @@ Namespace Lordaren.InterServices.Data.Updates
                 "          0," & System.Environment.NewLine &
                 "          NULL," & System.Environment.NewLine &
                 "          0," & System.Environment.NewLine &
-                "          a.FactureTotalTTC AS ResteAPayer" & System.Environment.NewLine &
+                "          0 AS ResteAPayer" & System.Environment.NewLine &
                 "  FROM (dbo.FAC_FACTURE f" & System.Environment.NewLine &
                 "  LEFT JOIN dbo.V_FAC_ARTICLE_TOTAL a ON f.IdFacture = a.CdFacture)" & System.Environment.NewLine &
                 "  LEFT JOIN dbo.V_FAC_PAIEMENT_TOTAL p ON f.IdFacture = p.CdFacture" & System.Environment.NewLine &
