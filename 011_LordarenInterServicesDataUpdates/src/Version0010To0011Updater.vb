@@ -444,6 +444,7 @@ Namespace Lordaren.InterServices.Data.Updates
             Enqueue("ALTER TABLE [dbo].[FAC_TYPE_COTISATION] ALTER COLUMN [SousTypeCotisation] varchar(4) NOT NULL")
 
             ' Recréation de l'index sur la table (car sous-type cotisation ajouté)
+            EnqueueDropIndex("dbo.FAC_TYPE_COTISATION", "FAC_TYPE_COTISATION_uq", True)
             EnqueueCreateIndex("dbo.FAC_TYPE_COTISATION", "FAC_TYPE_COTISATION_uq", "[CdCampagne], [Espece], [CdOrganisme], [SousTypeCotisation], [DepartementSelection]", "PRIMARY")
 
             ' Mise à jour des procédures associées à la table FAC_TYPE_COTISATION
