@@ -199,8 +199,8 @@ Namespace Lordaren.InterServices.Data.Updates
 							 "            DetEde.Detenteur AS Detenteur," & Environment.NewLine & _
 							 "            EntrepCa67.Id_Entreprise AS CdBdChab67," & Environment.NewLine & _
 							 "            EntrepCa67.Nu_Compta AS NumCompta," & Environment.NewLine & _
-							 "            det.Siren AS NumSiren," & Environment.NewLine & _
-							 "            InfoCheptelEde.Categorie AS CategorieCheptelBovin" & Environment.NewLine & _
+							 "            NULLIF(det.Siren, '') AS NumSiren," & Environment.NewLine & _
+							 "            NULLIF(InfoCheptelEde.Categorie, '') AS CategorieCheptelBovin" & Environment.NewLine & _
 							 "     FROM #tmp_Cheptel DetEde" & Environment.NewLine & _
 							 "     LEFT JOIN CA67.dbo.Entreprise_agricole EntrepCa67 ON DetEde.Detenteur = EntrepCa67.Nu_Detenteur" & Environment.NewLine & _
 							 "     LEFT JOIN EDE.belterex.DETENTEUR det ON DetEde.Detenteur = det.NumDetenteur" & Environment.NewLine & _
