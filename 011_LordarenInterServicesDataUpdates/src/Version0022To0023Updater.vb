@@ -672,7 +672,7 @@ Namespace Lordaren.InterServices.Data.Updates
                                "                OR" & Environment.NewLine &
                                "                ((CategorieCheptelBovin='CPV') AND (@AdhCPV=1))" & Environment.NewLine &
                                "                OR" & Environment.NewLine &
-                               "                (((CategorieCheptelBovin='HCP') OR (CategorieCheptelBovin='HCP')) AND (@AdhHCP=1))" & Environment.NewLine &
+                               "                (((CategorieCheptelBovin='HCP') OR (CategorieCheptelBovin IS NULL)) AND (@AdhHCP=1))" & Environment.NewLine &
                                "                OR" & Environment.NewLine &
                                "                ((CategorieCheptelBovin='CPLV') AND (@AdhCPLV=1))" & Environment.NewLine &
                                "               )" & Environment.NewLine &
