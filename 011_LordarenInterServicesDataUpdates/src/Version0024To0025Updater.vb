@@ -506,7 +506,7 @@ Friend NotInheritable Class Version0024To0025Updater
         ' still references it. The same holds for REF_COMPTABILITE through REF_ORGANISME_fk.
         ' FAC_INTERLOCUTEUR must already exist when this runs.
         EnqueueCreateForeignKey("dbo.REF_ORGANISME", "REF_ORGANISME_fk2", "InterlocuteurDefaut67", "dbo.FAC_INTERLOCUTEUR", "IdInterlocuteur", "NO ACTION", "NO ACTION")
-        EnqueueCreateForeignKey("dbo.REF_ORGANISME", "REF_ORGANISME_fk3", "InterlocuteurDefaut67", "dbo.FAC_INTERLOCUTEUR", "IdInterlocuteur", "NO ACTION", "NO ACTION")
+        EnqueueCreateForeignKey("dbo.REF_ORGANISME", "REF_ORGANISME_fk3", "InterlocuteurDefaut68", "dbo.FAC_INTERLOCUTEUR", "IdInterlocuteur", "NO ACTION", "NO ACTION")
         '   Modif de la procédure Action_REF_ORGANISME
         EnqueueWithInfo("ALTER PROCEDURE dbo.Action_REF_ORGANISME" & Environment.NewLine &
                 "       @MODE char(1)," & Environment.NewLine &
@@ -1726,7 +1726,7 @@ Friend NotInheritable Class Version0024To0025Updater
                 Environment.NewLine &
                 "               SET @Nb = (SELECT COUNT(*)" & Environment.NewLine &
                 "               FROM dbo.FAC_TARIF_ARTICLE" & Environment.NewLine &
-                "               WHERE ((CdCompte=@CdCompte) AND (DtDebValidite>=@DtDebValidite)))" & Environment.NewLine &
+                "               WHERE ((CdCompte=@CdCompte) AND (DtDebValidite<@DtDebValidite)))" & Environment.NewLine &
                 Environment.NewLine &
                 "          END" & Environment.NewLine &
                 "     ELSE" & Environment.NewLine &
@@ -1734,7 +1734,7 @@ Friend NotInheritable Class Version0024To0025Updater
                 Environment.NewLine &
                 "               SET @Nb = (SELECT COUNT(*)" & Environment.NewLine &
                 "               FROM dbo.FAC_TARIF_ARTICLE" & Environment.NewLine &
-                "               WHERE ((CdCompte=@CdCompte) AND (DtDebValidite>=@DtDebValidite)) OR ((CdCompte=@CdCompte) AND ((DtFinValidite IS NULL) OR (DtFinValidite<=@DtFinValidite))))" & Environment.NewLine &
+                "               WHERE ((CdCompte=@CdCompte) AND (DtDebValidite<@DtDebValidite)) OR ((CdCompte=@CdCompte) AND ((DtFinValidite IS NULL) OR (DtFinValidite>@DtFinValidite))))" & Environment.NewLine &
                 Environment.NewLine &
                 "          END" & Environment.NewLine &
                 Environment.NewLine &
