@@ -16,17 +16,17 @@ Namespace Lordaren.InterServices.Data.Updates
             ' that name already exists.
             EnqueueDropProcedure("dbo.sp_getcol_FAC_FACTURE_Bordereau", True)
 
-            ' Invoices are reached through FAC_PAIEMENT, so an invoice with two payments in one
-            ' bordereau is returned twice.
+            ' Invoices are selected when FAC_PAIEMENT holds a payment for them in the bordereau,
+            ' so an invoice with two payments in one bordereau is returned once.
             EnqueueWithInfo("CREATE PROCEDURE dbo.sp_getcol_FAC_FACTURE_Bordereau" & Environment.NewLine &
 "       @CdBordereau int" & Environment.NewLine &
 "AS" & Environment.NewLine &
 "BEGIN" & Environment.NewLine &
 "     SELECT f.*" & Environment.NewLine &
-"     FROM dbo.FAC_PAIEMENT p" & Environment.NewLine &
-"     INNER JOIN dbo.FAC_FACTURE f" & Environment.NewLine &
-"     ON p.CdFacture = f.IdFacture" & Environment.NewLine &
-"     WHERE p.CdBordereau=@CdBordereau" & Environment.NewLine &
+"     FROM dbo.FAC_FACTURE f" & Environment.NewLine &
+"     WHERE EXISTS (SELECT 1 FROM dbo.FAC_PAIEMENT p" & Environment.NewLine &
+"     WHERE p.CdFacture = f.IdFacture" & Environment.NewLine &
+"     AND p.CdBordereau=@CdBordereau)" & Environment.NewLine &
 "     ORDER BY f.NumOrdre ASC" & Environment.NewLine &
 "END")
         End Sub
