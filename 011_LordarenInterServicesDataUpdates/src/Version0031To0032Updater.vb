@@ -610,23 +610,26 @@ Friend NotInheritable Class Version0031To0032Updater
         For Each dr As DataRow In dt.Rows
             ' Looks up the register row at the invoice's value date, so the number stored is the
             ' one that held then, not the current one. The invoice's CpTiers goes in as
-            ' @PaysTiers. CDate needs DtValeur to be set; a NULL DtValeur comes back as DBNull,
-            ' CDate throws InvalidCastException and the step stops.
-            Dim drTiers = db.GetDataRow(CommandType.StoredProcedure,
+            ' @PaysTiers. A NULL DtValeur skips this lookup and goes straight to the procedure
+            ' without a date.
+            Dim drTiers = If(IsDBNull(dr("DtValeur")), Nothing, db.GetDataRow(CommandType.StoredProcedure,
                                         "dbo.sp_get_TIERS_NumTiers_DtRech",
                                         New SqlParameter("@PaysTiers", dr("CpTiers").ToString),
                                         New SqlParameter("@NumTiers", dr("NumTiers").ToString),
                                         New SqlParameter("@DtRech", CDate(dr("DtValeur")))
-                                        )
+                                        ))
             ' When no register row matches the value date, the procedure without a date is tried
-            ' instead. Every invoice's tiers must be found by one of the two, because Detenteur is
-            ' read from drTiers below without a check.
+            ' instead. An invoice whose tiers neither finds is skipped, and it and its links keep
+            ' NULL.
             If drTiers Is Nothing Then
                 drTiers = db.GetDataRow(CommandType.StoredProcedure,
                                         "dbo.sp_get_TIERS_NumTiers_Dernier",
                                         New SqlParameter("@PaysTiers", dr("CpTiers").ToString),
                                         New SqlParameter("@NumTiers", dr("NumTiers").ToString)
                                         )
+            End If
+            If drTiers Is Nothing Then
+                Continue For
             End If
             ' The number is written as a string literal. Trim drops the surrounding spaces, and
             ' doubling each single quote keeps the value a single literal: one quote in the value
