@@ -81,7 +81,11 @@ Friend NotInheritable Class Version0040To0041Updater
         Me.Enqueue("INSERT INTO dbo.REF_DIVERS (CodeRef, ValRef, LibRef, Ordre) VALUES ('RFARTS', 'CVOM', 'C.V.O Mixte', 4);")
 
         ' Added before the procedure below, which reads and writes this column.
-        Me.Enqueue("ALTER TABLE dbo.FAC_BORDEREAU_ATM ADD DtClotureCompte Datetime NOT NULL;")
+        Me.Enqueue("ALTER TABLE dbo.FAC_BORDEREAU_ATM ADD DtClotureCompte Datetime NULL;")
+        ' Existing slips take the day of their creation, as a new slip does, so that the column
+        ' can be made NOT NULL.
+        Me.Enqueue("UPDATE dbo.FAC_BORDEREAU_ATM SET DtClotureCompte=DATEADD(dd, DATEDIFF(dd, 0, DtCreation), 0);")
+        Me.Enqueue("ALTER TABLE dbo.FAC_BORDEREAU_ATM ALTER COLUMN DtClotureCompte Datetime NOT NULL;")
         ' @IDBordereauATM is an output only for 'I', where SCOPE_IDENTITY() returns the identity
         ' created by this INSERT and not one created by a trigger. For 'U' and 'D' it is the key
         ' to match. @DtClotureCompte has no default and must be passed in every mode.
