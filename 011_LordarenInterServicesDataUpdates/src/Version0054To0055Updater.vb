@@ -525,7 +525,7 @@ Namespace Lordaren.InterServices.Data.Updates
           "  [TypeVolaille] varchar(4) COLLATE French_CI_AS NOT NULL," & System.Environment.NewLine &
           "  [Quantite] decimal(10, 0) NOT NULL," & System.Environment.NewLine &
           "  [DtDebut] datetime NOT NULL," & System.Environment.NewLine &
-          "  [DtFin] datetime NOT NULL," & System.Environment.NewLine &
+          "  [DtFin] datetime NULL," & System.Environment.NewLine &
           "  CONSTRAINT [CVO_LISTE_VOLAILLE_pk] PRIMARY KEY CLUSTERED ([IdCvoListeVolaille])" & System.Environment.NewLine &
           ")" & System.Environment.NewLine &
           "ON [PRIMARY]")
@@ -663,7 +663,7 @@ Namespace Lordaren.InterServices.Data.Updates
           "CREATE PROCEDURE dbo.sp_getcol_CVO_LISTE_VOLAILLE_PeriodeCheptel" & System.Environment.NewLine &
           "       @DtMin datetime," & System.Environment.NewLine &
           "       @DtMax datetime," & System.Environment.NewLine &
-          "       @Cheptel char(8)" & System.Environment.NewLine &
+          "       @Cheptel varchar(8)" & System.Environment.NewLine &
           "AS" & System.Environment.NewLine &
           "BEGIN" & System.Environment.NewLine &
           "     SELECT *" & System.Environment.NewLine &
