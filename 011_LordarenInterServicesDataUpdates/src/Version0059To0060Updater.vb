@@ -281,7 +281,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             "          AND (CpTiers=@CpTiers)" & Environment.NewLine &
                             "          AND (NumTiers=@NumTiers)" & Environment.NewLine &
                             "          AND (CdOrganisme=@CdOrganisme)" & Environment.NewLine &
-                            "          AND ((CdCatPrest=@CdCatPrest) OR (((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')) OR (@IncludeSpecial_ALL=0)))" & Environment.NewLine &
+                            "          AND ((CdCatPrest=@CdCatPrest) OR ((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')))" & Environment.NewLine &
                             "          AND (((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation IS NULL))" & Environment.NewLine &
                             "            OR ((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation>=@DtRecherche)))" & Environment.NewLine &
                             "              );" & Environment.NewLine &
@@ -294,7 +294,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             "          AND (NumTiers=@NumTiers)" & Environment.NewLine &
                             "          AND (NumDetenteur=@NumDetenteur)" & Environment.NewLine &
                             "          AND (CdOrganisme=@CdOrganisme)" & Environment.NewLine &
-                            "          AND ((CdCatPrest=@CdCatPrest) OR (((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')) OR (@IncludeSpecial_ALL=0)))" & Environment.NewLine &
+                            "          AND ((CdCatPrest=@CdCatPrest) OR ((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')))" & Environment.NewLine &
                             "          AND (((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation IS NULL))" & Environment.NewLine &
                             "            OR ((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation>=@DtRecherche)))" & Environment.NewLine &
                             "              );" & Environment.NewLine &
