@@ -191,7 +191,7 @@ Namespace Lordaren.InterServices.Data.Updates
         "     SELECT bil.*" & Environment.NewLine &
         "     FROM dbo.V_FAC_FACTURE fa" & Environment.NewLine &
         "     INNER JOIN dbo.V_FAC_BILAN_CVO_Facture bil ON fa.IdFacture = bil.CdFacture" & Environment.NewLine &
-        "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture" & Environment.NewLine &
+        "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture AND pa.CdBordereauATM IS NOT NULL" & Environment.NewLine &
         "     WHERE ((fa.AnneeTitre=@AnneeTitre)" & Environment.NewLine &
         "        AND (fa.CdOrganisme=@CdOrganisme)" & Environment.NewLine &
         "        AND (fa.NumTitre IS NOT NULL)" & Environment.NewLine &
@@ -227,7 +227,7 @@ Namespace Lordaren.InterServices.Data.Updates
         "           WHERE ((r.TypeSpecial LIKE @TypeSpecial) AND (f.NumTitre IS NOT NULL) AND (f.ResteAPayer=0) AND (f.CdBordereauATM IS NULL) AND (f.Annule=0))" & Environment.NewLine &
         "           GROUP BY f.IdFacture) AS FactDispo" & Environment.NewLine &
         "     INNER JOIN dbo.FAC_FACTURE fa ON FactDispo.IdFacture = fa.IdFacture" & Environment.NewLine &
-        "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture" & Environment.NewLine &
+        "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture AND pa.CdBordereauATM IS NOT NULL" & Environment.NewLine &
         "     WHERE ((fa.AnneeTitre=@AnneeTitre)" & Environment.NewLine &
         "        AND (fa.CdOrganisme=@CdOrganisme)" & Environment.NewLine &
         "        AND (pa.CdBordereauATM IS NULL)" & Environment.NewLine &
