@@ -1061,7 +1061,7 @@ GROUP BY org.CodeComptabilite, f.TypeFacture, f.AnneeTitre, f.DtTitre, f.NumTitr
                     ' one id. When it returns none, CdMuseTitre stays NULL and tmp_VERIF_TITRES
                     ' raises. Example: IdFacture 12 with Exercice '2019' and NumTitre 57 is linked
                     ' to the title holding that accounting code, year, number and date.
-                    Enqueue("UPDATE dbo.FAC_FACTURE SET CdMuseTitre=(SELECT IdMuseTitre FROM dbo.FAC_MUSE_TITRE WHERE ((CdComptabilite='{1}') AND (Exercice='{2}') AND (DtTitre='{3}') AND (NumTitre={4}))) WHERE IdFacture={0};".ToFormatInvariant(dr("IdFacture"), dr("CodeComptabilite"), dr("Exercice"), CDate(dr("DtTitre")).ToShortDateString(), dr("NumTitre")))
+                    Enqueue("UPDATE dbo.FAC_FACTURE SET CdMuseTitre=(SELECT IdMuseTitre FROM dbo.FAC_MUSE_TITRE WHERE ((CdComptabilite='{1}') AND (Exercice='{2}') AND (DtTitre='{3}') AND (NumTitre={4}))) WHERE IdFacture={0};".ToFormatInvariant(dr("IdFacture"), dr("CodeComptabilite"), dr("Exercice"), CDate(dr("DtTitre")).ToString("yyyy-MM-dd'T'HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture), dr("NumTitre")))
 
                 Next
 
