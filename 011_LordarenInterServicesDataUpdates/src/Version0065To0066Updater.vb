@@ -74,7 +74,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             "     FROM dbo.V_FAC_FACTURE_COTISATION fa" & Environment.NewLine &
                             "     INNER JOIN dbo.V_FAC_BILAN_CVO_ComplementCotisation bil" & Environment.NewLine &
                             "     ON fa.CdComplCotisation = bil.CdComplCotisation" & Environment.NewLine &
-                            "     WHERE ((fa.Annee=Annee)" & Environment.NewLine &
+                            "     WHERE ((fa.Annee=@AnneeTitre)" & Environment.NewLine &
                             "        AND (fa.CdOrganisme=@CdOrganisme)" & Environment.NewLine &
                             "        AND (fa.NumTitre IS NULL)" & Environment.NewLine &
                             "        AND (fa.ResteAPayer>0)" & Environment.NewLine &
