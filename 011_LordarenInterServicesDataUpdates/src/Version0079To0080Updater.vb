@@ -2736,7 +2736,7 @@ vbTab & vbTab & " GROUP BY fa.CdOrganisme, fa.TypeTiers, fa.NumeroTiers" & Envir
 "         WHERE Editions.IdEditHisto Is Null" & Environment.NewLine &
 "        )" & Environment.NewLine & Environment.NewLine &
 "     /* Renvoi des données */" & Environment.NewLine &
-"     SELECT TOP (@MaxTiers)" & Environment.NewLine &
+"     SELECT DISTINCT TOP (@MaxTiers)" & Environment.NewLine &
 "            dbo.FAC_FACTURE.*" & Environment.NewLine &
 "     FROM tmp_Editions" & Environment.NewLine &
 "          INNER JOIN dbo.FAC_FACTURE ON dbo.FAC_FACTURE.IdFacture = tmp_Editions.IdFacture" & Environment.NewLine &
