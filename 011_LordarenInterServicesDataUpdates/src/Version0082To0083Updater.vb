@@ -219,16 +219,17 @@ Namespace Lordaren.InterServices.Data.Updates
             Enqueue("EXEC dbo.Action_FAC_SECTEUR_TVA @Mode='I', @IdSecteurTVA=NULL, @CdComptabilite='ATM', @CodeTVA='1', @TauxTVA=0.2, @Libelle='TVA collectée 20 %', @DtDebValidite='01/01/2014', @DtFinValidite=NULL;")
 
             ' Fills each tariff's sector by matching its organisation's accounting code and its
-            ' old TauxTVA to a seeded sector that starts on or before the tariff's start. Example:
-            ' a tariff at 0.2 starting in 2014 for an ALV organisation matches only the ALV 20 %
-            ' sector. This must run before TauxTVA is dropped.
+            ' old TauxTVA to the seeded sector with the latest start on or before the tariff's
+            ' start. Example: a tariff at 0 starting in 2014 for a CAR organisation matches only
+            ' the CAR C0 sector, not the HC one that ended in 2013. This must run before TauxTVA
+            ' is dropped.
             EnqueueWithInfo("UPDATE dbo.FAC_TARIF_ARTICLE" & Environment.NewLine &
 "SET CdSecteurTVA=Rq1.IdSecteurTVA" & Environment.NewLine &
 "FROM (SELECT art.IdTarifArticle," & Environment.NewLine &
 "       tva.IdSecteurTVA" & Environment.NewLine &
 "FROM (dbo.FAC_TARIF_ARTICLE art INNER JOIN dbo.REF_ORGANISME org ON art.CdOrganisme = org.IdOrganisme)" & Environment.NewLine &
 "LEFT JOIN dbo.FAC_SECTEUR_TVA tva ON org.CodeComptabilite = tva.CdComptabilite" & Environment.NewLine &
-"WHERE art.TauxTVA=tva.TauxTVA AND art.DtDebValidite>=tva.DtDebValidite) AS Rq1" & Environment.NewLine &
+"WHERE art.TauxTVA=tva.TauxTVA AND art.DtDebValidite>=tva.DtDebValidite AND NOT EXISTS (SELECT * FROM dbo.FAC_SECTEUR_TVA tv2 WHERE tv2.CdComptabilite=tva.CdComptabilite AND tv2.TauxTVA=tva.TauxTVA AND tv2.DtDebValidite>tva.DtDebValidite AND tv2.DtDebValidite<=art.DtDebValidite)) AS Rq1" & Environment.NewLine &
 "INNER JOIN dbo.FAC_TARIF_ARTICLE ON dbo.FAC_TARIF_ARTICLE.IdTarifArticle = Rq1.IdTarifArticle;")
 
             ' Succeeds only if the update gave every tariff a sector. A row still null makes this
