@@ -240,8 +240,8 @@ Namespace Lordaren.InterServices.Data.Updates
             ' ENTERPRISE_uq. DateCessation takes the later of the legal and economic cessation
             ' dates, with a NULL date counting as 01/01/1800. That literal reads as the same day
             ' under either day-month or month-day DATEFORMAT, and it lies inside the datetime
-            ' range, which starts in 1753. With both dates NULL neither test holds, so
-            ' DateCessation stays NULL. With the legal date NULL and the economic date set, it
+            ' range, which starts in 1753. With both dates NULL, DateCessation stays
+            ' NULL. With the legal date NULL and the economic date set, it
             ' takes the economic date. Actif is 1 only for the label 'Actif' and 0 only for
             ' 'Inactif'. Any other label, NULL included, leaves @Actif NULL, and the NOT NULL
             ' Actif column then rejects the INSERT or UPDATE.
@@ -275,7 +275,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             Environment.NewLine &
                             "    DECLARE @DateCessation datetime;" & Environment.NewLine &
                             "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" & Environment.NewLine &
-                            "    IF (ISNULL(@entdatecessjur_,'01/01/1800')>ISNULL(@entdatecesseco_,'01/01/1800')) SET @DateCessation = @entdatecessjur_;" & Environment.NewLine &
+                            "    IF (ISNULL(@entdatecessjur_,'01/01/1800')>=ISNULL(@entdatecesseco_,'01/01/1800')) SET @DateCessation = @entdatecessjur_;" & Environment.NewLine &
                             Environment.NewLine &
                             "	DECLARE @Actif bit;" & Environment.NewLine &
                             "    IF (@EntStatFicheLibelle='Actif') SET @Actif=1;" & Environment.NewLine &
