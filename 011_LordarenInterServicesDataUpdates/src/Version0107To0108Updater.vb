@@ -38,8 +38,8 @@ Namespace Lordaren.InterServices.Data.Updates
       ' existing permissions. The new @entcodeape_ and @EntCodeApeLibelle parameters have no
       ' defaults, so every caller must now pass them or the call fails. DateCessation takes the
       ' later of the economic and legal cessation dates, with NULL counted as the oldest. If only
-      ' one date is set, that one is used. If both are equal, or both NULL, neither IF fires and
-      ' DateCessation stays NULL. Actif is 1 only for the label 'Actif' and 0 only for 'Inactif'.
+      ' one date is set, that one is used. If both are equal, that date is used, and if both are
+      ' NULL, DateCessation stays NULL. Actif is 1 only for the label 'Actif' and 0 only for 'Inactif'.
       ' Any other label, or NULL, stores NULL. The row is matched on EntId: a missing row is
       ' inserted, and an existing one has every column overwritten, including the creation date
       ' and creator.
@@ -74,7 +74,7 @@ Namespace Lordaren.InterServices.Data.Updates
                              "BEGIN" & Environment.NewLine &
                              Environment.NewLine &
                              "    DECLARE @DateCessation datetime;" & Environment.NewLine &
-                             "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" & Environment.NewLine &
+                             "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>=ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" & Environment.NewLine &
                              "    IF (ISNULL(@entdatecessjur_,'01/01/1800')>ISNULL(@entdatecesseco_,'01/01/1800')) SET @DateCessation = @entdatecessjur_;" & Environment.NewLine &
                              Environment.NewLine &
                              "	DECLARE @Actif bit;" & Environment.NewLine &
