@@ -29,6 +29,9 @@ Namespace Lordaren.InterServices.Data.Updates
                                 Environment.NewLine &
                                 "     /* Desactivation du comptage */" & Environment.NewLine &
                                 "     SET NOCOUNT ON;" & Environment.NewLine &
+                                "     SET XACT_ABORT ON;" & Environment.NewLine &
+                                Environment.NewLine &
+                                "     BEGIN TRANSACTION;" & Environment.NewLine &
                                 Environment.NewLine &
                                 "     /* Effacement complet de la table dbo.TIERS */" & Environment.NewLine &
                                 "     TRUNCATE TABLE dbo.TIERS;" & Environment.NewLine &
@@ -119,6 +122,8 @@ Namespace Lordaren.InterServices.Data.Updates
                                 "     UPDATE dbo.TIERS" & Environment.NewLine &
                                 "     SET CategorieCheptelBovin=NULL" & Environment.NewLine &
                                 "     WHERE RTRIM(CategorieCheptelBovin)=''" & Environment.NewLine &
+                                Environment.NewLine &
+                                "     COMMIT TRANSACTION;" & Environment.NewLine &
                                 Environment.NewLine &
                                 "     /* Activation du comptage */" & Environment.NewLine &
                                 "     SET NOCOUNT OFF;" & Environment.NewLine &
