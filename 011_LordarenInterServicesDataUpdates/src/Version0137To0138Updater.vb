@@ -64,7 +64,7 @@ Namespace Lordaren.InterServices.Data.Updates
         "  LocCateg varchar(16) COLLATE French_CI_AS NULL," & Environment.NewLine &
         "  CategLibelle varchar(250) COLLATE French_CI_AS NULL," & Environment.NewLine &
         "  LocApet varchar(16) COLLATE French_CI_AS NULL," & Environment.NewLine &
-        "  ApetLibelle varchar(16) COLLATE French_CI_AS NULL," & Environment.NewLine &
+        "  ApetLibelle varchar(250) COLLATE French_CI_AS NULL," & Environment.NewLine &
         "  LocDateCreationEtab datetime NULL," & Environment.NewLine &
         "  LocDateCessation datetime NULL," & Environment.NewLine &
         "  LocMotifCessation varchar(16) COLLATE French_CI_AS NULL," & Environment.NewLine &
