@@ -574,6 +574,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "    	 	OctCedex=@LgCedex," + Environment.NewLine +
                     "    	 	OctCodeCedex=@LgCodeCedex," + Environment.NewLine +
                     "    	 	OctCodeCedexLibelle=@LgCodeCedexLibelle," + Environment.NewLine +
+                    "            OctAncienCodeInsee=@LgAncienCodeInsee," + Environment.NewLine +
                     "    	 	Adresse=@Adresse," + Environment.NewLine +
                     "    	 	Commune=@Commune" + Environment.NewLine +
                     "        WHERE ((OctParentId=@LgId) AND (TypeTable=3) AND (TypeAdresse=@TypeAdresse));" + Environment.NewLine + Environment.NewLine +
@@ -610,7 +611,7 @@ Friend NotInheritable Class Version0139To0140Updater
     ' Four parameters are added at the end of the list. Callers that pass arguments by position
     ' must now supply them after @entmodid. DateCessation takes the later of the two cessation
     ' dates, with a NULL date counted as the first of January 1800. When both dates are NULL,
-    ' neither branch fires and DateCessation stays NULL. The sentinel literal has 01 for both day
+    ' DateCessation stays NULL. The sentinel literal has 01 for both day
     ' and month, so it reads the same under either date order. Actif is set only for the labels
     ' "Actif" and "Inactif"; any other label, NULL included, leaves it NULL. Each debit bit is 1
     ' for "Oui" and 0 for "Non" or NULL. Any other label leaves the bit NULL. The COUNT on EntId
@@ -650,7 +651,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "AS" + Environment.NewLine +
                     "BEGIN" + Environment.NewLine + Environment.NewLine +
                     "    DECLARE @DateCessation datetime;" + Environment.NewLine +
-                    "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" + Environment.NewLine +
+                    "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>=ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" + Environment.NewLine +
                     "    IF (ISNULL(@entdatecessjur_,'01/01/1800')>ISNULL(@entdatecesseco_,'01/01/1800')) SET @DateCessation = @entdatecessjur_;" + Environment.NewLine + Environment.NewLine +
                     "	DECLARE @Actif bit;" + Environment.NewLine +
                     "    IF (@EntStatFicheLibelle='Actif') SET @Actif=1;" + Environment.NewLine +
