@@ -27,7 +27,7 @@ Namespace Lordaren.InterServices.Data.Updates
         ''' </summary>
         Private Sub Add_REF_PARAM_RefBoolean()
             EnqueueCreateColumn("dbo", "REF_PARAM", "RefBoolean", "bit", True, False, "0")
-            Enqueue("UPDATE dbo.REF_PARAM SET RefTexte='', RefBoolean=1 WHERE CodeRef='EXP_MUSE_FILL_PX_HT';")
+            Enqueue("UPDATE dbo.REF_PARAM SET RefTexte='', RefBoolean=CASE WHEN LOWER(LTRIM(RTRIM(RefTexte))) IN ('false','0') THEN 0 ELSE 1 END WHERE CodeRef='EXP_MUSE_FILL_PX_HT';")
         End Sub
 #End Region
 
