@@ -192,7 +192,7 @@ Namespace Lordaren.InterServices.Data.Updates
                          "    " & vbTab & "       NULL AS CdOrganisme," & Environment.NewLine &
                          "   " & vbTab & "           NULL AS NumCommande" & Environment.NewLine &
                          vbTab & "    FROM dbo.MVT_DOC_CIRC mvt" & Environment.NewLine &
-                         "        UNION" & Environment.NewLine &
+                         "        UNION ALL" & Environment.NewLine &
                          "        SELECT 2 AS SourceMvt," & Environment.NewLine &
                          "         " & vbTab & "   cde.IdCommande AS UniqueId," & Environment.NewLine &
                          "      " & vbTab & "       'D' AS TypeOperation," & Environment.NewLine &
