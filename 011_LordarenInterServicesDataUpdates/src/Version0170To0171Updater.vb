@@ -294,6 +294,7 @@ Friend NotInheritable Class Version0170To0171Updater
 
     Dim oIdComptabilite, oCodeLogiciel As String
     Dim dtDebValidite, dtFinValidite As Date
+    Dim qualLedgers As New System.Collections.Generic.HashSet(Of String)
 
     For Each r As DataRow In refTb.Rows
       oIdComptabilite = AddQuotes(r("IdComptabilite").ToString())
@@ -307,7 +308,9 @@ Friend NotInheritable Class Version0170To0171Updater
           Enqueue(tSql.ToFormatInvariant(oIdComptabilite, "'LOGI'", oCodeLogiciel, AddQuotes(FormatSqlDate(dtDebValidite)), AddQuotes(FormatSqlDate(2022, 12, 31))))
           ' The QUAL row starts the day after the MUSE row ends, so the two periods neither
           ' overlap nor leave a gap at day precision.
-          Enqueue(tSql.ToFormatInvariant(oIdComptabilite, "'LOGI'", "'QUAL'", AddQuotes(FormatSqlDate(2023, 1, 1)), "NULL"))
+          If qualLedgers.Add(oIdComptabilite) Then
+            Enqueue(tSql.ToFormatInvariant(oIdComptabilite, "'LOGI'", "'QUAL'", AddQuotes(FormatSqlDate(2023, 1, 1)), "NULL"))
+          End If
         Else
           Enqueue(tSql.ToFormatInvariant(oIdComptabilite, "'LOGI'", oCodeLogiciel, AddQuotes(FormatSqlDate(dtDebValidite)), "NULL"))
         End If
