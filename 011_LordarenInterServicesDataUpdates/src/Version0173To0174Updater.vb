@@ -298,7 +298,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             "BEGIN" & Environment.NewLine &
                             Environment.NewLine &
                             "    DECLARE @DateCessation datetime;" & Environment.NewLine &
-                            "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" & Environment.NewLine &
+                            "    IF (ISNULL(@entdatecesseco_,'01/01/1800')>=ISNULL(@entdatecessjur_,'01/01/1800')) SET @DateCessation = @entdatecesseco_;" & Environment.NewLine &
                             "    IF (ISNULL(@entdatecessjur_,'01/01/1800')>ISNULL(@entdatecesseco_,'01/01/1800')) SET @DateCessation = @entdatecessjur_;" & Environment.NewLine &
                             Environment.NewLine &
                             "	DECLARE @Actif bit;" & Environment.NewLine &
