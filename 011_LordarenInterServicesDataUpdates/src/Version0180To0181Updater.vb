@@ -22,7 +22,7 @@ Namespace Lordaren.InterServices.Data.Updates
 
         Protected Overrides Sub FillSqlCommands()
             ' Returns balance rows of fully paid, non-cancelled fee invoices that have no ATM
-            ' bordereau on the invoice or on the payment row, and no ATM transfer on the
+            ' bordereau on the invoice or on any of its payment rows, and no ATM transfer on the
             ' cotisation. The organisme tested is the cotisation's CdOrganismePrest. A
             ' @FilterCdDemFact of 0 or below keeps every request, and NULL returns nothing. Each
             ' invoice is paired with each of its V_FAC_PAIEMENT_BORDEREAU rows, so an invoice with
@@ -45,6 +45,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             "        AND (fa.CdBordereauATM IS NULL)" & Environment.NewLine &
                             "        AND (fa.Annule=0)" & Environment.NewLine &
                             "        AND (pa.CdBordereauATM IS NULL)" & Environment.NewLine &
+                            "        AND NOT EXISTS (SELECT 1 FROM dbo.V_FAC_PAIEMENT_BORDEREAU pa2 WHERE pa2.CdFacture = fa.IdFacture AND pa2.CdBordereauATM IS NOT NULL)" & Environment.NewLine &
                             "        AND (cot.CdComplCotisTrfAtm IS NULL)" & Environment.NewLine &
                             "        AND ((@FilterCdDemFact<=0) OR ((@FilterCdDemFact>0) AND (fa.CdDemandeFact=@FilterCdDemFact))))" & Environment.NewLine &
                             "     ORDER BY fa.NumOrdre ASC;" & Environment.NewLine &
