@@ -112,7 +112,7 @@ Namespace Belterex
             _MyAdresse.SetNom(dRow.Item("Civil").ToString())
             _MyAdresse.SetAdresse1(dRow.Item("Adresse").ToString())
             If (Not dRow.IsNull("Adresse2")) Then
-                _MyAdresse.SetAdresse2(dRow.Item("Adresse").ToString())
+                _MyAdresse.SetAdresse2(dRow.Item("Adresse2").ToString())
             Else
                 _MyAdresse.SetAdresse2(String.Empty)
             End If
