@@ -273,7 +273,7 @@ Namespace Belterex
 
             ' An empty result returns Date.MinValue at once, which EstActifBovin reads as "no
             ' cattle contract".
-            If colls.Count = 0 Then
+            If colls Is Nothing OrElse colls.Count = 0 Then
                 Return Date.MinValue
             End If
 
@@ -307,7 +307,7 @@ Namespace Belterex
             ' Same load as the cattle version; only the pack prefix tested below differs.
             Dim colls As AboNotifElecCollection = LoadActif(chept, dtActif)
 
-            If colls.Count = 0 Then
+            If colls Is Nothing OrElse colls.Count = 0 Then
                 Return Date.MinValue
             End If
 
