@@ -132,7 +132,7 @@ Namespace Belterex
                 _Annee = DirectCast(.ReadObject(), Annee)
                 _Mois = .ReadByte()
                 _AnneeMois = .ReadOptimizedString()
-                _NbMinutes = .ReadOptimizedInt16()
+                _NbMinutes = .ReadOptimizedInt32()
                 _DonneeCorrigee = .ReadBoolean()
                 _UL = DirectCast(.ReadObject(), UniteLaitiere)
             End With
