@@ -83,6 +83,10 @@ Public MustInherit Class BaseBovin
                 Me._TypeRacialPere = .ReadOptimizedString
                 Me._DtPremierVelage = .ReadOptimizedDateTime
                 Me._Genealogie = CType(.ReadObject, BaseGenealogie)
+                Me._Loaded_Lactations = .ReadBoolean()
+                .ReadObject()
+                Me._Loaded_ObservationsLaitieres = .ReadBoolean()
+                .ReadObject()
             End With
         End Sub
 
