@@ -68,7 +68,7 @@ Public MustInherit Class BasePeriodeConduiteCheptel
     Public Overrides ReadOnly Property IdentiteEntiteMetier As String
         Get
             ' The start date is formatted with the current culture's short date pattern.
-            Return Me._NumeroCheptel.ToString & " (" & Me._DtDebut.ToShortDateString & ")"
+            Return If(Me._NumeroCheptel Is Nothing, String.Empty, Me._NumeroCheptel.ToString) & " (" & Me._DtDebut.ToShortDateString & ")"
         End Get
     End Property
 #End Region
