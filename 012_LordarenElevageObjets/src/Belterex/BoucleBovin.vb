@@ -420,7 +420,8 @@ Namespace Belterex
                 If _DtFicSkb = Nothing Then
                     ' The maximum is taken over the whole table, not per herd. DirectCast needs
                     ' the scalar result to be a Date.
-                    _DtFicSkb = DirectCast(Lordaren.Belterex.Data.BelterexDataWorker.NewInstance.ExecuteScalar(System.Data.CommandType.Text, "SELECT MAX(TDaUtil) FROM belterex.SKB;"), Date)
+                    Dim valeur As Object = Lordaren.Belterex.Data.BelterexDataWorker.NewInstance.ExecuteScalar(System.Data.CommandType.Text, "SELECT MAX(TDaUtil) FROM belterex.SKB;")
+                    If valeur IsNot Nothing AndAlso Not Convert.IsDBNull(valeur) Then _DtFicSkb = DirectCast(valeur, Date)
                 End If
                 Return _DtFicSkb
             End Get
