@@ -452,7 +452,7 @@ Namespace Belterex
 
             Dim dataWorker As BelterexDataWorker = BelterexDataWorker.NewInstance()
             ' The animal is passed as the mother, since calvings are looked up with it as the dam.
-            Dim o As Object = dataWorker.ExecuteScalar(CommandType.StoredProcedure, "belterex.sp_getval_BOV_DernierVelage;", _
+            Dim o As Object = dataWorker.ExecuteScalar(CommandType.StoredProcedure, "belterex.sp_getval_BOV_DernierVelage", _
                                                        New SqlParameter("@CpMere", bovin.CodePays), _
                                                        New SqlParameter("@NumMere", bovin.NumeroNational), _
                                                        New SqlParameter("@DtLimite", dtLimite))
