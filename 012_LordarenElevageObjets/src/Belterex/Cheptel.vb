@@ -309,9 +309,9 @@ Public Class Cheptel
                 ' ToShortDateString and follow the current culture. For example, with the holder
                 ' number 12345678 and a French culture, the dates read like
                 ' "01/02/2010-31/12/2015".
-                Return "{0} [FR {1}] - {2} {3} ({4}-{5})".ToFormatInvariant(MyBase.FormattedNumeroTiers, Me.NumeroDetenteurActuel, detenteurCourant.NomComplet, detenteurCourant.Commune, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
+                Return "{0} [FR {1}] - {2} {3} ({4}-{5})".ToFormatInvariant(MyBase.FormattedNumeroTiers, Me.NumeroDetenteurActuel, detenteurCourant?.NomComplet, detenteurCourant?.Commune, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
             Else
-                Return "{0} [FR {1}] - {2} {3} ({4}- Pas de fin)".ToFormatInvariant(MyBase.FormattedNumeroTiers, Me.NumeroDetenteurActuel, detenteurCourant.NomComplet, detenteurCourant.Commune, Me.DateDebutActivite.ToShortDateString)
+                Return "{0} [FR {1}] - {2} {3} ({4}- Pas de fin)".ToFormatInvariant(MyBase.FormattedNumeroTiers, Me.NumeroDetenteurActuel, detenteurCourant?.NomComplet, detenteurCourant?.Commune, Me.DateDebutActivite.ToShortDateString)
             End If
         End Get
     End Property
@@ -908,9 +908,13 @@ Public Class Cheptel
         End If
         ' The stored procedure takes the country code and the number without its header, not the
         ' full identifier.
-        Return CDate(BelterexDataWorker.NewInstance().ExecuteScalar(CommandType.StoredProcedure, "belterex.sp_getmax_MVT_DtSortieCheptel",
+        Dim resultat As Object = BelterexDataWorker.NewInstance().ExecuteScalar(CommandType.StoredProcedure, "belterex.sp_getmax_MVT_DtSortieCheptel",
                                                           New SqlParameter("@CpCheptel", numeroCheptel.CodePays),
-                                                          New SqlParameter("@Cheptel", numeroCheptel.NumeroSansEntete)))
+                                                          New SqlParameter("@Cheptel", numeroCheptel.NumeroSansEntete))
+        If resultat Is Nothing OrElse IsDBNull(resultat) Then
+            Return Nothing
+        End If
+        Return CDate(resultat)
     End Function
 #End Region
 End Class
