@@ -180,10 +180,10 @@ Namespace Belterex
                 ' the current culture's short format; only the surrounding pattern is invariant.
                 If Me.DateFinActivite = Date.MinValue Then
                     Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("{0} [FR {1}] - {2} {3} ({4}- Pas de fin)", _
-                            Me.FormattedNumeroTiers, Me.NumeroDetenteurActuel, det.NomComplet, det.Commune, Me.DateDebutActivite.ToShortDateString)
+                            Me.FormattedNumeroTiers, Me.NumeroDetenteurActuel, det?.NomComplet, det?.Commune, Me.DateDebutActivite.ToShortDateString)
                 Else
                     Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("{0} [FR {1}] - {2} {3} ({4}-{5})", _
-                            Me.FormattedNumeroTiers, Me.NumeroDetenteurActuel, det.NomComplet, det.Commune, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
+                            Me.FormattedNumeroTiers, Me.NumeroDetenteurActuel, det?.NomComplet, det?.Commune, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
                 End If
             End Get
         End Property
@@ -227,7 +227,7 @@ Namespace Belterex
                 ' The holder is loaded again on every read of this and the other label properties;
                 ' unlike DetenteurActuel, nothing is cached here.
                 Dim det As Detenteur = Detenteur.Load(_PaysDetenteurActuel, NumeroDetenteurActuel)
-                Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("FR {0} - {1}", Me.NumeroDetenteurActuel, det.NomComplet)
+                Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("FR {0} - {1}", Me.NumeroDetenteurActuel, det?.NomComplet)
             End Get
         End Property
 
@@ -242,10 +242,10 @@ Namespace Belterex
                 Dim det As Detenteur = Detenteur.Load(_PaysDetenteurActuel, NumeroDetenteurActuel)
                 If Me.DateFinActivite = Date.MinValue Then
                     Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("FR {0} - {1} ({2}- Pas de fin)", _
-                            Me.NumeroDetenteurActuel, det.NomComplet, Me.DateDebutActivite.ToShortDateString)
+                            Me.NumeroDetenteurActuel, det?.NomComplet, Me.DateDebutActivite.ToShortDateString)
                 Else
                     Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("FR {0} - {1} ({2}-{3})", _
-                            Me.NumeroDetenteurActuel, det.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
+                            Me.NumeroDetenteurActuel, det?.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
                 End If
             End Get
         End Property
@@ -259,6 +259,9 @@ Namespace Belterex
         Public Overrides ReadOnly Property LibelleDenominationSeul() As String
             Get
                 Dim det As Detenteur = Detenteur.Load(_PaysDetenteurActuel, NumeroDetenteurActuel)
+                If det Is Nothing Then
+                    Return String.Empty
+                End If
                 Return det.NomComplet
             End Get
         End Property
@@ -274,9 +277,9 @@ Namespace Belterex
                 Dim det As Detenteur = Detenteur.Load(_PaysDetenteurActuel, NumeroDetenteurActuel)
 
                 If Me.DateFinActivite = Date.MinValue Then
-                    Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("{0} ({1}- Pas de fin)", det.NomComplet, Me.DateDebutActivite.ToShortDateString)
+                    Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("{0} ({1}- Pas de fin)", det?.NomComplet, Me.DateDebutActivite.ToShortDateString)
                 Else
-                    Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("{0} ({1}-{2})", det.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
+                    Return GallaTor.Extensions.StringExtensions.ToFormatInvariant("{0} ({1}-{2})", det?.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
                 End If
             End Get
         End Property
