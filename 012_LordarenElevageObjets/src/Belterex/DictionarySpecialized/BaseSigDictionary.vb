@@ -20,6 +20,7 @@ Public MustInherit Class BaseSigDictionary
     ByVal context As Runtime.Serialization.StreamingContext _
     )
         MyBase.New(info, context)
+        Me._Code = info.GetString("Code")
     End Sub
 
     <System.Security.SecurityCritical()> _
@@ -28,6 +29,7 @@ Public MustInherit Class BaseSigDictionary
     ByVal context As Runtime.Serialization.StreamingContext _
     )
         MyBase.GetObjectData(info, context)
+        info.AddValue("Code", Me._Code)
     End Sub
 
     Private Sub LoadFromDatabase()
