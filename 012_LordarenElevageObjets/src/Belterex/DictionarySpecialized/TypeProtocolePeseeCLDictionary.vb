@@ -459,7 +459,9 @@ Namespace Belterex.DictionarySpecialized
                      TypageProtocolePeseeCL.BR9, _
                      TypageProtocolePeseeCL.BR8, _
                      TypageProtocolePeseeCL.BR6, _
-                     TypageProtocolePeseeCL.BR5
+                     TypageProtocolePeseeCL.BR5, _
+                     TypageProtocolePeseeCL.AR6, _
+                     TypageProtocolePeseeCL.AR8
                     Return True
 
                 Case TypageProtocolePeseeCL.NonDefini
@@ -553,10 +555,6 @@ Namespace Belterex.DictionarySpecialized
                     Return False
 
                 Case TypageProtocolePeseeCL.BZ6
-                    Return False
-                Case TypageProtocolePeseeCL.AR6
-                    Return False
-                Case TypageProtocolePeseeCL.AR8
                     Return False
                 Case TypageProtocolePeseeCL.A11Monotraite
                     Return False
