@@ -758,7 +758,7 @@ Namespace Belterex
                 CommandType.StoredProcedure,
                 "belterex.sp_getcol_BOVIDE_MulticritereEcb",
                 New SqlParameter("@TestCheptel", useNumCheptelPassage),
-                New SqlParameter("@Cheptel", numCheptelPassage),
+                New SqlParameter("@Cheptel", If(CObj(numCheptelPassage), DBNull.Value)),
                 New SqlParameter("@TestDtRecherche", useDtInventaire),
                 New SqlParameter("@DtRecherche", If(useDtInventaire, CObj(dtInventaire.Value), DBNull.Value)),
                 New SqlParameter("@TestAgeMinMois", useAgeMinMois),
