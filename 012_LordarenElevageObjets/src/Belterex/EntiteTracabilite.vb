@@ -180,9 +180,9 @@ Namespace Belterex
             ' than looked up on each access.
             Dim l_EspeceDict As DictionarySpecialized.EspeceDictionary = DictionarySpecialized.EspeceDictionary.NewInstance()
             Me._LibEspece = l_EspeceDict.Item(Me._Espece).LibParam
-            ' Nom and Adresse2 are set to empty on null, while Adresse1, CPostal, Commune and
-            ' NomCommune are simply skipped. This leaves what a new SimpleAdresse holds by
-            ' default.
+            ' Nom and Adresse2 are set to empty on null, Commune is reset to Nothing, while
+            ' Adresse1, CPostal and NomCommune are simply skipped. This leaves what a new
+            ' SimpleAdresse holds by default.
             If (Not dRow.IsNull("NomEntite")) Then
                 Me._MyAdresse.SetNom(dRow.Item("NomEntite").ToString())
             Else
@@ -199,7 +199,7 @@ Namespace Belterex
                 Me._MyAdresse.SetAdresse2(String.Empty)
             End If
             If (Not dRow.IsNull("CPostal")) Then Me._MyAdresse.SetCPostal(dRow.Item("CPostal").ToString())
-            If (Not dRow.IsNull("Commune")) Then Me._CommuneINSEE = dRow.Item("Commune").ToString()
+            Me._CommuneINSEE = If(Not dRow.IsNull("Commune"), dRow.Item("Commune").ToString(), Nothing)
             If (Not dRow.IsNull("NomCommune")) Then Me._MyAdresse.SetCommune(dRow.Item("NomCommune").ToString())
 
             ' Periods are loaded eagerly at each fill, one extra query per entity. This must stay
