@@ -391,10 +391,10 @@ Namespace Belterex
                 If String.IsNullOrEmpty(Me._NumRepere) Then
                     numero = String.Empty
                 ElseIf (Me._PaysRepere = "FR") Then
-                    ' Everything from the seventh character of the trimmed number; with a
-                    ' 12-character number this is the last 6 characters. Fewer than 6 characters
+                    ' Everything from the second character of the trimmed number; with a
+                    ' 12-character number this is the last 11 characters. An empty trimmed number
                     ' makes Substring throw.
-                    numero = _NumRepere.Trim.Substring(6)
+                    numero = _NumRepere.Trim.Substring(1)
                 Else
                     numero = String.Empty
                 End If
