@@ -430,11 +430,14 @@ Namespace Belterex
                 ' On regarde si on a déjà lu cette donnée
                 If _DtFicMvt = Nothing Then
                     ' On lit cette donnée
-                    _DtFicMvt = DirectCast(BelterexDataWorker.NewInstance().ExecuteScalar(CommandType.Text, "SELECT MAX(TDNais) FROM belterex.MVT;"), DateTime)
+                    Dim resultat As Object = BelterexDataWorker.NewInstance().ExecuteScalar(CommandType.Text, "SELECT MAX(TDNais) FROM belterex.MVT;")
+                    If Not IsDBNull(resultat) Then
+                        _DtFicMvt = DirectCast(resultat, DateTime)
+                    End If
                 End If
                 ' The value is shared by all instances and is queried only while it still equals
                 ' the default Date. After the first read it stays fixed for the life of the
-                ' process. A result of DBNull, as on an empty table, fails the DirectCast. Two
+                ' process. A result of DBNull, as on an empty table, leaves the default Date. Two
                 ' threads reading at the same moment may both run the query.
                 Return _DtFicMvt
             End Get
