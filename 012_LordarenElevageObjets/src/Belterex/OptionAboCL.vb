@@ -15,7 +15,7 @@ Namespace Belterex
 <Serializable()> _
 Public NotInheritable Class OptionAboCL
     Inherits BaseObjetSig
-    Implements ICopyable(Of PeriodeProduction)
+    Implements ICopyable(Of OptionAboCL)
 
 #Region " Sous-objets "
 
@@ -113,8 +113,8 @@ Public NotInheritable Class OptionAboCL
 
 #Region " ICopyable "
 
-    Public Shadows Function Copy() As PeriodeProduction Implements ICopyable(Of PeriodeProduction).Copy
-        Return DirectCast(CObj(Me.CopyCore), PeriodeProduction)
+    Public Shadows Function Copy() As OptionAboCL Implements ICopyable(Of OptionAboCL).Copy
+        Return DirectCast(CObj(Me.CopyCore), OptionAboCL)
     End Function
 
 #End Region
