@@ -142,7 +142,11 @@ Namespace Belterex
       End Sub
 
       Public Overloads Shared Function Load(codeRef As String) As RefBelterexDiversDictionary
-        Return New RefBelterexDiversDictionary(RefBelterexDiversCollection.Load(codeRef))
+        Dim col As RefBelterexDiversCollection = RefBelterexDiversCollection.Load(codeRef)
+        If col Is Nothing Then
+          Return Nothing
+        End If
+        Return New RefBelterexDiversDictionary(col)
       End Function
     End Class
 
