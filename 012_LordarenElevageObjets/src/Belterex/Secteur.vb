@@ -274,7 +274,7 @@ Namespace Belterex
         End Property
         Public ReadOnly Property Mail() As String Implements GallaTor.Objets.Core.ISimpleAdresse.Mail
             Get
-                Return Me._MyAdresse.Mail
+                Return Me._Courriel
             End Get
         End Property
         Public ReadOnly Property AdresseCompleteFormatted() As String Implements GallaTor.Objets.Core.ISimpleAdresse.AdresseCompleteFormatted
