@@ -670,7 +670,7 @@ Rollback:
                     result = _SQLServ.ExecuteNonQuery(CommandType.StoredProcedure, tbl.ProcDebut.Trim, 3600)
                     dureeProc.Stop()
                     If result.Success Then
-                        MessageLogger.Logger(LogMode.Summary, "[OK -> Durée : {0}, Nb Enr. : {1}]", dureeProc.Elapsed.ToDurationString, nbEnrTotal)
+                        MessageLogger.Logger(LogMode.Summary, "[OK -> Durée : {0}, Nb Enr. : {1}]", dureeProc.Elapsed.ToDurationString, result.NbRecords)
                     Else
                         UserMessage.MessageCritical("Erreur de mise à jour d'une table !", "Echec lors de l'execution de la procédure stockée <{0}>", tbl.ProcDebut.Trim)
                         GoTo Rollback
@@ -1569,16 +1569,19 @@ eject:
 
         Using fileReader As New System.IO.StreamReader(fileName)
             Dim currentLine As Integer = 0
+            Dim inLiteral As Boolean = False
 
             OnLotSqlProcessStarted(EventArgs.Empty)
 
             While Not fileReader.EndOfStream
-                fileReader.ReadLine()
-                currentLine += 1
+                Dim line As String = fileReader.ReadLine()
+                ' A line with an odd number of quotes opens or closes a string literal.
+                If (line.Length - line.Replace("'", String.Empty).Length) Mod 2 = 1 Then inLiteral = Not inLiteral
+                If Not inLiteral Then currentLine += 1
 
                 ' With _NbEnrParLot at zero or below this never matches, because currentLine is at
                 ' least 1 here. The whole file then becomes one batch and the count stays 0.
-                If currentLine = _NbEnrParLot Then
+                If Not inLiteral AndAlso currentLine = _NbEnrParLot Then
                     tasksTotal += 1
                     currentLine = 0
                 End If
@@ -1589,13 +1592,17 @@ eject:
         Using fileReader As New System.IO.StreamReader(fileName)
 
             Dim currentLine As Integer = 0
+            Dim inLiteral As Boolean = False
 
             While Not fileReader.EndOfStream
 
-                sql.AppendLine(fileReader.ReadLine())
-                currentLine += 1
+                Dim line As String = fileReader.ReadLine()
+                sql.AppendLine(line)
+                ' A line with an odd number of quotes opens or closes a string literal.
+                If (line.Length - line.Replace("'", String.Empty).Length) Mod 2 = 1 Then inLiteral = Not inLiteral
+                If Not inLiteral Then currentLine += 1
 
-                If currentLine = _NbEnrParLot Then
+                If Not inLiteral AndAlso currentLine = _NbEnrParLot Then
 
                     If ExecuteLotToDatabase(sql) = -1 Then GoTo Rollback
 
