@@ -103,8 +103,8 @@ Public NotInheritable Class Element
         With reader
             _TypePanel = CType(.ReadOptimizedInt32(), TypePanel)
             _Titre = .ReadOptimizedString
-            _NumColonne = .ReadByte
-            _NumLigne = .ReadByte
+            _NumColonne = CByte(.ReadOptimizedInt16())
+            _NumLigne = CByte(.ReadOptimizedInt16())
             _Description = .ReadOptimizedString()
             _SpGlobaleDebut = .ReadOptimizedString()
             _DtMajOK = .ReadOptimizedDateTime()
