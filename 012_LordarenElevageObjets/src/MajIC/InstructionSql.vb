@@ -174,6 +174,7 @@ Namespace MajIC
                 If (Not Object.Equals(_CdTable, value)) Then
                     OnPropertyChanging("CodeTable")
                     _CdTable = value
+                    _Loaded_Table = False
                     OnPropertyChanged("CodeTable")
                 End If
             End Set
@@ -382,8 +383,8 @@ Namespace MajIC
         ''' <summary>Chargement différé de la Table liée</summary>
         Private Sub LoadRelatedTable()
             If (Not _Loaded_Table) Then
-                ' The cache is keyed by the flag, not by the code. Setting CodeTable afterwards
-                ' does not reset it, so Table keeps the earlier result.
+                ' The cache is keyed by the flag, not by the code. Setting CodeTable to a new
+                ' value resets it, so Table reloads for the new code.
                 _Table = Table.Load(_CdTable)
                 ' When no table is found the flag stays False, so the next access queries again.
                 If (Not _Table Is Nothing) Then
