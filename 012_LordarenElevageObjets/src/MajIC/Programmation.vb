@@ -142,6 +142,8 @@ Namespace MajIC
                 If (Not Object.Equals(_CdElement, value)) Then
                     OnPropertyChanging("CodeElement")
                     _CdElement = value
+                    _Element = Nothing
+                    _Loaded_Element = False
                     OnPropertyChanged("CodeElement")
                 End If
             End Set
@@ -191,8 +193,8 @@ Namespace MajIC
         ''' <summary>Chargement différé de l'Element lié</summary>
         Private Sub LoadRelatedElement()
             If (Not _Loaded_Element) Then
-                ' The cache is keyed by the flag, so setting CodeElement later does not refresh
-                ' Element. When nothing is found the flag stays False and the next access queries
+                ' The cache is keyed by the flag, which setting CodeElement clears so Element is
+                ' refreshed. When nothing is found the flag stays False and the next access queries
                 ' again.
                 _Element = Element.Load(_CdElement)
                 If (Not _Element Is Nothing) Then
