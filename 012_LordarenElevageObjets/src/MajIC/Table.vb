@@ -500,6 +500,7 @@ Namespace MajIC
                 If Not Object.Equals(_CdElement, Value) Then
                     OnPropertyChanging("CodeElement")
                     _CdElement = Value
+                    _Loaded_Element = False
                     OnPropertyChanged("CodeElement")
                 End If
             End Set
