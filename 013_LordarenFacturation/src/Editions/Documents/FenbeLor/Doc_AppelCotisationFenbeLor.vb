@@ -283,7 +283,7 @@ Namespace Editions.Documents.FenbeLor
                             If String.IsNullOrEmpty(art.Observations) Then
                                 e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + nbLignes, 2, art.TarifArticleLibelle)
                             Else
-                                e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + nbLignes, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+                                e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + nbLignes, 2, ("{0}" & Environment.NewLine & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
                             End If
 
                             e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + nbLignes, 3, art.TarifArticleMontantUnitHT.ToCurrencyString)
