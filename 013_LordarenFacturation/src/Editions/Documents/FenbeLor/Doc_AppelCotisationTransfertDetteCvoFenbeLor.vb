@@ -202,7 +202,7 @@ Friend NotInheritable Class Doc_AppelCotisationTransfertDetteCvoFenbeLor
                                                  2 + indexLigne, 2, cotisArticle.TarifArticleLibelle)
                      Else
                         .TableauSetValeurCellule("Tableau_Articles",
-                                                 2 + indexLigne, 2, "{0}\n({1})".ToFormatInvariant(cotisArticle.TarifArticleLibelle, cotisArticle.Observations))
+                                                 2 + indexLigne, 2, ("{0}" & vbCr & "({1})").ToFormatInvariant(cotisArticle.TarifArticleLibelle, cotisArticle.Observations))
                      End If
                      ' [3] : Montant unitaire.
                      .TableauSetValeurCellule("Tableau_Articles",
