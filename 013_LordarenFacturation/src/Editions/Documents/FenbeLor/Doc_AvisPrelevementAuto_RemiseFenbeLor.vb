@@ -186,7 +186,7 @@ Namespace Editions.Documents.FenbeLor
           If String.IsNullOrEmpty(art.Observations) Or fact.CodeCategoriePrestation = "CLAIT" Then
             .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 2, art.TarifArticleLibelle)
           Else
-            .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+            .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
           End If
           .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 3, art.MontantUnitBrutHT.ToCurrencyString(2))
           ' The unit total is shown with 3 decimals while the other amounts use 2.
@@ -351,7 +351,7 @@ Namespace Editions.Documents.FenbeLor
           If String.IsNullOrEmpty(art.Observations) Or fact.CodeCategoriePrestation = "CLAIT" Then
             .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 2, art.TarifArticleLibelle)
           Else
-            .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+            .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
           End If
           .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 3, art.MontantUnitBrutHT.ToCurrencyString(2))
           .TableauSetValeurCellule("Tableau_Articles", 2 + curLig, 4, art.MontantUnitTotalHT.ToCurrencyString(3))
