@@ -186,7 +186,7 @@ Namespace Editions.Documents.FenbeLor
                     If (String.IsNullOrEmpty(article.Observations) Or avis.CodeCategoriePrestation = "CLAIT") Then
                         Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 2, article.TarifArticleLibelle)
                     Else
-                        Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 2, String.Format(CultureInfo.InvariantCulture, "{0}\n({1})", article.TarifArticleLibelle, article.Observations))
+                        Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 2, String.Format(CultureInfo.InvariantCulture, "{0}" & vbLf & "({1})", article.TarifArticleLibelle, article.Observations))
                     End If
                     Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 4, article.Net.HT.ToCurrencyString(2))
@@ -347,7 +347,7 @@ Namespace Editions.Documents.FenbeLor
                     If (String.IsNullOrEmpty(article.Observations) Or avis.CodeCategoriePrestation = "CLAIT") Then
                         Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 2, article.TarifArticleLibelle)
                     Else
-                        Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 2, String.Format(CultureInfo.InvariantCulture, "{0}\n({1})", article.TarifArticleLibelle, article.Observations))
+                        Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 2, String.Format(CultureInfo.InvariantCulture, "{0}" & vbLf & "({1})", article.TarifArticleLibelle, article.Observations))
                     End If
                     Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     Call .TableauSetValeurCellule("Tableau_Articles", 2 + index, 4, article.Net.HT.ToCurrencyString(2))
