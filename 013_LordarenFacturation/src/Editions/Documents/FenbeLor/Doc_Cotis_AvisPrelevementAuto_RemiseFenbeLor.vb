@@ -210,7 +210,7 @@ Friend NotInheritable Class Doc_Cotis_AvisPrelevementAuto_RemiseFenbeLor
                 If String.IsNullOrEmpty(art.Observations) = True Or avis.CodeCategoriePrestation = "CLAIT" Then
                     e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, art.TarifArticleLibelle)
                 Else
-                    e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+                    e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
                 End If
                 e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, art.MontantUnitBrutHT.ToCurrencyString(2))
                 ' The unit total uses 3 decimals while the other amounts use 2.
@@ -387,7 +387,7 @@ Friend NotInheritable Class Doc_Cotis_AvisPrelevementAuto_RemiseFenbeLor
                 If String.IsNullOrEmpty(art.Observations) = True Or avis.CodeCategoriePrestation = "CLAIT" Then
                     e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, art.TarifArticleLibelle)
                 Else
-                    e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+                    e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
                 End If
                 e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, art.MontantUnitBrutHT.ToCurrencyString(2))
                 e.Document.TableauSetValeurCellule("Tableau_Articles", 2 + i, 4, art.MontantUnitTotalHT.ToCurrencyString(3))
