@@ -83,7 +83,7 @@ Namespace Editions.Documents.FenbeLor
 
                 Dim DemFact As Objets.DemandeFacturation = Facture.DemandeFacturation
 
-                If (Commande Is Nothing) Then
+                If (DemFact Is Nothing) Then
                     .FormFieldSetValue("NumDemFact", " - ")     ' Numéro Demande de facturation
                     .FormFieldSetValue("DtDemFact", "--/--/----") ' Date validation de la Demande de facturation
                 Else
@@ -141,7 +141,7 @@ Namespace Editions.Documents.FenbeLor
                     If String.IsNullOrEmpty(Article.Observations) Or Facture.CodeCategoriePrestation = "CLAIT" Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, Article.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(Article.TarifArticleLibelle, Article.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & vbCrLf & "({1})").ToFormatInvariant(Article.TarifArticleLibelle, Article.Observations))
                     End If
 
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, Article.TarifArticleMontantUnitHT.ToCurrencyString)
