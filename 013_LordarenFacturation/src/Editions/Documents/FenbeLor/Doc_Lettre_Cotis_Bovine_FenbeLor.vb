@@ -225,7 +225,7 @@ Namespace Editions.Documents.FenbeLor
             ' field when the queue is drained below.
             phrases = New Queue(Of String)
             If prevEdit IsNot Nothing Then
-                phrases.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2012.".ToFormatInvariant(idTxMin))
+                phrases.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2012.").ToFormatInvariant(idTxMin))
                 phrases.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2012 (01/01 au 31/12).")
                 phrases.Enqueue("Depuis 2011, nous vous proposons de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au " + numTel + ".")
                 idTxMin += 1
@@ -252,7 +252,7 @@ Namespace Editions.Documents.FenbeLor
                     ' at least 100. Below that, no paragraph is added and the numbering does not
                     ' advance.
                     If fact.Net.Ttc >= 100 Then
-                        phrases.Enqueue("{0}.\tUn nouveau mode de paiement : le prélèvement automatique.".ToFormatInvariant(idTxMin))
+                        phrases.Enqueue(("{0}." & vbTab & "Un nouveau mode de paiement : le prélèvement automatique.").ToFormatInvariant(idTxMin))
                         phrases.Enqueue("Pour payer cette cotisation, nous vous proposons depuis 2010 de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
                         ' The reply deadline is one week before the payment deadline. For example,
                         ' a payment deadline of 31/03 is printed as 24/03.
@@ -260,7 +260,7 @@ Namespace Editions.Documents.FenbeLor
                         idTxMin += 1
                     End If
                 Else
-                    phrases.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(idTxMin))
+                    phrases.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(idTxMin))
                     phrases.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Société Exemple.")
                     phrases.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.02.03.04.05 avant le {0}.".ToFormatInvariant(fact.DateLimitePaiement.AddDays(-7).ToShortDateString))
                     idTxMin += 1
@@ -269,7 +269,7 @@ Namespace Editions.Documents.FenbeLor
 
             ' This is the last paragraph queued, so the counter is not advanced after it.
             If model.AvecFactBouclesN10 Or model.AvecFactBouclesR2Elec Then
-                phrases.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2012.".ToFormatInvariant(idTxMin))
+                phrases.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2012.").ToFormatInvariant(idTxMin))
                 phrases.Enqueue("Comme prévu, l'appel de cotisation 2013 comporte cette année la refacturation du surcoût des boucles éléctroniques que vous avez commandé en 2012.")
                 phrases.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2012.")
             End If
@@ -451,7 +451,7 @@ Namespace Editions.Documents.FenbeLor
             ' The dashboard paragraph is only added for cotisations created in January to March
             ' that have not already been edited.
             If Not isEditioned And model.DateCreation.Month <= 3 Then
-                phrases.Enqueue("{0}.\tVotre tableau de bord I.P.G pour l’année 2013.".ToFormatInvariant(minIdPhaseTx))
+                phrases.Enqueue(("{0}." & vbTab & "Votre tableau de bord I.P.G pour l’année 2013.").ToFormatInvariant(minIdPhaseTx))
                 phrases.Enqueue("Ce document reprend les principaux critères qualité I.P.G calculés pour votre cheptel.")
                 phrases.Enqueue("Nous vous rappelons qu’une identification déficiente peut avoir des conséquences financières importantes dans le cadre de la conditionnalité des aides PAC, en cas de contrôle.")
                 minIdPhaseTx += 1
@@ -459,7 +459,7 @@ Namespace Editions.Documents.FenbeLor
             ' The herd-book paragraph needs both an edition for the previous year and no earlier
             ' edition with the model code checked above.
             If prevEdit IsNot Nothing And Not isEditioned Then
-                phrases.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2013.".ToFormatInvariant(minIdPhaseTx))
+                phrases.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2013.").ToFormatInvariant(minIdPhaseTx))
                 phrases.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2013 (01/01 au 31/12).")
                 phrases.Enqueue("Depuis 2011, nous vous proposons de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au " + numTel + ".")
                 minIdPhaseTx += 1
@@ -482,13 +482,13 @@ Namespace Editions.Documents.FenbeLor
                 End If
                 If IPGOk Then
                     If fact.Net.Ttc >= 100 Then
-                        phrases.Enqueue("{0}.\tUn nouveau mode de paiement : le prélèvement automatique.".ToFormatInvariant(minIdPhaseTx))
+                        phrases.Enqueue(("{0}." & vbTab & "Un nouveau mode de paiement : le prélèvement automatique.").ToFormatInvariant(minIdPhaseTx))
                         phrases.Enqueue("Pour payer cette cotisation, nous vous proposons depuis 2010 de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
                         phrases.Enqueue("Si vous êtes intéressé, vous pouvez nous contacter au 01.02.03.04.05 avant le {0}. Vous recevrez ensuite les documents nécessaires à la mise en place de ce prélèvement automatique.".ToFormatInvariant(fact.DateLimitePaiement.AddDays(-7).ToShortDateString))
                         minIdPhaseTx += 1
                     End If
                 Else
-                    phrases.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(minIdPhaseTx))
+                    phrases.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(minIdPhaseTx))
                     phrases.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Société Exemple.")
                     phrases.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.02.03.04.05 avant le {0}.".ToFormatInvariant(fact.DateLimitePaiement.AddDays(-7).ToShortDateString))
                     minIdPhaseTx += 1
@@ -496,7 +496,7 @@ Namespace Editions.Documents.FenbeLor
             End If
 
             If model.AvecFactBouclesN10 Or model.AvecFactBouclesR2Elec Then
-                phrases.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2013.".ToFormatInvariant(minIdPhaseTx))
+                phrases.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2013.").ToFormatInvariant(minIdPhaseTx))
                 phrases.Enqueue("Comme prévu, l'appel de cotisation 2014 comporte cette année la refacturation du surcoût des boucles éléctroniques que vous avez commandé en 2013.")
                 phrases.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2013.")
             End If
@@ -659,12 +659,12 @@ Namespace Editions.Documents.FenbeLor
             phrases = New Queue(Of String)
             ' Unlike 2014, the dashboard paragraph is added with no condition on earlier editions
             ' or on the creation month.
-            phrases.Enqueue("{0}.\tVotre tableau de bord I.P.G pour l’année 2014.".ToFormatInvariant(minIdPhaseTx))
+            phrases.Enqueue(("{0}." & vbTab & "Votre tableau de bord I.P.G pour l’année 2014.").ToFormatInvariant(minIdPhaseTx))
             phrases.Enqueue("Ce document reprend les principaux critères qualité I.P.G calculés pour votre cheptel.")
             phrases.Enqueue("Nous vous rappelons qu’une identification déficiente peut avoir des conséquences financières importantes dans le cadre de la conditionnalité des aides PAC, en cas de contrôle.")
             minIdPhaseTx += 1
             If prevEdit IsNot Nothing Then
-                phrases.Enqueue("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2014.".ToFormatInvariant(minIdPhaseTx))
+                phrases.Enqueue(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2014.").ToFormatInvariant(minIdPhaseTx))
                 phrases.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour l'année 2014 (01/01 au 31/12).")
                 phrases.Enqueue("Depuis 2011, nous vous proposons de vous envoyer ces documents à un autre moment de l'année, en fonction de vos besoins, en particulier comptables. Si vous êtes intéressé, merci de nous contacter au 01.02.03.04.05.")
                 minIdPhaseTx += 1
@@ -684,13 +684,13 @@ Namespace Editions.Documents.FenbeLor
                 End If
                 If IPGOk Then
                     If fact.Net.Ttc >= 100 Then
-                        phrases.Enqueue("{0}.\tUn nouveau mode de paiement : le prélèvement automatique.".ToFormatInvariant(minIdPhaseTx))
+                        phrases.Enqueue(("{0}." & vbTab & "Un nouveau mode de paiement : le prélèvement automatique.").ToFormatInvariant(minIdPhaseTx))
                         phrases.Enqueue("Pour payer cette cotisation, nous vous proposons depuis 2010 de souscrire au prélèvement automatique et de bénéficier d'une remise de 3 % sur cette somme.")
                         phrases.Enqueue("Si vous êtes intéressé, vous pouvez nous contacter au 01.02.03.04.05 avant le {0}. Vous recevrez ensuite les documents nécessaires à la mise en place de ce prélèvement automatique.".ToFormatInvariant(fact.DateLimitePaiement.AddDays(-7).ToShortDateString))
                         minIdPhaseTx += 1
                     End If
                 Else
-                    phrases.Enqueue("{0}.\tPayer cette cotisation par prélèvement automatique, c'est encore possible !".ToFormatInvariant(minIdPhaseTx))
+                    phrases.Enqueue(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est encore possible !").ToFormatInvariant(minIdPhaseTx))
                     phrases.Enqueue("Vous avez souscrit au prélèvement automatique pour d'autres prestations de la Société Exemple.")
                     phrases.Enqueue("Si vous souhaitez inclure la cotisation I.P.G à votre autorisation de prélèvement et bénéficier de la remise de 3 %, vous pouvez nous contacter au 01.02.03.04.05 avant le {0}.".ToFormatInvariant(fact.DateLimitePaiement.AddDays(-7).ToShortDateString))
                     minIdPhaseTx += 1
@@ -698,7 +698,7 @@ Namespace Editions.Documents.FenbeLor
             End If
 
             If model.AvecFactBouclesN10 Or model.AvecFactBouclesR2Elec Then
-                phrases.Enqueue("{0}.\tLa liste des boucles électroniques commandées en 2014.".ToFormatInvariant(minIdPhaseTx))
+                phrases.Enqueue(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2014.").ToFormatInvariant(minIdPhaseTx))
                 phrases.Enqueue("Comme prévu, l'appel de cotisation 2015 comporte cette année la refacturation du surcoût des boucles éléctroniques que vous avez commandé en 2014.")
                 phrases.Enqueue("Vous trouverez ci-joint une liste détaillant l'ensemble des boucles qui vous sont refacturées au titre de 2014.")
             End If
