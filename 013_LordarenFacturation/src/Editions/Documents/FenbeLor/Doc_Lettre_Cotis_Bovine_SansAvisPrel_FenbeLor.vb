@@ -138,7 +138,7 @@ Friend NotInheritable Class Doc_Lettre_Cotis_Bovine_SansAvisPrel_FenbeLor
 				Dim queue As New Queue(Of String)
 				If histoBovin IsNot Nothing Then
 					queue.Enqueue(
-						"{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2013.".ToFormatInvariant(pos))
+						("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2013.").ToFormatInvariant(pos))
 					queue.Enqueue("Le livre des bovins et le récapitualitif fiscal vous sont envoyés par défaut pour " & _
 							"l'année 2013 (01/01 au 31/12).")
 					queue.Enqueue( _
@@ -150,7 +150,7 @@ Friend NotInheritable Class Doc_Lettre_Cotis_Bovine_SansAvisPrel_FenbeLor
 				End If
 
 				If dpt = 68 Then
-					queue.Enqueue("{0}.\tUne information concernant la réorganisation du service identification.".ToFormatInvariant(pos))
+					queue.Enqueue(("{0}." & vbTab & "Une information concernant la réorganisation du service identification.").ToFormatInvariant(pos))
 					queue.Enqueue("A partir du 10/02/2014, le service identification s'est réorganisé et de nouveaux interlocuteurs sont à votre dispositon.")
 					queue.Enqueue("Le courrier ci-joint vous précise tous les détails de cette réorganisation. Merci d'en prendre bonne note.")
 
@@ -158,7 +158,7 @@ Friend NotInheritable Class Doc_Lettre_Cotis_Bovine_SansAvisPrel_FenbeLor
 				End If
 
 				If Not c.AdherantNotificationElectronique Then
-					queue.Enqueue("{0}.\tUne information concernant la notification électronique.".ToFormatInvariant(pos))
+					queue.Enqueue(("{0}." & vbTab & "Une information concernant la notification électronique.").ToFormatInvariant(pos))
 					queue.Enqueue("A partir du 01/01/2014, l'accès à la notification électronique est inclus dans la cotisation bovine.")
 					queue.Enqueue("Nous vous invitons à nous contacter si vous êtes intéressé par ce service.")
 				End If
