@@ -232,9 +232,10 @@ Namespace Editions.Documents.FenbeLor
             ' Built from the raw NumeroTiers, not from the formatted number printed on the letter.
             Dim idCheptel As New IdentifiantCheptel(facture.NumeroTiers)
             With e.Document
-                ' The rendering establishment is looked up for today's date, in Historique mode as
-                ' well.
-                Dim equarissage As EquarissageCommune = EquarissageCommune.Load(idCheptel, Date.Now)
+                ' The rendering establishment is looked up for today's date, or for the original
+                ' edition date in Historique mode.
+                Dim dateEquarissage As Date = If(e.ModeEdition = ModeEditionDocument.Historique, e.EditHistoView.DateHeureEdition, Date.Now)
+                Dim equarissage As EquarissageCommune = EquarissageCommune.Load(idCheptel, dateEquarissage)
                 .FormFieldSetValue("InfoMiseSousPli", equarissage.NomEtablissementEquarissage)
                 ' Date d'édition
                 If e.ModeEdition = ModeEditionDocument.Historique Then
