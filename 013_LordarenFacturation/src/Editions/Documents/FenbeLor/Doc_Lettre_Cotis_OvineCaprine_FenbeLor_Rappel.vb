@@ -79,7 +79,7 @@ Namespace Editions.Documents.FenbeLor
             ' Entité de données pour laquelle est généré le document
             Dim cotis As Cotisation = e.DataEntity
             Dim facture As Facture = cotis.Facture
-            Dim adresse As IAdresse = cotis.Tiers.AdresseCourrier
+            Dim adresse As IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, IAdresse))
             Dim numeroTiers As String = facture.Tiers.FormattedNumeroTiers
             ' Date d'édition
             If facture.EditionAppelCotisation Is Nothing Then
