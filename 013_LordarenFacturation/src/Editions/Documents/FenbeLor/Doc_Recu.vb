@@ -133,7 +133,7 @@ Namespace Editions.Documents.FenbeLor
                     If String.IsNullOrEmpty(a.Observations) Or dataEntity.CodeCategoriePrestation = "CLAIT" Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + compteur, 2, a.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + compteur, 2, "{0}\n({1})".ToFormatInvariant(a.TarifArticleLibelle, a.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + compteur, 2, ("{0}" & vbCr & "({1})").ToFormatInvariant(a.TarifArticleLibelle, a.Observations))
                     End If
                     .TableauSetValeurCellule("Tableau_Articles", 2 + compteur, 3, a.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     .TableauSetValeurCellule("Tableau_Articles", 2 + compteur, 4, a.Net.HT.ToCurrencyString(2))
