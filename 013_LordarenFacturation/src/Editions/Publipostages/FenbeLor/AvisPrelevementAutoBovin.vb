@@ -27,10 +27,10 @@ Namespace Editions.Publipostages.FenbeLor
     Protected Overloads Overrides Function CheckElementValidity(entity As Facture) As Boolean
         If entity Is Nothing Then Throw New ArgumentNullException("entity")
 
-        ' An invoice is rejected only when both conditions hold, so one with an empty TypeSpecial
-        ' passes whatever its category. And does not short-circuit, so both sides are evaluated.
+        ' An invoice is rejected when either condition holds, so only a bovine invoice with an
+        ' empty TypeSpecial passes. OrElse short-circuits, so the second side may not be evaluated.
         If entity.Prestation.CodeCategorie <> "IPGBO" _
-        And Not String.IsNullOrEmpty(entity.Prestation.TypeSpecial) Then
+        OrElse Not String.IsNullOrEmpty(entity.Prestation.TypeSpecial) Then
                 Return False
             End If
 
