@@ -66,7 +66,7 @@ Namespace Editions.Publipostages.FenbeLor
             If Not entity.HasComplementCotisation Then Return False
             If Not entity.HasCvoRetiree Then Return False
             ' Si campagne inférieur à 2010 et facture avec cvo, on n'imprime la lettre d'abandon cvo que s'il y a un titre p. avant 2010
-            If entity.Campagne <= 2010 AndAlso entity.HasCvo AndAlso Not (entity.HasTitre And entity.AnneeTitre = 2009) Then Return False
+            If entity.Campagne < 2010 AndAlso entity.HasCvo AndAlso Not (entity.HasTitre And entity.AnneeTitre = 2009) Then Return False
 
             ' The year is compared through Notation2Chiffres only.
             If entity.Annee.Notation2Chiffres <> Me.Annee.Notation2Chiffres Then Return False
