@@ -380,8 +380,8 @@ Namespace Objets.Extractions.FenbeLor
                 _SansPesee = .ReadBoolean()
                 _TypeProtocoleCalcule = DirectCast(.ReadObject(), TypageProtocolePeseeCL)
                 _TypeProtocoleFacture = DirectCast(.ReadObject(), TypageProtocolePeseeCL)
-                _NbConseilCalcule = .ReadOptimizedDecimal()
-                _NbConseilFacture = .ReadOptimizedDecimal()
+                _NbConseilCalcule = DirectCast(.ReadObject(), Decimal)
+                _NbConseilFacture = DirectCast(.ReadObject(), Decimal)
                 _TypeConseilCalcule = DirectCast(.ReadObject(), TypageConseilCL)
                 _TypeConseilFacture = DirectCast(.ReadObject(), TypageConseilCL)
                 _SubventionFamCalcule = DirectCast(.ReadObject(), TypeSubventionFam)
@@ -391,7 +391,7 @@ Namespace Objets.Extractions.FenbeLor
                 ' Read through the property, in the same position as it was written.
                 Commentaire = .ReadOptimizedString()
                 _CetomirFinPeriode = DirectCast(.ReadObject(), OptionAboCL)
-                _AvecCetomir = .ReadBoolean()
+                _AvecCetomir = DirectCast(.ReadObject(), Boolean)
             End With
         End Sub
 #End Region
@@ -559,11 +559,12 @@ Namespace Objets.Extractions.FenbeLor
             End If
 
             ' Autorisation de prélèvement ouverte mais qui ne correspond pas au détenteur actif du cheptel (on teste que l'adhésion est valide en fin de période)
-            Dim resExist As Integer = Lordaren.Facturation.Objets.AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), _CatPrest, _DtFinPeriode, True)
+            Dim catPrest As CategoriePrestation = If(_CatPrest, CategoriePrestation.GetCategoriePrestation(Organisme.GetOrganisme(FenbeLorGlobals.ServiceElevageCara), "CLAIT"))
+            Dim resExist As Integer = Lordaren.Facturation.Objets.AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), catPrest, _DtFinPeriode, True)
             ' resExist counts authorisations for the herd number and tiers type alone, while
             ' resValide uses the full herd identifier with its current holder. A non-zero first
             ' count with a zero second count means the authorisation belongs to another holder.
-            Dim resValide As Integer = Lordaren.Facturation.Objets.AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, _CatPrest, _DtFinPeriode, True)
+            Dim resValide As Integer = Lordaren.Facturation.Objets.AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, catPrest, _DtFinPeriode, True)
             If (resExist <> 0) And (resValide = 0) Then
                 _Errors.Add(12, "Le cheptel '{0}' a une autorisation de prélèvement active pour le contrôle laitier, mais elle ne correspond pas au détenteur 'FR {1}' actif sur ce cheptel en fin de période. Par précaution, la prestation à facturer est initialisée en mode 'Facture'. Il faut corriger l'autorisation de prélèvement enregistrée et relancer la recherche pour repasser en mode 'Prélèvement'.", _Cheptel.FormattedNumeroTiers, _Cheptel.NumeroCheptel.NumeroDetenteur)
             End If
@@ -883,8 +884,8 @@ Namespace Objets.Extractions.FenbeLor
         ''' <remarks></remarks>
         Public ReadOnly Property NombrePassages() As Integer
             Get
-                If _Contrats IsNot Nothing Then
-                    Return _Contrats.Count
+                If _Passages IsNot Nothing Then
+                    Return _Passages.Count
                 End If
                 Return 0
             End Get
