@@ -25,7 +25,7 @@ Public NotInheritable Class BonInterventionsBovinsFenbeLor
 
     ''' <summary>
     ''' A third party that is not a Cheptel skips the species check. When "B" has no active period,
-    ''' the user's answer is returned directly, so Yes bypasses base validation.
+    ''' the user is asked to confirm; No rejects the order and Yes continues to base validation.
     ''' </summary>
     Public Overrides Function ValidateCommande(ByVal cde As Commande) As Boolean
         If cde Is Nothing Then Throw New ArgumentNullException("cde")
@@ -36,9 +36,9 @@ Public NotInheritable Class BonInterventionsBovinsFenbeLor
             Dim pr As PeriodeProduction = ch.GetProductionActive("B")
 
             If pr Is Nothing Then
-                Return UserMessage.MessageQuestion(MessageQuestionType.YesNo, titreMessage, _
+                If UserMessage.MessageQuestion(MessageQuestionType.YesNo, titreMessage, _
                                     "Le cheptel qui passe commande n'est pas actif au niveau de l'espèce bovine " & Environment.NewLine & _
-                                    "Voulez-vous quand-même facturer ce cheptel ?") = UserMessageResponse.Yes
+                                    "Voulez-vous quand-même facturer ce cheptel ?") <> UserMessageResponse.Yes Then Return False
             End If
         End If
 
