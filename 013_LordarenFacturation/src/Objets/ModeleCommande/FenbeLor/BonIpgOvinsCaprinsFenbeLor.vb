@@ -59,13 +59,13 @@ Namespace Objets.ModeleCommande.FenbeLor
                                 sumOvin += art.NombreElement
                             End If
 
-                            If art.RangGroupe = 6 AndAlso art.TarifArticle.CodeReference.StartsWith("BC_TIP_20", StringComparison.Ordinal) Then
+                            If art.RangGroupe = 6 AndAlso art.HasTarifArticle AndAlso art.TarifArticle.CodeReference.StartsWith("BC_TIP_20", StringComparison.Ordinal) Then
                                 sumOvin += art.NombreElement * 20
                             End If
 
                             ' In these versions only group 7 codes containing "BS" count. Groups 8
                             ' and 9 count one unit each.
-                            If art.RangGroupe = 7 AndAlso art.TarifArticle.CodeReference.Contains("BS") Then
+                            If art.RangGroupe = 7 AndAlso art.HasTarifArticle AndAlso art.TarifArticle.CodeReference.Contains("BS") Then
                                 sumOvin += art.NombreElement
                             End If
 
@@ -109,6 +109,7 @@ Namespace Objets.ModeleCommande.FenbeLor
                             End If
 
                             ' PORT is a 0/1 quantity, never a count of parcels.
+                            If Not art.HasTarifArticle Then Continue For
                             If art.TarifArticle.CodeReference = "PORT" Then art.NombreElement = CType(If(isOnePort = True, 1, 0), Decimal)
                             If art.TarifArticle.CodeReference = "PORT" Then cde.RecalculTotaux() : Me.OnRequireArticleMaj(New CdeArticleEventArgs(art))
                         Next
