@@ -215,7 +215,7 @@ Friend NotInheritable Class Doc_AppelCotisation_GdsQuarelia
                     If String.IsNullOrEmpty(art.Observations) Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, art.TarifArticleLibelle)                                 '33
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))      '33
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & vbCr & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))      '33
                     End If
                     ' Colonne 3 : Prix U. H.T.
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, art.TarifArticleMontantUnitHT.ToCurrencyString)          '33
