@@ -65,11 +65,12 @@ Friend NotInheritable Class Doc_AppelCotisation_GdsQuarelia_Facultatif
         factCompta = cotis.Comptabilite
         factCheptelRef = fact.Tiers.FormattedNumeroTiers
 
-        ' The CodeBarre field needs the Code 128 font. Without it the sub exits before writing any
-        ' field and, unlike the checks below, leaves e.Cancel and e.Handled untouched.
+        ' The CodeBarre field needs the Code 128 font. Without it the sub cancels the edition and
+        ' exits before writing any field.
         If Not WindowsFont.CheckFont("Code 128") Then
             UserMessage.MessageCritical("Edition impossible",
                                            "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
+            e.Cancel = True
             Exit Sub
         End If
 
@@ -258,7 +259,7 @@ Friend NotInheritable Class Doc_AppelCotisation_GdsQuarelia_Facultatif
             If String.IsNullOrEmpty(art.Observations) Then
                 doc.TableauSetValeurCellule("Tableau_Articles", 2 + artPresentations, 2, art.TarifArticleLibelle)
             Else
-                doc.TableauSetValeurCellule("Tableau_Articles", 2 + artPresentations, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+                doc.TableauSetValeurCellule("Tableau_Articles", 2 + artPresentations, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
             End If
 
             doc.TableauSetValeurCellule("Tableau_Articles", 2 + artPresentations, 3, art.TarifArticleMontantUnitHT.ToCurrencyString(2))
