@@ -158,7 +158,7 @@ Namespace Editions.Documents.Quarelia
                     If String.IsNullOrEmpty(article.Observations) Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, article.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & Environment.NewLine & "({1})").ToFormatInvariant(
                                                                                  CObj(article.TarifArticleLibelle), article.Observations))
                     End If
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, article.TarifArticleMontantUnitHT.ToCurrencyString)
