@@ -151,7 +151,7 @@ Namespace Editions.Documents.Quarelia
                     If String.IsNullOrEmpty(article.Observations) Or f.CodeCategoriePrestation = "CLAIT" Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, article.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(CObj(article.TarifArticleLibelle), article.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" + vbLf + "({1})").ToFormatInvariant(CObj(article.TarifArticleLibelle), article.Observations))
                     End If
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, article.TarifArticleMontantUnitHT.ToCurrencyString)
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 4, article.Net.HT.ToCurrencyString)
