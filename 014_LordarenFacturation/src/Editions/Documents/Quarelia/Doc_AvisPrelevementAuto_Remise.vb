@@ -157,7 +157,7 @@ Namespace Editions.Documents.Quarelia
                         If String.IsNullOrEmpty(article.Observations) Or facture.CodeCategoriePrestation = "CLAIT" Then
                             .TableauSetValeurCellule("Tableau_Articles", 2 + indexArticle, 2, article.TarifArticleLibelle)
                         Else
-                            .TableauSetValeurCellule("Tableau_Articles", 2 + indexArticle, 2, "{0}\n({1})".ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
+                            .TableauSetValeurCellule("Tableau_Articles", 2 + indexArticle, 2, ("{0}" & vbLf & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
                         End If
                         .TableauSetValeurCellule("Tableau_Articles", 2 + indexArticle, 3, article.MontantUnitBrutHT.ToCurrencyString(2))
                         .TableauSetValeurCellule("Tableau_Articles", 2 + indexArticle, 4, article.MontantUnitTotalHT.ToCurrencyString(3))
