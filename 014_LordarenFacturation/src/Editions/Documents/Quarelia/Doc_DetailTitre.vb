@@ -115,7 +115,7 @@ Namespace Editions.Documents.Quarelia
                     If String.IsNullOrEmpty(art.Observations) Or fact.CodeCategoriePrestation = "CLAIT" Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCount, 2, art.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCount, 2, "{0}\n({1})".ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCount, 2, ("{0}" & Environment.NewLine & "({1})").ToFormatInvariant(art.TarifArticleLibelle, art.Observations))
                     End If
                     .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCount, 3, art.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCount, 4, art.Net.HT.ToCurrencyString(2))
