@@ -232,7 +232,7 @@ Namespace Editions.Documents.Quarelia
                     Else
                         .FormFieldSetValue("EstInternet", String.Empty)
 
-                        paraComplement1 = "{0}.\tVotre livre des bovins pour 2009.".ToFormatInvariant(compteurParagraphe)
+                        paraComplement1 = ("{0}." & vbTab & "Votre livre des bovins pour 2009.").ToFormatInvariant(compteurParagraphe)
                         compteurParagraphe += 1
                     End If
                 Else
@@ -264,7 +264,7 @@ Namespace Editions.Documents.Quarelia
                         ' Invoices under 100 incl. tax get no direct debit offer at all.
                         If facture.Net.Ttc >= 100D Then
 
-                            libCompPrel = ("{1}.\tUne autorisation de prélèvement, à retourner à la place de votre règlement " _
+                            libCompPrel = ("{1}." & vbTab & "Une autorisation de prélèvement, à retourner à la place de votre règlement " _
                                         + "avant le {0}, si vous souhaitez bénéficier de ce mode de paiement et " _
                                         + "de ses avantages (remise de 3 % sur votre cotisation).").ToFormatInvariant(facture.DateLimitePaiement.ToShortDateString(), compteurParagraphe)
                             libCompNoPrel = String.Empty
@@ -278,7 +278,7 @@ Namespace Editions.Documents.Quarelia
                     Else
                         ' This paragraph is split across two fields, A and B, which together read
                         ' as one sentence.
-                        libCompPrel = ("{0}.\tA l'automne 2009, vous avez choisi de ne pas demander l'extension du prélèvement " _
+                        libCompPrel = ("{0}." & vbTab & "A l'automne 2009, vous avez choisi de ne pas demander l'extension du prélèvement " _
                                     + "automatique à l'Identification Bovine. Vous pouvez néanmoins revenir sur votre choix " _
                                     + "et bénéficier du prélèvement automatique").ToFormatInvariant(compteurParagraphe)
                         ' The contact deadline is 15 days before the due date, so a due date of
