@@ -71,6 +71,8 @@ Namespace Editions.Documents.QuareliaVolaille
                UserMessage.MessageCritical("Edition impossible",
                                            "L'édition de cet appel de cotisation n'est pas possible car " &
                                            "la police 'Code 128' n'est pas installée correctement sur votre poste.")
+               e.Cancel = True
+               e.Handled = True
                Exit Sub
             End If
 
@@ -179,7 +181,7 @@ Namespace Editions.Documents.QuareliaVolaille
                   If String.IsNullOrEmpty(a.Observations) Then
                      .TableauSetValeurCellule(TABLEAU_ARTICLES, 2 + numLigneArticle, 2, a.TarifArticleLibelle)
                   Else
-                     .TableauSetValeurCellule(TABLEAU_ARTICLES, 2 + numLigneArticle, 2, "{0}\n({1})".ToFormatInvariant(a.TarifArticleLibelle, a.Observations))
+                     .TableauSetValeurCellule(TABLEAU_ARTICLES, 2 + numLigneArticle, 2, ("{0}" & vbCr & "({1})").ToFormatInvariant(a.TarifArticleLibelle, a.Observations))
                   End If
                   ' This condition must stay the same as the quantity test above, or the quantity
                   ' and unit price on one line would use different scales.
