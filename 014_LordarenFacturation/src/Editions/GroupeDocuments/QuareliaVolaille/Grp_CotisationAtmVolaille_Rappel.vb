@@ -40,9 +40,9 @@ Namespace Editions.GroupeDocuments.QuareliaVolaille
 		End Property
 		Public Overrides ReadOnly Property Annees() As AnneeCollection
 			Get
-				' This is called with one year, unlike the start/end ranges elsewhere, and 2011
-				' itself gets no document from the constructor above.
-				Return Annee.GetAnnees(2011)
+				' This is called with one year, unlike the start/end ranges elsewhere, and starts
+				' at 2012, the first year that gets a document from the constructor above.
+				Return Annee.GetAnnees(2012)
 			End Get
 		End Property
 		''' <summary>
