@@ -169,7 +169,7 @@ Namespace Editions.Publipostages.Quarelia
 				Throw New ArgumentNullException("entity")
 			End If
 
-			If entity.Prestation.CodeCategorie <> "IPGBO" And Not String.IsNullOrEmpty(entity.Prestation.TypeSpecial) Then
+			If entity.Prestation.CodeCategorie <> "IPGBO" Or Not String.IsNullOrEmpty(entity.Prestation.TypeSpecial) Then
 
 				Return False
 
