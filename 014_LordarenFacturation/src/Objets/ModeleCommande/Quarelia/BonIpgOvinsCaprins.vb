@@ -119,9 +119,6 @@ Namespace Objets.ModeleCommande.Quarelia
                     If (_art.RangGroupe = 6) Then
                         nbTotalBO += _art.NombreElement
                     End If
-                    If (_art.RangGroupe = 6) Then
-                        nbTotalBO += _art.NombreElement
-                    End If
                     If _art.TarifArticle.CodeReference = "BC_PA_J_EL" Then
                         nbTotalAP += _art.NombreElement
                     End If
