@@ -160,7 +160,7 @@ Namespace Editions.Documents.DalteRio
                     Else
                         ' Tariff observations, when present, are appended in parentheses after the
                         ' label.
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 2, "{0}\n({1})".ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 2, ("{0}" & vbCrLf & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
                     End If
                     'FIN AT->108514 : Prise en compte des observations du Tarif si existe <- REQ 2024 Forfaitisation de la cotisation GDS 67
                     .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
