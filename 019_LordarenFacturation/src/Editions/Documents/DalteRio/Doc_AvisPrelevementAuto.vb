@@ -127,11 +127,11 @@ Namespace Editions.Documents.DalteRio
                 .FormFieldSetValue("AdresseFact", facture.AdresseSeuleFormatted.ToPrintString)
                 .FormFieldSetValue("CPVilleFact", facture.CodePostalCommune)
                 If String.IsNullOrEmpty(facture.LibelleAnneeMoisCL) Then
-                    str_libelleprestation = prestation.LibellePrestationForPrint
+                    str_libelleprestation = If(prestation Is Nothing, " ", prestation.LibellePrestationForPrint)
                 Else
                     ' A non-empty CL month label is appended after " - ", giving "<prestation
                     ' label> - <month label>".
-                    str_libelleprestation = prestation.LibellePrestationForPrint & " - " & facture.LibelleAnneeMoisCL
+                    str_libelleprestation = If(prestation Is Nothing, facture.LibelleAnneeMoisCL, prestation.LibellePrestationForPrint & " - " & facture.LibelleAnneeMoisCL)
                 End If
                 .FormFieldSetValue("TypeAvis", str_libelleprestation)
                 .FormFieldSetValue("DtEcheance", facture.DemandeFacturation.DateReglement.ToShortDateString)
