@@ -214,15 +214,15 @@ Namespace Editions.Documents.DalteRio
                 ' Cotisation G.D.S
                 If Not cotis.AvecPartCaisseSolidarite And cotis.AvecPartFdsea Then
                     tarifUnit += 0.15D
-                    montantCotVariables &= "- Cotisation F.D.S.E.A.\t:\t0,15 €".ToFormatInvariant()
+                    montantCotVariables &= ("- Cotisation F.D.S.E.A." & vbTab & ":" & vbTab & "0,15 €").ToFormatInvariant()
                 ElseIf cotis.AvecPartCaisseSolidarite And Not cotis.AvecPartFdsea Then
                     tarifUnit += 0.5D
-                    montantCotVariables &= "- Caisse solidarité sanitaire\t:\t0,50 €".ToFormatInvariant()
+                    montantCotVariables &= ("- Caisse solidarité sanitaire" & vbTab & ":" & vbTab & "0,50 €").ToFormatInvariant()
                 ElseIf cotis.AvecPartCaisseSolidarite And cotis.AvecPartFdsea Then
                     tarifUnit += 0.65D
-                    montantCotVariables &= "- Cotisation F.D.S.E.A.\t:\t0,15 €".ToFormatInvariant()
+                    montantCotVariables &= ("- Cotisation F.D.S.E.A." & vbTab & ":" & vbTab & "0,15 €").ToFormatInvariant()
                     montantCotVariables &= Environment.NewLine
-                    montantCotVariables &= "- Caisse solidarité sanitaire\t:\t0,50 €".ToFormatInvariant()
+                    montantCotVariables &= ("- Caisse solidarité sanitaire" & vbTab & ":" & vbTab & "0,50 €").ToFormatInvariant()
                 End If
 
                 ' The value passed is never empty. With no extra part it is a single space.
