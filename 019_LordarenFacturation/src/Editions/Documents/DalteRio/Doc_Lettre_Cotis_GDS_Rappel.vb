@@ -235,15 +235,15 @@ Friend NotInheritable Class Doc_Lettre_Cotis_GDS_Rappel
 		Dim txtMontantVariable As String = ""
 		If (o.AvecPartCaisseSolidarite = False) And (o.AvecPartFdsea = True) Then
 			Montant = Montant + 15D / 100D
-			txtMontantVariable = "- Cotisation F.D.S.E.A.\t:\t0,15 €".ToFormatInvariant()
+			txtMontantVariable = "- Cotisation F.D.S.E.A.{0}:{0}0,15 €".ToFormatInvariant(vbTab)
 		ElseIf (o.AvecPartCaisseSolidarite = True) And (o.AvecPartFdsea = False) Then
 			Montant = Montant + 5D / 10D
-			txtMontantVariable = "- Caisse solidarité sanitaire\t:\t0,50 €".ToFormatInvariant()
+			txtMontantVariable = "- Caisse solidarité sanitaire{0}:{0}0,50 €".ToFormatInvariant(vbTab)
 		ElseIf (o.AvecPartCaisseSolidarite = True) And (o.AvecPartFdsea = True) Then
 			Montant = Montant + 65D / 100D
-			txtMontantVariable = "- Cotisation F.D.S.E.A.\t:\t0,15 €".ToFormatInvariant()
+			txtMontantVariable = "- Cotisation F.D.S.E.A.{0}:{0}0,15 €".ToFormatInvariant(vbTab)
 			txtMontantVariable += Environment.NewLine
-			txtMontantVariable += "- Caisse solidarité sanitaire\t:\t0,50 €".ToFormatInvariant()
+			txtMontantVariable += "- Caisse solidarité sanitaire{0}:{0}0,50 €".ToFormatInvariant(vbTab)
 		End If
 		If Facture.EditionAppelCotisation Is Nothing Then Throw New InvalidOperationException("Aucun historique d'édition n'a été trouvé pour la facture ID={0}.".ToFormatInvariant(Facture.IdFacture))
 		Dim DateEdition As Date
