@@ -155,7 +155,7 @@ Namespace Editions.Documents.DalteRio
             ' For category CLAIT the observations are never printed, only the tariff label.
             .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 2, article.TarifArticleLibelle)
           Else
-            .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 2, "{0}\n({1})".ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
+            .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 2, ("{0}" & vbCr & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
           End If
           'Colonne Tarif Unitaire HT
           .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
