@@ -146,7 +146,7 @@ Namespace Editions.Documents.DalteRio
           If String.IsNullOrEmpty(article.Observations) Then
             .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 1, article.TarifArticleLibelle)
           Else
-            .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 1, "{0}\n({1})".ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
+            .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 1, ("{0}" & Environment.NewLine & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
           End If
           'Colonne nombre d'heures
           .TableauSetValeurCellule("Tableau_Articles", 2 + ligneCourante, 2, article.NombreElement.ToCustomString(formatNombreElements))
