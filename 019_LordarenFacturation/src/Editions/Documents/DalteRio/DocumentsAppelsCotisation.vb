@@ -232,7 +232,7 @@ Namespace Editions.Documents.DalteRio
                         If String.IsNullOrEmpty(a.Observations) Then
                             .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 2, a.TarifArticleLibelle)
                         Else
-                            .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 2, "{0}\n({1})".ToFormatInvariant(a.TarifArticleLibelle, a.Observations))
+                            .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 2, ("{0}" & vbCrLf & "({1})").ToFormatInvariant(a.TarifArticleLibelle, a.Observations))
                         End If
                         .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 3, a.TarifArticleMontantUnitHT.ToCurrencyString(2))
                         .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 4, a.Net.HT.ToCurrencyString(2))
@@ -601,7 +601,7 @@ Namespace Editions.Documents.DalteRio
                         If String.IsNullOrEmpty(Art.Observations) Then
                             .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 2, Art.TarifArticleLibelle)
                         Else
-                            .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 2, "{0}\n({1})".ToFormatInvariant(Art.TarifArticleLibelle, Art.Observations))
+                            .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 2, ("{0}" & vbCrLf & "({1})").ToFormatInvariant(Art.TarifArticleLibelle, Art.Observations))
                         End If
 
                         .TableauSetValeurCellule("Tableau_Articles", 2 + idx, 3, Art.TarifArticleMontantUnitHT.ToCurrencyString(2))
