@@ -127,7 +127,7 @@ Namespace Editions.GroupeDocuments.DalteRio
 
         Public Overrides ReadOnly Property Annees() As AnneeCollection
             Get
-                Return Annee.GetAnnees(2007, 2008)
+                Return Annee.GetAnnees(2007, 2010)
             End Get
         End Property
 
