@@ -150,7 +150,7 @@ Namespace Objets.ModeleCommande.DalteRio
 
                 ' Cas particulier au : 01/07/2011
                 ' vl_fin_periode >= cde.DateCreation => Cas où on veut facturer une période postèrieur ou identique à la date de saisie (Affectation de la période à 100%).
-                If cde.MoisCL <> "07" And vl_fin_periode > cde.DateCreation Then
+                If cde.MoisCL <> "07" And vl_fin_periode >= cde.DateCreation Then
                     UserMessage.MessageWarning(vl_titre_non_valide, "Le mois de référence doit être strictment inférieur au mois de saisie.")
                     Return False
                 End If
