@@ -143,7 +143,7 @@ Namespace Background
                                 .From = New MailAddress("robot@notifications.example")
 
                                 For Each courriel As String In ligneCmd.Courriel
-                                    .To.Add(New MailAddress(courriel.Trim))
+                                    If Not String.IsNullOrWhiteSpace(courriel) Then .To.Add(New MailAddress(courriel.Trim))
                                 Next
 
                                 ' UTF-8 keeps the accented French subject and body intact.
