@@ -148,10 +148,10 @@ Public NotInheritable Class FenetrePrincipale
 
         ' The user, profile and rights buttons need IsVelbeTro. Admin mode is also open to users
         ' granted write on MODE_ADMIN.
-        btnGestionUsers.Enabled = Us.IsVelbeTro
-        btnGestionProfils.Enabled = Us.IsVelbeTro
-        btnSyncTypeDroits.Enabled = Us.IsVelbeTro
-        Ck_ModeAdmin.Enabled = (Us.IsGranted("MODE_ADMIN", TypeAutorisation.Write) Or Us.IsVelbeTro)
+        btnGestionUsers.Enabled = Us IsNot Nothing AndAlso Us.IsVelbeTro
+        btnGestionProfils.Enabled = Us IsNot Nothing AndAlso Us.IsVelbeTro
+        btnSyncTypeDroits.Enabled = Us IsNot Nothing AndAlso Us.IsVelbeTro
+        Ck_ModeAdmin.Enabled = Us IsNot Nothing AndAlso (Us.IsGranted("MODE_ADMIN", TypeAutorisation.Write) Or Us.IsVelbeTro)
 
     End Sub
     '---------------------------------------------------------------------------------------
@@ -207,6 +207,7 @@ Public NotInheritable Class FenetrePrincipale
         ' The admin box's enabled state depends on the user's rights. It is saved here and
         ' restored afterwards instead of being forced back to True.
         Dim modeAdminEnabled As Boolean = Ck_ModeAdmin.Enabled
+        Try
 
         Btn_MAJ.Enabled = False
         multiSel_Elements.Enabled = False
@@ -240,6 +241,7 @@ Public NotInheritable Class FenetrePrincipale
         ' Runs the update for programme DI, the only programme for which Btn_MAJ is enabled.
         Me._ProcessIC.TraitementMaj("DI")
 
+        Finally
         'Re-Initialisation de l'icône
         TaskIcon.Icon = My.Resources.majic_main
         lblStatus.Image = Nothing
@@ -262,6 +264,7 @@ Public NotInheritable Class FenetrePrincipale
         Me.cmbInfoAffiche.ListeEnabled = True
 
         _BMajRunning = False
+        End Try
 
     End Sub
 
