@@ -91,7 +91,7 @@ Public NotInheritable Class TiersDetenteurSelector
 
   <Browsable(True)>
   <Category("Apparence")>
-  <DefaultValue("Comptabilité")>
+  <DefaultValue("Détenteur")>
   <Bindable(True)>
   Public Property Titre As String
     Get
