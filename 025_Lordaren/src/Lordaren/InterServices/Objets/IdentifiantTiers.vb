@@ -377,8 +377,8 @@ Namespace Lordaren.InterServices.Objets
             ' compare as non-zero.
             If other Is Nothing Then Return 1
             If TypeTiers <> other.TypeTiers Then Return TypeTiers.CompareTo(other.TypeTiers)
-            If Numero <> other.Numero Then Return String.Compare(Numero, other.Numero, StringComparison.OrdinalIgnoreCase)
-            If NumeroDetenteur <> other.NumeroDetenteur Then Return String.Compare(NumeroDetenteur, other.NumeroDetenteur, StringComparison.OrdinalIgnoreCase)
+            If String.Compare(Numero, other.Numero, StringComparison.OrdinalIgnoreCase) <> 0 Then Return String.Compare(Numero, other.Numero, StringComparison.OrdinalIgnoreCase)
+            If String.Compare(NumeroDetenteur, other.NumeroDetenteur, StringComparison.OrdinalIgnoreCase) <> 0 Then Return String.Compare(NumeroDetenteur, other.NumeroDetenteur, StringComparison.OrdinalIgnoreCase)
             If DateDebutActivite <> other.DateDebutActivite Then Return DateDebutActivite.CompareTo(other.DateDebutActivite)
             Return 0
         End Function
