@@ -1207,10 +1207,10 @@ Namespace Lordaren.InterServices.Data.Updates
       "            WHERE IdTarifArticle = @IdTarifArticle;" & System.Environment.NewLine & System.Environment.NewLine &
       "END")
 
-      ' Counts tariffs on the given budget account that fall under the given validity bounds,
-      ' returned as a single NbIncoherent value. With no end date, it counts tariffs starting on
-      ' or after the start date. With an end date, it also counts any tariff on the account that
-      ' is open-ended or ends on or before that end date.
+      ' Counts tariffs on the given budget account that fall outside the given validity bounds,
+      ' returned as a single NbIncoherent value. With no end date, it counts tariffs starting
+      ' before the start date. With an end date, it also counts any tariff on the account that
+      ' is open-ended or ends after that end date.
       Me.EnqueueWithInfo(
       "CREATE PROCEDURE dbo.sp_getIncoherent_FAC_COMPTE_BUDGETAIRE" & System.Environment.NewLine &
       "       @CdCompteBudgetaire int," & System.Environment.NewLine &
@@ -1223,13 +1223,13 @@ Namespace Lordaren.InterServices.Data.Updates
       "          BEGIN" & System.Environment.NewLine & System.Environment.NewLine &
       "               SET @Nb = (SELECT COUNT(*)" & System.Environment.NewLine &
       "               FROM dbo.FAC_TARIF_ARTICLE" & System.Environment.NewLine &
-      "               WHERE ((CdCompteBudgetaire=@CdCompteBudgetaire) AND (DtDebValidite>=@DtDebValidite)))" & System.Environment.NewLine & System.Environment.NewLine &
+      "               WHERE ((CdCompteBudgetaire=@CdCompteBudgetaire) AND (DtDebValidite<@DtDebValidite)))" & System.Environment.NewLine & System.Environment.NewLine &
       "          END" & System.Environment.NewLine &
       "     ELSE" & System.Environment.NewLine &
       "          BEGIN" & System.Environment.NewLine & System.Environment.NewLine &
       "               SET @Nb = (SELECT COUNT(*)" & System.Environment.NewLine &
       "               FROM dbo.FAC_TARIF_ARTICLE" & System.Environment.NewLine &
-      "               WHERE ((CdCompteBudgetaire=@CdCompteBudgetaire) AND (DtDebValidite>=@DtDebValidite)) OR ((CdCompteBudgetaire=@CdCompteBudgetaire) AND ((DtFinValidite IS NULL) OR (DtFinValidite<=@DtFinValidite))))" & System.Environment.NewLine & System.Environment.NewLine &
+      "               WHERE ((CdCompteBudgetaire=@CdCompteBudgetaire) AND (DtDebValidite<@DtDebValidite)) OR ((CdCompteBudgetaire=@CdCompteBudgetaire) AND ((DtFinValidite IS NULL) OR (DtFinValidite>@DtFinValidite))))" & System.Environment.NewLine & System.Environment.NewLine &
       "          END" & System.Environment.NewLine & System.Environment.NewLine &
       "     SELECT @Nb AS NbIncoherent;" & System.Environment.NewLine & System.Environment.NewLine &
       "END")
@@ -1261,13 +1261,13 @@ Namespace Lordaren.InterServices.Data.Updates
       "          BEGIN" & System.Environment.NewLine & System.Environment.NewLine &
       "               SET @Nb = (SELECT COUNT(*)" & System.Environment.NewLine &
       "               FROM dbo.FAC_TARIF_ARTICLE" & System.Environment.NewLine &
-      "               WHERE ((CdCompteAnalytique=@CdCompteAnalytique) AND (DtDebValidite>=@DtDebValidite)))" & System.Environment.NewLine & System.Environment.NewLine &
+      "               WHERE ((CdCompteAnalytique=@CdCompteAnalytique) AND (DtDebValidite<@DtDebValidite)))" & System.Environment.NewLine & System.Environment.NewLine &
       "          END" & System.Environment.NewLine &
       "     ELSE" & System.Environment.NewLine &
       "          BEGIN" & System.Environment.NewLine & System.Environment.NewLine &
       "               SET @Nb = (SELECT COUNT(*)" & System.Environment.NewLine &
       "               FROM dbo.FAC_TARIF_ARTICLE" & System.Environment.NewLine &
-      "               WHERE ((CdCompteAnalytique=@CdCompteAnalytique) AND (DtDebValidite>=@DtDebValidite)) OR ((CdCompteAnalytique=@CdCompteAnalytique) AND ((DtFinValidite IS NULL) OR (DtFinValidite<=@DtFinValidite))))" & System.Environment.NewLine & System.Environment.NewLine &
+      "               WHERE ((CdCompteAnalytique=@CdCompteAnalytique) AND (DtDebValidite<@DtDebValidite)) OR ((CdCompteAnalytique=@CdCompteAnalytique) AND ((DtFinValidite IS NULL) OR (DtFinValidite>@DtFinValidite))))" & System.Environment.NewLine & System.Environment.NewLine &
       "          END" & System.Environment.NewLine & System.Environment.NewLine &
       "     SELECT @Nb AS NbIncoherent;" & System.Environment.NewLine & System.Environment.NewLine &
       "END")
