@@ -1834,7 +1834,7 @@ BEGIN
            WHERE ((r.TypeSpecial LIKE @TypeSpecial) AND (f.NumTitre IS NOT NULL) AND (f.ResteAPayer=0) AND (f.CdBordereauATM IS NULL) AND (f.Annule=0))
            GROUP BY f.IdFacture, f.Exercice, f.NumTitre) AS FactDispo
      INNER JOIN dbo.FAC_FACTURE fa ON FactDispo.IdFacture = fa.IdFacture
-     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture
+     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture AND pa.CdBordereauATM IS NOT NULL
      WHERE ((FactDispo.Exercice=@Exercice)
         AND (fa.CdOrganisme=@CdOrganisme)
         AND (pa.CdBordereauATM IS NULL)

@@ -33,7 +33,7 @@ Friend NotInheritable Class Version0111To0112Updater
                                "     SELECT bil.*" & System.Environment.NewLine &
                                "     FROM dbo.V_FAC_FACTURE_COTISATION fa" & System.Environment.NewLine &
                                "     INNER JOIN dbo.V_FAC_BILAN_CVO_Facture bil ON fa.IdFacture = bil.CdFacture" & System.Environment.NewLine &
-                               "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture" & System.Environment.NewLine &
+                               "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture AND pa.CdBordereauATM IS NOT NULL" & System.Environment.NewLine &
                                "     WHERE ((fa.Exercice=@Exercice)" & System.Environment.NewLine &
                                "        AND (fa.CdOrganismePrest=@CdOrganisme)" & System.Environment.NewLine &
                                "        AND (fa.NumTitre IS NOT NULL)" & System.Environment.NewLine &

@@ -27,7 +27,7 @@ Friend NotInheritable Class Version0168To0169Updater
                            "     FROM dbo.V_FAC_FACTURE_COTISATION fa" & Environment.NewLine &
                            "     INNER JOIN dbo.V_FAC_BILAN_CVO_Facture bil ON fa.IdFacture = bil.CdFacture" & Environment.NewLine &
                            "     INNER JOIN dbo.FAC_COMPL_COTISATION cot ON fa.CdComplCotisation = cot.IdComplCotisation" & Environment.NewLine &
-                           "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture" & Environment.NewLine &
+                           "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture AND pa.CdBordereauATM IS NOT NULL" & Environment.NewLine &
                            "     WHERE ((fa.Exercice=@Exercice)" & Environment.NewLine &
                            "        AND (fa.CdOrganismePrest=@CdOrganisme)" & Environment.NewLine &
                            "        AND (fa.NumTitre IS NOT NULL)" & Environment.NewLine &
