@@ -173,8 +173,8 @@ Namespace Lordaren.InterServices.Data.Updates
                             "            DetEde.DetenteurBDNI AS Detenteur," & Environment.NewLine &
                             "            EntrepCa67.Id_Entreprise AS CdBdChab67," & Environment.NewLine &
                             "            EntrepCa67.Nu_Compta AS NumCompta," & Environment.NewLine &
-                            "            InfoSirenEde.Numero AS NumSiren," & Environment.NewLine &
-                            "            InfoCheptelEde.Categorie AS CategorieCheptelBovin" & Environment.NewLine &
+                            "            NULLIF(InfoSirenEde.Numero, '') AS NumSiren," & Environment.NewLine &
+                            "            NULLIF(InfoCheptelEde.Categorie, '') AS CategorieCheptelBovin" & Environment.NewLine &
                             "     FROM ((#tmp_Cheptel DetEde" & Environment.NewLine &
                             "           LEFT JOIN CA67.dbo.Entreprise_agricole EntrepCa67" & Environment.NewLine &
                             "           ON DetEde.DetenteurBDNI = EntrepCa67.Nu_Detenteur)" & Environment.NewLine &
