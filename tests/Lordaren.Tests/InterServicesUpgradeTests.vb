@@ -55,4 +55,25 @@ Public Class InterServicesUpgradeTests
         Assert.Throws(Of InvalidOperationException)(Function() StepFrom(required))
     End Sub
 
+    <Fact>
+    Public Sub Step40To41AddsTheClosingDateOfAtmSlipsThatHoldRowsAndKeepsItRequired()
+        Dim updater As BaseSqlServerUpdater = StepFrom(40)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", flags).Invoke(updater, Nothing)
+        Dim queued As New List(Of String)
+        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), IEnumerable)
+            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
+        Next
+
+        ' Slips written at version 40 already sit in the table: the column goes in nullable, is
+        ' filled, then made NOT NULL, since BordereauAtm reads it with CDate.
+        Dim add As Integer = queued.FindIndex(Function(s) s.Contains("FAC_BORDEREAU_ATM ADD DtClotureCompte"))
+        Assert.True(add >= 0)
+        Assert.EndsWith(" NULL;", queued(add))
+        Assert.DoesNotContain("NOT NULL", queued(add))
+        Dim fill As Integer = queued.FindIndex(Function(s) s.StartsWith("UPDATE dbo.FAC_BORDEREAU_ATM SET DtClotureCompte="))
+        Dim required As Integer = queued.FindIndex(Function(s) s = "ALTER TABLE dbo.FAC_BORDEREAU_ATM ALTER COLUMN DtClotureCompte Datetime NOT NULL;")
+        Assert.True(add < fill AndAlso fill < required)
+    End Sub
+
 End Class
