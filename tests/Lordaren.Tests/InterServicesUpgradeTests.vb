@@ -76,4 +76,21 @@ Public Class InterServicesUpgradeTests
         Assert.True(add < fill AndAlso fill < required)
     End Sub
 
+    <Fact>
+    Public Sub Step10To11DropsTheTypeCotisationIndexBeforeCreatingItAgain()
+        Dim updater As BaseSqlServerUpdater = StepFrom(10)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", flags).Invoke(updater, Nothing)
+        Dim queued As New List(Of String)
+        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), IEnumerable)
+            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
+        Next
+
+        ' A version 10 database that already has the index would otherwise stop the step at the CREATE.
+        Dim create As Integer = queued.FindIndex(Function(s) s.StartsWith("CREATE NONCLUSTERED INDEX FAC_TYPE_COTISATION_uq "))
+        Dim drop As Integer = queued.FindIndex(Function(s) s.Contains("DROP INDEX FAC_TYPE_COTISATION_uq ON dbo.FAC_TYPE_COTISATION;"))
+        Assert.True(create >= 0)
+        Assert.InRange(drop, 0, create - 1)
+    End Sub
+
 End Class
