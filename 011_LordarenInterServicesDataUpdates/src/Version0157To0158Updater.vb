@@ -48,6 +48,9 @@ Friend NotInheritable Class Version0157To0158Updater
             .AppendLine()
             .AppendLine("     /* Desactivation du comptage */")
             .AppendLine("     SET NOCOUNT ON;")
+            .AppendLine("     SET XACT_ABORT ON;")
+            .AppendLine()
+            .AppendLine("     BEGIN TRANSACTION;")
             .AppendLine()
             .AppendLine("     /* Effacement complet de la table dbo.TIERS */")
             ' Every run rebuilds TIERS from nothing. TRUNCATE fails if any foreign key references
@@ -172,6 +175,8 @@ Friend NotInheritable Class Version0157To0158Updater
             .AppendLine("     UPDATE dbo.TIERS")
             .AppendLine("     SET Numagrit=NULL")
             .AppendLine("     WHERE RTRIM(Numagrit)=''")
+            .AppendLine()
+            .AppendLine("     COMMIT TRANSACTION;")
             .AppendLine()
             .AppendLine("     /* Activation du comptage */")
             .AppendLine("     SET NOCOUNT OFF;")
