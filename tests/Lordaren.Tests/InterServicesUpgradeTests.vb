@@ -93,4 +93,26 @@ Public Class InterServicesUpgradeTests
         Assert.InRange(drop, 0, create - 1)
     End Sub
 
+    <Fact>
+    Public Sub Step170WritesOneQualRowForAMuseLedgerWithSeveralOpenPeriods()
+        ' A MUSE ledger used by two organisms whose open periods start on different dates gives
+        ' two snapshot rows; the QUAL period (ledger, LOGI, 2023-01-01) must be queued only once.
+        Dim updater As BaseSqlServerUpdater = StepFrom(170)
+        Dim snapshot As New System.Data.DataTable()
+        snapshot.Columns.Add("IdComptabilite", GetType(String))
+        snapshot.Columns.Add("CodeLogiciel", GetType(String))
+        snapshot.Columns.Add("DtDebValidite", GetType(Date))
+        snapshot.Columns.Add("DtFinValidite", GetType(Date))
+        snapshot.Rows.Add("ALV", "MUSE", New Date(2010, 1, 1), DBNull.Value)
+        snapshot.Rows.Add("ALV", "MUSE", New Date(2015, 1, 1), DBNull.Value)
+
+        Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic
+        updater.GetType().GetMethod("Migrate_CodeLogiciel", flags).Invoke(updater, {snapshot, "INSERT INTO dbo.REF_COMPTABILITE_PARAM (CdComptabilite, CdParametre, Valeur, DtDebValidite, DtFinValidite) VALUES ({0}, {1}, {2}, {3}, {4});"})
+        Dim queued As IEnumerable(Of Object) = CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), System.Collections.IEnumerable).Cast(Of Object)()
+        Dim texts As List(Of String) = queued.Select(Function(c) CStr(c.GetType().GetField("Text").GetValue(c))).ToList()
+
+        Assert.Equal(2, texts.Where(Function(t) t.Contains("'MUSE'")).Count())
+        Assert.Single(texts.Where(Function(t) t.Contains("'ALV', 'LOGI', 'QUAL'")))
+    End Sub
+
 End Class
