@@ -334,31 +334,31 @@ Public Class Cheptel
     Public Overrides ReadOnly Property LibelleNumeroDetenteurNom() As String
         Get
             Dim detenteurCourant As Detenteur = Detenteur.Load(Me._PaysDetenteurActuel, Me.NumeroDetenteurActuel)
-            Return "FR {0} - {1}".ToFormatInvariant(Me.NumeroDetenteurActuel, detenteurCourant.NomComplet)
+            Return "FR {0} - {1}".ToFormatInvariant(Me.NumeroDetenteurActuel, detenteurCourant?.NomComplet)
         End Get
     End Property
     Public Overrides ReadOnly Property LibelleNumeroDetenteurNomDate() As String
         Get
             Dim detenteurCourant As Detenteur = Detenteur.Load(Me._PaysDetenteurActuel, Me.NumeroDetenteurActuel)
             If Me.DateFinActivite <> Nothing Then
-                Return "FR {0} - {1} ({2}-{3})".ToFormatInvariant(Me.NumeroDetenteurActuel, detenteurCourant.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
+                Return "FR {0} - {1} ({2}-{3})".ToFormatInvariant(Me.NumeroDetenteurActuel, detenteurCourant?.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
             Else
-                Return "FR {0} - {1} ({2}- Pas de fin)".ToFormatInvariant(Me.NumeroDetenteurActuel, detenteurCourant.NomComplet, Me.DateDebutActivite.ToShortDateString)
+                Return "FR {0} - {1} ({2}- Pas de fin)".ToFormatInvariant(Me.NumeroDetenteurActuel, detenteurCourant?.NomComplet, Me.DateDebutActivite.ToShortDateString)
             End If
         End Get
     End Property
     Public Overrides ReadOnly Property LibelleDenominationSeul() As String
         Get
-            Return Detenteur.Load(Me._PaysDetenteurActuel, Me.NumeroDetenteurActuel).NomComplet
+            Return If(Detenteur.Load(Me._PaysDetenteurActuel, Me.NumeroDetenteurActuel)?.NomComplet, String.Empty)
         End Get
     End Property
     Public Overrides ReadOnly Property LibelleDenominationDate() As String
         Get
             Dim detenteurCourant As Detenteur = Detenteur.Load(Me._PaysDetenteurActuel, Me.NumeroDetenteurActuel)
             If Me.DateFinActivite <> Nothing Then
-                Return "{0} ({1}-{2})".ToFormatInvariant(detenteurCourant.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
+                Return "{0} ({1}-{2})".ToFormatInvariant(detenteurCourant?.NomComplet, Me.DateDebutActivite.ToShortDateString, Me.DateFinActivite.ToShortDateString)
             Else
-                Return "{0} ({1}- Pas de fin)".ToFormatInvariant(detenteurCourant.NomComplet, Me.DateDebutActivite.ToShortDateString)
+                Return "{0} ({1}- Pas de fin)".ToFormatInvariant(detenteurCourant?.NomComplet, Me.DateDebutActivite.ToShortDateString)
             End If
         End Get
     End Property
