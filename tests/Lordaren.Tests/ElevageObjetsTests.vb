@@ -1,4 +1,8 @@
+Imports System.Data
 Imports System.IO
+Imports System.Reflection
+Imports Lordaren.Elevage.Objets.Belterex
+Imports Lordaren.Elevage.Objets.Belterex.DictionarySpecialized
 Imports Lordaren.Elevage.Objets.OpCom
 
 Public Class ElevageObjetsTests
@@ -24,6 +28,27 @@ Public Class ElevageObjetsTests
         Finally
             Directory.Delete(root, True)
         End Try
+    End Sub
+
+    ' A lactation row carries totals of several thousand kilos; they load as they are.
+    <Fact>
+    Public Sub LactationWithUsualMilkTotalsLoads()
+        Dim table As New DataTable()
+        For Each col As String In {"Pays", "Bovin", "NomBovi", "Race", "UL", "NuLact", "CaNoQu", "TyQuLa", "DuLact", "LaToLa", "MGToLa", "MPToLa", "TBTOLA", "TPToLa", "MSUToLa",
+                                   "LA305L", "MG305L", "MP305L", "TB305L", "TP305L", "MSU305", "Velage", "DaTariss1", "NomPere", "Cheptel", "DaTaDe", "Departement", "DtNaissance"}
+            table.Columns.Add(col, GetType(Object))
+        Next
+        Dim row As DataRow = table.NewRow()
+        row("NuLact") = 2
+        row("DuLact") = 305
+        row("LaToLa") = 9150
+        row("MSUToLa") = 40500
+        row("LA305L") = 8500
+
+        Dim lactation As Lactation = DirectCast(Activator.CreateInstance(GetType(Lactation), BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {row, 0}, Nothing), Lactation)
+
+        Assert.Equal(8500, lactation.Ref305Lait)
+        Assert.Equal(40500, lactation.BrutMsu)
     End Sub
 
 End Class
