@@ -51,4 +51,29 @@ Public Class ElevageObjetsTests
         Assert.Equal(40500, lactation.BrutMsu)
     End Sub
 
+    ' A copy of an animal keeps its own fields, read back after those of every animal.
+    <Fact>
+    Public Sub BovinCopyKeepsItsGeneticReference()
+        Dim table As New DataTable()
+        For Each col As String In {"CpBovin", "NumBovin", "Sexe", "Nom", "DtNaissance", "CpNaisseur", "NumNaisseur", "NumTravail", "TypeRacial", "CpMere", "NumMere",
+                                   "TypeRacialMere", "TypeRacialPere", "DatePremVelage", "CpPere", "NumPere", "DernRefGen", "DernDateRefGen"}
+            table.Columns.Add(col, GetType(Object))
+        Next
+        Dim row As DataRow = table.NewRow()
+        row("CpBovin") = "FR"
+        row("NumBovin") = "6712345678"
+        row("Sexe") = "F"
+        row("Nom") = "MARGUERITE"
+        row("DtNaissance") = New Date(2012, 3, 14)
+        row("DernRefGen") = "REF2015"
+        row("DernDateRefGen") = New Date(2015, 6, 1)
+
+        Dim bovin As Bovin = DirectCast(Activator.CreateInstance(GetType(Bovin), BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {row, 0}, Nothing), Bovin)
+        Dim copie As Bovin = bovin.Copy()
+
+        Assert.Equal("MARGUERITE", copie.Nom)
+        Assert.Equal("REF2015", copie.DerniereReferenceGenetique)
+        Assert.Equal(New Date(2015, 6, 1), copie.DateDerniereReferenceGenetique)
+    End Sub
+
 End Class
