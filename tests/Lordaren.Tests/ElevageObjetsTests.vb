@@ -76,4 +76,13 @@ Public Class ElevageObjetsTests
         Assert.Equal(New Date(2015, 6, 1), copie.DateDerniereReferenceGenetique)
     End Sub
 
+    ' The milking-robot protocols (second code R) count as robot whatever their number of passes.
+    <Fact>
+    Public Sub RobotProtocolsOfSixAndEightPassesAreRobot()
+        Assert.Equal(TypageProtocolePeseeCL.AR6, TypeProtocolePeseeCLDictionary.GetTypeContratCL("A", "R", "6", False))
+        Assert.True(TypeProtocolePeseeCLDictionary.EstProtocoleRobot(TypageProtocolePeseeCL.AR6))
+        Assert.True(TypeProtocolePeseeCLDictionary.EstProtocoleRobot(TypageProtocolePeseeCL.AR8))
+        Assert.True(TypeProtocolePeseeCLDictionary.EstProtocoleRobot(TypageProtocolePeseeCL.BR6))
+    End Sub
+
 End Class
