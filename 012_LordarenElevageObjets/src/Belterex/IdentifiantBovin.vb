@@ -215,7 +215,7 @@ Namespace Belterex
 
             ' The country code orders first; the national number only separates identifiers of the
             ' same country. Both use ordinal comparison ignoring case.
-            If Me._CodePays <> other.CodePays Then
+            If String.Compare(Me._CodePays, other.CodePays, StringComparison.OrdinalIgnoreCase) <> 0 Then
                 Return String.Compare(Me._CodePays, other.CodePays, StringComparison.OrdinalIgnoreCase)
             End If
 
