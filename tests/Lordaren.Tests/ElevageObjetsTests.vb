@@ -85,4 +85,15 @@ Public Class ElevageObjetsTests
         Assert.True(TypeProtocolePeseeCLDictionary.EstProtocoleRobot(TypageProtocolePeseeCL.BR6))
     End Sub
 
+    ' Two animals whose country codes differ only in letter case still differ by their national
+    ' number.
+    <Fact>
+    Public Sub BovinIdentifiersWithCountryCodesDifferingInCaseCompareByNationalNumber()
+        Dim a As New Lordaren.Elevage.Objets.Belterex.IdentifiantBovin("FR", "6700000001")
+        Dim b As New Lordaren.Elevage.Objets.Belterex.IdentifiantBovin("fr", "6700000002")
+        Assert.False(a = b)
+        Assert.True(a < b)
+        Assert.Equal(0, a.CompareTo(New Lordaren.Elevage.Objets.Belterex.IdentifiantBovin("fr", "6700000001")))
+    End Sub
+
 End Class
