@@ -317,7 +317,7 @@ Namespace Editions.Documents.FenbeLor
                     If String.IsNullOrEmpty(article.Observations) Or facture.CodeCategoriePrestation = "CLAIT" Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, article.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & vbCr & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
                     End If
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 4, article.Net.HT.ToCurrencyString(2))
