@@ -92,7 +92,7 @@ Namespace Editions.Documents.FenbeLor
             ' year as the herd book looked up below.
             Dim ube = CalculUbe.Load(New IdentifiantCheptel(model.NumeroTiers), model.Annee - 1)
 
-            Dim adrCourrier = model.Tiers.AdresseCourrier
+            Dim adrCourrier = If(model.Tiers.AdresseCourrier, DirectCast(model.Tiers, IAdresse))
             Dim cheptel As String = fact.Tiers.FormattedNumeroTiers
             ' This is the last herd-book edition for the previous year. When there is one, it adds
             ' a packing note and a herd-book paragraph to the letter.
@@ -330,7 +330,7 @@ Namespace Editions.Documents.FenbeLor
             Dim fact = model.Facture
             Dim typeCotis = model.TypeCotisation
             Dim ube = CalculUbe.Load(New IdentifiantCheptel(model.NumeroTiers), model.Annee - 1)
-            Dim adrCourrier = model.Tiers.AdresseCourrier
+            Dim adrCourrier = If(model.Tiers.AdresseCourrier, DirectCast(model.Tiers, IAdresse))
             Dim cheptel As String = fact.Tiers.FormattedNumeroTiers
             Dim prevEdit As HistoBelterexEdit = CType(fact.Tiers, Cheptel).EditionsBelterex.GetLastEditionLivreBovin(model.Annee - 1, True)
 
@@ -557,7 +557,7 @@ Namespace Editions.Documents.FenbeLor
             Dim fact = model.Facture
             Dim typeCotis = model.TypeCotisation
             Dim ube = CalculUbe.Load(New IdentifiantCheptel(model.NumeroTiers), model.Annee - 1)
-            Dim adrCourrier = model.Tiers.AdresseCourrier
+            Dim adrCourrier = If(model.Tiers.AdresseCourrier, DirectCast(model.Tiers, IAdresse))
             Dim cheptel As String = fact.Tiers.FormattedNumeroTiers
             Dim prevEdit As HistoBelterexEdit = CType(fact.Tiers, Cheptel).EditionsBelterex.GetLastEditionLivreBovin(model.Annee - 1, True)
 

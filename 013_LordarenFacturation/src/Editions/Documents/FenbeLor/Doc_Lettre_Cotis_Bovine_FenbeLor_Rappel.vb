@@ -86,7 +86,7 @@ Friend NotInheritable Class Doc_Lettre_Cotis_Bovine_FenbeLor_Rappel
 
 		Dim c As Cotisation = e.DataEntity
 		Dim f As Facture = c.Facture
-		Dim adr As IAdresse = c.Tiers.AdresseCourrier
+		Dim adr As IAdresse = If(c.Tiers.AdresseCourrier, DirectCast(c.Tiers, IAdresse))
 
 		Dim tiers As String = f.Tiers.FormattedNumeroTiers
 

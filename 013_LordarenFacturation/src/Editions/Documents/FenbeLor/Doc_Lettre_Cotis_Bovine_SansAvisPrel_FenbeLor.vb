@@ -81,7 +81,7 @@ Friend NotInheritable Class Doc_Lettre_Cotis_Bovine_SansAvisPrel_FenbeLor
 
 		Dim c As Cotisation = e.DataEntity
 		Dim f As Facture = c.Facture
-		Dim adr As IAdresse = c.Tiers.AdresseCourrier
+		Dim adr As IAdresse = If(c.Tiers.AdresseCourrier, DirectCast(c.Tiers, IAdresse))
 
 		Dim tiers As String = f.Tiers.FormattedNumeroTiers
 		' This is the last livestock book edition for the previous year. Nothing means no "LB"

@@ -90,7 +90,7 @@ Namespace Editions.Documents.FenbeLor
             ' Entité de données pour laquelle est généré le document
             Dim cotis As Cotisation = e.DataEntity
             Dim facture As Facture = cotis.Facture
-            Dim adresse As IAdresse = cotis.Tiers.AdresseCourrier
+            Dim adresse As IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, IAdresse))
             Dim numeroTiers As String = facture.Tiers.FormattedNumeroTiers
             With e.Document
                 ' Date d'édition
@@ -165,7 +165,7 @@ Namespace Editions.Documents.FenbeLor
             ' Entité de données pour laquelle est généré le document
             Dim cotis As Cotisation = e.DataEntity
             Dim facture As Facture = cotis.Facture
-            Dim adresse As IAdresse = cotis.Tiers.AdresseCourrier
+            Dim adresse As IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, IAdresse))
             Dim numeroTiers As String = facture.Tiers.FormattedNumeroTiers
             With e.Document
                 ' Date d'édition
@@ -227,7 +227,7 @@ Namespace Editions.Documents.FenbeLor
             ' Entité de données pour laquelle est généré le document
             Dim cotis As Cotisation = e.DataEntity
             Dim facture As Facture = cotis.Facture
-            Dim adresse As IAdresse = cotis.Tiers.AdresseCourrier
+            Dim adresse As IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, IAdresse))
             Dim numeroTiers As String = facture.Tiers.FormattedNumeroTiers
             ' Built from the raw NumeroTiers, not from the formatted number printed on the letter.
             Dim idCheptel As New IdentifiantCheptel(facture.NumeroTiers)
