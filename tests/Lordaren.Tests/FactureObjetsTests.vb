@@ -48,4 +48,18 @@ Public Class FactureObjetsTests
         Assert.Equal(2500D, restored.QuantiteCaisseCoupDur)
     End Sub
 
+    ' A milk-recording extraction row keeps its comment and its Cetomir option through a copy
+    ' (a serialization round trip): the advice counts written before them are read back in step.
+    <Fact>
+    Public Sub MilkRecordingRowKeepsItsCommentAndCetomirThroughACopy()
+        Dim row = DirectCast(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Lordaren.Facturation.Objets.Extractions.FenbeLor.ControleLaitierFenbeLor)), Lordaren.Facturation.Objets.Extractions.FenbeLor.ControleLaitierFenbeLor)
+        row.Commentaire = "Vaches taries en juin"
+        row.AvecCetomir = True
+
+        Dim copie = row.Copy()
+
+        Assert.Equal("Vaches taries en juin", copie.Commentaire)
+        Assert.True(copie.AvecCetomir)
+    End Sub
+
 End Class
