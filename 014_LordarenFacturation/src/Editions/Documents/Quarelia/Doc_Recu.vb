@@ -147,7 +147,7 @@ Namespace Editions.Documents.Quarelia
                     If String.IsNullOrEmpty(ligneArticle.Observations) Or Fact.CodeCategoriePrestation = "CLAIT" Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ligneArticle.TarifArticleLibelle)
                     Else
-                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, "{0}\n({1})".ToFormatInvariant(ligneArticle.TarifArticleLibelle, ligneArticle.Observations))
+                        .TableauSetValeurCellule("Tableau_Articles", 2 + i, 2, ("{0}" & Environment.NewLine & "({1})").ToFormatInvariant(ligneArticle.TarifArticleLibelle, ligneArticle.Observations))
                     End If
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 3, ligneArticle.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     .TableauSetValeurCellule("Tableau_Articles", 2 + i, 4, ligneArticle.Net.HT.ToCurrencyString(2))

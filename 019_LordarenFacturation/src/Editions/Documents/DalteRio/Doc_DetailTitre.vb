@@ -81,7 +81,7 @@ Namespace Editions.Documents.DalteRio
           .TableauSetValeurCellule("Tableau_Articles", ligne, 1, article.NombreElement.ToCustomString(formatNombre))
           .TableauSetValeurCellule("Tableau_Articles", ligne, 2, If(String.IsNullOrEmpty(article.Observations) Or facture.CodeCategoriePrestation = "CLAIT",
                                                                    article.TarifArticleLibelle,
-                                                                   "{0}\n({1})".ToFormatInvariant(article.TarifArticleLibelle, article.Observations)))
+                                                                   ("{0}" & Environment.NewLine & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations)))
           .TableauSetValeurCellule("Tableau_Articles", ligne, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
           .TableauSetValeurCellule("Tableau_Articles", ligne, 4, article.Net.HT.ToCurrencyString(2))
           .TableauSetValeurCellule("Tableau_Articles", ligne, 5, article.TarifArticleCodeTva)
