@@ -323,7 +323,7 @@ CANCEL_WRITE:
 					Else
 						.FormFieldSetValue("EstInternet", String.Empty)
 						laMsgComp = _
-						"{0}.\tVotre livre des bovins pour 2009." _
+						("{0}." & vbTab & "Votre livre des bovins pour 2009.") _
 						.ToFormatInvariant(idxInfoComp)
 						idxInfoComp += 1
 					End If
@@ -359,7 +359,7 @@ CANCEL_WRITE:
 						' shows the offer.
 						If (appel.Net.Ttc >= 100) Then
 							laMsgPrelev = _
-								("{1}.\tUne autorisation de prélèvement, à retourner à la place de " _
+								("{1}." & vbTab & "Une autorisation de prélèvement, à retourner à la place de " _
 							& "votre règlement avant le {0}, si vous souhaitez bénéficier de ce mode de paiement " _
 							& "et de ses avantages (remise de 3 % sur votre cotisation)." _
 							).ToFormatInvariant( _
@@ -374,7 +374,7 @@ CANCEL_WRITE:
 
 					Else
 						laMsgPrelev = _
-								("{0}.\tA l'automne 2009, vous avez choisi de ne pas demander " _
+								("{0}." & vbTab & "A l'automne 2009, vous avez choisi de ne pas demander " _
 						& "l'extension du prélèvement automatique à l'Identification Bovine. " _
 						& "Vous pouvez néanmoins revenir sur votre choix et bénéficier " _
 						& "du prélèvement automatique" _
@@ -603,7 +603,7 @@ CANCEL_WRITE:
 
 				Else
 					l1Titre = _
-							"{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2010." _
+							("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2010.") _
 					.ToFormatInvariant(idxInfoComp)
 
 					l1A = _
@@ -641,7 +641,7 @@ CANCEL_WRITE:
 					If (estPrelevAutoA) Then
 						If (appel.Net.Ttc >= 100) Then
 							l2Titre = _
-									"{0}.\tUn nouveau mode de paiement : le prélèvement automatique." _
+									("{0}." & vbTab & "Un nouveau mode de paiement : le prélèvement automatique.") _
 							.ToFormatInvariant(idxInfoComp)
 
 							l2A = _
@@ -666,7 +666,7 @@ CANCEL_WRITE:
 
 					Else
 						l2Titre = _
-								("{0}.\tPayer cette cotisation par prélèvement automatique, c'est " _
+								("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est " _
 						& "encore possible !" _
 							).ToFormatInvariant(idxInfoComp)
 
@@ -895,7 +895,7 @@ CANCEL_WRITE:
 				Dim complement As New Queue(Of String)()
 				If (livrePapier IsNot Nothing) Then
 					complement.Enqueue _
-						(("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2011." _
+						(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2011." _
 					  ).ToFormatInvariant(idxInfoComp))
 
 					complement.Enqueue _
@@ -930,7 +930,7 @@ CANCEL_WRITE:
 					If (estPrelevAutoA) Then
 						If (appel.Net.Ttc >= 100) Then
 							complement.Enqueue _
-								(("{0}.\tUn nouveau mode de paiement : le prélèvement automatique." _
+								(("{0}." & vbTab & "Un nouveau mode de paiement : le prélèvement automatique." _
 							  ).ToFormatInvariant(idxInfoComp))
 
 							complement.Enqueue _
@@ -953,7 +953,7 @@ CANCEL_WRITE:
 
 					Else
 						complement.Enqueue _
-							(("{0}.\tPayer cette cotisation par prélèvement automatique, c'est " _
+							(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est " _
 								& "encore possible !" _
 								).ToFormatInvariant(idxInfoComp))
 
@@ -977,7 +977,7 @@ CANCEL_WRITE:
 				' The boucles item is always queued last, so idxInfoComp is not advanced after it.
 				If (cotis.AvecFactBouclesN10 Or cotis.AvecFactBouclesR2Elec) Then
 					complement.Enqueue _
-						(("{0}.\tLa liste des boucles électroniques commandées en 2011." _
+						(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2011." _
 					  ).ToFormatInvariant(idxInfoComp))
 
 					complement.Enqueue _
@@ -1191,7 +1191,7 @@ CANCEL_WRITE:
 				Dim complement As New Queue(Of String)()
 				If (livrePapier IsNot Nothing) Then
 					complement.Enqueue _
-						(("{0}.\tVotre livre des bovins et votre récapitulatif fiscal pour 2012." _
+						(("{0}." & vbTab & "Votre livre des bovins et votre récapitulatif fiscal pour 2012." _
 					  ).ToFormatInvariant(idxInfoComp))
 
 					complement.Enqueue _
@@ -1227,7 +1227,7 @@ CANCEL_WRITE:
 					If (estPrelevAutoA) Then
 						If (appel.Net.Ttc >= 100) Then
 							complement.Enqueue _
-								(("{0}.\tUn nouveau mode de paiement : le prélèvement automatique." _
+								(("{0}." & vbTab & "Un nouveau mode de paiement : le prélèvement automatique." _
 							  ).ToFormatInvariant(idxInfoComp))
 
 							complement.Enqueue _
@@ -1250,7 +1250,7 @@ CANCEL_WRITE:
 
 					Else
 						complement.Enqueue _
-							(("{0}.\tPayer cette cotisation par prélèvement automatique, c'est " _
+							(("{0}." & vbTab & "Payer cette cotisation par prélèvement automatique, c'est " _
 								& "encore possible !" _
 								).ToFormatInvariant(idxInfoComp))
 
@@ -1274,7 +1274,7 @@ CANCEL_WRITE:
 				' The boucles item is always queued last, so idxInfoComp is not advanced after it.
 				If (cotis.AvecFactBouclesN10 Or cotis.AvecFactBouclesR2Elec) Then
 					complement.Enqueue _
-						(("{0}.\tLa liste des boucles électroniques commandées en 2012." _
+						(("{0}." & vbTab & "La liste des boucles électroniques commandées en 2012." _
 					  ).ToFormatInvariant(idxInfoComp))
 
 					complement.Enqueue _

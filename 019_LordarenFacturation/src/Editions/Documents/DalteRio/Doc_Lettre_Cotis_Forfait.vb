@@ -127,12 +127,12 @@ Namespace Editions.Documents.DalteRio
 			' With neither flag set the text stays empty. The trailing space still gives the field
 			' at least one character.
 			If Not CotisForfait.AvecPartCaisseSolidarite And CotisForfait.AvecPartFdsea Then
-				strCotisVariable = "- Cotisation F.D.S.E.A.               : \t0,50 €".ToFormatInvariant
+				strCotisVariable = ("- Cotisation F.D.S.E.A.               : " & vbTab & "0,50 €").ToFormatInvariant
 			ElseIf CotisForfait.AvecPartCaisseSolidarite And Not CotisForfait.AvecPartFdsea Then
-				strCotisVariable = "- Caisse solidarité sanitaire        : \t1,35 € (voir document joint)".ToFormatInvariant
+				strCotisVariable = ("- Caisse solidarité sanitaire        : " & vbTab & "1,35 € (voir document joint)").ToFormatInvariant
 			ElseIf CotisForfait.AvecPartCaisseSolidarite And CotisForfait.AvecPartFdsea Then
-				strCotisVariable = "- Cotisation F.D.S.E.A.               : \t0,50 €".ToFormatInvariant
-				strCotisVariable &= Environment.NewLine & "- Caisse solidarité sanitaire        : \t1,35 € (voir document joint)".ToFormatInvariant
+				strCotisVariable = ("- Cotisation F.D.S.E.A.               : " & vbTab & "0,50 €").ToFormatInvariant
+				strCotisVariable &= Environment.NewLine & ("- Caisse solidarité sanitaire        : " & vbTab & "1,35 € (voir document joint)").ToFormatInvariant
 			End If
 			' In 2008 only this value goes into a form field. Every other value goes into a
 			' bookmark, so the template must define both kinds under these names.
