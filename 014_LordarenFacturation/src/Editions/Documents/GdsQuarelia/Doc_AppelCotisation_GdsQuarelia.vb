@@ -50,6 +50,7 @@ Friend NotInheritable Class Doc_AppelCotisation_GdsQuarelia
         ' before any field is written.
         If CB.Common.WindowsFont.CheckFont("Code 128") = False Then
             Call CB.UI.Core.UserMessage.MessageCritical("Edition impossible", "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
+            e.Cancel = True
             Exit Sub
         End If
         ' Contributions with optional articles are cancelled and not printed by this document.

@@ -132,11 +132,12 @@ Namespace Editions.Documents.Quarelia
                 If okPourTraitement Then
 
                     ' Only models 0 and 3 print the CodeBarre field, so only they need the Code
-                    ' 128 font. Exiting here sets neither e.Cancel nor e.Handled.
+                    ' 128 font. Without it the edition is cancelled.
                     If Not GallaTor.Common.WindowsFont.CheckFont("Code 128") And (_NumModele = 3 Or _NumModele = 0) Then
                         UserMessage.MessageCritical(
                             "Edition impossible",
                             "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
+                        e.Cancel = True
                         Exit Sub
                     End If
 

@@ -66,6 +66,7 @@ Namespace Editions.Documents.DalteRio
             'Vérif existence de la police
             If Not CheckFont("Code 128") Then
                 UserMessage.MessageCritical("Edition impossible", "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
+                e.Cancel = True
                 Return
             End If
             'Tip/Détermination du rang de l'edition --->

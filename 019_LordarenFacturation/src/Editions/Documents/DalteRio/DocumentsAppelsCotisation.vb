@@ -61,10 +61,10 @@ Namespace Editions.Documents.DalteRio
 
             Dim libelleTiers As String = f.Tiers.FormattedNumeroTiers
 
-            ' Checked before anything is written; on failure the method returns with neither
-            ' Cancel nor Handled set.
+            ' Checked before anything is written; on failure the edition is cancelled.
             If (Not GallaTor.Common.WindowsFont.CheckFont("Code 128")) Then
                 UserMessage.MessageCritical("Edition impossible", "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
+                e.Cancel = True
                 Return
             End If
 
@@ -386,10 +386,10 @@ Namespace Editions.Documents.DalteRio
 
             Dim libelleTiers As String = f.Tiers.FormattedNumeroTiers
 
-            ' Checked before anything is written; on failure the method returns with neither
-            ' Cancel nor Handled set.
+            ' Checked before anything is written; on failure the edition is cancelled.
             If (Not GallaTor.Common.WindowsFont.CheckFont("Code 128")) Then
                 UserMessage.MessageCritical("Edition impossible", "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
+                e.Cancel = True
                 Return
             End If
 
