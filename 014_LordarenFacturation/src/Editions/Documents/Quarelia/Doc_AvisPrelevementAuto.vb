@@ -96,7 +96,7 @@ Namespace Editions.Documents.Quarelia
                 .FormFieldSetValue("CPVilleFact", f.CodePostalCommune)
 
                 ' The month label is appended only when present, giving "<service> - <month>".
-                Dim libellePrestation As String = If(String.IsNullOrEmpty(f.LibelleAnneeMoisCL), prestation.LibellePrestationForPrint, prestation.LibellePrestationForPrint + " - " + f.LibelleAnneeMoisCL)
+                Dim libellePrestation As String = If(prestation Is Nothing, If(String.IsNullOrEmpty(f.LibelleAnneeMoisCL), " ", f.LibelleAnneeMoisCL), If(String.IsNullOrEmpty(f.LibelleAnneeMoisCL), prestation.LibellePrestationForPrint, prestation.LibellePrestationForPrint + " - " + f.LibelleAnneeMoisCL))
                 .FormFieldSetValue("TypeAvis", libellePrestation)
                 .FormFieldSetValue("DtEcheance", f.DemandeFacturation.DateReglement.ToShortDateString)
 

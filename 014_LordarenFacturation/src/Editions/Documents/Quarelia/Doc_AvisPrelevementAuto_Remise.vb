@@ -104,7 +104,7 @@ Namespace Editions.Documents.Quarelia
                     .FormFieldSetValue("CPVilleFact", facture.CodePostalCommune)
 
                     ' The month label is appended after " - " only when it is present.
-                    Dim typeAvis As String = If(String.IsNullOrEmpty(facture.LibelleAnneeMoisCL), prestation.LibellePrestationForPrint, prestation.LibellePrestationForPrint & " - " & facture.LibelleAnneeMoisCL)
+                    Dim typeAvis As String = If(prestation Is Nothing, If(String.IsNullOrEmpty(facture.LibelleAnneeMoisCL), " ", facture.LibelleAnneeMoisCL), If(String.IsNullOrEmpty(facture.LibelleAnneeMoisCL), prestation.LibellePrestationForPrint, prestation.LibellePrestationForPrint & " - " & facture.LibelleAnneeMoisCL))
                     .FormFieldSetValue("TypeAvis", typeAvis)
                     ' P2 scales the rate by 100. For example, 0.05 prints as "5.00 %", with
                     ' spacing that follows the culture.
