@@ -45,7 +45,7 @@ Namespace Objets.ModeleCommande.Quarelia
 				End If
 				If cde.MoisCL <> "B0" Then
 					Dim dtFinMoisCL As Date = cde.Annee.DonneDernierJourPeriode(cde.MoisCL)
-					If cde.MoisCL <> "07" And Date.Compare(dtFinMoisCL, cde.DateCreation) > 0 Then
+					If cde.MoisCL <> "07" And Date.Compare(dtFinMoisCL, cde.DateCreation) >= 0 Then
 						GallaTor.UI.Core.UserMessage.MessageWarning(msgTitreFaux, "Le mois de référence doit être strictment inférieur au mois de saisie.")
 						Return False
 					End If

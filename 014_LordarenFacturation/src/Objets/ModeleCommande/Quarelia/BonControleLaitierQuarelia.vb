@@ -52,11 +52,11 @@ Namespace Objets.ModeleCommande.Quarelia
 					GallaTor.UI.Core.UserMessage.MessageWarning(msgTitreIncomplete, "Le mois de référence est obligatoire pour une prestation Contrôle Laitier.")
 					Return False
 				End If
-				' B0 skips the date check. Otherwise the period's last day must not be after the
+				' B0 skips the date check. Otherwise the period's last day must be before the
 				' creation date; month 07 is exempt.
 				If cde.MoisCL <> "B0" Then
 					Dim dtFinMoisCL As Date = cde.Annee.DonneDernierJourPeriode(cde.MoisCL)
-					If cde.MoisCL <> "07" And Date.Compare(dtFinMoisCL, cde.DateCreation) > 0 Then
+					If cde.MoisCL <> "07" And Date.Compare(dtFinMoisCL, cde.DateCreation) >= 0 Then
 						GallaTor.UI.Core.UserMessage.MessageWarning(msgTitreFaux, "Le mois de référence doit être strictment inférieur au mois de saisie.")
 						Return False
 					End If
