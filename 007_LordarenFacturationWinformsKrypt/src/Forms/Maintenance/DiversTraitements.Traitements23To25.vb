@@ -354,9 +354,9 @@ Errorend:
 
                     End If
 
-                    ' Articles(0) requires the original invoice to have at least one article. A
+                    ' An original invoice with no article left gives no key. A
                     ' key K becomes K_CVO on every article of the new invoice.
-                    Dim code As String = cotFact.Articles(0).BellemexCleRdo
+                    Dim code As String = If(cotFact.Articles.Count > 0, cotFact.Articles(0).BellemexCleRdo, Nothing)
                     If Not String.IsNullOrEmpty(code) Then
 
                         code &= "_CVO"

@@ -202,7 +202,7 @@ Partial Public NotInheritable Class DiversTraitements
             End If
 
             'Mise à jour des articles correspond à l'OC
-            Dim bellemexCleRdo As String = fctCIEBase.Articles(0).BellemexCleRdo
+            Dim bellemexCleRdo As String = If(fctCIEBase.Articles.Count > 0, fctCIEBase.Articles(0).BellemexCleRdo, Nothing)
             If Not String.IsNullOrEmpty(bellemexCleRdo) Then
                 Dim bellemexCIE As String = bellemexCleRdo & "_CVO"
 
