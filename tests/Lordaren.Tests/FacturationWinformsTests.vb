@@ -130,6 +130,20 @@ Public Class FacturationWinformsTests
         End Using
     End Sub
 
+    ''' <summary>A category that has no service yet offers to create its first one.</summary>
+    <Fact>
+    Public Sub CategoryWithoutServicesOffersItsFirstService()
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        WinformsKryptonTests.AsUser(MenuDeadEndsTests.RegisteredLordarenUser(),
+            Sub()
+                Using screen As New Forms.Parametres.ParamPrestation()
+                    GetType(Forms.Parametres.ParamPrestation).GetField("_Prestations", flags).SetValue(screen, PrestationCollection.NewInstance())
+                    GetType(Forms.Parametres.ParamPrestation).GetMethod("MajBoutons_Prestation", flags).Invoke(screen, Nothing)
+                    Assert.True(Find(Of Control)(screen, "Btn_NewPrest").Enabled)
+                End Using
+            End Sub)
+    End Sub
+
     ''' <summary>The titles of a slip can be saved only where the caller lets them be changed.</summary>
     <Fact>
     Public Sub TitlesOfASlipAreSavedOnlyWhereTheyMayChange()
