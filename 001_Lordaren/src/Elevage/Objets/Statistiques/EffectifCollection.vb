@@ -97,7 +97,7 @@ Public NotInheritable Class EffectifCollection
 
         Dim query As New SqlParameter("@NumCheptel", numeroCheptel.Numero)
 
-        Dim dt As DataTable = dal.GetDataTable(handler, CommandType.StoredProcedure, "stats.sp_getcol_EFF_PAR_CATEGORIE;", query)
+        Dim dt As DataTable = dal.GetDataTable(handler, CommandType.StoredProcedure, "stats.sp_getcol_EFF_PAR_CATEGORIE", query)
         ' When the data worker returns no table, Load returns Nothing rather than an empty
         ' collection. Callers must test for Nothing.
         If dt Is Nothing Then
