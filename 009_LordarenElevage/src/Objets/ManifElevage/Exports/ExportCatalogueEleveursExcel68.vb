@@ -116,7 +116,7 @@ Namespace Objets.ManifElevage.Exports
                             wks.Name = "Liste"
 
                             Dim bovins = If(grp.IsAllGroup, BovinPresenteCollection.Load(evt), BovinPresenteCollection.Load(grp))
-                            If Not (bovins Is Nothing Or bovins.Count = 0) Then
+                            If Not (bovins Is Nothing OrElse bovins.Count = 0) Then
 
                                 Dim dic As New Dictionary(Of String, Integer)
                                 Dim bovCount As Integer = 0
