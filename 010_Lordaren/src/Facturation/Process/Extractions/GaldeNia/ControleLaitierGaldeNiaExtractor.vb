@@ -969,7 +969,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     cdeVachesFacturees.CodeCommande = -1
                     cdeVachesFacturees.NombreElement = item.NombreVachesFacturees
                     cdeVachesFacturees.Observations = If(item.PrinonoExemptCotisationBase, item.LibelleListeControles & " - Cheptel exempt de cotisation", item.LibelleListeControles)
-                    cdeVachesFacturees.Observations = If(item.PrinonoDemiCotisationBase, item.LibelleListeControles & " - Cheptel 1/2 cotisation", item.LibelleListeControles)
+                    cdeVachesFacturees.Observations = If(item.PrinonoDemiCotisationBase, item.LibelleListeControles & " - Cheptel 1/2 cotisation", cdeVachesFacturees.Observations)
 
                     Dim cheptelLPRandARGRobot As Boolean = False
 
@@ -1008,7 +1008,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 Continue For
                             End If
                     End Select
-                    cdeVachesFacturees.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", cdeVachesFacturees.Tag.ToString())
+                    If cdeVachesFacturees.Tag IsNot Nothing Then cdeVachesFacturees.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", cdeVachesFacturees.Tag.ToString())
 
                     cdeConseilsFactures.CodeCommande = -1
                     cdeConseilsFactures.NombreElement = item.NombreConseilFacture
@@ -1200,7 +1200,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     cdeVachesFacturees.CodeCommande = -1
                     cdeVachesFacturees.NombreElement = item.NombreVachesFacturees
                     cdeVachesFacturees.Observations = If(item.PrinonoExemptCotisationBase, item.LibelleListeControles & " - Cheptel exempt de cotisation", item.LibelleListeControles)
-                    cdeVachesFacturees.Observations = If(item.PrinonoDemiCotisationBase, item.LibelleListeControles & " - Cheptel 1/2 cotisation", item.LibelleListeControles)
+                    cdeVachesFacturees.Observations = If(item.PrinonoDemiCotisationBase, item.LibelleListeControles & " - Cheptel 1/2 cotisation", cdeVachesFacturees.Observations)
 
                     ' In 2018 the robot protocols map to their per-cow articles but set no rental
                     ' flag, and no rental article is built.
@@ -1239,7 +1239,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 Continue For
                             End If
                     End Select
-                    cdeVachesFacturees.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", cdeVachesFacturees.Tag.ToString())
+                    If cdeVachesFacturees.Tag IsNot Nothing Then cdeVachesFacturees.TarifArticle = TarifArticle.Load(cde.DateValeur, cde.CodeOrganisme, "CLAIT", cdeVachesFacturees.Tag.ToString())
 
                     cdeConseilsFactures.CodeCommande = -1
                     cdeConseilsFactures.NombreElement = item.NombreConseilFacture
