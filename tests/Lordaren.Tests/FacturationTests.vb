@@ -75,6 +75,30 @@ Public Class FacturationTests
         Assert.Throws(Of InvalidOperationException)(Function() FinanceHelper.ConvertirRibVersIban("2004", "01005", "0500013M026", "06"))
     End Sub
 
+    ' A GaldeNia milk-recording billing line is copied (serialized and read back) with its
+    ' advice counts and its Cetomir choice, and the fields after them stay in step.
+    <Fact>
+    Public Sub GaldeNiaMilkRecordingLineKeepsItsAdviceCountsAndCetomirWhenCopied()
+        Dim ligne As Lordaren.Facturation.Objets.Extractions.GaldeNia.ControleLaitierGaldeNia =
+            CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Lordaren.Facturation.Objets.Extractions.GaldeNia.ControleLaitierGaldeNia)),
+                  Lordaren.Facturation.Objets.Extractions.GaldeNia.ControleLaitierGaldeNia)
+        For Each champ In {New KeyValuePair(Of String, Object)("_NbConseilCalcule", 2D),
+                           New KeyValuePair(Of String, Object)("_NbConseilFacture", 3D),
+                           New KeyValuePair(Of String, Object)("_NbLocationPreleveurRobot", 1D),
+                           New KeyValuePair(Of String, Object)("_AvecCetomir", True)}
+            GetType(Lordaren.Facturation.Objets.Extractions.GaldeNia.ControleLaitierGaldeNia).GetField(champ.Key, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(ligne, champ.Value)
+        Next
+        ligne.Commentaire = "Relevé de mai"
+
+        Dim copie = ligne.Copy()
+
+        Assert.Equal(2D, copie.NombreConseilCalcule)
+        Assert.Equal(3D, copie.NombreConseilFacture)
+        Assert.Equal(1D, copie.NombreLocationPreleveurRobot)
+        Assert.Equal("Relevé de mai", copie.Commentaire)
+        Assert.True(copie.AvecCetomir)
+    End Sub
+
     Private Shared Function InCulture(Of T)(name As String, action As Func(Of T)) As T
         Dim previous As CultureInfo = Thread.CurrentThread.CurrentCulture
         Thread.CurrentThread.CurrentCulture = New CultureInfo(name)
