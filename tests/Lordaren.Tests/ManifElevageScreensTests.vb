@@ -121,6 +121,15 @@ Public Class ManifElevageScreensTests
         End Using
     End Sub
 
+    ''' <summary>A criterion on the age at first calving alone is a valid condition.</summary>
+    <Fact>
+    Public Sub CriterionOnTheAgeAtFirstCalvingAloneIsValid()
+        Dim shown As MajICTests.Messages = Capture()
+        Dim critere As New CritereParticipation() With {.CodeEvenement = 7, .AgePremierVelageMinimum = 24, .AgePremierVelageMaximum = 36}
+        Assert.True(critere.Validate())
+        Assert.Empty(shown.Shown)
+    End Sub
+
     ''' <summary>GestBovinInscritManif: an alert is lifted or reactivated according to its state.</summary>
     <Fact>
     Public Sub AlertButtonsFollowTheAlertLifted()
