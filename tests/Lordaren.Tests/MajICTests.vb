@@ -264,6 +264,19 @@ Public Class MajICTests
     End Sub
 
     <Fact>
+    Public Sub MainWindowIsGivenBackAfterAnUpdateThatFails()
+        Capture()
+        MajICUser()
+        Using f As New Lordaren.Progs.MajIC.ClientWinforms.FenetrePrincipale
+            UntilSqlClient(BelterexDataWorker.NewInstance(), Sub() f.Show())
+            ' The update cannot read its programme; its buttons come back, so the window can close.
+            UntilSqlClient(BelterexDataWorker.NewInstance(), Sub() f.Btn_MAJ.PerformClick())
+            Assert.True(f.Btn_MAJ.Enabled)
+            Assert.True(f.Btn_Quitter.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UsersAndProfilesAreReadFromTheRightsDatabase()
         Capture()
         MajICUser()
