@@ -121,8 +121,8 @@ Namespace Editions.Documents.FenbeLor
                     ' Pas de code à barre : Pas de réleve infalisable
                     If (Not CheckFont("Code 128")) And (_NumModele = NumeroModeleDocument.Modele3 Or _NumModele = NumeroModeleDocument.Defaut) Then
                         Call MessageCritical("Edition impossible", "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
-                        ' This leaves before e.Handled or e.Cancel is set, so this document gets
-                        ' neither flag.
+                        ' Without it the edition is cancelled.
+                        e.Cancel = True
                         Exit Sub
                     End If
 
