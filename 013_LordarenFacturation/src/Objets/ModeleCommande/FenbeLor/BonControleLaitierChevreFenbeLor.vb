@@ -47,7 +47,7 @@ Public NotInheritable Class BonControleLaitierChevreFenbeLor
                 ' Le mois de référence doit etre strictment inferieur au mois de creation
                 Dim dt As Date = cde.Annee.DonneDernierJourPeriode(cde.MoisCL)
                 ' Month "07" is exempt too. With And, DonneDernierJourPeriode still runs for it.
-                If cde.MoisCL <> "07" And dt > cde.DateCreation Then
+                If cde.MoisCL <> "07" And dt >= cde.DateCreation Then
                     message = "Le mois de référence doit être strictment inférieur au mois de saisie."
                     UserMessage.MessageWarning(titreMessage2, message)
                     Return False

@@ -62,9 +62,9 @@ Public NotInheritable Class BonControleLaitierFenbeLor
         If cde.MoisCL <> "B0" Then
             ' Le mois de référence doit etre strictment inferieur au mois de creation
             Dim dt As Date = cde.Annee.DonneDernierJourPeriode(cde.MoisCL)
-            ' An order created before the last day of its reference period is rejected, e.g. one
-            ' created on the 10th cannot reference the current month.
-            If cde.MoisCL <> "07" And dt > cde.DateCreation Then
+            ' An order created on or before the last day of its reference period is rejected, e.g.
+            ' one created on the 10th cannot reference the current month.
+            If cde.MoisCL <> "07" And dt >= cde.DateCreation Then
                 message = "Le mois de référence doit être strictment inférieur au mois de saisie."
                 UserMessage.MessageWarning(titreMessage2, message)
                 Return False
