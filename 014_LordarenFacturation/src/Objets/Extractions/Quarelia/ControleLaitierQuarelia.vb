@@ -386,8 +386,9 @@ Namespace Objets.Extractions.Quarelia
       ' autoAvant looks authorisations up under an IdentifiantTiers built from the herd number and
       ' tiers type. autoApres uses the full herd identifier, as the constructor does. When only
       ' the first finds one, the constructor has already chosen "F", which error 12 explains.
-      Dim autoAvant As Integer = AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), _CatPrest, _DtFinPeriode, True)
-      Dim autoApres As Integer = AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, _CatPrest, _DtFinPeriode, True)
+      Dim catPrest As CategoriePrestation = If(_CatPrest, CategoriePrestation.GetCategoriePrestation(Organisme.GetOrganisme(Elevage.QuareliaGlobals.ServiceElevageQuarelia), "CLAIT"))
+      Dim autoAvant As Integer = AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), catPrest, _DtFinPeriode, True)
+      Dim autoApres As Integer = AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, catPrest, _DtFinPeriode, True)
 
       If autoAvant <> 0 And autoApres = 0 Then _
         _Errors.Add(12, "Le cheptel '{0}' a une autorisation de prélèvement active pour le contrôle laitier, mais elle ne correspond pas au détenteur 'FR {1}' actif sur ce cheptel en fin de période. Par précaution, la prestation à facturer est initialisée en mode 'Facture'. Il faut corriger l'autorisation de prélèvement enregistrée et relancer la recherche pour repasser en mode 'Prélèvement'.", _Cheptel.FormattedNumeroTiers, _Cheptel.NumeroCheptel.NumeroDetenteur)
@@ -509,7 +510,7 @@ Namespace Objets.Extractions.Quarelia
 
     Public ReadOnly Property NombrePassages As Integer
       Get
-        If _Contrats IsNot Nothing Then Return _Contrats.Count
+        If _Passages IsNot Nothing Then Return _Passages.Count
         Return 0
       End Get
     End Property
