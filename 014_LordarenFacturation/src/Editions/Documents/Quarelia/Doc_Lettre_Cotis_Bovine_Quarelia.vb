@@ -201,7 +201,7 @@ Namespace Editions.Documents.Quarelia
 
 			Dim cotis As Cotisation = e.DataEntity
 			Dim appel As Facture = cotis.Facture
-			Dim adresse As GallaTor.Objets.Core.IAdresse = cotis.Tiers.AdresseCourrier
+			Dim adresse As GallaTor.Objets.Core.IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, GallaTor.Objets.Core.IAdresse))
 
 			Dim debutFacture As String = appel.Tiers.FormattedNumeroTiers
 
@@ -270,7 +270,7 @@ CANCEL_WRITE:
 
 			Dim cotis As Cotisation = e.DataEntity
 			Dim appel As Facture = cotis.Facture
-			Dim adresse As GallaTor.Objets.Core.IAdresse = cotis.Tiers.AdresseCourrier
+			Dim adresse As GallaTor.Objets.Core.IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, GallaTor.Objets.Core.IAdresse))
 			Dim debutFacture As String = appel.Tiers.FormattedNumeroTiers
 			Dim numDepartement As References.Departement = cotis.NumeroTiers.ToDepartement()
 
@@ -438,7 +438,7 @@ CANCEL_WRITE:
 				= Lordaren.Elevage.Objets.Statistiques.CalculUbe.Load( _
 						New Elevage.Objets.Belterex.IdentifiantCheptel(cotis.NumeroTiers), _
 						(cotis.Annee - 1))
-			Dim adresse As GallaTor.Objets.Core.IAdresse = cotis.Tiers.AdresseCourrier
+			Dim adresse As GallaTor.Objets.Core.IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, GallaTor.Objets.Core.IAdresse))
 			Dim debutFacture As String = appel.Tiers.FormattedNumeroTiers
 			Dim livrePapier As Elevage.Objets.Belterex.HistoBelterexEdit = Nothing
 			' DirectCast throws InvalidCastException when the invoice's Tiers is not a Cheptel.
@@ -750,7 +750,7 @@ CANCEL_WRITE:
 				= Lordaren.Elevage.Objets.Statistiques.CalculUbe.Load( _
 						New Elevage.Objets.Belterex.IdentifiantCheptel(cotis.NumeroTiers), _
 						(cotis.Annee - 1))
-			Dim adresse As GallaTor.Objets.Core.IAdresse = cotis.Tiers.AdresseCourrier
+			Dim adresse As GallaTor.Objets.Core.IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, GallaTor.Objets.Core.IAdresse))
 			Dim debutFacture As String = appel.Tiers.FormattedNumeroTiers
 			Dim livrePapier As Elevage.Objets.Belterex.HistoBelterexEdit = Nothing
 			livrePapier = DirectCast(appel.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel) _
@@ -1047,7 +1047,7 @@ CANCEL_WRITE:
 				= Lordaren.Elevage.Objets.Statistiques.CalculUbe.Load( _
 						New Elevage.Objets.Belterex.IdentifiantCheptel(cotis.NumeroTiers), _
 						(cotis.Annee - 1))
-			Dim adresse As GallaTor.Objets.Core.IAdresse = cotis.Tiers.AdresseCourrier
+			Dim adresse As GallaTor.Objets.Core.IAdresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, GallaTor.Objets.Core.IAdresse))
 			Dim debutFacture As String = appel.Tiers.FormattedNumeroTiers
 			Dim livrePapier As Elevage.Objets.Belterex.HistoBelterexEdit = Nothing
 			livrePapier = DirectCast(appel.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel) _

@@ -117,7 +117,7 @@ Namespace Editions.Documents.Quarelia
 
       Dim cotisation As Cotisation = e.DataEntity
       Dim facture As Facture = cotisation.Facture
-      Dim adrCourrier As IAdresse = cotisation.Tiers.AdresseCourrier
+      Dim adrCourrier As IAdresse = If(cotisation.Tiers.AdresseCourrier, DirectCast(cotisation.Tiers, IAdresse))
       Dim numCheptel As String = facture.Tiers.FormattedNumeroTiers
       Dim rang As Byte
       Dim dtDernierEnvoi As DateTime
@@ -214,7 +214,7 @@ Namespace Editions.Documents.Quarelia
 
       Dim cotisation As Cotisation = e.DataEntity
       Dim facture As Facture = cotisation.Facture
-      Dim adrCourrier As IAdresse = cotisation.Tiers.AdresseCourrier
+      Dim adrCourrier As IAdresse = If(cotisation.Tiers.AdresseCourrier, DirectCast(cotisation.Tiers, IAdresse))
       Dim numCheptel As String = facture.Tiers.FormattedNumeroTiers
       Dim rang As Byte
       Dim dtDernierEnvoi As DateTime
@@ -284,7 +284,7 @@ Namespace Editions.Documents.Quarelia
 
       Dim cotisation As Cotisation = e.DataEntity
       Dim facture As Facture = cotisation.Facture
-      Dim adrCourrier As IAdresse = cotisation.Tiers.AdresseCourrier
+      Dim adrCourrier As IAdresse = If(cotisation.Tiers.AdresseCourrier, DirectCast(cotisation.Tiers, IAdresse))
       Dim numCheptel As String = facture.Tiers.FormattedNumeroTiers
       Dim rang As Byte
       Dim dtDernierEnvoi As DateTime

@@ -419,7 +419,7 @@ Namespace Editions.Documents.QuareliaVolaille
          Dim cheptel As String = factureCourante.Tiers.FormattedNumeroTiers
          ' The cheptel number comes from the invoice's Tiers, but the address comes from the fee's
          ' Tiers mail address and not from the invoice address fields used by the notice.
-         Dim adresse As IAdresse = cotisationCourante.Tiers.AdresseCourrier
+         Dim adresse As IAdresse = If(cotisationCourante.Tiers.AdresseCourrier, DirectCast(cotisationCourante.Tiers, IAdresse))
 
          ' Détermination de la date
 

@@ -57,7 +57,7 @@ Namespace Editions.Documents.QuareliaVolaille
             ' The number comes from the invoice's tiers, while the address comes from the
             ' cotisation's tiers.
             Dim num As String = fac.Tiers.FormattedNumeroTiers
-            Dim ad As IAdresse = co.Tiers.AdresseCourrier
+            Dim ad As IAdresse = If(co.Tiers.AdresseCourrier, DirectCast(co.Tiers, IAdresse))
             Dim dateEdition As Date
 
             If e.ModeEdition = ModeEditionDocument.Archive Then
