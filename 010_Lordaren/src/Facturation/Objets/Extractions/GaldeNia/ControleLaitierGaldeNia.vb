@@ -484,8 +484,9 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End If
             ' The first count is for the holder, the second for the herd itself. When only the
             ' holder has an authorisation, the invoice type set in the constructor stays "F".
-            Dim prelevFinPeriodeEleveur As Integer = AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), _CatPrest, _DtFinPeriode, True)
-            Dim prelevFinPeriodeCheptel As Integer = AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, _CatPrest, _DtFinPeriode, True)
+            Dim catPrest As CategoriePrestation = If(_CatPrest, CategoriePrestation.GetCategoriePrestation(Organisme.GetOrganisme(GaldeNiaGlobals.ServiceElevageSyroren), "CLAIT"))
+            Dim prelevFinPeriodeEleveur As Integer = AdhesionPrelAuto.GetCount(New IdentifiantTiers(_Cheptel.NumeroCheptel.Numero, _Cheptel.NumeroCheptel.TypeTiers), catPrest, _DtFinPeriode, True)
+            Dim prelevFinPeriodeCheptel As Integer = AdhesionPrelAuto.GetCount(_Cheptel.NumeroCheptel, catPrest, _DtFinPeriode, True)
             If prelevFinPeriodeEleveur <> 0 And prelevFinPeriodeCheptel = 0 Then
                 _Errors.Add(12, "Le cheptel '{0}' a une autorisation de prélèvement active pour le contrôle laitier, mais elle ne correspond pas au détenteur 'FR {1}' actif sur ce cheptel en fin de période. Par précaution, la prestation à facturer est initialisée en mode 'Facture'. Il faut corriger l'autorisation de prélèvement enregistrée et relancer la recherche pour repasser en mode 'Prélèvement'.",
                             _Cheptel.FormattedNumeroTiers, _Cheptel.NumeroCheptel.NumeroDetenteur)
