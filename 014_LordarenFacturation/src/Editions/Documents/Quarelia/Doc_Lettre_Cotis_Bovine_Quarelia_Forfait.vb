@@ -127,7 +127,7 @@ Namespace Editions.Documents.Quarelia
 
             Dim appelcotis As Objets.Cotisation = e.DataEntity
             Dim facture As Objets.Facture = appelcotis.Facture
-            Dim adresseCour As IAdresse = appelcotis.Tiers.AdresseCourrier
+            Dim adresseCour As IAdresse = If(appelcotis.Tiers.AdresseCourrier, DirectCast(appelcotis.Tiers, IAdresse))
 
             Dim cheptel As String = facture.Tiers.FormattedNumeroTiers
 
@@ -179,7 +179,7 @@ Namespace Editions.Documents.Quarelia
 
             Dim appelcotis As Objets.Cotisation = e.DataEntity
             Dim facture As Objets.Facture = appelcotis.Facture
-            Dim adresseCour As IAdresse = appelcotis.Tiers.AdresseCourrier
+            Dim adresseCour As IAdresse = If(appelcotis.Tiers.AdresseCourrier, DirectCast(appelcotis.Tiers, IAdresse))
 
             Dim cheptel As String = facture.Tiers.FormattedNumeroTiers
 

@@ -165,7 +165,7 @@ Namespace Editions.Documents.Quarelia
          'Exclusion de certains tiers dont la saisie n'est pas gérée pour 2009
          Dim objCotis = e.DataEntity
          Dim objFacture = objCotis.Facture
-         Dim adresseCourrier = objCotis.Tiers.AdresseCourrier
+         Dim adresseCourrier = If(objCotis.Tiers.AdresseCourrier, DirectCast(objCotis.Tiers, GallaTor.Objets.Core.IAdresse))
          Dim numeroTiers = objFacture.Tiers.FormattedNumeroTiers
 
          ' The 2009 campaign is split by department. Model 1 keeps only department 67 and model 2
@@ -206,7 +206,7 @@ Namespace Editions.Documents.Quarelia
          'Exclusion des tiers à zero reproducteurs et engraissés
          Dim objCotis = e.DataEntity
          Dim objFacture = objCotis.Facture
-         Dim adresseCourrier = objCotis.Tiers.AdresseCourrier
+         Dim adresseCourrier = If(objCotis.Tiers.AdresseCourrier, DirectCast(objCotis.Tiers, GallaTor.Objets.Core.IAdresse))
          Dim numeroTiers = objFacture.Tiers.FormattedNumeroTiers
 
          ' 2010 split on total breeding animals. Model 1 keeps holdings with 100 or fewer and
@@ -327,7 +327,7 @@ exclusion:
 
          Dim objCotis = e.DataEntity
          Dim objFacture = objCotis.Facture
-         Dim adresseCourrier = objCotis.Tiers.AdresseCourrier
+         Dim adresseCourrier = If(objCotis.Tiers.AdresseCourrier, DirectCast(objCotis.Tiers, GallaTor.Objets.Core.IAdresse))
          Dim numeroTiers = objFacture.Tiers.FormattedNumeroTiers
 
          With e.Document
@@ -409,7 +409,7 @@ exclusion:
 
          Dim objCotis = e.DataEntity
          Dim objFacture = objCotis.Facture
-         Dim adresseCourrier = objCotis.Tiers.AdresseCourrier
+         Dim adresseCourrier = If(objCotis.Tiers.AdresseCourrier, DirectCast(objCotis.Tiers, GallaTor.Objets.Core.IAdresse))
          Dim numeroTiers = objFacture.Tiers.FormattedNumeroTiers
 
          With e.Document

@@ -147,7 +147,7 @@ Namespace Editions.Documents.Quarelia
 			Dim dtEdit As Date
 			Dim rang As Byte
 
-			adresse = cotis.Tiers.AdresseCourrier
+			adresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, IAdresse))
 			cheptel = fact.Tiers.FormattedNumeroTiers
 
 			' The reminder rank and the list of earlier mailings come from this history, so an
@@ -247,7 +247,7 @@ Namespace Editions.Documents.Quarelia
 			Dim dtEdit As Date
 			Dim rang As Byte
 
-			adresse = cotis.Tiers.AdresseCourrier
+			adresse = If(cotis.Tiers.AdresseCourrier, DirectCast(cotis.Tiers, IAdresse))
 			cheptel = fact.Tiers.FormattedNumeroTiers
 
 			If fact.EditionAppelCotisation Is Nothing Then
