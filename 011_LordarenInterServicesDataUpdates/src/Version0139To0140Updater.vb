@@ -207,7 +207,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "  	@EntCommune varchar(16)," + Environment.NewLine +
                     "  	@EntCommuneLibelle varchar(250)," + Environment.NewLine +
                     "  	@EntInsee varchar(5)," + Environment.NewLine +
-                    "  	@EntPays varchar(16)," + Environment.NewLine +
+                    "  	@EntPays varchar(38)," + Environment.NewLine +
                     "  	@EntPaysLibelle varchar(250)," + Environment.NewLine +
                     "  	@EntCedex varchar(20)," + Environment.NewLine +
                     "  	@EntCodeCedex varchar(16)," + Environment.NewLine +
@@ -344,7 +344,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "  	@LocCommune varchar(16)," + Environment.NewLine +
                     "  	@LocCommuneLibelle varchar(250)," + Environment.NewLine +
                     "  	@LocInsee varchar(5)," + Environment.NewLine +
-                    "  	@LocPays varchar(16)," + Environment.NewLine +
+                    "  	@LocPays varchar(38)," + Environment.NewLine +
                     "  	@LocPaysLibelle varchar(250)," + Environment.NewLine +
                     "  	@LocCedex varchar(20)," + Environment.NewLine +
                     "  	@LocCodeCedex varchar(16)," + Environment.NewLine +
@@ -481,7 +481,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "  	@LgCommune varchar(16)," + Environment.NewLine +
                     "  	@LgCommuneLibelle varchar(250)," + Environment.NewLine +
                     "  	@LgInsee varchar(5)," + Environment.NewLine +
-                    "  	@LgPays varchar(16)," + Environment.NewLine +
+                    "  	@LgPays varchar(38)," + Environment.NewLine +
                     "  	@LgPaysLibelle varchar(250)," + Environment.NewLine +
                     "  	@LgCedex varchar(20)," + Environment.NewLine +
                     "  	@LgCodeCedex varchar(16)," + Environment.NewLine +
