@@ -545,8 +545,7 @@ Namespace Lordaren.InterServices.Data.Updates
 
             ' A NULL @NumDetenteur drops the detenteur condition and returns mandates for any
             ' detenteur. The end date is inclusive here, so a mandate ending on @DtRecherche still
-            ' matches. sp_getcol_FAC_ADH_PREL_AUTO_CatPrest_DtRech treats the end date as
-            ' excluded.
+            ' matches, as in sp_getcol_FAC_ADH_PREL_AUTO_CatPrest_DtRech.
             EnqueueWithInfo("ALTER PROCEDURE dbo.sp_get_FAC_ADH_PREL_AUTO_TiersOrgaCatDt" & Environment.NewLine &
 "       @TypeTiers int," & Environment.NewLine &
 "       @NumeroTiers varchar(16)," & Environment.NewLine &
@@ -722,7 +721,7 @@ Namespace Lordaren.InterServices.Data.Updates
 "       END" & Environment.NewLine & Environment.NewLine &
 "END")
 
-            ' The end date is excluded here: a mandate ending on @DtRech does not match.
+            ' The end date is inclusive here: a mandate ending on @DtRech still matches.
             ' Open-ended mandates match from their start onward.
             EnqueueWithInfo("ALTER PROCEDURE dbo.sp_getcol_FAC_ADH_PREL_AUTO_CatPrest_DtRech" & Environment.NewLine &
 "       @CdCatPrest varchar(5)," & Environment.NewLine &
@@ -733,7 +732,7 @@ Namespace Lordaren.InterServices.Data.Updates
 "     SELECT *" & Environment.NewLine &
 "     FROM dbo.FAC_ADH_PREL_AUTO p" & Environment.NewLine &
 "     WHERE ((p.CdCatPrest=@CdCatPrest) AND (p.CdOrganisme=@CdOrganisme)" & Environment.NewLine &
-"         AND (((p.DtDebutAutorisation<=@DtRech) AND (p.DtFinAutorisation>@DtRech))" & Environment.NewLine &
+"         AND (((p.DtDebutAutorisation<=@DtRech) AND (p.DtFinAutorisation>=@DtRech))" & Environment.NewLine &
 "             OR" & Environment.NewLine &
 "             ((p.DtDebutAutorisation<=@DtRech) AND (p.DtFinAutorisation Is Null)))" & Environment.NewLine &
 "            )" & Environment.NewLine &
