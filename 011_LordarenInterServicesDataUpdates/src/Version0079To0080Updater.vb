@@ -580,10 +580,9 @@ Namespace Lordaren.InterServices.Data.Updates
 "      END" & Environment.NewLine & Environment.NewLine &
 "END")
 
-            ' With @IncludeSpecial_ALL = 0 the category test is always true, so every category of
-            ' the organisme is counted, not just @CdCatPrest. With 1, rows whose CdCatPrest is
+            ' With @IncludeSpecial_ALL = 0 only @CdCatPrest counts. With 1, rows whose CdCatPrest is
             ' '[ALL]' are counted alongside @CdCatPrest. For example, a tiers with one 'A' mandate
-            ' and one '[ALL]' mandate, queried for 'B', counts 2 with flag 0 and 1 with flag 1. A
+            ' and one '[ALL]' mandate, queried for 'B', counts 0 with flag 0 and 1 with flag 1. A
             ' NULL @NumDetenteur drops the detenteur condition, as in
             ' sp_get_FAC_ADH_PREL_AUTO_TiersOrgaCatDt.
             EnqueueWithInfo("ALTER PROCEDURE dbo.sp_getCount_FAC_ADH_PREL_AUTO_TiersOrgaCatDt" & Environment.NewLine &
@@ -602,7 +601,7 @@ Namespace Lordaren.InterServices.Data.Updates
 "       WHERE ((TypeTiers=@TypeTiers)" & Environment.NewLine &
 "          AND (NumeroTiers=@NumeroTiers)" & Environment.NewLine &
 "          AND (CdOrganisme=@CdOrganisme)" & Environment.NewLine &
-"          AND ((CdCatPrest=@CdCatPrest) OR (((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')) OR (@IncludeSpecial_ALL=0)))" & Environment.NewLine &
+"          AND ((CdCatPrest=@CdCatPrest) OR ((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')))" & Environment.NewLine &
 "          AND (((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation IS NULL))" & Environment.NewLine &
 "            OR ((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation>=@DtRecherche)))" & Environment.NewLine &
 "              );" & Environment.NewLine &
@@ -614,7 +613,7 @@ Namespace Lordaren.InterServices.Data.Updates
 "          AND (NumeroTiers=@NumeroTiers)" & Environment.NewLine &
 "          AND (NumDetenteur=@NumDetenteur)" & Environment.NewLine &
 "          AND (CdOrganisme=@CdOrganisme)" & Environment.NewLine &
-"          AND ((CdCatPrest=@CdCatPrest) OR (((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')) OR (@IncludeSpecial_ALL=0)))" & Environment.NewLine &
+"          AND ((CdCatPrest=@CdCatPrest) OR ((@IncludeSpecial_ALL=1) AND (CdCatPrest='[ALL]')))" & Environment.NewLine &
 "          AND (((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation IS NULL))" & Environment.NewLine &
 "            OR ((DtDebutAutorisation<=@DtRecherche) AND (DtFinAutorisation>=@DtRecherche)))" & Environment.NewLine &
 "              );" & Environment.NewLine &
