@@ -24,9 +24,8 @@ Namespace Lordaren.InterServices.Data.Updates
             ' Returns balance rows of fully paid, non-cancelled fee invoices that have no ATM
             ' bordereau on the invoice or on any of its payment rows, and no ATM transfer on the
             ' cotisation. The organisme tested is the cotisation's CdOrganismePrest. A
-            ' @FilterCdDemFact of 0 or below keeps every request, and NULL returns nothing. Each
-            ' invoice is paired with each of its V_FAC_PAIEMENT_BORDEREAU rows, so an invoice with
-            ' two payment rows returns its balance rows twice.
+            ' @FilterCdDemFact of 0 or below keeps every request, and NULL returns nothing. Only
+            ' payment rows on an ATM bordereau are joined, so each invoice's balance rows come once.
             EnqueueWithInfo("ALTER PROCEDURE dbo.sp_getcol_V_FAC_BILAN_CVO_Facture_DisponibleATM" & Environment.NewLine &
                             "       @CdOrganisme char(5)," & Environment.NewLine &
                             "       @Exercice char(2)," & Environment.NewLine &
@@ -38,7 +37,7 @@ Namespace Lordaren.InterServices.Data.Updates
                             "     FROM dbo.V_FAC_FACTURE_COTISATION fa" & Environment.NewLine &
                             "     INNER JOIN dbo.V_FAC_BILAN_CVO_Facture bil ON fa.IdFacture = bil.CdFacture" & Environment.NewLine &
                             "     INNER JOIN dbo.FAC_COMPL_COTISATION cot ON fa.CdComplCotisation = cot.IdComplCotisation" & Environment.NewLine &
-                            "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture" & Environment.NewLine &
+                            "     LEFT JOIN dbo.V_FAC_PAIEMENT_BORDEREAU pa ON pa.CdFacture = fa.IdFacture AND pa.CdBordereauATM IS NOT NULL" & Environment.NewLine &
                             "     WHERE ((fa.ExerciceDemFact=@Exercice)" & Environment.NewLine &
                             "        AND (fa.CdOrganismePrest=@CdOrganisme)" & Environment.NewLine &
                             "        AND (fa.ResteAPayer=0)" & Environment.NewLine &
