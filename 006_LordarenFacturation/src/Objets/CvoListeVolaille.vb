@@ -297,16 +297,16 @@ Namespace Objets
       ' ct_cd_type_volaille
       _CdTypeVolaille = dRow.Item("TypeVolaille").ToString()
 
-      ' CDec and CDate throw on DBNull, so Quantite, DtDebut and DtFin must come back non-null. A
-      ' null cheptel or type, by contrast, becomes an empty string through ToString and is then
-      ' caught by OnValidating.
+      ' CDec and CDate throw on DBNull, so Quantite and DtDebut must come back non-null; a NULL
+      ' DtFin (no end) becomes Date.MinValue. A null cheptel or type, by contrast, becomes an
+      ' empty string through ToString and is then caught by OnValidating.
       _Quantite = CDec(dRow.Item("Quantite"))
 
       ' Date du début de validité.
       _DtDebut = CDate(dRow.Item("DtDebut"))
 
       ' Date de fin de validité.
-      _DtFin = CDate(dRow.Item("DtFin"))
+      _DtFin = If(dRow.IsNull("DtFin"), Date.MinValue, CDate(dRow.Item("DtFin")))
     End Sub
 
     ''' <summary>
