@@ -2264,9 +2264,9 @@ Namespace Objets.Extractions.FenbeLor
                 Case "DateControle"
                     Me.OnPropertyChanging(New String() {String.Format("DatePassage{0}", num)})
                     Me.OnPropertyChanging(New String() {String.Format("LibelleDatePassage{0}", num)})
-                Case "TypeContrat"
-                    Me.OnPropertyChanging(New String() {String.Format("ContratPassage{0}", num)})
-                    Me.OnPropertyChanging(New String() {String.Format("LibelleContratPassage{0}", num)})
+                Case "TypeProtocole"
+                    Me.OnPropertyChanging(New String() {String.Format("ProtocolePassage{0}", num)})
+                    Me.OnPropertyChanging(New String() {String.Format("LibelleProtocolePassage{0}", num)})
                 Case "NombreVachesPresentes"
                     Me.OnPropertyChanging(New String() {String.Format("NombreVPPassage{0}", num)})
                     Me.OnPropertyChanging(New String() {String.Format("LibelleNombreVPPassage{0}", num)})
@@ -2304,9 +2304,9 @@ Namespace Objets.Extractions.FenbeLor
                 Case "DateControle"
                     Me.OnPropertyChanged(New String() {String.Format("DatePassage{0}", num)})
                     Me.OnPropertyChanged(New String() {String.Format("LibelleDatePassage{0}", num)})
-                Case "TypeContrat"
-                    Me.OnPropertyChanged(New String() {String.Format("ContratPassage{0}", num)})
-                    Me.OnPropertyChanged(New String() {String.Format("LibelleContratPassage{0}", num)})
+                Case "TypeProtocole"
+                    Me.OnPropertyChanged(New String() {String.Format("ProtocolePassage{0}", num)})
+                    Me.OnPropertyChanged(New String() {String.Format("LibelleProtocolePassage{0}", num)})
                 Case "NombreVachesPresentes"
                     Me.OnPropertyChanged(New String() {String.Format("NombreVPPassage{0}", num)})
                     Me.OnPropertyChanged(New String() {String.Format("LibelleNombreVPPassage{0}", num)})
