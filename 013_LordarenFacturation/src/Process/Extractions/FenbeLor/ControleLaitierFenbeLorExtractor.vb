@@ -461,7 +461,7 @@ Namespace Process.Extractions.FenbeLor
 							a2.CodeCommande = -1
 							a2.NombreElement = elt.NombreVachesFacturees
 							a2.Observations = If(elt.BallmannExemptCotisationBase = True, elt.LibelleListeControles & " - Cheptel exempt de cotisation", elt.LibelleListeControles)
-							a2.Observations = If(elt.BallmannDemiCotisationBase = True, elt.LibelleListeControles & " - Cheptel 1/2 cotisation", elt.LibelleListeControles)
+							a2.Observations = If(elt.BallmannDemiCotisationBase = True, elt.LibelleListeControles & " - Cheptel 1/2 cotisation", a2.Observations)
 
 							Dim IsRobot As Boolean = False
 
@@ -637,7 +637,7 @@ Namespace Process.Extractions.FenbeLor
 							a2014_2.CodeCommande = -1
 							a2014_2.NombreElement = elt.NombreVachesFacturees
 							a2014_2.Observations = If(elt.BallmannExemptCotisationBase = True, elt.LibelleListeControles & " - Cheptel exempt de cotisation", elt.LibelleListeControles)
-							a2014_2.Observations = If(elt.BallmannDemiCotisationBase = True, elt.LibelleListeControles & " - Cheptel 1/2 cotisation", elt.LibelleListeControles)
+							a2014_2.Observations = If(elt.BallmannDemiCotisationBase = True, elt.LibelleListeControles & " - Cheptel 1/2 cotisation", a2014_2.Observations)
 
 							Dim IsRobot As Boolean = False
 
@@ -969,7 +969,7 @@ Namespace Process.Extractions.FenbeLor
 							a2014_2.CodeCommande = -1
 							a2014_2.NombreElement = elt.NombreVachesFacturees
 							a2014_2.Observations = If(elt.BallmannExemptCotisationBase = True, elt.LibelleListeControles & " - Cheptel exempt de cotisation", elt.LibelleListeControles)
-							a2014_2.Observations = If(elt.BallmannDemiCotisationBase = True, elt.LibelleListeControles & " - Cheptel 1/2 cotisation", elt.LibelleListeControles)
+							a2014_2.Observations = If(elt.BallmannDemiCotisationBase = True, elt.LibelleListeControles & " - Cheptel 1/2 cotisation", a2014_2.Observations)
 
 							Dim IsRobot As Boolean = False
 

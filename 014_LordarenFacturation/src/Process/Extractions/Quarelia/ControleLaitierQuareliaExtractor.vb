@@ -963,7 +963,7 @@ Namespace Process.Extractions.Quarelia
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
                     articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", articleBase.Observations)
 
                     Dim locationRobotAutorisee As Boolean = False
                     ' The protocol is read from the row itself here; 2009 and 2010 read the same
@@ -1166,7 +1166,7 @@ Namespace Process.Extractions.Quarelia
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
                     articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", articleBase.Observations)
 
                     Dim locationRobotAutorisee As Boolean = False
                     Dim typeProtocolefacture As CEOA.TypageProtocolePeseeCL = controleLaitier.TypeProtocoleFacture
@@ -1348,7 +1348,7 @@ Namespace Process.Extractions.Quarelia
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
                     articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel 1/2 cotisation", articleBase.Observations)
 
                     Dim locationRobotAutorisee As Boolean = False
                     Dim typeProtocolefacture As CEOA.TypageProtocolePeseeCL = controleLaitier.TypeProtocoleFacture
