@@ -24,6 +24,23 @@ Public Class InterServicesUpgradeTests
         Return LoadStep(_Upgrader, version)
     End Function
 
+    Private Const NonPublic As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+
+    ''' <summary>The SQL texts the step has queued so far, in order.</summary>
+    Private Shared Function QueuedSql(updater As BaseSqlServerUpdater) As List(Of String)
+        Dim queued As New List(Of String)
+        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", NonPublic).GetValue(updater), IEnumerable)
+            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
+        Next
+        Return queued
+    End Function
+
+    ''' <summary>The SQL texts of the whole step, as its FillSqlCommands queues them.</summary>
+    Private Shared Function FilledSql(updater As BaseSqlServerUpdater) As List(Of String)
+        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", NonPublic).Invoke(updater, Nothing)
+        Return QueuedSql(updater)
+    End Function
+
     <Fact>
     Public Sub EachVersionGetsItsOwnStepToTheNextUpToTheCheckersVersion()
         Dim required As Integer = New InterServicesDataChecker().RequiredVersion
@@ -57,13 +74,7 @@ Public Class InterServicesUpgradeTests
 
     <Fact>
     Public Sub Step40To41AddsTheClosingDateOfAtmSlipsThatHoldRowsAndKeepsItRequired()
-        Dim updater As BaseSqlServerUpdater = StepFrom(40)
-        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", flags).Invoke(updater, Nothing)
-        Dim queued As New List(Of String)
-        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), IEnumerable)
-            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
-        Next
+        Dim queued As List(Of String) = FilledSql(StepFrom(40))
 
         ' Slips written at version 40 already sit in the table: the column goes in nullable, is
         ' filled, then made NOT NULL, since BordereauAtm reads it with CDate.
@@ -78,13 +89,7 @@ Public Class InterServicesUpgradeTests
 
     <Fact>
     Public Sub Step10To11DropsTheTypeCotisationIndexBeforeCreatingItAgain()
-        Dim updater As BaseSqlServerUpdater = StepFrom(10)
-        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", flags).Invoke(updater, Nothing)
-        Dim queued As New List(Of String)
-        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), IEnumerable)
-            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
-        Next
+        Dim queued As List(Of String) = FilledSql(StepFrom(10))
 
         ' A version 10 database that already has the index would otherwise stop the step at the CREATE.
         Dim create As Integer = queued.FindIndex(Function(s) s.StartsWith("CREATE NONCLUSTERED INDEX FAC_TYPE_COTISATION_uq "))
@@ -106,10 +111,8 @@ Public Class InterServicesUpgradeTests
         snapshot.Rows.Add("ALV", "MUSE", New Date(2010, 1, 1), DBNull.Value)
         snapshot.Rows.Add("ALV", "MUSE", New Date(2015, 1, 1), DBNull.Value)
 
-        Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic
-        updater.GetType().GetMethod("Migrate_CodeLogiciel", flags).Invoke(updater, {snapshot, "INSERT INTO dbo.REF_COMPTABILITE_PARAM (CdComptabilite, CdParametre, Valeur, DtDebValidite, DtFinValidite) VALUES ({0}, {1}, {2}, {3}, {4});"})
-        Dim queued As IEnumerable(Of Object) = CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), System.Collections.IEnumerable).Cast(Of Object)()
-        Dim texts As List(Of String) = queued.Select(Function(c) CStr(c.GetType().GetField("Text").GetValue(c))).ToList()
+        updater.GetType().GetMethod("Migrate_CodeLogiciel", NonPublic).Invoke(updater, {snapshot, "INSERT INTO dbo.REF_COMPTABILITE_PARAM (CdComptabilite, CdParametre, Valeur, DtDebValidite, DtFinValidite) VALUES ({0}, {1}, {2}, {3}, {4});"})
+        Dim texts As List(Of String) = QueuedSql(updater)
 
         Assert.Equal(2, texts.Where(Function(t) t.Contains("'MUSE'")).Count())
         Assert.Single(texts.Where(Function(t) t.Contains("'ALV', 'LOGI', 'QUAL'")))
