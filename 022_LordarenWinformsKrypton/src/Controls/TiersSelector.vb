@@ -315,8 +315,8 @@ Public NotInheritable Class TiersSelector
                 UpdateTextboxContent()
                 ResetTiers()
             Else
-                _NumeroTiers = value
                 SelectTypeTiers(value.TypeTiers) ' car le TypeSelectedTiers et le NumeroTiers.Type DOIVENT correspondre !
+                _NumeroTiers = value
                 UpdateTextboxContent()
                 LoadTiers()
             End If
@@ -470,8 +470,12 @@ Public NotInheritable Class TiersSelector
 
     Private Sub txtPaysTiers_TextChanged(sender As Object, e As System.EventArgs) Handles txtEnteteNumero.TextChanged
 
+        If _IsTextboxUpdating Then
+            Exit Sub
+        End If
+
         ' On ne traite ce bloc que si une entete valide est fournie
-        If txtEnteteNumero.Text.Length = 2 Then
+        If txtEnteteNumero.Text.Length = 2 OrElse txtEnteteNumero.Text = "E" Then
 
             If txtEnteteNumero.Text = "FR" Then
                 If txtNumTiers.Text.Length > 8 Then
@@ -553,9 +557,12 @@ Public NotInheritable Class TiersSelector
         If Entete = "E" And Not String.IsNullOrEmpty(NumTiers) Then
             NumTiers = NumTiers.Replace("E", "")
             ' With header "E", every "E" is removed and the rest is padded to nine digits, e.g.
-            ' "1234567" becomes "001234567". Long.Parse throws if what remains is not an integer
-            ' in the current culture.
-            NumTiers = Long.Parse(NumTiers, CultureInfo.CurrentCulture).ToString("000000000", CultureInfo.CurrentCulture)
+            ' "1234567" becomes "001234567". If what remains is not an integer in the current
+            ' culture, it is kept as is.
+            Dim Parsed As Long
+            If Long.TryParse(NumTiers, NumberStyles.Integer, CultureInfo.CurrentCulture, Parsed) Then
+                NumTiers = Parsed.ToString("000000000", CultureInfo.CurrentCulture)
+            End If
         End If
 
         _NumeroTiers = New IdentifiantTiers(NumTiers, _TypeSelectedTiers)
@@ -651,6 +658,10 @@ Public NotInheritable Class TiersSelector
                     cmnuChoixEntrepriseAgricole.Checked = False
                     _MaxLength = _PropMaxLength
             End Select
+        ElseIf _TypeSelectedTiers = TypeTiersEnum.Cheptel OrElse _TypeSelectedTiers = TypeTiersEnum.EntrepriseBellemex Then
+            _MaxLength = IdentifiantTiers.GiveLongueurNumeroDefaut(_TypeSelectedTiers)
+        Else
+            _MaxLength = _PropMaxLength
         End If
         txtNumTiers.MaxLength = _MaxLength
 
@@ -844,8 +855,7 @@ Public NotInheritable Class TiersSelector
         End If
 
         ' Setting Checked inside the loop raises this handler again. This flag turns those calls
-        ' into no-ops and makes MajControl leave the check marks and _MaxLength alone while the
-        ' type changes.
+        ' into no-ops and makes MajControl leave the check marks alone while the type changes.
         _ItemCheckedProcessing = True
 
         For Each Item As KryptonContextMenuItemBase In cmnuChoixItems.Items
