@@ -168,9 +168,12 @@ Namespace Forms.Editions
             UIWorker.Publipostage.AvecSuiviReponse = ckSuiviReponse.Checked
             ' The worker's events are wired to the form only for the duration of Print.
             MyBase.ConnectBaseFormEvents(UIWorker.Publipostage)
-            UIWorker.Publipostage.Print()
-            MyBase.DisconnectBaseFormEvents(UIWorker.Publipostage)
-            MyBase.CursorSetDefaut()
+            Try
+                UIWorker.Publipostage.Print()
+            Finally
+                MyBase.DisconnectBaseFormEvents(UIWorker.Publipostage)
+                MyBase.CursorSetDefaut()
+            End Try
         End Sub
 
         Private Sub btnFermer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFermer.Click
