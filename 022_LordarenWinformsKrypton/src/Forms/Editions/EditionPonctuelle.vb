@@ -130,7 +130,7 @@ Partial Public NotInheritable Class EditionPonctuelle
 		End If
 
 		Btn_Supprimer.Enabled = (_UiWorker.Publipostage.NombreTotal > 0)
-		Ck_SuiviReponse.Enabled = True
+		Ck_SuiviReponse.Enabled = Not _UiWorker.Publipostage.IsPrinting
 	End Sub
 #End Region
 
