@@ -46,10 +46,10 @@ Public NotInheritable Class EditionRelances
         ConnectBaseFormEvents(_UiWorker.Publipostage)
         ' An empty maximum is passed as 0. Txt_NbJours is never empty here because leaving it
         ' restores "30".
-        If String.IsNullOrEmpty(Txt_MaxElev.Text) Then
-            _UiWorker.RechercheRelance(0, CInt(Txt_NbJours.Text))
-        Else
-            _UiWorker.RechercheRelance(CInt(Txt_MaxElev.Text), CInt(Txt_NbJours.Text))
+        Dim maxElev As Integer = 0
+        Dim nbJours As Integer
+        If (String.IsNullOrEmpty(Txt_MaxElev.Text) OrElse Integer.TryParse(Txt_MaxElev.Text, maxElev)) AndAlso Integer.TryParse(Txt_NbJours.Text, nbJours) Then
+            _UiWorker.RechercheRelance(maxElev, nbJours)
         End If
         dBind_Elements.DataSource = _UiWorker.Items
 
