@@ -88,8 +88,11 @@ Public Class EnregistreReponses
         ' The worker's Publipostage is connected to the form's base events only while the reply is
         ' being recorded.
         Me.ConnectBaseFormEvents(_UiWorker.Publipostage)
-        _UiWorker.EnregistreReponse("OK")
-        Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        Try
+            _UiWorker.EnregistreReponse("OK")
+        Finally
+            Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        End Try
         ' The counts are recomputed because recording replies can change which items are listed or
         ' ticked.
         CompteElements()
@@ -104,11 +107,14 @@ Public Class EnregistreReponses
     Private Sub Btn_Rechercher_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                                      Handles Btn_Rechercher.Click
         Me.ConnectBaseFormEvents(_UiWorker.Publipostage)
-        _UiWorker.RechercheNonReponse(Me.ctlDepartement.Departement)
-        ' Rebinding after the call makes the grid show whatever Items holds once the search is
-        ' done.
-        dBind_Reponses.DataSource = _UiWorker.Items
-        Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        Try
+            _UiWorker.RechercheNonReponse(Me.ctlDepartement.Departement)
+            ' Rebinding after the call makes the grid show whatever Items holds once the search is
+            ' done.
+            dBind_Reponses.DataSource = _UiWorker.Items
+        Finally
+            Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        End Try
 
         CompteElements()
 
