@@ -42,7 +42,7 @@ Public NotInheritable Class HistoriqueEditions
 		ResetData()
 
 		With dBind_Editions
-			.DataSource = GetType(GallaTor.UI.Core.ITiersInformation)
+			.DataSource = GetType(GallaTor.Objets.Editions.BaseEditHistoView)
 		End With
 		With dGrid_Editions
 			.AutoGenerateColumns = False
@@ -62,7 +62,7 @@ Public NotInheritable Class HistoriqueEditions
 	End Sub
 
 	Private Sub SelectionCheptel_RechercheNonTrouve(ByVal sender As Object, ByVal e As EventArgs) Handles SelectionTiers.RechercheNonTrouve
-		Btn_Reedition.Enabled = True
+		Btn_Reedition.Enabled = False
 
 		With dBind_Editions
 			' The sort is cleared together with the list so the old sort expression is not
@@ -99,10 +99,13 @@ Public NotInheritable Class HistoriqueEditions
 					_UiWorker.LoadPublipostage(curEditionHisto)
 					'Connexion des événements au Control MDIParent
 					Me.ConnectBaseFormEvents(_UiWorker.Publipostage)
-					'La saisie des éléments du modèle de lettre doit être faite du coté de l'ui Worker, mais l'appel à la boite de dialogue doit être faite ici.
-					_UiWorker.Reedition(curEditionHisto)
-					'Déconnexion des événements au Control MDIParent
-					Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+					Try
+						'La saisie des éléments du modèle de lettre doit être faite du coté de l'ui Worker, mais l'appel à la boite de dialogue doit être faite ici.
+						_UiWorker.Reedition(curEditionHisto)
+					Finally
+						'Déconnexion des événements au Control MDIParent
+						Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+					End Try
 				Catch ex As NullReferenceException
 					' Only a NullReferenceException is treated as a failed letter load. Any other
 					' exception still propagates once the publipostage is reset.
