@@ -26,6 +26,7 @@ Namespace Forms.Security
         Private _Profil As Profil
         Private _BSuspendDataLoading As Boolean
         Private _BAllowClosing As Boolean
+        Private _BDroitsModifies As Boolean
 
 #End Region
 
@@ -90,6 +91,9 @@ Namespace Forms.Security
             If Not _BAllowClosing Then
                 If Not Me.ExitWithoutSaving() Then
                     e.Cancel = True
+                Else
+                    _Profil.Reload()
+                    OnProfilUpdated(New ProfilUpdatedEventArgs(_Profil, ActionRealiseSurObjet.Abandon))
                 End If
             End If
         End Sub
@@ -190,10 +194,10 @@ Namespace Forms.Security
 
         Private Function ExitWithoutSaving() As Boolean
 
-            ' The prompt appears only when the profile is dirty and at least one assigned right is
-            ' dirty. In every other case leaving is allowed silently.
+            ' The prompt appears when an assigned right has been removed, or when the profile is dirty
+            ' and at least one assigned right is dirty. In every other case leaving is allowed silently.
             If _Profil Is Nothing Then Return True
-            If Not _Profil.IsDirty Then Return True
+            If Not _Profil.IsDirty AndAlso Not _BDroitsModifies Then Return True
 
             'Collecte si un élément a été modifié
             Dim IsDirty As Boolean = False
@@ -203,7 +207,7 @@ Namespace Forms.Security
                 End If
             Next
 
-            If Not IsDirty Then Return True
+            If Not IsDirty AndAlso Not _BDroitsModifies Then Return True
 
             Return UserMessage.MessageQuestion(MessageQuestionType.Warning,
                                            "Quitter sans sauvegarder les modifications ?",
@@ -296,6 +300,7 @@ Namespace Forms.Security
                             btnEnregistrer.Focus()
                         End If
                         _ElementsSelect.RemoveAt(i)
+                        _BDroitsModifies = True
                         Exit For
                     End If
                 Next
@@ -320,6 +325,7 @@ Namespace Forms.Security
                         btnEnregistrer.Focus()
                     End If
                     _ElementsSelect.RemoveAt(i)
+                    _BDroitsModifies = True
                     ' The loop bound is fixed at the starting count. Stepping i back keeps it at
                     ' 0, so each pass removes the first row. Example: 3 rows give 3 passes at
                     ' index 0, then one more pass that finds the list empty.
