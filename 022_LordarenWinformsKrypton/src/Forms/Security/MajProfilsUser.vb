@@ -40,6 +40,7 @@ Public NotInheritable Class MajProfilsUser
 
     Private _BSuspendDataLoading As Boolean
     Private _BAllowClosing As Boolean
+    Private _BProfilsModifies As Boolean
 #End Region
 
 #Region "Events"
@@ -179,22 +180,22 @@ Public NotInheritable Class MajProfilsUser
 
         ' Only errors raised while formatting cells are silenced. Other contexts keep the grid's
         ' default handling.
-        If e.Context = DataGridViewDataErrorContexts.Display Then
+        If (e.Context And DataGridViewDataErrorContexts.Formatting) = DataGridViewDataErrorContexts.Formatting Then
             e.Cancel = True
         End If
     End Sub
 
     ''' <summary>
-    ''' Returns True when there is nothing to lose. The question is only asked when the user is
-    ''' dirty and at least one assignment is dirty.
+    ''' Returns True when there is nothing to lose. The question is only asked when a profile was
+    ''' attached or detached, or when the user is dirty and at least one assignment is dirty.
     ''' </summary>
     Private Function ExitWithoutSaving() As Boolean
 
         If _User Is Nothing Then Return True
-        If Not _User.IsDirty Then Return True
+        If Not _User.IsDirty AndAlso Not _BProfilsModifies Then Return True
 
         'Test si un profil a été rattaché ou détaché
-        Dim bIsDirty As Boolean = False
+        Dim bIsDirty As Boolean = _BProfilsModifies
         For Each pr As Progs.Objets.Security.AffectationUsers In _ElementsSelect
             If pr.IsDirty Then
                 bIsDirty = True
@@ -269,6 +270,7 @@ Public NotInheritable Class MajProfilsUser
         'Ajout du profil à la liste des éléments sélectionnés
         Dim ai As New Progs.Objets.Security.AffectationUsers(_User, prof)
         _ElementsSelect.Add(ai)
+        _BProfilsModifies = True
 
         'Retrait du profil de la liste des éléments disponibles
         For i As Integer = 0 To _ElementsDispo.Count - 1 Step 1
@@ -316,6 +318,7 @@ Public NotInheritable Class MajProfilsUser
                 End If
             Next
 
+            _BProfilsModifies = True
             CompteElements()
         End If
     End Sub
@@ -342,6 +345,7 @@ Public NotInheritable Class MajProfilsUser
                 End If
 
                 _ElementsSelect.RemoveAt(i)
+                _BProfilsModifies = True
                 ' Stepping back keeps the index at the slot just emptied, because RemoveAt shifts
                 ' the next entry into it. With 3 entries the bound is fixed at 2, and i stays at 0
                 ' for every removal.
@@ -349,7 +353,7 @@ Public NotInheritable Class MajProfilsUser
             Else
                 ' The loop stops at the first deletion that is refused. Entries handled before it
                 ' stay moved to the available list.
-                Exit Sub
+                Exit For
             End If
         Next
 
