@@ -76,14 +76,16 @@ Public NotInheritable Class AffectationSection
                 initManif = .IdGroupe
                 initSect = Me._InitSection.IdSection
 
+                Me._IsLoading = True
                 Me.ctlAnnee.Annee = manif.Annee
 
                 'Chargement de la combo des manifestations
-                Me._IsLoading = True
                 Me.LoadComboManifestation(Me.ctlAnnee.Annee, initAnnee)
+                Me.dBindManifestation.DataSource = If(CObj(Me.cmbManifestation.GiveSelectedModel(Of Evenement)), GetType(Evenement))
 
                 'Chargement de la combo des races
                 Me.LoadComboRace(Me.cmbManifestation.GiveSelectedModel(Of Evenement), initManif)
+                Me.dBindRace.DataSource = If(CObj(Me.cmbRace.GiveSelectedModel(Of Groupe)), GetType(Groupe))
                 ' Cleared before the section combo is filled so cmbSection_ValueChanged runs,
                 ' binds the section and loads the animals.
                 Me._IsLoading = False
