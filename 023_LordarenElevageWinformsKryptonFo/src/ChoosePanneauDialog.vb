@@ -95,9 +95,9 @@ Public NotInheritable Class ChoosePanneauDialog
 
     Private Sub For_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
-        ' This check runs in both modes, so with no printer installed the dialog closes with
-        ' CancelPrint set even when only a folder is wanted.
-        If PrinterSettings.InstalledPrinters.Count = 0 Then
+        ' This check runs only in print mode, so with no printer installed the dialog closes
+        ' with CancelPrint set only when printing is wanted.
+        If _Mode = PanneauMode.Impression AndAlso PrinterSettings.InstalledPrinters.Count = 0 Then
 
             UserMessage.MessageCritical("Pas d'imprimante installée !", "L'impression demandé va être annulée car aucune imprimante n'est installée sur cet ordianateur.")
             _CancelPrint = True
