@@ -176,13 +176,15 @@ Partial Public NotInheritable Class GestBovinInscritManif
             If idx <> -1 Then
 
                 ' On enregistre les informations
-                If bovpres.SaveToDatabase Then bovpres.Reload()
+                If bovpres.SaveToDatabase Then
+                    bovpres.Reload()
 
-                ' On met à jour le bovin dans la collection
-                _ColBovin(idx) = bovpres
+                    ' On met à jour le bovin dans la collection
+                    _ColBovin(idx) = bovpres
 
-                ' On remet en mode d'ajout
-                ResetMajBovin()
+                    ' On remet en mode d'ajout
+                    ResetMajBovin()
+                End If
             End If
 
         End If
@@ -258,8 +260,8 @@ Partial Public NotInheritable Class GestBovinInscritManif
         ' Récupération du bovin en cours
         Dim bovPres As BovinPresente = TryCast(dBindBovin.Current, BovinPresente)
 
-        ' Printing needs a template and saving needs a folder. Each mode exits early when its own
-        ' choice is missing.
+        ' Both modes need a template, and saving also needs a folder. Each mode exits early when a
+        ' needed choice is missing.
         If bovPres IsNot Nothing Then
 
             ' Sélection du modèle de panneau.
@@ -287,7 +289,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
             If mode = PanneauMode.Impression Then
                 If model Is Nothing Then Exit Sub
             ElseIf mode = PanneauMode.Enregistrement Then
-                If String.IsNullOrEmpty(folder) Then Exit Sub
+                If model Is Nothing OrElse String.IsNullOrEmpty(folder) Then Exit Sub
             End If
 
             ' Création de la boîte de génération des panneaux.
