@@ -143,6 +143,7 @@ Public NotInheritable Class GestExtractions
         ' a dialog request raised after the call returns is not handled here.
         AddHandler oEx.ShowSaveFileDialog, AddressOf Handle_ShowSaveFileDialog
         Me.ConnectBaseFormEvents(oEx)
+        Try
 
         Select Case tyEx
             Case TypeExport.Word
@@ -154,8 +155,10 @@ Public NotInheritable Class GestExtractions
         End Select
 
 
+        Finally
         RemoveHandler oEx.ShowSaveFileDialog, AddressOf Handle_ShowSaveFileDialog
         Me.DisconnectBaseFormEvents(oEx)
+        End Try
 
     End Sub
 
