@@ -368,6 +368,7 @@ Public NotInheritable Class GestSectionManif
             ' order matches the numbering that Count + 1 relies on when adding.
             Call _ColRaces.MoveItem(Element, CollectionItemMovingDirection.Up)
             _ColRaces = GroupeCollection.NewInstance(From ra As Groupe In _ColRaces Order By ra.Ordre)
+            Me.dBindListeRaces.DataSource = _ColRaces
 
             Me.dBindListeRaces.ResetBindings(False)                      ' On actualise l'affichage
             ' The moved item is now one row up. Btn_Up_Race is only enabled when Position > 0,
@@ -385,6 +386,7 @@ Public NotInheritable Class GestSectionManif
         If Element IsNot Nothing Then
             Call _ColRaces.MoveItem(Element, CollectionItemMovingDirection.Down)
             _ColRaces = GroupeCollection.NewInstance(From ra As Groupe In _ColRaces Order By ra.Ordre)
+            Me.dBindListeRaces.DataSource = _ColRaces
 
             Me.dBindListeRaces.ResetBindings(False)                      ' On actualise l'affichage
             ' The moved item is now one row down. Btn_Down_Race is disabled on the last row.
@@ -458,6 +460,7 @@ Public NotInheritable Class GestSectionManif
         If Element IsNot Nothing Then
             Call _ColSections.MoveItem(Element, CollectionItemMovingDirection.Up)
             _ColSections = SectionCollection.NewInstance(From sec As Section In _ColSections Order By sec.NumOrdre)
+            Me.dBindListeSections.DataSource = _ColSections
 
             Me.dBindListeSections.ResetBindings(False)                  ' On actualise l'affichage
             ' Keeps the moved section selected. Btn_Up_Section is only enabled when Position >
@@ -475,6 +478,7 @@ Public NotInheritable Class GestSectionManif
         If Element IsNot Nothing Then
             Call _ColSections.MoveItem(Element, CollectionItemMovingDirection.Down)
             _ColSections = SectionCollection.NewInstance(From sec As Section In _ColSections Order By sec.NumOrdre)
+            Me.dBindListeSections.DataSource = _ColSections
 
             Me.dBindListeSections.ResetBindings(False)                  ' On actualise l'affichage
             ' Keeps the moved section selected. Btn_Down_Section is disabled on the last row.
@@ -492,6 +496,7 @@ Public NotInheritable Class GestSectionManif
             ' follows do not lose them.
             If _ModeMajSection = ModeMajObjet.Modify Then
                 Call Me.ModifierSection()
+                sec = TryCast(Me.dBindListeSections.Current, Section)
             End If
             Using frm As New AffectationSection(sec)
                 ' The cursor is reset before ShowDialog, so the modal dialog does not open
