@@ -188,7 +188,7 @@ Public NotInheritable Class MajEvenement
 
         ' Index 3 is colBtnCriteres by its position in the designer's column list. Reordering the
         ' columns breaks this test.
-        If e.ColumnIndex = 3 Then
+        If e.ColumnIndex = 3 AndAlso e.RowIndex >= 0 Then
             Evenement = DirectCast(dBindListeManifestations.Current, Evenement)
             If Evenement IsNot Nothing Then
                 Using Frm As New MajCriteres(Evenement)
