@@ -552,7 +552,7 @@ Friend NotInheritable Class Version0000To0001Updater
                           "  WHERE ((ExtLinkID=@ExtLinkID) AND (ExtLinkType=@ExtLinkType))" & Environment.NewLine &
                           "END")
 
-    EnqueueWithInfo("CREATE PROCEDURE ede.Action_EDI_TYPEEDITION" & Environment.NewLine &
+    EnqueueWithInfo("CREATE PROCEDURE ref.Action_EDI_TYPEEDITION" & Environment.NewLine &
                           "       @MODE char(1)," & Environment.NewLine &
                           "       @IdEdition int," & Environment.NewLine &
                           "       @Libelle varchar(100)" & Environment.NewLine &
@@ -561,7 +561,7 @@ Friend NotInheritable Class Version0000To0001Updater
                           Environment.NewLine &
                           "     IF (@MODE='I')" & Environment.NewLine &
                           "     BEGIN" & Environment.NewLine &
-                          "            INSERT INTO ede.EDI_TYPEEDITION" & Environment.NewLine &
+                          "            INSERT INTO ref.EDI_TYPEEDITION" & Environment.NewLine &
                           "                   (IdEdition," & Environment.NewLine &
                           "                    Libelle)" & Environment.NewLine &
                           "            VALUES" & Environment.NewLine &
@@ -570,12 +570,12 @@ Friend NotInheritable Class Version0000To0001Updater
                           "     END" & Environment.NewLine &
                           Environment.NewLine &
                           "     IF (@MODE='U')" & Environment.NewLine &
-                          "            UPDATE ede.EDI_TYPEEDITION" & Environment.NewLine &
+                          "            UPDATE ref.EDI_TYPEEDITION" & Environment.NewLine &
                           "            SET Libelle=@Libelle" & Environment.NewLine &
                           "            WHERE IdEdition=@IdEdition;" & Environment.NewLine &
                           Environment.NewLine &
                           "     IF (@MODE='D')" & Environment.NewLine &
-                          "            DELETE FROM ede.EDI_TYPEEDITION" & Environment.NewLine &
+                          "            DELETE FROM ref.EDI_TYPEEDITION" & Environment.NewLine &
                           "            WHERE IdEdition = @IdEdition;" & Environment.NewLine &
                           Environment.NewLine &
                           "END")
