@@ -446,7 +446,8 @@ Namespace Lordaren.Elevage.Data.Updates
                             "        INNER JOIN INTER_SERVICES.dbo.TIERS Chept" & Environment.NewLine &
                             "        ON (MaxDet.PaysTiers = Chept.PaysTiers)" & Environment.NewLine &
                             "        AND (MaxDet.NumTiers = Chept.NumTiers)" & Environment.NewLine &
-                            "        AND (MaxDet.MaxDeDtDebutActivite = Chept.DtDebutActivite));")
+                            "        AND (MaxDet.MaxDeDtDebutActivite = Chept.DtDebutActivite)" & Environment.NewLine &
+                            "        AND (Chept.TypeTiers='1'));")
         End Sub
 
         ''' <summary>
