@@ -158,14 +158,14 @@ Namespace Lordaren.Elevage.Data.Updates
                 "  WHERE ((CpCheptel=@CpCheptel) AND (NumCheptel=@NumCheptel) AND (CdAnnee=@CdAnnee));" & System.Environment.NewLine & System.Environment.NewLine &
                 "END")
 
-            ' Reads CALCUL_UBE_Annee, not the CALCUL_UBE table. @Departement is compared with
+            ' Reads the CALCUL_UBE table. @Departement is compared with
             ' LIKE, so it may be a pattern of at most two characters. Rows are sorted by herd.
-            EnqueueWithInfo("CREATE PROCEDURE stats.sp_getcol_CALCUL_UBE" & System.Environment.NewLine &
+            EnqueueWithInfo("CREATE PROCEDURE stats.sp_getcol_CALCUL_UBE_Annee" & System.Environment.NewLine &
                 "       @CdAnnee char(2)," & System.Environment.NewLine &
                 "       @Departement varchar(2)" & System.Environment.NewLine &
                 "AS" & System.Environment.NewLine &
                 "BEGIN" & System.Environment.NewLine & System.Environment.NewLine &
-                "  SELECT * FROM stats.CALCUL_UBE_Annee" & System.Environment.NewLine &
+                "  SELECT * FROM stats.CALCUL_UBE" & System.Environment.NewLine &
                 "  WHERE ((CdAnnee=@CdAnnee) AND (Departement LIKE @Departement))" & System.Environment.NewLine &
                 "  ORDER BY CpCheptel ASC, NumCheptel ASC" & System.Environment.NewLine & System.Environment.NewLine &
                 "END")
