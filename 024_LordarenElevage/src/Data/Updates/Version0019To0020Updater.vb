@@ -494,10 +494,10 @@ Friend NotInheritable Class Version0019To0020Updater
                                "            UPDATE progs.AUTH_TYPEDROITS" & Environment.NewLine &
                                "            SET CdApplication=@CdApplication," & Environment.NewLine &
                                "                Libelle=@Libelle" & Environment.NewLine &
-                               "            WHERE IdTypeDroit=@IdTypeDroit;" & Environment.NewLine & Environment.NewLine &
+                               "            WHERE ((IdTypeDroit=@IdTypeDroit) AND (CdApplication=@CdApplication));" & Environment.NewLine & Environment.NewLine &
                                "       IF (@MODE='D')" & Environment.NewLine &
                                "            DELETE FROM progs.AUTH_TYPEDROITS" & Environment.NewLine &
-                               "            WHERE IdTypeDroit=@IdTypeDroit;" & Environment.NewLine & Environment.NewLine &
+                               "            WHERE ((IdTypeDroit=@IdTypeDroit) AND (CdApplication=@CdApplication));" & Environment.NewLine & Environment.NewLine &
                                "END")
         MyBase.EnqueueWithInfo("CREATE PROCEDURE progs.Action_AUTH_USERPROFILS" & Environment.NewLine &
                                "       @MODE char(1)," & Environment.NewLine &
