@@ -92,8 +92,8 @@ Namespace Lordaren.Elevage.Data.Updates
 
             ' Truncates the table, then inserts 10 rows per month (2 departments × 5 species
             ' codes) from @MinDate up to today. For example, 12 months give 120 rows. The start
-            ' literal is parsed according to the session's DATEFORMAT, so its meaning depends on
-            ' the login's language. Nothing here wraps the loop in a transaction: a failure
+            ' literal uses the unseparated yyyymmdd form, which is read the same whatever the
+            ' login's language. Nothing here wraps the loop in a transaction: a failure
             ' partway leaves the months already written in place.
             Me.EnqueueWithInfo("CREATE PROCEDURE stats.sp_ChercheNbCheptels" & _
                                Environment.NewLine & "AS" & _
@@ -105,7 +105,7 @@ Namespace Lordaren.Elevage.Data.Updates
                                Environment.NewLine & "  DECLARE @CurDate AS datetime;" & _
                                Environment.NewLine & "  DECLARE @NbExp AS int;" & _
                                Environment.NewLine & Environment.NewLine & _
-                               "  SET @MinDate='01/07/2003';" & _
+                               "  SET @MinDate='20030701';" & _
                                Environment.NewLine & "  SET @MaxDate=GETDATE();" & _
                                Environment.NewLine & "  SET @CurDate=@MinDate;" & _
                                Environment.NewLine & Environment.NewLine & _
