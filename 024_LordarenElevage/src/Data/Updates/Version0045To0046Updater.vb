@@ -203,7 +203,7 @@ Namespace Lordaren.Elevage.Data.Updates
       ' establishment, subject to the EQUA_DOCUMENT_fk constraint.
       EnqueueWithInfo("CREATE PROCEDURE ref.Action_EQUA_DOCUMENT" & Environment.NewLine & _
                          "       @MODE char(1)," & Environment.NewLine & _
-                         "       @IdDocument int," & Environment.NewLine & _
+                         "       @IdDocument int OUTPUT," & Environment.NewLine & _
                          "       @CdEtabEquarissage varchar(10)," & Environment.NewLine & _
                          "       @NomDocument varchar(100)," & Environment.NewLine & _
                          "       @CheminDocument varchar(255)," & Environment.NewLine & _
