@@ -25,10 +25,11 @@ Namespace Lordaren.Elevage.Data.Updates
                 Dim userId As Integer = CInt(row("IdUser"))
                 Dim allowedOrganismes As String = row("AllowedOrganismes").ToString()
 
-                ' Only codes preceded by ';' are removed. A code at the very start of the list has
-                ' no separator before it and stays.
-                allowedOrganismes = allowedOrganismes.Replace(";ENV67", "")
+                ' Only codes preceded by ';' are removed. A ';' is put in front of the list so that a
+                ' code at the very start is removed too, and taken off again afterwards.
+                allowedOrganismes = (";" & allowedOrganismes).Replace(";ENV67", "")
                 allowedOrganismes = allowedOrganismes.Replace(";ECO67", "")
+                If allowedOrganismes.StartsWith(";") Then allowedOrganismes = allowedOrganismes.Substring(1)
 
                 ' A NULL AllowedOrganismes reads as an empty string here, so it is written back as
                 ' ''. Quotes are doubled because the value is spliced into the SQL text.
