@@ -138,10 +138,10 @@ Namespace Lordaren.Elevage.Data.Updates
             Dim dt68 As DataTable = DatabaseWorker.GetDataTable(CommandType.Text, "SELECT u.* FROM progs.AUTH_USERPROFILS u INNER JOIN progs.AUTH_PROFILS p ON (u.CdProfil = p.IdProfil) WHERE p.CdApplication=5;")
             For Each dr As DataRow In dt68.Rows
                 Dim idProfilEnv As Integer = CInt(dr("CdProfil"))
-                ' Names of application 5 profiles must also exist under GESTIPG_AL. The previous
-                ' version copied only application 4 profiles, so an unmatched name throws here.
+                ' Names of application 5 profiles may be missing under GESTIPG_AL. The previous
+                ' version copied only application 4 profiles, so links to an unmatched name are skipped.
                 nomProfil = _DicProfils68(idProfilEnv)
-                cdProfil = _DicProfilsAls(nomProfil)
+                If Not _DicProfilsAls.TryGetValue(nomProfil, cdProfil) Then Continue For
                 cdUser = CInt(dr("CdUser"))
                 userProfilStr = "{0}|{1}".ToFormat(cdUser, cdProfil)
                 If Not existsUserProfils.Contains(userProfilStr) Then
