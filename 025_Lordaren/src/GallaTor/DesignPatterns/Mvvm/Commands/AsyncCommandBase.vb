@@ -41,8 +41,11 @@ Namespace GallaTor.DesignPatterns.Mvvm.Commands
 		''' </summary>
 		Public Async Sub Execute(ByVal parameter As Object) Implements ICommand.Execute
 			Me.IsExecuting = True
-			Await Me.ExecuteAsync(parameter)
-			Me.IsExecuting = False
+			Try
+				Await Me.ExecuteAsync(parameter)
+			Finally
+				Me.IsExecuting = False
+			End Try
 		End Sub
 
 		Public MustOverride Function ExecuteAsync(ByVal parameter As Object) As Task
