@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports GallaTor.Extensions
 Imports GallaTor.Objets.Core
 
@@ -154,22 +155,20 @@ Namespace GallaTor.DesignPatterns.Mvvm.Model
             If _InnerData.Count = 0 Then Return _InnerData.GetHashCode()
 
             ' The dictionary's own hash is fixed for this instance, so only the values can change
-            ' the result. Values are combined with Xor, which gives the same result in any
-            ' enumeration order.
-            Dim baseHash As Integer = _InnerData.GetHashCode()
+            ' the result. Keys and values are combined in key order, so the result does not
+            ' depend on the enumeration order and each value is tied to its key.
+            Dim baseHash As Long = _InnerData.GetHashCode()
 
-            For Each value As Object In _InnerData.Values
+            For Each key As String In _InnerData.Keys.OrderBy(Function(k) k, StringComparer.Ordinal)
 
-                If value Is Nothing Then
-                    ' L'opération Xor n'ayant pas d'impact sur le basehash:
-                    baseHash = baseHash Xor 0
-                Else
-                    baseHash = baseHash Xor value.GetHashCode()
-                End If
+                Dim value As Object = _InnerData(key)
+                Dim valueHash As Integer = If(value Is Nothing, 0, value.GetHashCode())
+                baseHash = (baseHash * 31 + key.GetHashCode()) Mod Integer.MaxValue
+                baseHash = (baseHash * 31 + valueHash) Mod Integer.MaxValue
 
             Next
 
-            Return baseHash
+            Return CInt(baseHash)
 
         End Function
 
