@@ -145,12 +145,12 @@ Namespace Lordaren.Bellemex.Objets
 
 		''' <summary>
 		''' Builds the command text only. The run date is the local clock when the text is built,
-		''' written in the current culture's format. Single quotes in the table name are doubled so
+		''' written in ISO 8601 format. Single quotes in the table name are doubled so
 		''' it stays within its literal.
 		''' </summary>
 		Public Function GetSqlCommand(modeRechargement As Process.ModeRechargementBellemex) As String
 			Return "EXEC octave.sp_Sync_SUIVI_MAJ @TableName='{0}', @DateDernierTraitement='{1}', @DernierTraitementType={2}, @NbEnrTraites={3};".ToFormatInvariant(If(Me.TableName, String.Empty).Replace("'", "''"),
-																																																	Date.Now.ToString(Globalization.CultureInfo.CurrentCulture),
+																																																	Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture),
 																																																	CInt(modeRechargement), Me.NombreEnregistrementsTraites)
 		End Function
 
