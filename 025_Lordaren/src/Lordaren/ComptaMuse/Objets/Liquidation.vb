@@ -54,7 +54,7 @@ Namespace Lordaren.ComptaMuse.Objets
 
         Public Overrides ReadOnly Property IdentiteEntiteMetier() As String
             Get
-                Return "{0}-{1}-{2}-{3:N4}-{4}-{5:N7}".ToFormatInvariant(Me.CodeEtablissement, Me.CodeComptabiliteMuse, Me.TypeLiquidation, Me.ExerciceMuse, Me.JournalLiquidation, Me.NumeroLiquidation)
+                Return "{0}-{1}-{2}-{3:D4}-{4}-{5:D7}".ToFormatInvariant(Me.CodeEtablissement, Me.CodeComptabiliteMuse, Me.TypeLiquidation, Me.ExerciceMuse, Me.JournalLiquidation, Me.NumeroLiquidation)
             End Get
         End Property
 
