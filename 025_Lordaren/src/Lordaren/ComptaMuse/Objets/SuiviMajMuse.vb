@@ -201,7 +201,7 @@ Namespace Lordaren.ComptaMuse.Objets
             ' Single quotes in the code and table name are doubled so each value stays inside its
             ' string literal. The date sent is the current time, not DateDernierTraitement.
             Return "EXEC muse.sp_Sync_SUIVI_MAJ_MUSE @CdComptabilite='{0}', @TableName='{1}', @DateDernierTraitement='{2}', @DernierTraitementType={3}, @NbEnrTraites={4};".ToFormatInvariant( _
-                If(Me.CodeComptabilite, String.Empty).Replace("'", "''"), If(Me.TableName, String.Empty).Replace("'", "''"), Date.Now.ToString(CultureInfo.CurrentCulture), _
+                If(Me.CodeComptabilite, String.Empty).Replace("'", "''"), If(Me.TableName, String.Empty).Replace("'", "''"), Date.Now.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture), _
                 CType(modeRechargement, Integer), Me.NombreEnregistrementsTraites _
             )
         End Function
