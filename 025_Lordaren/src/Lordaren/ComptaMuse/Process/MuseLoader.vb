@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Globalization
 Imports Lordaren.ComptaMuse.Objets
 Imports GallaTor.Data
 Imports Lordaren.ComptaMuse.Data
@@ -170,11 +171,11 @@ Rollback:
                     For Each column As DataColumn In data.Columns
                         ' The marker keeps DBNull apart from real values, including empty strings.
                         ' Non-null values are trimmed.
-                        Dim value As String = If(row(column.ColumnName) Is DBNull.Value, "@@NULL@@", row(column.ColumnName).ToString().Trim())
+                        Dim value As String = If(row(column.ColumnName) Is DBNull.Value, "@@NULL@@", If(TypeOf row(column.ColumnName) Is DateTime, DirectCast(row(column.ColumnName), DateTime).ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture), Convert.ToString(row(column.ColumnName), CultureInfo.InvariantCulture).Trim()))
                         If value <> "@@NULL@@" Then
                             Select Case column.ColumnName.ToUpperInvariant()
-                                ' Amount columns. ToString follows the current culture and may use
-                                ' a comma as the decimal separator, so it becomes a dot for SQL
+                                ' Amount columns. The source value may still use a comma as the
+                                ' decimal separator, so it becomes a dot for SQL
                                 ' Server. A new amount column needs to be added to this list.
                                 Case "PUDEVE", "TA1MHT", "TA1MTT", "TA2MHT", "TA2MTT", "TA3MHT",
                                         "TA3MTT", "TARECL", "MONTTC", "TACHAN", "MOTTEU", "MOHTLI",
