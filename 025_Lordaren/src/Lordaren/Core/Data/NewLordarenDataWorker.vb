@@ -77,7 +77,7 @@ Namespace Lordaren.Core.Data
                 ' dbId is only taken when the worker is created. A later call with the same key
                 ' and another dbId returns the cached worker with its first DbId.
                 If wrk Is Nothing Then
-                    Dim cnxString As String = BuildConnectionStringFromContext(Contexte.NewServeurSql, dbName, "gestipg_v5", "<DB_PASSWORD>")
+                    Dim cnxString As String = BuildConnectionStringFromContext(If(Contexte Is Nothing, Nothing, Contexte.NewServeurSql), dbName, "gestipg_v5", "<DB_PASSWORD>")
                     wrk = New NewLordarenDataWorker(cnxString, dbName) With {.DbId = dbId}
                     _Workers.Add(workerKey, wrk)
                 End If
