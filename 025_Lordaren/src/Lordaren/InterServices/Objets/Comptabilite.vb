@@ -61,7 +61,11 @@ Namespace Lordaren.InterServices.Objets
             End Sub
 
             Public Shared Function Load() As ComptabiliteDictionary
-                Return New ComptabiliteDictionary(ComptabiliteCollection.Load())
+                Dim col As ComptabiliteCollection = ComptabiliteCollection.Load()
+                If col Is Nothing Then
+                    Throw New InvalidOperationException("Une erreur s'est produite dans le chargement des comptabilités.")
+                End If
+                Return New ComptabiliteDictionary(col)
             End Function
 
         End Class
@@ -541,7 +545,7 @@ Namespace Lordaren.InterServices.Objets
         End Function
 
         ''' <summary>
-        ''' Each software code is looked up once and the result, even an empty one, stays cached
+        ''' Each software code of each ledger is looked up once and the result, even an empty one, stays cached
         ''' until SetLastSync or ResetDictionaries clears the whole last-sync cache.
         ''' </summary>
         Private Function LoadLastSync(ByVal cdLogiciel As String) As SyncInfo
@@ -550,8 +554,9 @@ Namespace Lordaren.InterServices.Objets
             End If
 
             Dim sync As SyncInfo = Nothing
+            Dim key As String = "{0}-{1}".ToFormatInvariant(IdComptabilite, cdLogiciel)
 
-            If _DicLastSync.TryGetValue(cdLogiciel, sync) Then
+            If _DicLastSync.TryGetValue(key, sync) Then
                 Return sync
             Else
                 Dim paramIdComptabilite As SqlParameter = New SqlParameter("@CdComptabilite", Me.IdComptabilite)
@@ -571,7 +576,7 @@ Namespace Lordaren.InterServices.Objets
                     .UserLastSync = dRow("UserLastSync").ToString}
                 End If
 
-                _DicLastSync.Add(cdLogiciel, sync)
+                _DicLastSync.Add(key, sync)
 
                 Return sync
             End If
