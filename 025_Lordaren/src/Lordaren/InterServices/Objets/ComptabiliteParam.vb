@@ -606,7 +606,7 @@ Namespace Lordaren.InterServices.Objets
             End If
             ' Ligne de données
             Dim row As DataRow = InterServicesDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, _
-                "dbo.sp_getcol_FAC_DIMINUTION", _
+                "dbo.sp_get_REF_COMPTABILITE_PARAM_ParamDate", _
                 New SqlParameter("@CdComptabilite", compta.IdComptabilite), _
                 New SqlParameter("@CdParametre", cdParametre), _
                 New SqlParameter("@DtRech", dtRech))
