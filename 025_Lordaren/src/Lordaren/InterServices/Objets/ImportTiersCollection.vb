@@ -172,7 +172,9 @@ Namespace Lordaren.InterServices.Objets
             ' type.
             _LoadedTiers = False
             _InitTypeTiers = typeTiers
-            _NumeroTiers = New IdentifiantTiers(_NumeroTiers.Numero, _InitTypeTiers)
+            If _NumeroTiers IsNot Nothing Then
+                _NumeroTiers = New IdentifiantTiers(_NumeroTiers.Numero, _InitTypeTiers)
+            End If
             ' The lookup is eager, so each inserted item costs one load.
             Me.LoadTiers()
         End Sub
@@ -185,7 +187,7 @@ Namespace Lordaren.InterServices.Objets
         ''' </summary>
         Private Sub LoadTiers()
             If _LoadedTiers = False Then
-                _Tiers = Tiers.LoadTiers(_NumeroTiers)
+                _Tiers = If(_NumeroTiers Is Nothing, Nothing, Tiers.LoadTiers(_NumeroTiers))
                 _LoadedTiers = True
             End If
         End Sub
@@ -197,6 +199,7 @@ Namespace Lordaren.InterServices.Objets
         Inherits BaseDataEntityCollection(Of ImportTiers)
 
         Private _DefautTypeTiers As TypeTiersEnum
+        Private _ConserverTypeTiers As Boolean
 
 #Region "Constructeur"
         ''' <summary>
@@ -239,9 +242,11 @@ Namespace Lordaren.InterServices.Objets
                 Throw New ArgumentNullException("item")
             End If
 
-            ' Every item added to the collection takes the collection's default type. A collection
-            ' built from a query result keeps the enum default.
-            item.InitializeTiers(DefautTypeTiers)
+            ' Every item added to the collection takes the collection's default type. Items of a
+            ' collection built from a query result keep their own type.
+            If Not _ConserverTypeTiers Then
+                item.InitializeTiers(DefautTypeTiers)
+            End If
             MyBase.AfterInsertItem(index, item)
         End Sub
 
@@ -258,7 +263,9 @@ Namespace Lordaren.InterServices.Objets
 
         Public Shared Function NewInstance(ByVal queryResult As IEnumerable(Of ImportTiers)) As ImportTiersCollection
             Dim oCol As ImportTiersCollection = NewInstance()
+            oCol._ConserverTypeTiers = True
             oCol.InitializeCollection(queryResult)
+            oCol._ConserverTypeTiers = False
             Return oCol
         End Function
 #End Region
