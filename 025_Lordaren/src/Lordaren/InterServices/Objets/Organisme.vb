@@ -952,7 +952,7 @@ Namespace Lordaren.InterServices.Objets
             ' LibelleCourt is capped at 10 characters and LibelleLong at 100, matching the limits
             ' given in the property summaries.
             Dim p0 As New SqlParameter("@MODE", SqlDbType.Char, 1)
-            Dim p1 As New SqlParameter("@IDOrganisme", SqlDbType.Char, 3)
+            Dim p1 As New SqlParameter("@IDOrganisme", SqlDbType.Char, 5)
             Dim p2 As New SqlParameter("@LibelleCourt", SqlDbType.VarChar, 10)
             Dim p3 As New SqlParameter("@LibelleLong", SqlDbType.VarChar, 100)
             Dim p4 As New SqlParameter("@EstExterne", SqlDbType.Bit)
@@ -1370,7 +1370,7 @@ Namespace Lordaren.InterServices.Objets
         Public Shared Operator >(obj1 As Organisme, obj2 As Organisme) As Boolean
 
             If obj1 Is Nothing Then
-                Return obj2 Is Nothing
+                Return False
             Else
                 Return obj1.CompareTo(obj2) > 0
             End If
