@@ -17,7 +17,9 @@ Namespace Lordaren.InterServices.Objets
       MyBase.New()
 
       ' Add throws on a duplicate key, so CodeRef must be unique in the table.
-      For Each rd As RefParamDivers In RefParamDiversCollection.Load
+      Dim rows As System.Collections.IEnumerable = RefParamDiversCollection.Load
+      If rows Is Nothing Then Throw New InvalidOperationException("Une erreur s'est produite dans le chargement des paramètres globaux.")
+      For Each rd As RefParamDivers In rows
         Me.Add(rd.CodeRef, rd)
       Next
     End Sub
@@ -38,10 +40,12 @@ Namespace Lordaren.InterServices.Objets
 #Region "Methods"
 
     Public Sub ReloadFromDatabase()
-      ' Cleared first so rows deleted from the table also disappear here.
+      ' Cleared before adding so rows deleted from the table also disappear here.
+      Dim rows As System.Collections.IEnumerable = RefParamDiversCollection.Load
+      If rows Is Nothing Then Return
       Me.Clear()
 
-      For Each rd As RefParamDivers In RefParamDiversCollection.Load
+      For Each rd As RefParamDivers In rows
         Me.Add(rd.CodeRef, rd)
       Next
 
