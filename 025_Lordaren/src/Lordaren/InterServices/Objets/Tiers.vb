@@ -951,6 +951,7 @@ Namespace Lordaren.InterServices.Objets
             ' Changing the identifier affects every label built from it, so all of those labels
             ' are announced together.
             Me.OnPropertyChanging({NameOf(Tiers.NumeroTiers), NameOf(TiersGlobalId), NameOf(TiersUniqueId),
+                    NameOf(LibelleTiersComplet),
                     NameOf(LibelleNumeroDetenteurSeul), NameOf(LibelleNumeroDetenteurDate), NameOf(LibelleNumeroDetenteurNom), NameOf(LibelleNumeroDetenteurNomDate),
                     NameOf(LibelleDenominationSeul), NameOf(LibelleDenominationDate)})
             Me._NumeroTiers = numTiers
@@ -1179,7 +1180,7 @@ Namespace Lordaren.InterServices.Objets
 
         Public Overloads Shared Operator >(obj1 As Tiers, obj2 As Tiers) As Boolean
             If obj1 Is Nothing Then
-                Return obj2 Is Nothing
+                Return False
             Else
                 Return (obj1.CompareTo(obj2) > 0)
             End If
