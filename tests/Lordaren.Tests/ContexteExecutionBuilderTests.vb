@@ -9,8 +9,8 @@ Public Class ContexteExecutionBuilderTests
     <InlineData(SiteExecProg.CA67, "S:\IPG\99 - Deploiement GestIPG\")>
     <InlineData(SiteExecProg.CA68, "S:\IPG\99 - Deploiement GestIPG\")>
     <InlineData(SiteExecProg.VpnCrage, "S:\IPG\99 - Deploiement GestIPG\")>
-    <InlineData(SiteExecProg.Gds67, "\\10.67.2.2\\Déploiement\gestIPG\")>
-    <InlineData(SiteExecProg.Gds68, "\\10.67.2.2\\Déploiement\gestIPG\")>
+    <InlineData(SiteExecProg.Gds67, "\\10.67.2.2\Déploiement\gestIPG\")>
+    <InlineData(SiteExecProg.Gds68, "\\10.67.2.2\Déploiement\gestIPG\")>
     <InlineData(SiteExecProg.Home, "\\progs.maison.example\ReleasedProgs\")>
     <InlineData(SiteExecProg.Unknown, "S:\IPG\99 - Deploiement GestIPG\")>
     Public Sub EachSiteGetsItsPublicationFolderPerMode(site As SiteExecProg, pubDir As String)

@@ -60,7 +60,7 @@ Namespace Lordaren.Progs.Objets.Security
 				Case SiteExecProg.CA67, SiteExecProg.CA68, SiteExecProg.VpnCrage
 					pubDir = "S:\IPG\99 - Deploiement GestIPG\"
 				Case SiteExecProg.Gds67, SiteExecProg.Gds68
-					pubDir = "\\10.67.2.2\\Déploiement\gestIPG\"
+					pubDir = "\\10.67.2.2\Déploiement\gestIPG\"
 				Case SiteExecProg.Home
 					pubDir = "\\progs.maison.example\ReleasedProgs\"
 				' Unknown reuses the office values so a machine outside the listed networks still
