@@ -95,7 +95,8 @@ Namespace Lordaren.Progs.Objets.Security
 		Protected Overrides Function CheckIsRunningHome() As Boolean
 
 			' Tester l'adresse IP
-			Return AdresseIP.ToString.StartsWith("192.168", StringComparison.OrdinalIgnoreCase)
+			Return AdresseIP.ToString.StartsWith("192.168", StringComparison.OrdinalIgnoreCase) _
+				AndAlso Not IsRunningCA67
 
 		End Function
 
