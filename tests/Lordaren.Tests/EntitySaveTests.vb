@@ -73,6 +73,21 @@ Public Class EntitySaveTests
         End Try
     End Sub
 
+    ''' <summary>An identity finds its own user before one it begins; a name cut to 10 characters still finds its user.</summary>
+    <Fact>
+    Public Sub GetUserGivesTheUserOfThatIdentity()
+        Dim users = {New RegisteredUser With {.WindowsIdentity = "DOMAINE\DUPONTEL"}, New RegisteredUser With {.WindowsIdentity = "DOMAINE\DUPONT"},
+                     New RegisteredUser With {.WindowsIdentity = "DOMAINE\MARTINEZLOPEZ"}}
+        Dim cache As FieldInfo = GetType(RegisteredUser).GetField("_DicRefUsers", BindingFlags.Static Or BindingFlags.NonPublic)
+        cache.SetValue(Nothing, Activator.CreateInstance(cache.FieldType, New Object() {users}))
+        Try
+            Assert.Same(users(1), RegisteredUser.GetUser("domaine\dupont"))
+            Assert.Same(users(2), RegisteredUser.GetUser("DOMAINE\MARTINEZLO"))
+        Finally
+            cache.SetValue(Nothing, Nothing)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ImportationCalculUbeSavesAnImportedHerdThroughActionCalculUbe()
         Dim ube = ImportCalculUbeCollection.NewInstance()

@@ -133,6 +133,9 @@ Namespace Lordaren.Progs.Objets.Security
                 _Prenom = .ReadOptimizedString()
                 _CdOrganisme = .ReadOptimizedString()
                 _AllowedOrganismes = CType(.ReadObject(), OrganismeCollection)
+                If _AllowedOrganismes IsNot Nothing Then
+                    AddHandler _AllowedOrganismes.ListChanged, AddressOf HandleSubCollectionsListChanged
+                End If
                 _Courriel = .ReadOptimizedString()
                 _IdentifiantBellemex = .ReadOptimizedString()
 
@@ -1056,11 +1059,16 @@ Namespace Lordaren.Progs.Objets.Security
             ' The argument is trimmed and upper-cased to match the dictionary keys.
             If Not String.IsNullOrEmpty(windowsIdentity) Then windowsIdentity = windowsIdentity.Trim.ToUpperInvariant
 
+            ' An exact key match comes first. A Nothing argument makes TryGetValue throw.
+            Dim util As RegisteredUser = Nothing
+            If DictionaryWinUser.TryGetValue(windowsIdentity, util) Then
+                Return util
+            End If
+
+            ' Otherwise a prefix match, for names stored cut short (Facture.UserCreation keeps 10
+            ' characters). An empty argument matches no one.
             For Each util In DictionaryWinUser.Values
-                ' This is a prefix match, and the first entry found in enumeration order is
-                ' returned. An empty argument matches every identity. Nothing makes StartsWith
-                ' throw.
-                If util.WindowsIdentity.StartsWith(windowsIdentity) Then
+                If windowsIdentity.Length > 0 AndAlso util.WindowsIdentity.StartsWith(windowsIdentity) Then
                     Return util
                 End If
             Next
