@@ -15,6 +15,8 @@ Namespace Lordaren.Progs.Objets.Security
             Dim gds68 As NetTools.IPAddressRange = NetTools.IPAddressRange.Parse("172.25.68.0/24")
             Dim homeRange As NetTools.IPAddressRange = NetTools.IPAddressRange.Parse("192.168.16.0/20")
 
+            _HSetSites.Clear()
+
             Dim ipHostEntry As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName())
 
             For Each address As IPAddress In ipHostEntry.AddressList
