@@ -169,7 +169,7 @@ Namespace Forms.Security
         Private Sub dGrid_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles dGrid_ElementsDispo.DataError, dGrid_ElementsRattachees.DataError
             ' Only errors raised while displaying a cell are suppressed. Errors from other
             ' contexts go through the grid's default handling.
-            If e.Context = DataGridViewDataErrorContexts.Display Then e.Cancel = True
+            If (e.Context And DataGridViewDataErrorContexts.Display) = DataGridViewDataErrorContexts.Display Then e.Cancel = True
         End Sub
 
 #End Region
@@ -194,7 +194,7 @@ Namespace Forms.Security
 
         Private Function ExitWithoutSaving() As Boolean
 
-            ' The prompt appears when an assigned right has been removed, or when the profile is dirty
+            ' The prompt appears when a right has been attached or removed, or when the profile is dirty
             ' and at least one assigned right is dirty. In every other case leaving is allowed silently.
             If _Profil Is Nothing Then Return True
             If Not _Profil.IsDirty AndAlso Not _BDroitsModifies Then Return True
@@ -268,6 +268,7 @@ Namespace Forms.Security
 
             Dim droit As New AffectationDroit(_Profil, Dispo)
             _ElementsSelect.Add(droit)
+            _BDroitsModifies = True
 
             'Suppression de l'élément dans la liste des droits disponibles
             For i As Integer = 0 To _ElementsDispo.Count - 1
@@ -332,8 +333,8 @@ Namespace Forms.Security
                     i -= 1
                 Else
                     ' If one Delete returns False, the loop stops there. Rows already moved stay
-                    ' in the available list, and the counts and buttons are not refreshed.
-                    Exit Sub
+                    ' in the available list.
+                    Exit For
                 End If
             Next
             btnEnregistrer.Focus()
