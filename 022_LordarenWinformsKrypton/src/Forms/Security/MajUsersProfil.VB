@@ -74,7 +74,12 @@ Partial Public NotInheritable Class MajUsersProfil
 
     Private Sub Me_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not _BAllowClosing Then
-            If Not ExitWithoutSaving() Then e.Cancel = True
+            If Not ExitWithoutSaving() Then
+                e.Cancel = True
+            Else
+                _Profil.Reload()
+                OnProfilUpdated(New ProfilUpdatedEventArgs(_Profil, ActionRealiseSurObjet.LECTURE))
+            End If
         End If
     End Sub
 
