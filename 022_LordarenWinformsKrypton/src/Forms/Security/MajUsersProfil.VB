@@ -29,6 +29,9 @@ Partial Public NotInheritable Class MajUsersProfil
     ''' <summary>Indique si l'on autorise ou non la fermeture de la page.</summary>
     Private _BAllowClosing As Boolean
 
+    ''' <summary>Indique si un utilisateur a été rattaché ou détaché.</summary>
+    Private _BUsersModifies As Boolean
+
 #End Region
 
 #Region "Evènements public"
@@ -157,7 +160,7 @@ Partial Public NotInheritable Class MajUsersProfil
         ' Cela a pour effet d'empécher l'affichage du message d'erreur d'affichage
         ' (qui se produit en général à cause de l'exception raise en cliquant sur le bouton de suppresion
         ' de la dernière ligne du tableau sans que cette ligne ait pu être supprimée).
-        If e.Context = DataGridViewDataErrorContexts.Display Then e.Cancel = True
+        If (e.Context And DataGridViewDataErrorContexts.Display) = DataGridViewDataErrorContexts.Display Then e.Cancel = True
     End Sub
 
 #End Region
@@ -181,10 +184,10 @@ Partial Public NotInheritable Class MajUsersProfil
     End Sub
 
     Private Function ExitWithoutSaving() As Boolean
-        If _Profil Is Nothing OrElse Not _Profil.IsDirty Then
+        If _Profil Is Nothing OrElse (Not _Profil.IsDirty AndAlso Not _BUsersModifies) Then
             Return True
         Else
-            Dim bIsElementsSelectDirty As Boolean = False
+            Dim bIsElementsSelectDirty As Boolean = _BUsersModifies
             For Each el As AffectationUsers In _ElementsSelect
                 If el.IsDirty Then
                     bIsElementsSelectDirty = True
@@ -237,6 +240,7 @@ Partial Public NotInheritable Class MajUsersProfil
         Dim ed As New AffectationUsers(egr, _Profil)
 
         _ElementsSelect.Add(ed)
+        _BUsersModifies = True
 
         For i As Int32 = 0 To _ElementsDispo.Count - 1
             If _ElementsDispo(i).ObjectId = egr.ObjectId Then
@@ -260,6 +264,7 @@ Partial Public NotInheritable Class MajUsersProfil
                 If _ElementsSelect(i).ObjectId = ed.ObjectId Then
                     If _ElementsSelect.Count = 1 Then btnEnregistrer.Focus()
                     _ElementsSelect.RemoveAt(i)
+                    _BUsersModifies = True
                     Exit For
                 End If
             Next
@@ -278,11 +283,12 @@ Partial Public NotInheritable Class MajUsersProfil
             If _ElementsSelect.Count = 0 Then Exit For
 
             Dim ed As AffectationUsers = _ElementsSelect(i)
-            If ed.DataState <> DataState.DeletedNotSaved AndAlso Not ed.Delete Then Exit Sub
+            If ed.DataState <> DataState.DeletedNotSaved AndAlso Not ed.Delete Then Exit For
 
             _ElementsDispo.Add(ed.Utilisateur)
             If _ElementsSelect.Count = 1 Then btnEnregistrer.Focus()
             _ElementsSelect.RemoveAt(i)
+            _BUsersModifies = True
             i -= 1
         Next
 
