@@ -180,7 +180,7 @@ Public NotInheritable Class HistoriqueEditions
 	End Sub
 
 	Private Sub dGrid_Editions_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dGrid_Editions.DataError
-		If e.Context = DataGridViewDataErrorContexts.Display Then
+		If (e.Context And DataGridViewDataErrorContexts.Display) = DataGridViewDataErrorContexts.Display Then
 			' Display-time errors are cancelled so a value that cannot be shown does not raise the
 			' grid's error dialog. Errors in other contexts still do.
 			e.Cancel = True
