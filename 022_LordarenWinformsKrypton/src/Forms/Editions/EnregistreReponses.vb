@@ -131,8 +131,11 @@ Public Class EnregistreReponses
         If editView Is Nothing Then Exit Sub
 
         Me.ConnectBaseFormEvents(_UiWorker.Publipostage)
-        _UiWorker.Reedition(editView)
-        Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        Try
+            _UiWorker.Reedition(editView)
+        Finally
+            Me.DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        End Try
     End Sub
 
     ''' <summary>
