@@ -77,9 +77,11 @@ Partial Public NotInheritable Class EditionPonctuelle
 		' The checkbox state is copied just before printing. A box that is hidden but checked (see
 		' the template handling below) still turns tracking on.
 		_UiWorker.Publipostage.AvecSuiviReponse = Ck_SuiviReponse.Checked
-		_UiWorker.Publipostage.Print()
-
-		DisconnectBaseFormEvents(_UiWorker.Publipostage)
+		Try
+			_UiWorker.Publipostage.Print()
+		Finally
+			DisconnectBaseFormEvents(_UiWorker.Publipostage)
+		End Try
 	End Sub
 
 	Private Sub Btn_Fermer_Click(sender As Object, e As EventArgs) Handles Btn_Fermer.Click

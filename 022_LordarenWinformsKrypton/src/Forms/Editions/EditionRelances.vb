@@ -62,8 +62,11 @@ Public NotInheritable Class EditionRelances
         If _UiWorker.Publipostage Is Nothing Then Exit Sub
 
         ConnectBaseFormEvents(_UiWorker.Publipostage)
-        _UiWorker.Publipostage.PrintRelance()
-        DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        Try
+            _UiWorker.Publipostage.PrintRelance()
+        Finally
+            DisconnectBaseFormEvents(_UiWorker.Publipostage)
+        End Try
     End Sub
 
     Private Sub Btn_Fermer_Click(sender As Object, e As System.EventArgs) Handles Btn_Fermer.Click
