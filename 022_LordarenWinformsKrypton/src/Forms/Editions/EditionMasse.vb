@@ -205,7 +205,12 @@ Namespace Forms.Editions
                 ' are disconnected once the grid is bound.
                 MyBase.ConnectBaseFormEvents(UIWorker.Publipostage)
 
-                UIWorker.RechercherMasse(Me.NombreMaxRecherche, ctlDepartement.Departement, ckElevHCP.Checked, ckElevCPL.Checked, ckElevCPV.Checked, ckElevCPLV.Checked)
+                Try
+                    UIWorker.RechercherMasse(Me.NombreMaxRecherche, ctlDepartement.Departement, ckElevHCP.Checked, ckElevCPL.Checked, ckElevCPV.Checked, ckElevCPLV.Checked)
+                Catch
+                    MyBase.DisconnectBaseFormEvents(UIWorker.Publipostage)
+                    Throw
+                End Try
 
 
                 ' Flags recipients listed more than once. Groups use both number and name, so one

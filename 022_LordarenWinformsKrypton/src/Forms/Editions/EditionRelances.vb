@@ -49,7 +49,12 @@ Public NotInheritable Class EditionRelances
         Dim maxElev As Integer = 0
         Dim nbJours As Integer
         If (String.IsNullOrEmpty(Txt_MaxElev.Text) OrElse Integer.TryParse(Txt_MaxElev.Text, maxElev)) AndAlso Integer.TryParse(Txt_NbJours.Text, nbJours) Then
-            _UiWorker.RechercheRelance(maxElev, nbJours)
+            Try
+                _UiWorker.RechercheRelance(maxElev, nbJours)
+            Catch
+                DisconnectBaseFormEvents(_UiWorker.Publipostage)
+                Throw
+            End Try
         End If
         dBind_Elements.DataSource = _UiWorker.Items
 
