@@ -57,6 +57,18 @@ Public Class WinformsKryptonTests
     End Sub
 
     <Fact>
+    Public Sub TiersSelectorTakesANonNumericPasteForACompany()
+        AsUser(New GenericPrincipal(New GenericIdentity("x"), {}),
+               Sub()
+                   Using selector As New TiersSelector() With {.AllowedTiers = TiersFilterMode.EntreprisesAgricoles}
+                       ' A paste passes by the key filter: the company number is then incomplete, not an error.
+                       selector.Controls.Find("txtNumTiers", True)(0).Text = "12AB"
+                       Assert.False(selector.NumeroTiersComplete)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DepartementSelectorOffersAllDepartementsFirst()
         Using selector As New DepartementSelector()
             selector.InitializeDepartements()
