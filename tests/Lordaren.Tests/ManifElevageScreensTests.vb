@@ -261,4 +261,15 @@ Public Class ManifElevageScreensTests
         Assert.Throws(Of InvalidOperationException)(Function() New ChoosePanneauDialog(CType(7, PanneauMode)))
     End Sub
 
+    ''' <summary>ChoosePanneauDialog: saving to a folder needs no printer, so the dialog opens without one.</summary>
+    <Fact>
+    Public Sub PlacardDialogSavesWithoutAPrinter()
+        Dim shown As MajICTests.Messages = Capture()
+        Using f As New ChoosePanneauDialog(PanneauMode.Enregistrement)
+            f.Show()
+            Assert.Empty(shown.Shown)
+            Assert.False(f.CancelPrint)
+        End Using
+    End Sub
+
 End Class
