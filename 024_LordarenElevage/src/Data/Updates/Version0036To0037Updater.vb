@@ -776,9 +776,9 @@ Namespace Lordaren.Elevage.Data.Updates
                          "              FROM INTER_SERVICES.dbo.FAC_CDE_COMMANDE c" & Environment.NewLine &
                          "              WHERE ((c.CdPrestation=@CdPrestation)" & Environment.NewLine &
                          "                     AND" & Environment.NewLine &
-                         "                     (((@CdAnnee='08') AND (GETDATE()>'01/01/2009') AND (c.DtValeur>'01/07/2008')) -- Facturation de l'année 2008 sur 2008 en janvier 2009" & Environment.NewLine &
+                         "                     (((@CdAnnee='08') AND (GETDATE()>'01/01/2009') AND (c.DtValeur>'20080701')) -- Facturation de l'année 2008 sur 2008 en janvier 2009" & Environment.NewLine &
                          "                     OR" & Environment.NewLine &
-                         "                     ((@CdAnnee='08') AND (GETDATE()<'01/01/2009') AND (c.DtValeur<'01/07/2008')) -- Facturation de l'année 2007 sur 2008 en juin 2008" & Environment.NewLine &
+                         "                     ((@CdAnnee='08') AND (GETDATE()<'01/01/2009') AND (c.DtValeur<'20080701')) -- Facturation de l'année 2007 sur 2008 en juin 2008" & Environment.NewLine &
                          "                     OR" & Environment.NewLine &
                          "                     ((@CdAnnee<>'08') AND (c.CdAnnee=@CdAnnee)))" & Environment.NewLine &
                          "                    )" & Environment.NewLine &
