@@ -30,13 +30,13 @@ Namespace Lordaren.Elevage.Data.Updates
 
 
       MyBase.EnqueueWithInfo("INSERT INTO ede.CHEP_COMPLEMENTS (Cheptel, CdOrganisme, CdTypeComplement, DtDebutValidite)" + Environment.NewLine +
-                             "SELECT res.Cheptel, 'CARAE', res.CdTypeComplement, '01/07/2013'" + Environment.NewLine +
+                             "SELECT res.Cheptel, 'CARAE', res.CdTypeComplement, '20130701'" + Environment.NewLine +
                              "FROM (SELECT * FROM ede.CHEP_COMPLEMENTS comp WHERE comp.CdOrganisme='CRAEL' and comp.CdTypeComplement like 'FACL%' and comp.DtFinValidite Is NULL) res;")
 
       ' Must stay after the copy. The copy reads open CRAEL rows, and once this runs none are
       ' left, so nothing would move.
       MyBase.EnqueueWithInfo("UPDATE ede.CHEP_COMPLEMENTS" + Environment.NewLine +
-                             "SET DtFinValidite='30/06/2013'" + Environment.NewLine +
+                             "SET DtFinValidite='20130630'" + Environment.NewLine +
                              "WHERE ((DtFinValidite IS NULL) and (CdOrganisme='CRAEL'));")
 
     End Sub
