@@ -83,7 +83,7 @@ Namespace Lordaren.Elevage.Data.Updates
                             "FROM (SELECT * FROM ede.CHEP_COMPLEMENTS" & System.Environment.NewLine &
                             "      WHERE CdTypeComplement='FACL_BAXCO' AND CdOrganisme='EDE67' AND DtFinValidite IS NULL" & System.Environment.NewLine &
                             "     ) AS c")
-            EnqueueWithInfo("UPDATE ede.CHEP_COMPLEMENTS SET DtFinValidite='31/12/2008'" & System.Environment.NewLine &
+            EnqueueWithInfo("UPDATE ede.CHEP_COMPLEMENTS SET DtFinValidite='20081231'" & System.Environment.NewLine &
                             "WHERE CdTypeComplement='FACL_BAXCO' AND CdOrganisme='EDE67' AND DtFinValidite IS NULL;")
         End Sub
 
