@@ -47,4 +47,29 @@ Public Class WpfViewModelTests
         Next
     End Sub
 
+    Private NotInheritable Class Reglage
+        Inherits GallaTor.DesignPatterns.Mvvm.Model.BaseModel
+
+        Public Sub New()
+            SetValue("Actif", True)
+            SetValue("Visible", True)
+            MarkLoadedFromDB()
+        End Sub
+
+        Public Sub Eteindre()
+            SetValue("Actif", False)
+            SetValue("Visible", False)
+        End Sub
+
+        Protected Overrides Sub SetPrimaryKeyValue(pkValue As Object)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ALoadedModelWhoseTwoFlagsBothTurnOffIsDirty()
+        Dim model As New Reglage()
+        model.Eteindre()
+        Assert.True(model.IsDirty)
+    End Sub
+
 End Class
