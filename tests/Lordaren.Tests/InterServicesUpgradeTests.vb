@@ -118,4 +118,17 @@ Public Class InterServicesUpgradeTests
         Assert.Single(texts.Where(Function(t) t.Contains("'ALV', 'LOGI', 'QUAL'")))
     End Sub
 
+    ''' <summary>octave.sp_Sync_SUIVI_MAJ takes its run date as datetime: the command gives it in ISO 8601, read alike by any server.</summary>
+    <Fact>
+    Public Sub TrackingCommandGivesItsRunDateInIsoFormatOnAFrenchClient()
+        Dim previous = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            Dim sql As String = New Lordaren.Bellemex.Objets.SuiviMaj("ACTOR").GetSqlCommand(Lordaren.Bellemex.Process.ModeRechargementBellemex.Complet)
+            Assert.Matches("@DateDernierTraitement='\d{4}-\d\d-\d\dT\d\d:\d\d:\d\d\.\d{3}'", sql)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = previous
+        End Try
+    End Sub
+
 End Class
