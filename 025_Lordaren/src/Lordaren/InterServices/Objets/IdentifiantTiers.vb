@@ -356,7 +356,7 @@ Namespace Lordaren.InterServices.Objets
         ''' </history>
         ''' -----------------------------------------------------------------------------
         Public Function Copy() As IdentifiantTiers Implements ICopyable(Of IdentifiantTiers).Copy
-            Return New IdentifiantTiers(Me.Numero, Me.TypeTiers, Me.NumeroDetenteur)
+            Return New IdentifiantTiers(Me)
         End Function
 
         ''' -----------------------------------------------------------------------------
