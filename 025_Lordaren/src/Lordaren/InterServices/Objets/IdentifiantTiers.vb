@@ -773,9 +773,9 @@ Namespace Lordaren.InterServices.Objets
         ''' </history>
         ''' -----------------------------------------------------------------------------
         Public Shared Operator =(ByVal an1 As IdentifiantTiers, ByVal an2 As IdentifiantTiers) As Boolean
-            ' If either operand is Nothing, = is False and <> is True, even when both are Nothing.
+            ' Two Nothing operands are equal; if only one is Nothing, = is False and <> is True.
             ' Otherwise Equals decides, so the rules on type, number and holder apply.
-            If an1 Is Nothing Then Return False
+            If an1 Is Nothing Then Return an2 Is Nothing
             If an2 Is Nothing Then Return False
 
             Return Object.Equals(an1, an2)
@@ -794,7 +794,7 @@ Namespace Lordaren.InterServices.Objets
         ''' </history>
         ''' -----------------------------------------------------------------------------
         Public Shared Operator <>(ByVal an1 As IdentifiantTiers, ByVal an2 As IdentifiantTiers) As Boolean
-            If an1 Is Nothing Then Return True
+            If an1 Is Nothing Then Return an2 IsNot Nothing
             If an2 Is Nothing Then Return True
 
             Return Not Object.Equals(an1, an2)
