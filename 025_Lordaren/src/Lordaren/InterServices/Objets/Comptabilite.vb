@@ -692,8 +692,7 @@ Namespace Lordaren.InterServices.Objets
         End Operator
 
         Public Shared Operator >(obj1 As Comptabilite, obj2 As Comptabilite) As Boolean
-            ' A Nothing left operand makes ">" true only when both operands are Nothing.
-            If obj1 Is Nothing Then Return obj2 Is Nothing
+            If obj1 Is Nothing Then Return False
             Return (obj1.CompareTo(obj2) > 0)
         End Operator
 
