@@ -972,7 +972,9 @@ Namespace Lordaren.Progs.Objets.Security
             Public Shared Function Load() As TypeDroitDictionary
                 ' Two rows with the same application code and id would make Add in the constructor
                 ' throw ArgumentException, so the whole load would fail.
-                Return New TypeDroitDictionary(TypeDroitCollection.Load())
+                Dim col As TypeDroitCollection = TypeDroitCollection.Load()
+                If col Is Nothing Then Throw New InvalidOperationException("Une erreur s'est produite dans le chargement des types de droit.")
+                Return New TypeDroitDictionary(col)
             End Function
 
 #End Region
