@@ -503,7 +503,9 @@ Namespace Lordaren.Progs.Objets.Security
 
 #Region " Méthodes Shared "
 			Public Shared Function Load() As ProfilDictionary
-				Return New ProfilDictionary(ProfilCollection.Load)
+				Dim col As ProfilCollection = ProfilCollection.Load
+				If col Is Nothing Then Throw New InvalidOperationException("Une erreur s'est produite dans le chargement des profils.")
+				Return New ProfilDictionary(col)
 			End Function
 #End Region
 		End Class
