@@ -59,4 +59,18 @@ Public Class IdentifiantTiersTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub TwoMissingIdentifiersAreEqual()
+        Dim none As IdentifiantTiers = Nothing
+        Assert.True(none = Nothing)
+        Assert.False(none <> Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub ImportedRowWithoutIdIsAnUnknownTiers()
+        Dim col As ImportTiersCollection = ImportTiersCollection.NewInstance(TypeTiersEnum.Cheptel)
+        col.Add(New ImportTiers())
+        Assert.False(col(0).TiersIsValid)
+    End Sub
+
 End Class
