@@ -9,10 +9,6 @@ using NetTools;
 /// </summary>
 public class SiteExecutionFinder
 {
-    /// <summary>
-    /// The set is kept across calls, so a site found by an earlier call still counts in a later one
-    /// even if that address is gone.
-    /// </summary>
     private readonly HashSet<SiteExecProg> _hSetSites = new HashSet<SiteExecProg>();
 
     /// <summary>
@@ -31,6 +27,8 @@ public class SiteExecutionFinder
         var plageGds67 = IPAddressRange.Parse("172.25.67.0/24");
         var plageGds68 = IPAddressRange.Parse("172.25.68.0/24");
         var plageHome = IPAddressRange.Parse("192.168.16.0/20");
+
+        _hSetSites.Clear();
 
         // Resolves this machine's own name, so every local interface address is tested, and one
         // machine may match several ranges.
