@@ -53,10 +53,7 @@ Public Class EdeUpgradeTests
 
     <Fact>
     Public Sub Step15To16CreatesTheYearProcedureThatCalculUbeCollectionCallsOnTheUbeTable()
-        Dim updater As BaseSqlServerUpdater = StepFrom(15)
-        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", flags).Invoke(updater, Nothing)
-        Dim texts As IEnumerable(Of String) = CType(GetType(BaseSqlServerUpdater).GetField("_Commands", flags).GetValue(updater), IEnumerable).Cast(Of Object)().Select(Function(c) CStr(c.GetType().GetField("Text").GetValue(c)))
+        Dim texts As List(Of String) = FilledSql(StepFrom(15))
 
         ' CalculUbeCollection.Load(an, dept) reads a year through stats.sp_getcol_CALCUL_UBE_Annee.
         Dim proc As String = texts.Single(Function(t) t.StartsWith("CREATE PROCEDURE stats.sp_getcol_CALCUL_UBE_Annee" & Environment.NewLine))

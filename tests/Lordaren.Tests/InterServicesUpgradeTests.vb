@@ -26,21 +26,6 @@ Public Class InterServicesUpgradeTests
 
     Private Const NonPublic As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
 
-    ''' <summary>The SQL texts the step has queued so far, in order.</summary>
-    Private Shared Function QueuedSql(updater As BaseSqlServerUpdater) As List(Of String)
-        Dim queued As New List(Of String)
-        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", NonPublic).GetValue(updater), IEnumerable)
-            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
-        Next
-        Return queued
-    End Function
-
-    ''' <summary>The SQL texts of the whole step, as its FillSqlCommands queues them.</summary>
-    Private Shared Function FilledSql(updater As BaseSqlServerUpdater) As List(Of String)
-        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", NonPublic).Invoke(updater, Nothing)
-        Return QueuedSql(updater)
-    End Function
-
     <Fact>
     Public Sub EachVersionGetsItsOwnStepToTheNextUpToTheCheckersVersion()
         Dim required As Integer = New InterServicesDataChecker().RequiredVersion

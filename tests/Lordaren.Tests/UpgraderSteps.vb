@@ -22,4 +22,19 @@ Friend Module UpgraderSteps
         End Try
     End Function
 
+    ''' <summary>The SQL texts the step has queued so far, in order.</summary>
+    Function QueuedSql(updater As BaseSqlServerUpdater) As List(Of String)
+        Dim queued As New List(Of String)
+        For Each cmd As Object In CType(GetType(BaseSqlServerUpdater).GetField("_Commands", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(updater), IEnumerable)
+            queued.Add(CStr(cmd.GetType().GetField("Text").GetValue(cmd)))
+        Next
+        Return queued
+    End Function
+
+    ''' <summary>The SQL texts of the whole step, as its FillSqlCommands queues them.</summary>
+    Function FilledSql(updater As BaseSqlServerUpdater) As List(Of String)
+        GetType(BaseSqlServerUpdater).GetMethod("FillSqlCommands", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(updater, Nothing)
+        Return QueuedSql(updater)
+    End Function
+
 End Module
