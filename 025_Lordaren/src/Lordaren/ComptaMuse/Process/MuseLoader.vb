@@ -171,7 +171,8 @@ Rollback:
                     For Each column As DataColumn In data.Columns
                         ' The marker keeps DBNull apart from real values, including empty strings.
                         ' Non-null values are trimmed.
-                        Dim value As String = If(row(column.ColumnName) Is DBNull.Value, "@@NULL@@", If(TypeOf row(column.ColumnName) Is DateTime, DirectCast(row(column.ColumnName), DateTime).ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture), Convert.ToString(row(column.ColumnName), CultureInfo.InvariantCulture).Trim()))
+                        Dim cell As Object = row(column.ColumnName)
+                        Dim value As String = If(cell Is DBNull.Value, "@@NULL@@", If(TypeOf cell Is DateTime, DirectCast(cell, DateTime).ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture), Convert.ToString(cell, CultureInfo.InvariantCulture).Trim()))
                         If value <> "@@NULL@@" Then
                             Select Case column.ColumnName.ToUpperInvariant()
                                 ' Amount columns. The source value may still use a comma as the

@@ -1,4 +1,3 @@
-Imports System.Linq
 Imports GallaTor.Extensions
 Imports GallaTor.Objets.Core
 
