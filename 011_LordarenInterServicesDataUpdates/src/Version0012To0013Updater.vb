@@ -16,12 +16,9 @@ Namespace Lordaren.InterServices.Data.Updates
 		''' </summary>
 		Public Sub New()
 			' The base class receives the data worker, a checker and the versions 12 and 13, in
-			' that order. DirectCast throws InvalidCastException if NewInstance does not return a
-			' SqlServerWorker, so a non-SQL Server worker fails here at construction.
+			' that order.
 			MyBase.New( _
-				DirectCast( _
-					InterServicesDataWorker.NewInstance(), _
-					SqlServerWorker), _
+				InterServicesDataWorker.NewInstance(), _
 				New InterServicesDataChecker(), _
 				12, 13)
 		End Sub

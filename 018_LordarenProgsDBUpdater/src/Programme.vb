@@ -7,7 +7,6 @@ Imports Lordaren.Progs.Objets.Security
 Imports GallaTor.UI.Core
 Imports Lordaren.Winforms.Krypton.Forms
 Imports GallaTor.Objets.Security
-Imports System.Security.Principal
 
 ''' <summary>
 ''' Startup runs in this order: context, update check, rights check, then the main window. Any
@@ -97,7 +96,7 @@ Public NotInheritable Class Programme
                 MessageLogger.Logger(LogMode.Acces_Interdit, myUser.UserInfoText)
                 GoTo Sortie
             End If
-            Threading.Thread.CurrentPrincipal = CType(myUser, IPrincipal)
+            Threading.Thread.CurrentPrincipal = myUser
         Catch ex As UserNotRegistredException
             UserMessage.MessageCritical("UTILISATEUR NON REFERENCE !", ex.Message)
             GoTo Sortie
