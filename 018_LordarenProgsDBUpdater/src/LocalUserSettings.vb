@@ -12,9 +12,9 @@ Public NotInheritable Class LocalUserSettings
     End Sub
 
     Public Shared Sub Initialize(iniFileName As String)
-        Dim localOnly As Boolean = System.IO.File.Exists(iniFileName)
+        Dim fileExists As Boolean = System.IO.File.Exists(iniFileName)
 
-        _IniFile = New IniFile(iniFileName, Not localOnly)
+        _IniFile = New IniFile(iniFileName, Not fileExists)
         _IniFile.MergeFile(_ModelIniFileName)
         Return
     End Sub

@@ -303,15 +303,15 @@ Public NotInheritable Class FenetrePrincipale
     '---------------------------------------------------------------------------------------
     Private Sub Btn_Quitter_Click(sender As Object, e As EventArgs) Handles Btn_Quitter.Click
         'Etape1 : Purge elements majic encours (Table ProgRapideDI)
-        Dim _pc As ProgrammationCollection
+        Dim programmations As ProgrammationCollection
         ' Removes the current user's pending DI entries before closing. A Nothing or empty
         ' collection deletes nothing.
-        _pc = Elevage.Objets.MajIC.ProgrammationCollection.Load("DI", Me.CurrentUser.NomUtilisateur, False)
-        If Not _pc Is Nothing Then
-            If _pc.Count > 0 Then
-                For i = _pc.Count - 1 To 0 Step -1
-                    _pc(i).Delete()
-                    _pc(i).SaveToDatabase()
+        programmations = Elevage.Objets.MajIC.ProgrammationCollection.Load("DI", Me.CurrentUser.NomUtilisateur, False)
+        If Not programmations Is Nothing Then
+            If programmations.Count > 0 Then
+                For i = programmations.Count - 1 To 0 Step -1
+                    programmations(i).Delete()
+                    programmations(i).SaveToDatabase()
                 Next
             End If
         End If
@@ -535,13 +535,13 @@ Public NotInheritable Class FenetrePrincipale
 #Region "Divers"
     '---------------------------------------------------------------------------------------
     Private Function GiveMajIcPanel(elem As Element) As MajICPanel
-        Dim pnl As String, mic As MajICPanel
+        Dim pnlName As String, mic As MajICPanel
 
-        pnl = "{0}_{1}_{2}".ToFormatInvariant(_CtlMainPanel.Name, elem.NumColonne, elem.NumLigne)
+        pnlName = "{0}_{1}_{2}".ToFormatInvariant(_CtlMainPanel.Name, elem.NumColonne, elem.NumLigne)
         ' The cell must exist and hold at least one control, or this line throws. Nothing comes
         ' back only when the first child is not a MajICPanel. The name here is built without
         ' ToNumberString and must still match the names built in BuildPanels.
-        mic = TryCast(CType(_CtlMainPanel.Controls.Item(pnl), Panel).Controls.Item(0), MajICPanel)
+        mic = TryCast(CType(_CtlMainPanel.Controls.Item(pnlName), Panel).Controls.Item(0), MajICPanel)
 
         Return mic
     End Function

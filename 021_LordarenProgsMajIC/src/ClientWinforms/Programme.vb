@@ -119,10 +119,10 @@ Namespace ClientWinforms
                'SpyController.start:
                DataAccessSpy.StopLogging(DataAccessSpy.BeginLogging("Debut du programme", True))
 
-               Dim importerChecker As New BelterexDataChecker
+               Dim belterexDataChecker As New BelterexDataChecker
                Dim sp As ServerInformation = contexte.OldServeurSql
                ' If the database check fails, the program goes straight to the exit at the end.
-               If importerChecker.CheckDatabase(sp.ServerNameOrIp, sp.ServerPort, 2000, Me._IsRunningWithAppTesteur) Then
+               If belterexDataChecker.CheckDatabase(sp.ServerNameOrIp, sp.ServerPort, 2000, Me._IsRunningWithAppTesteur) Then
 
                   'Vérification des droits d'accès au programme pour l'utilisateur Windows connecté
                   'SecurityCheck: IDENTIFICATION/AUTORISATION
