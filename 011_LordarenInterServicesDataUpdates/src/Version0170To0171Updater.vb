@@ -103,12 +103,9 @@ Friend NotInheritable Class Version0170To0171Updater
   Private Shared Function AddQuotes(txt As String) As String
 
     Dim retour As String
-    Dim result As String
 
     retour = txt.Replace("'", "''")
-    result = "'" & retour & "'"
-
-    Return result
+    Return "'" & retour & "'"
   End Function
 
   Private Sub Create_REF_COMPTABILITE_PARAM()

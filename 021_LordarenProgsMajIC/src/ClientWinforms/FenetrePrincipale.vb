@@ -535,15 +535,13 @@ Public NotInheritable Class FenetrePrincipale
 #Region "Divers"
     '---------------------------------------------------------------------------------------
     Private Function GiveMajIcPanel(elem As Element) As MajICPanel
-        Dim pnlName As String, mic As MajICPanel
+        Dim pnlName As String
 
         pnlName = "{0}_{1}_{2}".ToFormatInvariant(_CtlMainPanel.Name, elem.NumColonne, elem.NumLigne)
         ' The cell must exist and hold at least one control, or this line throws. Nothing comes
         ' back only when the first child is not a MajICPanel. The name here is built without
         ' ToNumberString and must still match the names built in BuildPanels.
-        mic = TryCast(CType(_CtlMainPanel.Controls.Item(pnlName), Panel).Controls.Item(0), MajICPanel)
-
-        Return mic
+        Return TryCast(CType(_CtlMainPanel.Controls.Item(pnlName), Panel).Controls.Item(0), MajICPanel)
     End Function
 
 #End Region
