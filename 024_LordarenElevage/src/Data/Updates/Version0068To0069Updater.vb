@@ -184,7 +184,7 @@ Namespace Lordaren.Elevage.Data.Updates
 
                 ' A NULL sex becomes Indéfini. Lactation limits are set to 0 because the old
                 ' sections had no such bounds.
-                Dim sexe As Sexe = If(CBool(dRow.IsNull("Sexe")), Sexe.Indéfini, CType(dRow.Item("Sexe"), Sexe))
+                Dim sexe As Sexe = If(dRow.IsNull("Sexe"), Sexe.Indéfini, CType(dRow.Item("Sexe"), Sexe))
 
                 Dim newSection As New Objets.ManifElevage.Section()
                 newSection.CodeGroupe = idGroup
@@ -423,65 +423,65 @@ Namespace Lordaren.Elevage.Data.Updates
             {
                 .IDBovin = CType(dRow.Item("IDBovin"), Integer),
                 .CdFestival = CType(dRow.Item("CdFestival"), Integer),
-                .CdSection = If(CBool(dRow.IsNull("CdSection")), 0, CType(dRow.Item("CdSection"), Integer)),
-                .NumOrdre = If(CBool(dRow.IsNull("NumOrdre")), String.Empty, dRow.Item("NumOrdre").ToString),
-                .Categorie = If(CBool(dRow.IsNull("Categorie")), String.Empty, dRow.Item("Categorie").ToString),
+                .CdSection = If(dRow.IsNull("CdSection"), 0, CType(dRow.Item("CdSection"), Integer)),
+                .NumOrdre = If(dRow.IsNull("NumOrdre"), String.Empty, dRow.Item("NumOrdre").ToString),
+                .Categorie = If(dRow.IsNull("Categorie"), String.Empty, dRow.Item("Categorie").ToString),
                 .NumeroBovin = New IdentifiantBovin(dRow.Item("CpBovin").ToString, dRow.Item("Bovin").ToString),
-                .DtNaiss = If(CBool(dRow.IsNull("DtNaiss")), Nothing, CDate(dRow.Item("DtNaiss"))),
+                .DtNaiss = If(dRow.IsNull("DtNaiss"), Nothing, CDate(dRow.Item("DtNaiss"))),
                 .Sexe = CType(CInt(dRow.Item("Sexe")), Sexe),
-                .Nom = If(CBool(dRow.IsNull("Nom")), "", dRow.Item("Nom").ToString.Trim),
+                .Nom = If(dRow.IsNull("Nom"), "", dRow.Item("Nom").ToString.Trim),
                 .RaceSujet =
-                    If(CBool(dRow.IsNull("RaceSujet")) OrElse _
+                    If(dRow.IsNull("RaceSujet") OrElse _
                             String.IsNullOrEmpty(dRow.Item("RaceSujet").ToString),
                         String.Empty,
                         dRow.Item("RaceSujet").ToString),
                 .Mere =
-                    If(Not CBool(dRow.IsNull("CpMere")) And Not CBool(dRow.IsNull("NumMere")),
+                    If(Not dRow.IsNull("CpMere") And Not dRow.IsNull("NumMere"),
                         New IdentifiantBovin(dRow.Item("CpMere").ToString.Trim, dRow.Item("NumMere").ToString.Trim),
                         Nothing),
-                .NomMere = If(CBool(dRow.IsNull("NomMere")), "", dRow.Item("NomMere").ToString.Trim),
+                .NomMere = If(dRow.IsNull("NomMere"), "", dRow.Item("NomMere").ToString.Trim),
                 .RaceMere =
-                    If(CBool(dRow.IsNull("RaceMere")) OrElse _
+                    If(dRow.IsNull("RaceMere") OrElse _
                             String.IsNullOrEmpty(dRow.Item("RaceMere").ToString),
                         String.Empty,
                         dRow.Item("RaceMere").ToString),
                 .Pere =
-                    If(Not CBool(dRow.IsNull("CpPere")) And Not CBool(dRow.IsNull("NumPere")),
+                    If(Not dRow.IsNull("CpPere") And Not dRow.IsNull("NumPere"),
                         New IdentifiantBovin(dRow.Item("CpPere").ToString.Trim, dRow.Item("NumPere").ToString.Trim),
                         Nothing),
-                .NomPere = If(CBool(dRow.IsNull("NomPere")), "", dRow.Item("NomPere").ToString.Trim),
+                .NomPere = If(dRow.IsNull("NomPere"), "", dRow.Item("NomPere").ToString.Trim),
                 .RacePere =
-                    If(CBool(dRow.IsNull("RacePere")) OrElse _
+                    If(dRow.IsNull("RacePere") OrElse _
                             String.IsNullOrEmpty(dRow.Item("RacePere").ToString),
                         String.Empty,
                         dRow.Item("RacePere").ToString),
                 .NomGrandPereMaternel =
-                    If(CBool(dRow.IsNull("NomGrandPereMaternel")), "", dRow.Item("NomGrandPereMaternel").ToString.Trim),
-                .DtDerniereIA = If(CBool(dRow.IsNull("DtDerniereIA")), Nothing, CDate(dRow.Item("DtDerniereIA"))),
-                .DtDernierVelage = If(CBool(dRow.IsNull("DtDernierVelage")), Nothing, CDate(dRow.Item("DtDernierVelage"))),
+                    If(dRow.IsNull("NomGrandPereMaternel"), "", dRow.Item("NomGrandPereMaternel").ToString.Trim),
+                .DtDerniereIA = If(dRow.IsNull("DtDerniereIA"), Nothing, CDate(dRow.Item("DtDerniereIA"))),
+                .DtDernierVelage = If(dRow.IsNull("DtDernierVelage"), Nothing, CDate(dRow.Item("DtDernierVelage"))),
                 .NumChepDet =
-                    If(Not CBool(dRow.IsNull("CpChepDet")) And Not CBool(dRow.IsNull("NumChepDet")),
+                    If(Not dRow.IsNull("CpChepDet") And Not dRow.IsNull("NumChepDet"),
                         New IdentifiantCheptel(dRow.Item("CpChepDet").ToString, dRow.Item("NumChepDet").ToString),
                         Nothing),
-                .NomChepDet = If(CBool(dRow.IsNull("NomChepDet")), String.Empty, dRow.Item("NomChepDet").ToString),
-                .Adr1ChepDet = If(CBool(dRow.IsNull("Adr1ChepDet")), String.Empty, dRow.Item("Adr1ChepDet").ToString),
-                .Adr2ChepDet = If(CBool(dRow.IsNull("Adr2ChepDet")), String.Empty, dRow.Item("Adr2ChepDet").ToString),
-                .CPostChepDet = If(CBool(dRow.IsNull("CPostChepDet")), String.Empty, dRow.Item("CPostChepDet").ToString),
-                .VilleChepDet = If(CBool(dRow.IsNull("VilleChepDet")), String.Empty, dRow.Item("VilleChepDet").ToString),
-                .PrimipareMeilleurLait = If(CBool(dRow.IsNull("PrimipareMeilleurLait")), 0, CType(dRow.Item("PrimipareMeilleurLait"), Integer)),
-                .PrimipareDateCtl = If(CBool(dRow.IsNull("PrimipareDateCtl")), Nothing, CDate(dRow.Item("PrimipareDateCtl"))),
+                .NomChepDet = If(dRow.IsNull("NomChepDet"), String.Empty, dRow.Item("NomChepDet").ToString),
+                .Adr1ChepDet = If(dRow.IsNull("Adr1ChepDet"), String.Empty, dRow.Item("Adr1ChepDet").ToString),
+                .Adr2ChepDet = If(dRow.IsNull("Adr2ChepDet"), String.Empty, dRow.Item("Adr2ChepDet").ToString),
+                .CPostChepDet = If(dRow.IsNull("CPostChepDet"), String.Empty, dRow.Item("CPostChepDet").ToString),
+                .VilleChepDet = If(dRow.IsNull("VilleChepDet"), String.Empty, dRow.Item("VilleChepDet").ToString),
+                .PrimipareMeilleurLait = If(dRow.IsNull("PrimipareMeilleurLait"), 0, CType(dRow.Item("PrimipareMeilleurLait"), Integer)),
+                .PrimipareDateCtl = If(dRow.IsNull("PrimipareDateCtl"), Nothing, CDate(dRow.Item("PrimipareDateCtl"))),
                 .PrimipareAvecLait = CBool(dRow.Item("PrimipareAvecLait")),
-                .LactMereNumLact = If(CBool(dRow.IsNull("LactMereNumLact")), CShort(0), CType(dRow.Item("LactMereNumLact"), Short)),
-                .LactMereDureeLact = If(CBool(dRow.IsNull("LactMereDureeLact")), CShort(0), CType(dRow.Item("LactMereDureeLact"), Short)),
-                .LactMereLait305j = If(CBool(dRow.IsNull("LactMereLait305j")), 0, CType(dRow.Item("LactMereLait305j"), Integer)),
-                .LactMereTB305j = If(CBool(dRow.IsNull("LactMereTB305j")), CShort(0), CType(dRow.Item("LactMereTB305j"), Short)),
-                .LactMereTA305j = If(CBool(dRow.IsNull("LactMereTA305j")), CShort(0), CType(dRow.Item("LactMereTA305j"), Short)),
-                .LactSujetNumLact = If(CBool(dRow.IsNull("LactSujetNumLact")), CShort(0), CType(dRow.Item("LactSujetNumLact"), Short)),
-                .LactSujetDureeLact = If(CBool(dRow.IsNull("LactSujetDureeLact")), CShort(0), CType(dRow.Item("LactSujetDureeLact"), Short)),
-                .LactSujetLait305j = If(CBool(dRow.IsNull("LactSujetLait305j")), 0, CType(dRow.Item("LactSujetLait305j"), Integer)),
-                .LactSujetTB305j = If(CBool(dRow.IsNull("LactSujetTB305j")), CShort(0), CType(dRow.Item("LactSujetTB305j"), Short)),
-                .LactSujetTA305j = If(CBool(dRow.IsNull("LactSujetTA305j")), CShort(0), CType(dRow.Item("LactSujetTA305j"), Short)),
-                .LactSujetNumLactEnCours = If(CBool(dRow.IsNull("LactSujetNumLactEnCours")), CShort(0), CType(dRow.Item("LactSujetNumLactEnCours"), Short))
+                .LactMereNumLact = If(dRow.IsNull("LactMereNumLact"), CShort(0), CType(dRow.Item("LactMereNumLact"), Short)),
+                .LactMereDureeLact = If(dRow.IsNull("LactMereDureeLact"), CShort(0), CType(dRow.Item("LactMereDureeLact"), Short)),
+                .LactMereLait305j = If(dRow.IsNull("LactMereLait305j"), 0, CType(dRow.Item("LactMereLait305j"), Integer)),
+                .LactMereTB305j = If(dRow.IsNull("LactMereTB305j"), CShort(0), CType(dRow.Item("LactMereTB305j"), Short)),
+                .LactMereTA305j = If(dRow.IsNull("LactMereTA305j"), CShort(0), CType(dRow.Item("LactMereTA305j"), Short)),
+                .LactSujetNumLact = If(dRow.IsNull("LactSujetNumLact"), CShort(0), CType(dRow.Item("LactSujetNumLact"), Short)),
+                .LactSujetDureeLact = If(dRow.IsNull("LactSujetDureeLact"), CShort(0), CType(dRow.Item("LactSujetDureeLact"), Short)),
+                .LactSujetLait305j = If(dRow.IsNull("LactSujetLait305j"), 0, CType(dRow.Item("LactSujetLait305j"), Integer)),
+                .LactSujetTB305j = If(dRow.IsNull("LactSujetTB305j"), CShort(0), CType(dRow.Item("LactSujetTB305j"), Short)),
+                .LactSujetTA305j = If(dRow.IsNull("LactSujetTA305j"), CShort(0), CType(dRow.Item("LactSujetTA305j"), Short)),
+                .LactSujetNumLactEnCours = If(dRow.IsNull("LactSujetNumLactEnCours"), CShort(0), CType(dRow.Item("LactSujetNumLactEnCours"), Short))
             }
         End Function
 

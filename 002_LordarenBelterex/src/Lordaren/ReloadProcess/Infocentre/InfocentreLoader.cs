@@ -1389,7 +1389,7 @@ public sealed partial class InfocentreLoader : IDisposable
                     iNbLigne = 0;
                     //regarde si le fichier ne dépasse pas la taille max autorisée
                     var curFile = _fileSystem.FileInfo.New(_lotFileName);
-                    if (curFile.Length > FILEMAXSIZE * (double)Math.Pow(1024, (double)3))
+                    if (curFile.Length > FILEMAXSIZE * Math.Pow(1024, 3))
                     {
                         _logger.LogError("Dans le cadre du traitement d'un chargement non transactionnel, la taille du fichier temporaire '{LotFileName}' a atteint le maximum autorisé ({FILE_MAX_SIZE} Go). Le traitement est annulé et le fichier a été supprimé.", _lotFileName, FILEMAXSIZE);
                         return IcResult.Failure;
