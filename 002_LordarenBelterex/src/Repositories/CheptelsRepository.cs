@@ -50,17 +50,13 @@ public class CheptelsRepository(IRepositoryServicesAggregate services)
     {
         // '%' passes through as the wildcard, so this returns active herds of every production
         // type.
-        IReadOnlyCollection<Cheptel> cheptels = await GetAllActifsAsync(departement, '%', cancellationToken);
-
-        return cheptels;
+        return await GetAllActifsAsync(departement, '%', cancellationToken);
     }
 
     public async Task<IReadOnlyCollection<TiersCheptelId>> GetAllActifsIdAsync(Departement departement,
                                                                                CancellationToken cancellationToken)
     {
-        IReadOnlyCollection<TiersCheptelId> cheptels = await GetAllActifsIdAsync(departement, '%', cancellationToken);
-
-        return cheptels;
+        return await GetAllActifsIdAsync(departement, '%', cancellationToken);
     }
 
     public async Task<IReadOnlyCollection<Cheptel>> GetAllActifsAsync(Departement departement, char production,

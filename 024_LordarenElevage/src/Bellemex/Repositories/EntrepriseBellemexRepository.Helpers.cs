@@ -16,8 +16,7 @@ namespace Lordaren.Elevage.Bellemex.Repositories
         public async Task<int> GetCountNumDetenteurAsync(string numDetenteur, CancellationToken cancellationToken)
         {
             string sql = $"SELECT COUNT(*) FROM {this.SqlTableName} WHERE EntNumDet=@numDetenteur;";
-            int retval = await this.DB.ExecuteScalarAsync<int>(sql.Flatten(), new { numDetenteur = numDetenteur }, cancellationToken: cancellationToken);
-            return retval;
+            return await this.DB.ExecuteScalarAsync<int>(sql.Flatten(), new { numDetenteur = numDetenteur }, cancellationToken: cancellationToken);
         }
 
         private async Task CompleteEnterpriseCollectionAsync(IEnumerable<dynamic>? entreprises, CancellationToken cancellationToken)

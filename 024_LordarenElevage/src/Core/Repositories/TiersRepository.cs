@@ -31,8 +31,7 @@ public class TiersRepository : BaseSelectOnlyRepository<Tiers, TiersId, TiersMod
         // reached with a real number and type.
         ArgumentNullException.ThrowIfNull(id, nameof(id));
 
-        var result = await GetDernierByIdAsync(id.Numero, id.TypeTiers);
-        return result;
+        return await GetDernierByIdAsync(id.Numero, id.TypeTiers);
     }
 
     /// <inheritdoc cref="ITiersRepository.GetDernierByIdAsync(string, TypologieTiers)"/>

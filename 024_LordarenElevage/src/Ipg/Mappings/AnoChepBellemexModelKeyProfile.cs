@@ -22,8 +22,7 @@ public sealed class AnoChepBellemexModelKeyProfile : MappingProfile<AnoChepBelle
         // The key holds no fourth identifier, so an empty string fills that slot; the typology is
         // always Cheptel, since every anomaly key points at a herd.
         var tiersId = new TiersId(src.Cheptel, TypologieTiers.Cheptel, src.CodeEntBellemex, string.Empty);
-        var idVetel = new AnoChepBellemexId(tiersId, src.Synchro);
-        return idVetel;
+        return new AnoChepBellemexId(tiersId, src.Synchro);
     }
 
     /// <inheritdoc cref="MappingProfile{TSource, TDestination}.InternalMapBack(TDestination)"/>

@@ -130,8 +130,7 @@ public sealed partial class InfocentreLoader : IDisposable
 
         // ParProgramme mode is what allows elements that finish correctly to be removed from NX
         // afterwards.
-        var curBilan = await BeginTraitementAsync(ModeSelection.ParProgramme, dicElements.Values, userId, bilan, cancellationToken);
-        return curBilan;
+        return await BeginTraitementAsync(ModeSelection.ParProgramme, dicElements.Values, userId, bilan, cancellationToken);
     }
 
     /// <summary>
