@@ -17,11 +17,8 @@ Namespace Lordaren.Belterex.Data.Updates
         ''' goes from and to, 43 and 44.
         ''' </summary>
         Public Sub New()
-            ' Option Strict On requires the explicit CType. If NewInstance returns an object that
-            ' is not a SqlServerWorker, CType throws an InvalidCastException here, before any
-            ' command is queued.
             MyBase.New(
-                CType(BelterexDataWorker.NewInstance(), GallaTor.Data.SqlServer.SqlServerWorker),
+                BelterexDataWorker.NewInstance(),
                 New BelterexDataChecker,
                 43,
                 44)

@@ -16,10 +16,7 @@ Namespace Lordaren.Belterex.Data.Updates
         ''' statements queued in FillSqlCommands.
         ''' </summary>
         Public Sub New()
-            ' DirectCast throws InvalidCastException when NewInstance returns something that is
-            ' not a SqlServerWorker, so construction fails at once rather than running with
-            ' another worker type.
-            MyBase.New(DirectCast(BelterexDataWorker.NewInstance(), SqlServerWorker), _
+            MyBase.New(BelterexDataWorker.NewInstance(), _
                        New BelterexDataChecker(), 94, 95)
         End Sub
 

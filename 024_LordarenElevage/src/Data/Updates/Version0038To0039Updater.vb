@@ -15,10 +15,9 @@ Friend NotInheritable Class Version0038To0039Updater
 
 
   Public Sub New()
-    ' The cast throws InvalidCastException if EdeDataWorker.NewInstance returns anything other
-    ' than a SqlServerWorker. The last two arguments are the schema version this update starts
-    ' from and the one it leaves.
-    MyBase.New(CType(EdeDataWorker.NewInstance(), GallaTor.Data.SqlServer.SqlServerWorker), New EdeDataChecker(), 38, 39)
+    ' The last two arguments are the schema version this update starts from and the one it
+    ' leaves.
+    MyBase.New(EdeDataWorker.NewInstance(), New EdeDataChecker(), 38, 39)
   End Sub
 
 

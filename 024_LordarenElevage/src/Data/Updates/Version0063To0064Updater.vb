@@ -441,7 +441,7 @@ Namespace Lordaren.Elevage.Data.Updates
         ''' </summary>
         Private Sub Recalcule_AgePremierVelage()
             ' AgeMois apparemment non mis à jour correctement
-            Dim tbl As DataTable = DirectCast(EdeDataWorker.NewInstance(), SqlServerWorker) _
+            Dim tbl As DataTable = EdeDataWorker.NewInstance() _
                 .GetDataTable(Nothing, CommandType.Text, "SELECT IdBovin, DtNaiss, DtPremierVelage FROM ede.MANELV_BOVINS WHERE ((DtNaiss IS NOT NULL) AND (DtPremierVelage IS NOT NULL));")
 
             ' When no table comes back, or it has no rows, no UPDATE is queued and
