@@ -64,13 +64,13 @@ Namespace Lordaren.Elevage.Data.Updates
                 If Not ExecuteSql("DELETE FROM ede.FESTIVAL_SECTION WHERE IDSection={0};", i) Then Return False
             Next
             For Each s As String In _DicRace.Keys
-                ' Keys have the form "CdFestival¤Race", for example "12¤34", so table(0) is the
-                ' old event id and table(1) is the race code. Both go in as parameters.
-                Dim table() As String = Strings.Split(s, "¤")
+                ' Keys have the form "CdFestival¤Race", for example "12¤34", so keyParts(0) is the
+                ' old event id and keyParts(1) is the race code. Both go in as parameters.
+                Dim keyParts() As String = Strings.Split(s, "¤")
                 If Not DatabaseWorker.ExecuteNonQuery(Nothing, CommandType.Text,
                                                       "DELETE FROM ede.FESTIVAL_RACE WHERE CdFestival=@CdFestival AND Race=@Race;",
-                                                      New SqlParameter("@CdFestival", table(0)),
-                                                      New SqlParameter("@Race", table(1))).Success Then Return False
+                                                      New SqlParameter("@CdFestival", keyParts(0)),
+                                                      New SqlParameter("@Race", keyParts(1))).Success Then Return False
             Next
             For Each i As Integer In _DicFestival.Keys
                 If Not ExecuteSql("DELETE FROM ede.FESTIVAL WHERE IDFestival={0};", i) Then Return False

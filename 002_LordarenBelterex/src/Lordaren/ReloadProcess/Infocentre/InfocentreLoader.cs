@@ -1029,7 +1029,7 @@ public sealed partial class InfocentreLoader : IDisposable
 
         IcResult icResult = IcResult.Failure;
         int retries = 0;
-        object? exEx = null;
+        object? caughtIoEx = null;
    
         do
         {
@@ -1096,7 +1096,7 @@ public sealed partial class InfocentreLoader : IDisposable
             }
             catch (IOException ioEx) when (!readStarted)
             {
-                exEx = ioEx;
+                caughtIoEx = ioEx;
                 bContinue = 1;
             }
             catch (Exception ex)
@@ -1108,9 +1108,9 @@ public sealed partial class InfocentreLoader : IDisposable
             // retrying manually 
             if (bContinue == 1)
             {
-                // exEx is set only in the IOException catch, which is also the only place
+                // caughtIoEx is set only in the IOException catch, which is also the only place
                 // bContinue becomes 1, so the cast cannot fail.
-                var ioEx = (IOException)exEx!;
+                var ioEx = (IOException)caughtIoEx!;
 
                 _logger.LogWarning("Une erreur de communication avec le serveur s'est produite : {Message}", ioEx.Message);
                 retries++;
@@ -1563,7 +1563,7 @@ public sealed partial class InfocentreLoader : IDisposable
 
                 // on enrgistre le use courant pour l'instruction et on le rejoue en début de tout fichier pour passer
                 // d'une bd à l'autre
-                string curCommandeUserUsed = string.Empty;
+                string curCommandeUse = string.Empty;
 
                 while (!sr.EndOfStream)
                 {
@@ -1571,7 +1571,7 @@ public sealed partial class InfocentreLoader : IDisposable
 
                     if (sLine.StartsWith("USE "))
                     {
-                        curCommandeUserUsed = sLine;
+                        curCommandeUse = sLine;
                     }
 
                     curSb.AppendLine(sLine);
@@ -1592,7 +1592,7 @@ public sealed partial class InfocentreLoader : IDisposable
                         curSb = new StringBuilder();
                         // Without this repeated USE, a chunk starting in the middle of a table's
                         // EXEC lines would run against the connection's default database.
-                        curSb.AppendLine(curCommandeUserUsed);
+                        curSb.AppendLine(curCommandeUse);
                     }
 
                 }

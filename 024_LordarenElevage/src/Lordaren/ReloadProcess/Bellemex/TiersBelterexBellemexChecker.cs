@@ -179,8 +179,8 @@ public sealed class TiersBelterexBellemexChecker
                                 {
                                     // Only active establishments are used to collect sites, so
                                     // sites under inactive establishments are never considered.
-                                    IEnumerable<EtablissementBellemex>? ie = from e in liEtabs where e.EstActif select e;
-                                    if (ie == null || !ie.Any())
+                                    IEnumerable<EtablissementBellemex>? etabsActifs = from e in liEtabs where e.EstActif select e;
+                                    if (etabsActifs == null || !etabsActifs.Any())
                                     {
                                         res.Result = TiersBellemexCheckResultType.AucunEtablissementActif;
                                         res.UserMessage = "L'entreprise Bellemex <{2}> rattachée au tiers <{0} - {1}> ne possède aucun établissement actif dans BELLEMEX.".ToFormatInvariant(ti.FormattedNumeroTiersInsecable, tEntity.Denomination, ent.CodeBellemex);
@@ -192,9 +192,9 @@ public sealed class TiersBelterexBellemexChecker
                                         // one list, so a site is matched across the whole company
                                         // and not per establishment.
                                         List<LieuGeographiqueBellemex>? liLieux = new();
-                                        foreach (EtablissementBellemex iee in ie)
+                                        foreach (EtablissementBellemex etabActif in etabsActifs)
                                         {
-                                            IReadOnlyCollection<LieuGeographiqueBellemex>? lgGeo = await lgRepo.GetAllByEtablissementAsync(iee.Id, cancellationToken);
+                                            IReadOnlyCollection<LieuGeographiqueBellemex>? lgGeo = await lgRepo.GetAllByEtablissementAsync(etabActif.Id, cancellationToken);
                                             // Establishments with no sites, or with a null result,
                                             // add nothing to the list.
                                             if (lgGeo != null && lgGeo.Count != 0) liLieux.AddRange(lgGeo);
