@@ -27,7 +27,7 @@ public sealed class AnoChepBellemexModelProfile : MappingProfile<AnoChepBellemex
 
         // The anomaly code is cast to int for storage, and this profile is back-only, so models
         // are never turned into entities here.
-        AnoChepBellemexModel result = new()
+        return new AnoChepBellemexModel()
         {
             Cheptel = src.Id.Cheptel,
             CodeEntBellemex = src.Id.CodeBellemex,
@@ -38,7 +38,5 @@ public sealed class AnoChepBellemexModelProfile : MappingProfile<AnoChepBellemex
             DtAnomalie = src.DateAnomalie,
             Statut = src.Statut
         };
-
-        return result;
     }
 }
