@@ -356,7 +356,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
                 ' sur la collection de la bdd.
                 If bovin.DataState <> DataState.New Then
                     ' The grid is refreshed so it shows the alert's new state.
-                    CType(alerte, UpdatableDataEntity).SaveToDatabase()
+                    alerte.SaveToDatabase()
                     dBindAlertes.ResetBindings(False)
 
                 End If
@@ -396,7 +396,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
                 ' dans la liste des bovins de l'exploitation. Il faut donc agir directement
                 ' sur la collection de la bdd.
                 If bovin.DataState <> DataState.New Then
-                    CType(alerte, UpdatableDataEntity).SaveToDatabase()
+                    alerte.SaveToDatabase()
                     dBindAlertes.ResetBindings(False)
                 End If
 

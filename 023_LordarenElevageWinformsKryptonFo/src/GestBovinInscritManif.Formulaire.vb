@@ -47,8 +47,7 @@ Partial Public NotInheritable Class GestBovinInscritManif
         ' ----------------------------------------
         Dim liste_PerfLait As RefDiversComboItemCollection = New RefDiversComboItemCollection
         For Each lTypeLait As RefEdeDivers In RefEdeDiversCollection.Load("MAETPL")
-            ' Each entry is cast to BaseRefDivers, the type this combo collection takes.
-            liste_PerfLait.Add(CType(lTypeLait, BaseRefDivers))
+            liste_PerfLait.Add(lTypeLait)
         Next lTypeLait
         cmbTypePerfLaitiere.Initialize(liste_PerfLait)
 

@@ -432,7 +432,7 @@ Namespace Belterex
         Private Shared Function ReadData(ByVal identifiant As String) As DataRow
             ' Calls belterex.sp_get_CIRC with its single parameter @Identifiant. The DirectCast
             ' throws if BelterexDataWorker.NewInstance() does not return a SqlServerWorker.
-            Return DirectCast(BelterexDataWorker.NewInstance(), SqlServerWorker).GetDataRow(CommandType.StoredProcedure,
+            Return BelterexDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure,
                                                           "belterex.sp_get_CIRC",
                                                           New Microsoft.Data.SqlClient.SqlParameter("@Identifiant", identifiant))
         End Function

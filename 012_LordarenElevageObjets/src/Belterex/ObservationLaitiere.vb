@@ -458,7 +458,7 @@ Public NotInheritable Class ObservationLaitiere
 
         ' Looks up by control date instead of control number, through its own procedure. Returns
         ' Nothing when no row matches.
-        Dim newDt As DataRow = CType(BelterexDataWorker.NewInstance(), SqlServerWorker).GetDataRow _
+        Dim newDt As DataRow = BelterexDataWorker.NewInstance().GetDataRow _
         (System.Data.CommandType.StoredProcedure, _
             "belterex.sp_get_CL_OBSV_DateBovinLact", _
             New SqlParameter("@DaPaUL", dtControle), _

@@ -1028,7 +1028,7 @@ Namespace Belterex
             Else
                 ' A new worker is obtained on every call. The cast throws if NewInstance returns
                 ' something other than a SqlServerWorker.
-                Dim dataWorker As SqlServerWorker = DirectCast(BelterexDataWorker.NewInstance, SqlServerWorker)
+                Dim dataWorker As SqlServerWorker = BelterexDataWorker.NewInstance
                 ' Parameter names must match those declared by belterex.sp_get_V_CL_REFLETS. Only
                 ' the Numero part of the identifier is sent. The control date is passed as given,
                 ' including any time-of-day part it carries.

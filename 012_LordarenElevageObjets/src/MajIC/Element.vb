@@ -464,7 +464,7 @@ Public NotInheritable Class Element
 
 #Region "Méthodes partagées"
     Private Shared Function ReadData(ByVal idElement As Integer) As DataRow
-        Dim sqlWorker As SqlServerWorker = CType(BelterexDataWorker.NewInstance, SqlServerWorker)
+        Dim sqlWorker As SqlServerWorker = BelterexDataWorker.NewInstance
         Dim params(0) As Microsoft.Data.SqlClient.SqlParameter
 
         params(0) = New Microsoft.Data.SqlClient.SqlParameter("@IdElement", idElement)

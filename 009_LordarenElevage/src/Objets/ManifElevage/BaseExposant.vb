@@ -88,7 +88,7 @@ Namespace Objets.ManifElevage
 
             ' A null writer is rejected before the base class writes anything, so no partial
             ' output is produced.
-            If (CType(writer, SerializationWriter) Is Nothing) Then Throw New ArgumentNullException("writer")
+            If (writer Is Nothing) Then Throw New ArgumentNullException("writer")
             MyBase.InternalSerializeOwnedData(writer, context)
             ' The write order, address then identifier, must match the read order in
             ' InternalDeserializeOwnedData, because the reader returns objects by position, not by
@@ -99,7 +99,7 @@ Namespace Objets.ManifElevage
 
         Protected Overrides Sub InternalDeserializeOwnedData(ByVal reader As SerializationReader, ByVal context As Object)
             ' A null reader is rejected before any field is overwritten.
-            If (CType(reader, SerializationReader) Is Nothing) Then Throw New ArgumentNullException("reader")
+            If (reader Is Nothing) Then Throw New ArgumentNullException("reader")
             MyBase.InternalDeserializeOwnedData(reader, context)
             With reader
                 ' Objects are read in the order they were written: address first, identifier
@@ -124,7 +124,7 @@ Namespace Objets.ManifElevage
         ''' Remplit l'objet à partir d'une ligne de la table
         ''' </summary>
         Protected Overrides Sub FillEntityFromDataRow(ByVal dRow As DataRow, ByVal rowPosition As Integer)
-            If (CType(dRow, DataRow) Is Nothing) Then Throw New ArgumentNullException("dRow")
+            If (dRow Is Nothing) Then Throw New ArgumentNullException("dRow")
 
             ' A fresh SimpleAdresse drops every earlier value. Telephones, fax, mail and contact
             ' have no column in the row, so after a refill they hold whatever a new SimpleAdresse

@@ -389,7 +389,7 @@ Namespace Objets.ManifElevage
 #Region "Lecture des données dans le DataWorker"
         Private Shared Function ReadData(ByVal idEvenement As Integer) As DataRow
 
-            Return CType(EdeDataWorker.NewInstance, SqlServerWorker) _
+            Return EdeDataWorker.NewInstance _
                         .GetDataRow(CommandType.StoredProcedure, _
                                     "ede.sp_get_MANELV_EVENTS_Id", _
                                     New SqlParameter("@IdEvenement", idEvenement))
@@ -422,7 +422,7 @@ Namespace Objets.ManifElevage
             End If
 
             ' The procedure returns a count, and any value above zero means the event is in use.
-            Return CInt(CType(EdeDataWorker.NewInstance, SqlServerWorker) _
+            Return CInt(EdeDataWorker.NewInstance _
                         .ExecuteScalar(CommandType.StoredProcedure, _
                                         "ede.sp_getused_MANELV_EVENTS", _
                                         New SqlParameter("@IdEvenement", even.IdEvenement))) > 0

@@ -115,7 +115,7 @@ Namespace Objets.ManifElevage
             ' is disconnected afterwards on both outcomes.
             ConnectDataProcessingEvents(col, enty, handler)
             ' The year is passed to the procedure as an.Notation2Chiffres.
-            Dim dTable As DataTable = CType(enty, SqlServerWorker).GetDataTable(handler, _
+            Dim dTable As DataTable = enty.GetDataTable(handler, _
                                                                                 CommandType.StoredProcedure, _
                                                                                 "ede.sp_getcol_MANELV_EVENTS_Annee", _
                                                                                 New SqlParameter("@CdAnnee", an.Notation2Chiffres))
