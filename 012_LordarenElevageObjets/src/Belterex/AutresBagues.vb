@@ -64,9 +64,7 @@ Namespace Belterex
         Public Shared Shadows Function NewInstance() As BoucleOvinCaprinCollection
             ' The parameterless constructor is private, so callers get instances only through
             ' NewInstance or the Load methods.
-            Dim bOC As New BoucleOvinCaprinCollection
-
-            Return bOC
+            Return New BoucleOvinCaprinCollection
         End Function
 
         ''' <summary>

@@ -526,9 +526,7 @@ Namespace Belterex
         Public Shared Shadows Function NewInstance() As BovinCollection
             ' The parameterless constructor is private, so instances come only from NewInstance or
             ' the Load methods.
-            Dim cpx As New BovinCollection
-
-            Return cpx
+            Return New BovinCollection
         End Function
 
         ''' <summary>

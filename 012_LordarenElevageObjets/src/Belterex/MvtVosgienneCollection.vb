@@ -63,8 +63,7 @@ Public NotInheritable Class MvtVosgienneCollection
     Public Overloads Shared Function NewInstance() As MvtVosgienneCollection
 
         ' Returns an empty collection with no data-processing events connected.
-        Dim objNew As New MvtVosgienneCollection()
-        Return objNew
+        Return New MvtVosgienneCollection()
 
     End Function
 

@@ -528,8 +528,7 @@ Public NotInheritable Class ObservationLaitiereCollection
     '''---------------------------------------------------------------------------
     Public Overloads Shared Function NewInstance() As ObservationLaitiereCollection
 
-        Dim objNew As New ObservationLaitiereCollection()
-        Return objNew
+        Return New ObservationLaitiereCollection()
 
     End Function
 

@@ -33,8 +33,7 @@ Namespace Belterex
 
 #Region "Méthodes d'usine"
         Public Shared Function NewInstance() As RefSigDiversCollection
-            Dim instance As RefSigDiversCollection = New RefSigDiversCollection()
-            Return instance
+            Return New RefSigDiversCollection()
         End Function
         Public Shared Function NewInstance(ByVal queryResult As IEnumerable(Of RefSigDivers)) As RefSigDiversCollection
             Dim instance As RefSigDiversCollection = RefSigDiversCollection.NewInstance()

@@ -55,8 +55,7 @@ Namespace Belterex
         ''' </summary>
         Public Shared Function Load(ByVal codeParam As String) As RefSigDiversDictionary
             Dim secteurCol As RefSigDiversCollection = RefSigDiversCollection.Load(codeParam)
-            Dim dic As New RefSigDiversDictionary(secteurCol)
-            Return dic
+            Return New RefSigDiversDictionary(secteurCol)
         End Function
 #End Region
 

@@ -27,8 +27,7 @@ Namespace Belterex
 
 #Region "Méthodes d'usine"
         Public Shared Function NewInstance() As RefletCLCollection
-            Dim instance As RefletCLCollection = New RefletCLCollection()
-            Return instance
+            Return New RefletCLCollection()
         End Function
         ''' <summary>
         ''' Builds the collection from a sequence already in memory; no database call is made.

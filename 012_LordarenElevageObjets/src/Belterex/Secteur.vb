@@ -433,8 +433,7 @@ Namespace Belterex
 
             Public Shared Function Load() As SecteurDictionary
                 Dim miCol As SecteurCollection = SecteurCollection.Load()
-                Dim dic As New SecteurDictionary(miCol)
-                Return dic
+                Return New SecteurDictionary(miCol)
             End Function
         End Class
 

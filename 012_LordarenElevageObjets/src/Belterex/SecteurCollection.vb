@@ -33,8 +33,7 @@ Namespace Belterex
 
 #Region "Méthodes d'usine"
         Public Shared Function NewInstance() As SecteurCollection
-            Dim instance As SecteurCollection = New SecteurCollection()
-            Return instance
+            Return New SecteurCollection()
         End Function
         Public Shared Function NewInstance(ByVal queryResult As IEnumerable(Of Secteur)) As SecteurCollection
             Dim instance As SecteurCollection = SecteurCollection.NewInstance()

@@ -468,9 +468,7 @@ Public NotInheritable Class Element
         Dim params(0) As Microsoft.Data.SqlClient.SqlParameter
 
         params(0) = New Microsoft.Data.SqlClient.SqlParameter("@IdElement", idElement)
-        Dim dRow As DataRow = sqlWorker.GetDataRow(CommandType.StoredProcedure, "progs.sp_get_MAJIC_ELEMENTS", params)
-
-        Return dRow
+        Return sqlWorker.GetDataRow(CommandType.StoredProcedure, "progs.sp_get_MAJIC_ELEMENTS", params)
     End Function
 
     ''' <summary>

@@ -507,9 +507,7 @@ Namespace Belterex.Statistiques
         ''' <returns>Une nouvelle collection vide</returns>
         Public Shared Shadows Function NewInstance() As EtatStockN98Collection
 
-            'déclare la nouvelle entité
-            Dim result As New EtatStockN98Collection
-            Return result
+            Return New EtatStockN98Collection
 
         End Function
 

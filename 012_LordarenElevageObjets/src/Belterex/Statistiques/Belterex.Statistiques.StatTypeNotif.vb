@@ -344,9 +344,7 @@ Namespace Belterex.Statistiques
         ''' <returns>Une nouvelle collection vide</returns>
         Public Shared Shadows Function NewInstance() As StatTypeNotifCollection
 
-            'déclare la nouvelle entité
-            Dim result As New StatTypeNotifCollection
-            Return result
+            Return New StatTypeNotifCollection
 
         End Function
 
