@@ -267,7 +267,7 @@ Public NotInheritable Class AffectationSection
         If rac Is Nothing Then Return False
 
         Using db As EdeDataWorker = EdeDataWorker.NewInstance
-            Dim tndAffec As Guid = db.BeginTransaction
+            Dim transID As Guid = db.BeginTransaction
 
             ' Création d'un dictionnaire contenant toutes les sections de la race.
             ' On sait que Id unique par section
@@ -330,7 +330,7 @@ Public NotInheritable Class AffectationSection
 
                 End If
 
-                db.CommitTransaction(tndAffec)
+                db.CommitTransaction(transID)
 
                 If (onlyRemove) Then
                     GallaTor.UI.Core.UserMessage.MessageInformation("Action terminée", "Le retrait des bovins de toutes les sections relatives à la race sélectionnée s'est terminée avec succés.")
@@ -351,7 +351,7 @@ Erreur:
                     GallaTor.UI.Core.UserMessage.MessageCritical("Affectation automatique en erreur", "L'affectation automatique ne s'est pas déroulée correctement.")
                 End If
                 Me.ResetAllStatusInfo()
-                db.RollbackTransaction(tndAffec)
+                db.RollbackTransaction(transID)
 
             End If
         End Using
@@ -388,8 +388,8 @@ Erreur:
             AutomaticTrans = True
         End If
 
-        Dim tndAffec As Guid
-        If Not (AutomaticTrans) Then tndAffec = db.BeginTransaction
+        Dim transID As Guid
+        If Not (AutomaticTrans) Then transID = db.BeginTransaction
 
         Dim ds As SectionCollection = SectionCollection.Load(rac, False)
         If Not (ds Is Nothing) Then
@@ -427,7 +427,7 @@ Erreur:
                     Next
                 End If
             Next
-            If Not (AutomaticTrans) Then db.CommitTransaction(tndAffec)
+            If Not (AutomaticTrans) Then db.CommitTransaction(transID)
             Me.ResetAllStatusInfo()
             If showMessages Then GallaTor.UI.Core.UserMessage.MessageInformation("Renumérotation terminée", "La renumérotation de {0} bovin(s) s'est terminée avec succés.", nbTotalBovins)
             ok = True
@@ -437,7 +437,7 @@ Erreur:
         If Not (ok) Then
             If showMessages Then GallaTor.UI.Core.UserMessage.MessageCritical("Renumérotation en erreur", "La renumérotation ne s'est pas déroulée correctement.")
             Me.ResetAllStatusInfo()
-            If Not (AutomaticTrans) Then db.RollbackTransaction(tndAffec)
+            If Not (AutomaticTrans) Then db.RollbackTransaction(transID)
         End If
 
         ' Only a worker created here is disposed. A parent's worker stays open for its caller.

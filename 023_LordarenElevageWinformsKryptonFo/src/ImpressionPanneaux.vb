@@ -58,15 +58,15 @@ Public Class ImpressionPanneaux
     Dim eve As Evenement = TryCast(Me.cmbEvenement.SelectedModel, Evenement)
     If eve Is Nothing OrElse Ubov.Bovin Is Nothing Then Exit Sub
 
-    Dim blindTemp As BovinPresente = BovinPresente.Load(Ubov.Bovin, eve)
+    Dim bovPres As BovinPresente = BovinPresente.Load(Ubov.Bovin, eve)
 
-    If blindTemp Is Nothing Then
+    If bovPres Is Nothing Then
       GallaTor.UI.Core.UserMessage.MessageCritical("Bovin non trouvé !", "Le bovin {0} {1} ne peut pas être ajouté car il n'est pas référencé pour cette manifestation.".ToFormatInvariant(Ubov.Bovin.CodePays, Ubov.Bovin.NumeroNational))
     Else
       ' An animal already listed is skipped silently, but the list is still re-sorted.
-      If Not _DicBovins.Contains(blindTemp.IdBovin) Then
-        _Bovins.Add(blindTemp)
-        _DicBovins.Add(blindTemp.IdBovin)
+      If Not _DicBovins.Contains(bovPres.IdBovin) Then
+        _Bovins.Add(bovPres)
+        _DicBovins.Add(bovPres.IdBovin)
       End If
       SortBovins()
     End If
@@ -76,12 +76,12 @@ Public Class ImpressionPanneaux
 
   Private Sub Btn_AjouterGrp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_AjouterGrp.Click
     Dim eve As Evenement = TryCast(Me.cmbEvenement.SelectedModel, Evenement)
-    Dim idra As Groupe = TryCast(Me.cmbGroupe.SelectedModel, Groupe)
+    Dim grp As Groupe = TryCast(Me.cmbGroupe.SelectedModel, Groupe)
     Dim sect As Section = TryCast(Me.cmbSection.SelectedModel, Section)
 
-    If eve Is Nothing OrElse idra Is Nothing OrElse sect Is Nothing Then Exit Sub
+    If eve Is Nothing OrElse grp Is Nothing OrElse sect Is Nothing Then Exit Sub
 
-    Dim ListeBovins As BovinPresenteCollection = BovinPresenteCollection.Load(eve, idra, TypeSelectionBovinPresente.DansSection, sect)
+    Dim ListeBovins As BovinPresenteCollection = BovinPresenteCollection.Load(eve, grp, TypeSelectionBovinPresente.DansSection, sect)
     If ListeBovins Is Nothing Then Exit Sub
 
     For Each bov As BovinPresente In ListeBovins
@@ -298,8 +298,8 @@ Public Class ImpressionPanneaux
       Me.cmbGroupe.Clear()
     Else
       Dim col As New GallaTor.UI.Specialized.IntegerComboItemCollection
-      For Each idra In GroupeCollection.Load(eve, True)
-        col.Add(idra.IdGroupe, idra.Titre, idra)
+      For Each grp In GroupeCollection.Load(eve, True)
+        col.Add(grp.IdGroupe, grp.Titre, grp)
       Next
       Me.cmbGroupe.Initialize(col)
     End If
@@ -311,19 +311,19 @@ Public Class ImpressionPanneaux
 
   Private Sub LoadComboSection()
     Dim eve As Evenement = TryCast(Me.cmbEvenement.SelectedModel, Evenement)
-    Dim idra As Groupe = TryCast(Me.cmbGroupe.SelectedModel, Groupe)
+    Dim grp As Groupe = TryCast(Me.cmbGroupe.SelectedModel, Groupe)
     Dim col As New GallaTor.UI.Specialized.IntegerComboItemCollection
-    If idra Is Nothing Or eve Is Nothing Then
+    If grp Is Nothing Or eve Is Nothing Then
       Me.cmbSection.Clear()
-    ElseIf idra.IsAllGroup Then
+    ElseIf grp.IsAllGroup Then
       Dim listeVide = SectionCollection.NewInstance
-      listeVide.Insert(0, Section.AllSection(idra))
+      listeVide.Insert(0, Section.AllSection(grp))
       For Each sect In listeVide
         col.Add(sect.IdSection, sect.Description, sect)
       Next
       Me.cmbSection.Initialize(col)
     Else
-      For Each sect In SectionCollection.Load(idra, True)
+      For Each sect In SectionCollection.Load(grp, True)
         col.Add(sect.IdSection, sect.Description, sect)
       Next
       Me.cmbSection.Initialize(col)

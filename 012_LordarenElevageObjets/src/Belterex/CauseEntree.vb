@@ -173,8 +173,8 @@ Namespace Belterex
 
                 MyBase.New()
 
-                For Each album As CauseEntree In queryResult
-                    Me.Add(album.Code, album)
+                For Each item As CauseEntree In queryResult
+                    Me.Add(item.Code, item)
                 Next
             End Sub
 

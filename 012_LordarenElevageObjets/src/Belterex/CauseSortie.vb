@@ -176,8 +176,8 @@ Namespace Belterex
 
                 MyBase.New()
 
-                For Each album As CauseSortie In queryResult
-                    Me.Add(album.Code, album)
+                For Each item As CauseSortie In queryResult
+                    Me.Add(item.Code, item)
                 Next
             End Sub
 

@@ -150,12 +150,12 @@ Namespace Belterex
                                             handler As EventHandler(Of DataProcessingEventArgs)) As ContratCpbCollection
             ' There is no null check here. Every public caller checks numeroCheptel before
             ' calling.
-            Dim h As BelterexDataWorker = BelterexDataWorker.NewInstance()
+            Dim worker As BelterexDataWorker = BelterexDataWorker.NewInstance()
             Dim col As ContratCpbCollection = NewInstance()
             ' Events are connected before the query and disconnected after the fill, so the
             ' handler sees the whole load.
-            ConnectDataProcessingEvents(col, h, handler)
-            Dim dt As DataTable = h.GetDataTable( _
+            ConnectDataProcessingEvents(col, worker, handler)
+            Dim dt As DataTable = worker.GetDataTable( _
                 handler, CommandType.StoredProcedure, "belterex.sp_getcol_ECB", _
                 New SqlParameter("@CpCheptel", numeroCheptel.CodePays), _
                 New SqlParameter("@Cheptel", numeroCheptel.Numero), _
@@ -168,7 +168,7 @@ Namespace Belterex
                 col.Fill(True, dt)
             End If
             ' Detaches the handler so it does not stay attached to the worker after this load.
-            DisconnectDataProcessingEvents(col, h, handler)
+            DisconnectDataProcessingEvents(col, worker, handler)
             Return col
         End Function
 #End Region

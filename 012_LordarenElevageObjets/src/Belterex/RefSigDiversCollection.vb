@@ -56,22 +56,22 @@ Namespace Belterex
         Private Shared Function InternalLoad(ByVal codeParam As String, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As RefSigDiversCollection
             Dim dataAccess As BelterexDataWorker = BelterexDataWorker.NewInstance
 
-            Dim secteurCol As RefSigDiversCollection = RefSigDiversCollection.NewInstance()
+            Dim refSigDiversCol As RefSigDiversCollection = RefSigDiversCollection.NewInstance()
             ' The handler is connected before the query and disconnected after it, so it receives
             ' the events raised by this load only.
-            BaseDataEntityCollection(Of RefSigDivers).ConnectDataProcessingEvents(secteurCol, dataAccess, handler)
-            Dim sdr As System.Data.DataTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_RFPADI", New Microsoft.Data.SqlClient.SqlParameter("@COPARA", codeParam))
+            BaseDataEntityCollection(Of RefSigDivers).ConnectDataProcessingEvents(refSigDiversCol, dataAccess, handler)
+            Dim dTable As System.Data.DataTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_RFPADI", New Microsoft.Data.SqlClient.SqlParameter("@COPARA", codeParam))
             ' A Nothing table gives a Nothing collection instead of an empty one.
             ' RefSigDiversDictionary.Load passes that straight to its constructor, which then
             ' throws ArgumentNullException.
-            If sdr Is Nothing Then
-                secteurCol = Nothing
+            If dTable Is Nothing Then
+                refSigDiversCol = Nothing
             Else
-                secteurCol.Fill(True, sdr)
+                refSigDiversCol.Fill(True, dTable)
             End If
-            BaseDataEntityCollection(Of RefSigDivers).DisconnectDataProcessingEvents(secteurCol, dataAccess, handler)
+            BaseDataEntityCollection(Of RefSigDivers).DisconnectDataProcessingEvents(refSigDiversCol, dataAccess, handler)
 
-            Return secteurCol
+            Return refSigDiversCol
         End Function
 
 #End Region

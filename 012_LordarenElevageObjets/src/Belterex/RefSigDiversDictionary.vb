@@ -54,8 +54,8 @@ Namespace Belterex
         ''' instead of returning an empty dictionary.
         ''' </summary>
         Public Shared Function Load(ByVal codeParam As String) As RefSigDiversDictionary
-            Dim secteurCol As RefSigDiversCollection = RefSigDiversCollection.Load(codeParam)
-            Return New RefSigDiversDictionary(secteurCol)
+            Dim refSigDiversCol As RefSigDiversCollection = RefSigDiversCollection.Load(codeParam)
+            Return New RefSigDiversDictionary(refSigDiversCol)
         End Function
 #End Region
 

@@ -94,22 +94,22 @@ Namespace Belterex
         Private Shared Function InternalLoad(ByVal numeroCheptel As IdentifiantCheptel, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As RefletCLCollection
             Dim dataAccess As BelterexDataWorker = BelterexDataWorker.NewInstance
 
-            Dim elevageCol As RefletCLCollection = RefletCLCollection.NewInstance()
+            Dim refletCol As RefletCLCollection = RefletCLCollection.NewInstance()
             ' The handler is attached to the collection and the worker before the query and
             ' detached after it, so it receives the events raised during this load.
-            BaseDataEntityCollection(Of RefletCL).ConnectDataProcessingEvents(elevageCol, dataAccess, handler)
-            Dim sdr As System.Data.DataTable
-            sdr = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_V_CL_REFLETS_Cheptel", New Microsoft.Data.SqlClient.SqlParameter("@Cheptel", numeroCheptel.Numero))
+            BaseDataEntityCollection(Of RefletCL).ConnectDataProcessingEvents(refletCol, dataAccess, handler)
+            Dim dTable As System.Data.DataTable
+            dTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_V_CL_REFLETS_Cheptel", New Microsoft.Data.SqlClient.SqlParameter("@Cheptel", numeroCheptel.Numero))
             ' A Nothing table gives a Nothing result, not an empty collection. Callers must test
             ' for Nothing before iterating.
-            If sdr Is Nothing Then
-                elevageCol = Nothing
+            If dTable Is Nothing Then
+                refletCol = Nothing
             Else
-                elevageCol.Fill(True, sdr)
+                refletCol.Fill(True, dTable)
             End If
-            BaseDataEntityCollection(Of RefletCL).DisconnectDataProcessingEvents(elevageCol, dataAccess, handler)
+            BaseDataEntityCollection(Of RefletCL).DisconnectDataProcessingEvents(refletCol, dataAccess, handler)
 
-            Return elevageCol
+            Return refletCol
         End Function
 
         ''' <summary>
@@ -124,9 +124,9 @@ Namespace Belterex
 
             Dim dataAccess As BelterexDataWorker = BelterexDataWorker.NewInstance
 
-            Dim elevageCol As RefletCLCollection = RefletCLCollection.NewInstance()
-            BaseDataEntityCollection(Of RefletCL).ConnectDataProcessingEvents(elevageCol, dataAccess, handler)
-            Dim sdr As System.Data.DataTable
+            Dim refletCol As RefletCLCollection = RefletCLCollection.NewInstance()
+            BaseDataEntityCollection(Of RefletCL).ConnectDataProcessingEvents(refletCol, dataAccess, handler)
+            Dim dTable As System.Data.DataTable
             Dim storedProcedure As String
             ' Both procedures take the same three parameters. The flag only chooses which one
             ' runs, and the _HorsGenere procedure is used when exclureGenereAuto is True.
@@ -137,17 +137,17 @@ Namespace Belterex
             End If
             ' The bounds reach the procedure unchanged, time of day included. Their order is not
             ' checked here.
-            sdr = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, storedProcedure, _
+            dTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, storedProcedure, _
                                                             New Microsoft.Data.SqlClient.SqlParameter("@Cheptel", numeroCheptel.Numero), _
                                                             New Microsoft.Data.SqlClient.SqlParameter("@DtDeb", dtDeb), New Microsoft.Data.SqlClient.SqlParameter("@DtFin", dtFin))
-            If sdr Is Nothing Then
-                elevageCol = Nothing
+            If dTable Is Nothing Then
+                refletCol = Nothing
             Else
-                elevageCol.Fill(True, sdr)
+                refletCol.Fill(True, dTable)
             End If
-            BaseDataEntityCollection(Of RefletCL).DisconnectDataProcessingEvents(elevageCol, dataAccess, handler)
+            BaseDataEntityCollection(Of RefletCL).DisconnectDataProcessingEvents(refletCol, dataAccess, handler)
 
-            Return elevageCol
+            Return refletCol
         End Function
 #End Region
 

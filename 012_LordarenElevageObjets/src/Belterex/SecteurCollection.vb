@@ -61,14 +61,14 @@ Namespace Belterex
             ' The handler is connected before the query and disconnected after it, so it receives
             ' the events raised by this load only.
             BaseDataEntityCollection(Of Secteur).ConnectDataProcessingEvents(secteurCol, dataAccess, handler)
-            Dim sdr As System.Data.DataTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_CL_AGTS")
+            Dim dTable As System.Data.DataTable = dataAccess.GetDataTable(handler, System.Data.CommandType.StoredProcedure, "belterex.sp_getcol_CL_AGTS")
             ' A Nothing table gives a Nothing collection, not an empty one. The sector cache in
             ' Secteur passes that result to SecteurDictionary, whose constructor then fails on
             ' GetEnumerator.
-            If sdr Is Nothing Then
+            If dTable Is Nothing Then
                 secteurCol = Nothing
             Else
-                secteurCol.Fill(True, sdr)
+                secteurCol.Fill(True, dTable)
             End If
             BaseDataEntityCollection(Of Secteur).DisconnectDataProcessingEvents(secteurCol, dataAccess, handler)
 

@@ -474,10 +474,10 @@ Namespace Objets.ManifElevage
             ''' <summary>Constructeur usuel à partir d'un résultat de requête LINQ</summary>
             Public Sub New(ByVal queryResult As IEnumerable(Of Race))
                 MyBase.New()
-                For Each emb As Race In queryResult
+                For Each item As Race In queryResult
                     ' Dictionary.Add throws ArgumentException on a duplicate CodeRace, so each
                     ' code must appear only once in the source.
-                    MyBase.Add(emb.CodeRace, emb)
+                    MyBase.Add(item.CodeRace, item)
                 Next
             End Sub
 #End Region '"Constructeurs"
