@@ -32,8 +32,8 @@ Public NotInheritable Class MajEvenement
     Private Sub ResetMajManif()
         ' A type as data source leaves the bound controls empty while keeping their schema.
         dBindMajManifestation.DataSource = GetType(Evenement)
-        ' Zero means no entry in progress, which hides the entry fields.
-        _ModeMajEvent = 0
+        ' Aucun means no entry in progress, which hides the entry fields.
+        _ModeMajEvent = ModeMajObjet.Aucun
         Call MajAffiche()
     End Sub
 
@@ -47,7 +47,7 @@ Public NotInheritable Class MajEvenement
 
         Annee = ctlAnnee.Annee
         dBindMajManifestation.ResetBindings(False)
-        If _ModeMajEvent = 0 Or Annee Is Nothing Then
+        If _ModeMajEvent = ModeMajObjet.Aucun Or Annee Is Nothing Then
             txtDtManifestation.Visible = False
             txtNomManifestation.Visible = False
             btnAddManif.Enabled = False
@@ -205,7 +205,7 @@ Public NotInheritable Class MajEvenement
         Dim Evenement As Evenement
 
         ' Any pending new entry is dropped before the clicked event is loaded for editing.
-        If _ModeMajEvent <> 0 Then
+        If _ModeMajEvent <> ModeMajObjet.Aucun Then
             Call ResetMajManif()
         End If
         Evenement = TryCast(dBindListeManifestations.Current, Evenement)

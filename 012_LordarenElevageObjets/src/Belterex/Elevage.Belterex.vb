@@ -730,12 +730,13 @@ Namespace Belterex
             '
             ' Le flag restriction sur les reproducteurs : si initialisé
             '
-            Dim useWithRefGen As Boolean = (withRefGen <> -2)
-            ' Any withRefGen value other than -2 turns the filter on. -1 asks for animals with a
-            ' reference and 0 for animals without one. hasRefGen stays False for any other value.
+            Dim useWithRefGen As Boolean = (withRefGen <> GallaTor.Objets.Core.TriState.UseDefault)
+            ' Any withRefGen value other than UseDefault (-2) turns the filter on. True (-1) asks for
+            ' animals with a reference and False (0) for animals without one. hasRefGen stays False
+            ' for any other value.
             Dim hasRefGen As Boolean
-            If (withRefGen = -1) Then hasRefGen = True
-            If (withRefGen = 0) Then hasRefGen = False
+            If (withRefGen = GallaTor.Objets.Core.TriState.True) Then hasRefGen = True
+            If (withRefGen = GallaTor.Objets.Core.TriState.False) Then hasRefGen = False
 
 #End Region
 

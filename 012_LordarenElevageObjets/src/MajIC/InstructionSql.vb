@@ -512,7 +512,7 @@ Namespace MajIC
             End If
 
             'Connexion obligatoire
-            If (_CdConnexion = 0) Then
+            If (_CdConnexion = ConnexionRechargement.NonDefini) Then
                 UserMessage.MessageWarning _
                     (WarnTitleSaisieIncomplete, _
                      "Le type de connexion est obligatoire !")

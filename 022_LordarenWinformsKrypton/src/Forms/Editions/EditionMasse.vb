@@ -406,7 +406,7 @@ Namespace Forms.Editions
 
         Protected Sub UpdateDepartement(ByVal dept As Departement)
             ' A department value of 0 clears the selector instead of initialising it from a zone.
-            If dept = 0 Then
+            If dept = GallaTor.Objets.References.Departement.Aucun Then
                 ctlDepartement.Clear()
             Else
                 ctlDepartement.InitializeFromZone(dept)
