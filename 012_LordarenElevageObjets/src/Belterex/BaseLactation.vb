@@ -100,7 +100,7 @@ Public MustInherit Class BaseLactation
             _Nom = .ReadOptimizedString
             _Race = .ReadOptimizedString
             _NumUL = .ReadOptimizedString
-            _NumLact = CByte(.ReadByte)
+            _NumLact = .ReadByte
             _CauseNonQualif = .ReadOptimizedString
             _Qualif = .ReadOptimizedString
             _Duree = .ReadOptimizedInt16

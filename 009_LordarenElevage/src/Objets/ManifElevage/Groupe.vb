@@ -450,7 +450,7 @@ Namespace Objets.ManifElevage
             Else
                 ' No race is set, so CodeRace is empty for this group.
                 Dim grp As New Groupe() With { _
-                    .CodeEvenement = CInt(evt.IdEvenement), _
+                    .CodeEvenement = evt.IdEvenement, _
                     .Titre = "[Tous les groupes et races]", _
                     .Ordre = 0}
                 grp.SetAsGroupAll()
