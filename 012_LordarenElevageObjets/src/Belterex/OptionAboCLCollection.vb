@@ -50,11 +50,11 @@ Public NotInheritable Class OptionAboCLCollection
     ''' </summary>
     Public Shared Function NewInstance(ByVal queryResult As IEnumerable(Of OptionAboCL)) As OptionAboCLCollection
 
-        Dim e As OptionAboCLCollection = NewInstance()
+        Dim col As OptionAboCLCollection = NewInstance()
 
-        e.InitializeCollection(queryResult)
+        col.InitializeCollection(queryResult)
 
-        Return e
+        Return col
 
     End Function
 

@@ -48,11 +48,11 @@ Public NotInheritable Class PeriodeActiviteCheptelCollection
     ''' </summary>
     Public Shared Function NewInstance(ByVal queryResult As IEnumerable(Of PeriodeActiviteCheptel)) As PeriodeActiviteCheptelCollection
 
-        Dim e As PeriodeActiviteCheptelCollection = NewInstance()
+        Dim col As PeriodeActiviteCheptelCollection = NewInstance()
 
-        e.InitializeCollection(queryResult)
+        col.InitializeCollection(queryResult)
 
-        Return e
+        Return col
 
     End Function
 
