@@ -295,12 +295,10 @@ Namespace Belterex
       End If
 
       Dim dWrk As SqlServerWorker = BelterexDataWorker.NewInstance()
-      Dim dRow As DataRow = dWrk.GetDataRow(CommandType.StoredProcedure, _
+      Return dWrk.GetDataRow(CommandType.StoredProcedure, _
                                                   "belterex.sp_get_GEN", _
                                             New SqlParameter("@CpBovin", bovin.CodePays), _
                                             New SqlParameter("@Bovin", bovin.NumeroNational))
-
-      Return dRow
 
     End Function 'ReadData
 
@@ -584,12 +582,10 @@ Namespace Belterex
       End If
 
       Dim dWrk As SqlServerWorker = BelterexDataWorker.NewInstance()
-      Dim dRow As DataRow = dWrk.GetDataRow(CommandType.StoredProcedure, _
+      Return dWrk.GetDataRow(CommandType.StoredProcedure, _
                                                   "belterex.sp_get_RVG_BOVIGE", _
                                             New SqlParameter("@COPAIP", bovin.CodePays), _
                                             New SqlParameter("@NUNATI", bovin.NumeroNational))
-
-      Return dRow
 
     End Function 'ReadData
 

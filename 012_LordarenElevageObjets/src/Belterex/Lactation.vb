@@ -180,14 +180,12 @@ Namespace Belterex
 
             ' A Nothing row is how Load detects a lactation that does not exist. The number is a
             ' Byte, so only 0 to 255 can be requested.
-            Dim dt As DataRow = BelterexDataWorker.NewInstance.GetDataRow(
+            Return BelterexDataWorker.NewInstance.GetDataRow(
             System.Data.CommandType.StoredProcedure,
             "belterex.sp_get_CL_LACT ",
             New SqlParameter("@Pays", bovin.CodePays),
             New SqlParameter("@Bovin", bovin.NumeroNational),
             New SqlParameter("@NuLact", numLactation))
-
-            Return dt
 
         End Function
 

@@ -358,13 +358,11 @@ Public NotInheritable Class ObservationLaitiere
         ' no country code.
         Dim sqlWorker As SqlServerWorker = BelterexDataWorker.NewInstance()
 
-        Dim tRetour As DataRow = sqlWorker.GetDataRow(CommandType.StoredProcedure, _
+        Return sqlWorker.GetDataRow(CommandType.StoredProcedure, _
             "belterex.sp_get_CL_OBSV", _
             New SqlParameter("@Bovin", numBovin), _
             New SqlParameter("@NuLact", numLactation), _
             New SqlParameter("@NuCont", numControle))
-
-        Return tRetour
 
     End Function
 

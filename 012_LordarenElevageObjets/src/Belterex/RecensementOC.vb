@@ -305,13 +305,11 @@ Public NotInheritable Class RecensementOC
 
         Dim wrk As BelterexDataWorker = BelterexDataWorker.NewInstance()
         ' The year is sent as its four-digit notation, the same form as IdentiteEntiteMetier uses.
-        Dim dr As System.Data.DataRow = wrk.GetDataRow(System.Data.CommandType.StoredProcedure, _
+        Return wrk.GetDataRow(System.Data.CommandType.StoredProcedure, _
             "belterex.sp_get_V_RECENSEMENT_OC", _
             New SqlParameter("@CpCheptel", numeroCheptel.CodePays), _
             New SqlParameter("@Cheptel", numeroCheptel.Numero), _
             New SqlParameter("@AnneeBDNI", an.Notation4Chiffres))
-
-        Return dr
     End Function
 
 

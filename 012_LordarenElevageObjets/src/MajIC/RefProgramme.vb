@@ -239,10 +239,9 @@ Public NotInheritable Class RefProgramme
 
     Private Shared Function ReadData(ByVal sIdProg As String) As DataRow
         Dim data As GallaTor.Data.SqlServer.SqlServerWorker = Lordaren.Belterex.Data.BelterexDataWorker.NewInstance
-        Dim dr As DataRow = data.GetDataRow(CommandType.StoredProcedure, _
+        Return data.GetDataRow(CommandType.StoredProcedure, _
                                             "progs.sp_get_MAJIC_PROG_REF", _
                                             New Microsoft.Data.SqlClient.SqlParameter("@IdProg", sIdProg))
-        Return dr
     End Function
 
 #End Region

@@ -744,10 +744,8 @@ Namespace MajIC
 #Region " Shared "
 
         Private Shared Function ReadData(ByVal idTable As Integer) As DataRow
-            Dim dRow As DataRow = BelterexDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, "progs.sp_get_MAJIC_TABLES",
+            Return BelterexDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, "progs.sp_get_MAJIC_TABLES",
                                          New SqlParameter("@IdTable", idTable))
-
-            Return dRow
         End Function
 
         ''' <summary>
