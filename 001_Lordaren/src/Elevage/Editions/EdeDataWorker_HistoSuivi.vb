@@ -108,7 +108,7 @@ Public NotInheritable Class EditHistoSuiviElevage
     Protected Overrides Function LoadRangMaximum() As Byte
         Dim resExecuteScalar As Object
 
-        resExecuteScalar = CType(EdeDataWorker.NewInstance(), EdeDataWorker).ExecuteScalar(CommandType.StoredProcedure, "ede.sp_getmax_EDI_HISTO_SUIVI", _
+        resExecuteScalar = EdeDataWorker.NewInstance().ExecuteScalar(CommandType.StoredProcedure, "ede.sp_getmax_EDI_HISTO_SUIVI", _
             New SqlClient.SqlParameter("@CdEditHisto", Me.CodeEditHisto))
         If resExecuteScalar IsNot Nothing Then
             Return CByte(resExecuteScalar)
@@ -120,7 +120,7 @@ Public NotInheritable Class EditHistoSuiviElevage
 #End Region
 
     Private Shared Function ReadData(ByVal cdEditHisto As Integer, ByVal rang As Byte) As DataRow
-        Return CType(EdeDataWorker.NewInstance(), EdeDataWorker).GetDataRow(CommandType.StoredProcedure, "ede.sp_get_EDI_HISTO_SUIVI", _
+        Return EdeDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, "ede.sp_get_EDI_HISTO_SUIVI", _
             New SqlClient.SqlParameter("@CdEditHisto", cdEditHisto), _
             New SqlClient.SqlParameter("@Rang", rang))
     End Function

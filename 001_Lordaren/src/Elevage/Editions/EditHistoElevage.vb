@@ -635,7 +635,7 @@ Namespace Elevage.Editions
 
         Private Shared Function ReadData(ByVal idEditHisto As Integer) As System.Data.DataRow
             ' Returns Nothing when the procedure finds no row.
-            Dim worker As SqlServerWorker = CType(EdeDataWorker.NewInstance, SqlServerWorker)
+            Dim worker As SqlServerWorker = EdeDataWorker.NewInstance
 
             Dim paramCodeEdithisto As New SqlParameter("@IdEditHisto", idEditHisto)
 
@@ -665,7 +665,7 @@ Namespace Elevage.Editions
         Public Shared Function Load(ByVal extLink As EditLinkedObjectElevage) As EditHistoElevage
             If extLink Is Nothing Then Throw New ArgumentNullException("extLink")
 
-            Dim worker As SqlServerWorker = CType(EdeDataWorker.NewInstance, SqlServerWorker)
+            Dim worker As SqlServerWorker = EdeDataWorker.NewInstance
 
             Dim paramExtLinkIdObj As New SqlParameter("@ExtLinkID", extLink.Id)
             ' CObj makes the constructor take the enum as the parameter value, not as a SqlDbType.

@@ -418,9 +418,7 @@ Namespace Elevage.Objets.GestionCheptel
 
         Private Shared Function ReadData(ByVal idTypeComplement As String, ByVal codeOrganisme As String) As DataRow
 
-            ' EdeDataWorker.NewInstance must return a SqlServerWorker, or the cast throws
-            ' InvalidCastException.
-            Return DirectCast(EdeDataWorker.NewInstance(), SqlServerWorker).GetDataRow(CommandType.StoredProcedure, _
+            Return EdeDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, _
                    "ref.sp_get_CHEP_TYPE_COMPLEMENT", _
                    New SqlParameter("@IdTypeComplement", idTypeComplement), _
                    New SqlParameter("@CdOrganisme", codeOrganisme))
@@ -452,7 +450,7 @@ Namespace Elevage.Objets.GestionCheptel
             ' The procedure returns a count of uses; any value above zero means in use. Its
             ' parameter is named @CdTypeComplement, unlike the @IdTypeComplement of the other
             ' procedures.
-            Return CInt(DirectCast(EdeDataWorker.NewInstance(), SqlServerWorker) _
+            Return CInt(EdeDataWorker.NewInstance() _
                    .ExecuteScalar(CommandType.StoredProcedure, _
                           "ref.sp_getused_CHEP_TYPE_COMPLEMENT", _
                           New SqlParameter("@CdOrganisme", orga.IdOrganisme), _
@@ -467,7 +465,7 @@ Namespace Elevage.Objets.GestionCheptel
 
             ' Matches on organisation and identifier only. The instance's own saved row therefore
             ' also counts.
-            Return CInt(DirectCast(EdeDataWorker.NewInstance(), SqlServerWorker) _
+            Return CInt(EdeDataWorker.NewInstance() _
                    .ExecuteScalar(CommandType.StoredProcedure, _
                           "ref.sp_getexists_CHEP_TYPE_COMPLEMENT", _
                           New SqlParameter("@CdOrganisme", orga.IdOrganisme), _

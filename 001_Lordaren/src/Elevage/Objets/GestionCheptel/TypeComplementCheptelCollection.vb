@@ -133,7 +133,7 @@ Namespace Elevage.Objets.GestionCheptel
             ' loading, and it is detached afterwards.
             ConnectDataProcessingEvents(c, edeWk, handler)
 
-            Dim dt As DataTable = DirectCast(edeWk, SqlServerWorker).GetDataTable(handler, _
+            Dim dt As DataTable = edeWk.GetDataTable(handler, _
                                     CommandType.StoredProcedure, _
                                     "ref.sp_getcol_CHEP_TYPE_COMPLEMENT_All")
 
@@ -167,7 +167,7 @@ Namespace Elevage.Objets.GestionCheptel
             Dim c As TypeComplementCheptelCollection = TypeComplementCheptelCollection.NewInstance()
             ConnectDataProcessingEvents(c, edeWk, handler)
 
-            Dim dt As DataTable = DirectCast(edeWk, SqlServerWorker).GetDataTable(handler, _
+            Dim dt As DataTable = edeWk.GetDataTable(handler, _
                                     CommandType.StoredProcedure, _
                                     "ref.sp_getcol_CHEP_TYPE_COMPLEMENT_Organisme", _
                                     New SqlParameter("@CdOrganisme", orga.IdOrganisme))

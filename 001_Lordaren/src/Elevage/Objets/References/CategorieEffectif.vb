@@ -143,7 +143,7 @@ Namespace Elevage.Objets.References
 		End Sub
 
 		Private Shared Function ReadData(ByVal id As Integer) As DataRow
-			Return DirectCast(EdeDataWorker.NewInstance(), SqlServerWorker).GetDataRow(CommandType.StoredProcedure, "ref.sp_get_EFF_CATEGORIE_id", New SqlParameter() {New SqlParameter("@IDCategorie", id)})
+			Return EdeDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, "ref.sp_get_EFF_CATEGORIE_id", New SqlParameter() {New SqlParameter("@IDCategorie", id)})
 		End Function
 
 #End Region

@@ -153,7 +153,7 @@ Namespace Facturation.Process.Export
         For i = 0 To (_DicArticles.Count - 1)
           ' An Integer index reads the OrderedDictionary by position, not by key.
           Dim tarifArticle As TarifArticle = DirectCast(_DicArticles(i), TarifArticle)
-          cptArticle.Add(tarifArticle.IdTarifArticle, CInt(i))
+          cptArticle.Add(tarifArticle.IdTarifArticle, i)
           xlsWorkSheet.Cells(rowIndex, colStart).Value2 = tarifArticle.Libelle
           ' Each tariff label spans its four sub-columns.
           xlsWorkSheet.Range(xlsWorkSheet.Cells(rowIndex, colStart),
