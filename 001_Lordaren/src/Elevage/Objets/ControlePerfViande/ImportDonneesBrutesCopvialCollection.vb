@@ -63,8 +63,7 @@ Namespace Elevage.Objets.ControlePerfViande
         Public Shared Function NewInstance() As ImportDonneesBrutesCopvialCollection
             ' The constructor is private, so the two NewInstance overloads and Load are the only
             ' ways to obtain a collection.
-            Dim lInstance As New ImportDonneesBrutesCopvialCollection()
-            Return lInstance
+            Return New ImportDonneesBrutesCopvialCollection()
         End Function
 
         ''' <summary>

@@ -203,14 +203,12 @@ Namespace Elevage.Objets.OpCom
 		Public Shared Async Function LoadAsync(ByVal files As FichierOpComCollection, _
 		                                        ByVal decalage As Integer, _
 		                                        ByVal progress As IProgress(Of ProgressInfo)) As Task(Of MvtOpComCollection)
-			Dim coll = Await Task.Run(Function() MvtOpComCollection.InnerLoad(files, decalage, progress)).ConfigureAwait(True)	'Exécution sur un thread de threadpool, mais attente de la fin de l'exécution sur le thread IHM original.
-			Return coll
+			Return Await Task.Run(Function() MvtOpComCollection.InnerLoad(files, decalage, progress)).ConfigureAwait(True)	'Exécution sur un thread de threadpool, mais attente de la fin de l'exécution sur le thread IHM original.
 		End Function
 
 		Public Shared Async Function LoadAsync(ByVal files As FichierOpComCollection, _
 		                                        ByVal decalage As Integer) As Task(Of MvtOpComCollection)
-			Dim coll = Await Task.Run(Function() MvtOpComCollection.InnerLoad(files, decalage, Nothing)).ConfigureAwait(True)	'Exécution sur un thread de threadpool, mais attente de la fin de l'exécution sur le thread IHM original.
-			Return coll
+			Return Await Task.Run(Function() MvtOpComCollection.InnerLoad(files, decalage, Nothing)).ConfigureAwait(True)	'Exécution sur un thread de threadpool, mais attente de la fin de l'exécution sur le thread IHM original.
 		End Function
 
 #End Region

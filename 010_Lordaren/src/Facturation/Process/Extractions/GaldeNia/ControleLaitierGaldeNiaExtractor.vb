@@ -472,9 +472,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
 #End Region
 
         Protected Overrides Function InternalEstFacturationSpeciale(an As Annee, periode As String) As Boolean
-            Dim resultat As Boolean = False
-
-            Return resultat
+            Return False
         End Function
 
         Private Sub GenerateCommandes_2016(an As Annee, periode As String)
