@@ -23,7 +23,7 @@ Public NotInheritable Class ControleLaitier2008WinformsExtractor
 		If columnName = "col_NombreVachesPresentes" AndAlso controle.NombreVachesPresentes = 0 Then e.CellStyle.BackColor = Color.LightSalmon
 		' Date.MinValue marks a visit with no date recorded.
 		If columnName = "col_LibelleDateControle" AndAlso controle.DateControle = Date.MinValue Then e.CellStyle.BackColor = Color.LightSalmon
-		If columnName = "col_TypeContrat" AndAlso controle.TypeContrat = 0 Then e.CellStyle.BackColor = Color.Red
+		If columnName = "col_TypeContrat" AndAlso controle.TypeContrat = TypageProtocolePeseeCL.NonDefini Then e.CellStyle.BackColor = Color.Red
 	End Sub
 
 End Class

@@ -469,7 +469,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             For Each contrat As ContratPeseeCL In _ContratsPesee
                 ' A protocol type of 0 means the contract was not recognised. The detail lists its
                 ' raw criteria so the contract can be corrected.
-                If contrat.TypeProtocolePeseeCL = 0 Then
+                If contrat.TypeProtocolePeseeCL = TypageProtocolePeseeCL.NonDefini Then
                     _Errors.Add(6, "Le type de protocole de pesée débutant le {0} n'est pas reconnu." & eol1 &
                                    "Détail : RespMesure='{1}'   NbTraiteObsv='{2}'   FreqPassage='{3}'   PresRobot='{4}' ",
                                 contrat.DateDebutContrat.ToShortDateString, contrat.ResponsableMesure, contrat.CodeNombreTraiteObserve,
@@ -566,7 +566,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End If
 
             For Each contrat As ContratConseilCL In _ContratsConseil
-                If contrat.TypeConseilCL = 0 Then
+                If contrat.TypeConseilCL = TypageConseilCL.NonDefini Then
                     _Errors.Add(36, "Le type de conseil débutant le {0} n'est pas reconnu." & eol1 &
                                    "Détail : Code='{1}'   Libellé='{2}' ",
                                 contrat.DateDebutContrat.ToShortDateString, contrat.CodeTypeAdhesion, contrat.LibelleTypeAdhesion)
@@ -1583,7 +1583,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
         ''' must appear in the protocol list of their own year.
         ''' </summary>
         Private Shared Function ProtocoleIsValid(pass As PassageCL) As Boolean
-            If pass.TypeProtocole = 0 Then
+            If pass.TypeProtocole = TypageProtocolePeseeCL.NonDefini Then
                 Return True
             End If
             Dim typePrest As TypageProtocolePeseeCL = pass.TypeProtocole

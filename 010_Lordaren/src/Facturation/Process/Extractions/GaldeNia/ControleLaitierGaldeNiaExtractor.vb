@@ -499,7 +499,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                 ' VB's And binds tighter than Or, so a row is billed when it is selected, has a
                 ' billed advice type, and is either marked SansPesee or has a nonzero billed cow
                 ' count with a billed protocol. Rows failing the test stay in the list untouched.
-                If item.Selected And (Not item.SansPesee And item.NombreVachesFacturees <> Decimal.Zero And item.TypeProtocolePeseeFacture <> 0 Or item.SansPesee) And item.TypeConseilFacture <> 0 Then
+                If item.Selected And (Not item.SansPesee And item.NombreVachesFacturees <> Decimal.Zero And item.TypeProtocolePeseeFacture <> TypageProtocolePeseeCL.NonDefini Or item.SansPesee) And item.TypeConseilFacture <> TypageConseilCL.NonDefini Then
                     Dim cde As New Commande
 
                     Dim cheptelTiers As Cheptel = TryCast(item.Tiers, Cheptel)
@@ -923,7 +923,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
 
                 ' Same billing condition as in the 2016 method: the row must be selected, have a
                 ' billed advice type, and be either SansPesee or have cows and a protocol.
-                If item.Selected And (Not item.SansPesee And item.NombreVachesFacturees <> Decimal.Zero And item.TypeProtocolePeseeFacture <> 0 Or item.SansPesee) And item.TypeConseilFacture <> 0 Then
+                If item.Selected And (Not item.SansPesee And item.NombreVachesFacturees <> Decimal.Zero And item.TypeProtocolePeseeFacture <> TypageProtocolePeseeCL.NonDefini Or item.SansPesee) And item.TypeConseilFacture <> TypageConseilCL.NonDefini Then
                     Dim cde As New Commande
 
                     Dim cheptelTiers As Cheptel = TryCast(item.Tiers, Cheptel)
@@ -1162,7 +1162,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                 Dim item As ControleLaitierGaldeNia = _Elements(index)
 
                 ' Same billing condition as in the 2016 method.
-                If item.Selected And (Not item.SansPesee And item.NombreVachesFacturees <> Decimal.Zero And item.TypeProtocolePeseeFacture <> 0 Or item.SansPesee) And item.TypeConseilFacture <> 0 Then
+                If item.Selected And (Not item.SansPesee And item.NombreVachesFacturees <> Decimal.Zero And item.TypeProtocolePeseeFacture <> TypageProtocolePeseeCL.NonDefini Or item.SansPesee) And item.TypeConseilFacture <> TypageConseilCL.NonDefini Then
                     Dim cde As New Commande
 
                     Dim cheptelTiers As Cheptel = TryCast(item.Tiers, Cheptel)
