@@ -545,51 +545,51 @@ Fermeture:
 			' mode returns an empty string. An unknown type or age key throws
 			' InvalidOperationException, which ends the export. A name shorter than three
 			' characters makes Substring throw.
-			Dim screw_offset As String = String.Empty
 			Dim srow_offset As String = String.Empty
+			Dim scol_offset As String = String.Empty
 			If sMode = "CFG67" Then
 				Select Case sNomCourt.Substring(sNomCourt.Length - 2)
 					Case "LA"
-						srow_offset = "C"
+						scol_offset = "C"
 					Case "VA"
-						srow_offset = "E"
+						scol_offset = "E"
 					Case "MI"
-						srow_offset = "G"
+						scol_offset = "G"
 					Case Else
 						Throw New InvalidOperationException($"La valeur de colonne '{sNomCourt.Substring(sNomCourt.Length - 2)}' n'est pas reconnue")
 				End Select
 				Select Case sNomCourt.Substring(0, sNomCourt.Length - 3)
 					Case "MAL_0_3"
-						screw_offset = (Li + 8).ToNumberInvariantString()
+						srow_offset = (Li + 8).ToNumberInvariantString()
 					Case "MAL_3_6"
-						screw_offset = (Li + 9).ToNumberInvariantString()
+						srow_offset = (Li + 9).ToNumberInvariantString()
 					Case "MAL_6_12"
-						screw_offset = (Li + 10).ToNumberInvariantString()
+						srow_offset = (Li + 10).ToNumberInvariantString()
 					Case "MAL_12_18"
-						screw_offset = (Li + 11).ToNumberInvariantString()
+						srow_offset = (Li + 11).ToNumberInvariantString()
 					Case "MAL_18_24"
-						screw_offset = (Li + 12).ToNumberInvariantString()
+						srow_offset = (Li + 12).ToNumberInvariantString()
 					Case "MAL_24"
-						screw_offset = (Li + 13).ToNumberInvariantString()
+						srow_offset = (Li + 13).ToNumberInvariantString()
 					Case "GEN_0_3"
-						screw_offset = (Li + 14).ToNumberInvariantString()
+						srow_offset = (Li + 14).ToNumberInvariantString()
 					Case "GEN_3_6"
-						screw_offset = (Li + 15).ToNumberInvariantString()
+						srow_offset = (Li + 15).ToNumberInvariantString()
 					Case "GEN_6_12"
-						screw_offset = (Li + 16).ToNumberInvariantString()
+						srow_offset = (Li + 16).ToNumberInvariantString()
 					Case "GEN_12_18"
-						screw_offset = (Li + 17).ToNumberInvariantString()
+						srow_offset = (Li + 17).ToNumberInvariantString()
 					Case "GEN_18_24"
-						screw_offset = (Li + 18).ToNumberInvariantString()
+						srow_offset = (Li + 18).ToNumberInvariantString()
 					Case "GEN_24"
-						screw_offset = (Li + 19).ToNumberInvariantString()
+						srow_offset = (Li + 19).ToNumberInvariantString()
 					Case "VACHE"
-						screw_offset = (Li + 20).ToNumberInvariantString()
+						srow_offset = (Li + 20).ToNumberInvariantString()
 					Case Else
 						Throw New InvalidOperationException($"La valeur de ligne '{sNomCourt.Substring(0, sNomCourt.Length - 3)}' n'est pas reconnue")
 				End Select
 			End If
-			Return srow_offset & screw_offset
+			Return scol_offset & srow_offset
 		End Function
 
 		'-------------------------------------------------------------------------------
@@ -598,51 +598,51 @@ Fermeture:
 			' Same mapping for the pension table: rows start one lower because of the Tout/Pens.
 			' sub-header. isPension moves the count to the narrow column on the right of each
 			' type. With Li = 32, pension "GEN_24_VA" gives "F52".
-			Dim screw_offset As String = String.Empty
 			Dim srow_offset As String = String.Empty
+			Dim scol_offset As String = String.Empty
 			If sMode = "CFG67" Then
 				Select Case sNomCourt.Substring(sNomCourt.Length - 2)
 					Case "LA"
-						srow_offset = If(isPension = False, "C", "D")
+						scol_offset = If(isPension = False, "C", "D")
 					Case "VA"
-						srow_offset = If(isPension = False, "E", "F")
+						scol_offset = If(isPension = False, "E", "F")
 					Case "MI"
-						srow_offset = If(isPension = False, "G", "H")
+						scol_offset = If(isPension = False, "G", "H")
 					Case Else
 						Throw New InvalidOperationException($"La valeur de colonne '{sNomCourt.Substring(sNomCourt.Length - 2)}' n'est pas reconnue")
 				End Select
 				Select Case sNomCourt.Substring(0, sNomCourt.Length - 3)
 					Case "MAL_0_3"
-						screw_offset = (Li + 9).ToNumberInvariantString()
+						srow_offset = (Li + 9).ToNumberInvariantString()
 					Case "MAL_3_6"
-						screw_offset = (Li + 10).ToNumberInvariantString()
+						srow_offset = (Li + 10).ToNumberInvariantString()
 					Case "MAL_6_12"
-						screw_offset = (Li + 11).ToNumberInvariantString()
+						srow_offset = (Li + 11).ToNumberInvariantString()
 					Case "MAL_12_18"
-						screw_offset = (Li + 12).ToNumberInvariantString()
+						srow_offset = (Li + 12).ToNumberInvariantString()
 					Case "MAL_18_24"
-						screw_offset = (Li + 13).ToNumberInvariantString()
+						srow_offset = (Li + 13).ToNumberInvariantString()
 					Case "MAL_24"
-						screw_offset = (Li + 14).ToNumberInvariantString()
+						srow_offset = (Li + 14).ToNumberInvariantString()
 					Case "GEN_0_3"
-						screw_offset = (Li + 15).ToNumberInvariantString()
+						srow_offset = (Li + 15).ToNumberInvariantString()
 					Case "GEN_3_6"
-						screw_offset = (Li + 16).ToNumberInvariantString()
+						srow_offset = (Li + 16).ToNumberInvariantString()
 					Case "GEN_6_12"
-						screw_offset = (Li + 17).ToNumberInvariantString()
+						srow_offset = (Li + 17).ToNumberInvariantString()
 					Case "GEN_12_18"
-						screw_offset = (Li + 18).ToNumberInvariantString()
+						srow_offset = (Li + 18).ToNumberInvariantString()
 					Case "GEN_18_24"
-						screw_offset = (Li + 19).ToNumberInvariantString()
+						srow_offset = (Li + 19).ToNumberInvariantString()
 					Case "GEN_24"
-						screw_offset = (Li + 20).ToNumberInvariantString()
+						srow_offset = (Li + 20).ToNumberInvariantString()
 					Case "VACHE"
-						screw_offset = (Li + 21).ToNumberInvariantString()
+						srow_offset = (Li + 21).ToNumberInvariantString()
 					Case Else
 						Throw New InvalidOperationException($"La valeur de ligne '{sNomCourt.Substring(0, sNomCourt.Length - 3)}' n'est pas reconnue")
 				End Select
 			End If
-			Return srow_offset & screw_offset
+			Return scol_offset & srow_offset
 		End Function
 
 		'-------------------------------------------------------------------------------
