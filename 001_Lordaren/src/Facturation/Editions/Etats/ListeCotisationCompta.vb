@@ -53,15 +53,15 @@ Namespace Facturation.Editions.Etats
             _TypCot = typCotis
 
             ' Vérifier la cohérence : un seul organisme en mode directe
-            Dim Salut = factures.EtatCompte
+            Dim etatsCompte = factures.EtatCompte
             ' The recap reads a single account state, so the invoices must come from exactly one
             ' organisme, and it must be the organisme of the contribution type.
-            If Salut.Count <> 1 OrElse Not Salut.ContainsKey(_TypCot.CodeOrganisme) Then
+            If etatsCompte.Count <> 1 OrElse Not etatsCompte.ContainsKey(_TypCot.CodeOrganisme) Then
                 Throw New InvalidOperationException("Les factures de cette liste sont issues de plusieurs organismes ou l'organisme relatif à ces factures n'est pas présent dans le bilan final, ce qui n'est pas normal.")
             End If
 
             ' The check above guarantees this key exists.
-            _Etat = Salut(_TypCot.CodeOrganisme)
+            _Etat = etatsCompte(_TypCot.CodeOrganisme)
 
             ' #7261 suivi des versions
             _OldVersion = oldVersion
