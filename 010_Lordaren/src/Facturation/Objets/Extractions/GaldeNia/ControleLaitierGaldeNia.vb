@@ -163,24 +163,24 @@ Namespace Facturation.Objets.Extractions.GaldeNia
 
             ' Each herd complement below is read as active or not on the last day of the period,
             ' not over the whole period.
-            Dim prinono As TypeComplementCheptel = TypeComplementCheptel.Load("FACL_BAXCO", GaldeNiaGlobals.ServiceElevageSyroren)
-            _PrinonoExemptCotisationBase = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
+            Dim typeComplement As TypeComplementCheptel = TypeComplementCheptel.Load("FACL_BAXCO", GaldeNiaGlobals.ServiceElevageSyroren)
+            _PrinonoExemptCotisationBase = typeComplement.IsComplementActif(_Cheptel, _DtFinPeriode)
 
-            prinono = TypeComplementCheptel.Load("FACL_BADCO", GaldeNiaGlobals.ServiceElevageSyroren)
-            _PrinonoDemiCotisationBase = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
+            typeComplement = TypeComplementCheptel.Load("FACL_BADCO", GaldeNiaGlobals.ServiceElevageSyroren)
+            _PrinonoDemiCotisationBase = typeComplement.IsComplementActif(_Cheptel, _DtFinPeriode)
 
-            prinono = TypeComplementCheptel.Load("FACL_PRXLO", GaldeNiaGlobals.ServiceElevageSyroren)
-            _ExemptLocationPreleveurRobot = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
+            typeComplement = TypeComplementCheptel.Load("FACL_PRXLO", GaldeNiaGlobals.ServiceElevageSyroren)
+            _ExemptLocationPreleveurRobot = typeComplement.IsComplementActif(_Cheptel, _DtFinPeriode)
 
-            prinono = TypeComplementCheptel.Load("FACL_DPRLO", GaldeNiaGlobals.ServiceElevageSyroren)
-            _DemiLocationPreleveurRobot = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
+            typeComplement = TypeComplementCheptel.Load("FACL_DPRLO", GaldeNiaGlobals.ServiceElevageSyroren)
+            _DemiLocationPreleveurRobot = typeComplement.IsComplementActif(_Cheptel, _DtFinPeriode)
 
             Dim actifFamP As Boolean
             Dim actifFamM As Boolean
-            prinono = TypeComplementCheptel.Load("FACL_FAM_P", GaldeNiaGlobals.ServiceElevageSyroren)
-            actifFamP = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
-            prinono = TypeComplementCheptel.Load("FACL_FAM_M", GaldeNiaGlobals.ServiceElevageSyroren)
-            actifFamM = prinono.IsComplementActif(_Cheptel, _DtFinPeriode)
+            typeComplement = TypeComplementCheptel.Load("FACL_FAM_P", GaldeNiaGlobals.ServiceElevageSyroren)
+            actifFamP = typeComplement.IsComplementActif(_Cheptel, _DtFinPeriode)
+            typeComplement = TypeComplementCheptel.Load("FACL_FAM_M", GaldeNiaGlobals.ServiceElevageSyroren)
+            actifFamM = typeComplement.IsComplementActif(_Cheptel, _DtFinPeriode)
 
             ' A herd listed as both plain and mountain cannot be billed automatically. The
             ' computed value records PlaineMontagne, but the billed value is left undefined so someone has
