@@ -1023,10 +1023,10 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End Get
             Set(value As String)
                 If String.IsNullOrEmpty(value) Then value = "0"
-                Dim intvalue As Decimal
-                If Decimal.TryParse(value, intvalue) AndAlso Not _TypeProtocolePeseeFacture.Equals(value) Then
+                Dim numValue As Decimal
+                If Decimal.TryParse(value, numValue) AndAlso Not _TypeProtocolePeseeFacture.Equals(value) Then
                     OnPropertyChanging(NameOf(NombreVachesFacturees), NameOf(LibelleNombreVachesFacturees))
-                    _NbVachesFacturees = intvalue
+                    _NbVachesFacturees = numValue
                     OnPropertyChanged(NameOf(NombreVachesFacturees), NameOf(LibelleNombreVachesFacturees))
                 End If
                 CheckReductionConseil(_DtFinPeriode)
@@ -1248,10 +1248,10 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End Get
             Set(value As String)
                 If String.IsNullOrEmpty(value) Then value = "0"
-                Dim intvalue As Decimal
-                If Decimal.TryParse(value, intvalue) AndAlso Not _NbCotBase.Equals(value) Then
+                Dim numValue As Decimal
+                If Decimal.TryParse(value, numValue) AndAlso Not _NbCotBase.Equals(value) Then
                     OnPropertyChanging(NameOf(NombreCotisationBase), NameOf(LibelleNombreCotisationBase))
-                    _NbCotBase = intvalue
+                    _NbCotBase = numValue
                     OnPropertyChanged(NameOf(NombreCotisationBase), NameOf(LibelleNombreCotisationBase))
                 End If
             End Set
@@ -1286,10 +1286,10 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End Get
             Set(value As String)
                 If String.IsNullOrEmpty(value) Then value = "0"
-                Dim intvalue As Decimal
-                If Decimal.TryParse(value, intvalue) AndAlso Not _NbConseilFacture.Equals(value) Then
+                Dim numValue As Decimal
+                If Decimal.TryParse(value, numValue) AndAlso Not _NbConseilFacture.Equals(value) Then
                     OnPropertyChanging(NameOf(NombreConseilFacture), NameOf(LibelleNombreConseilFacture))
-                    _NbConseilFacture = intvalue
+                    _NbConseilFacture = numValue
                     OnPropertyChanged(NameOf(NombreConseilFacture), NameOf(LibelleNombreConseilFacture))
                 End If
             End Set
@@ -1324,10 +1324,10 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             End Get
             Set(value As String)
                 If String.IsNullOrEmpty(value) Then value = "0"
-                Dim intvalue As Decimal
-                If Decimal.TryParse(value, intvalue) AndAlso Not _TypeProtocolePeseeFacture.Equals(value) Then
+                Dim numValue As Decimal
+                If Decimal.TryParse(value, numValue) AndAlso Not _TypeProtocolePeseeFacture.Equals(value) Then
                     OnPropertyChanging(NameOf(NombreLocationPreleveurRobot), NameOf(NombreLocationPreleveurRobotCalcule))
-                    _NbLocationPreleveurRobot = intvalue
+                    _NbLocationPreleveurRobot = numValue
                     OnPropertyChanged(NameOf(NombreLocationPreleveurRobot), NameOf(NombreLocationPreleveurRobotCalcule))
                 End If
             End Set
