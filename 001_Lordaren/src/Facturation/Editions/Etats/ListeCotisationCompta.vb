@@ -15,11 +15,11 @@ Namespace Facturation.Editions.Etats
         ' Gestion de la collection des factures elevage
         Private ReadOnly _Factures As FactureCollection
 
-        ' Demande #58 - Attention : en lecture seule
+        ' Attention : en lecture seule
         Private ReadOnly _Etat As EtatCompteEleveur
         Private ReadOnly _TypCot As TypeCotisation
 
-        ' #7261 Suivi de version des listes
+        ' Suivi de version des listes
         Private ReadOnly _OldVersion As VersionListeCompta
         Private ReadOnly _NewVersion As VersionListeCompta
 
@@ -63,7 +63,7 @@ Namespace Facturation.Editions.Etats
             ' The check above guarantees this key exists.
             _Etat = etatsCompte(_TypCot.CodeOrganisme)
 
-            ' #7261 suivi des versions
+            ' Suivi des versions
             _OldVersion = oldVersion
             ' oldVersion Nothing marks the initial version; when oldVersion is set, newVersion
             ' must be set too, because the title reads its number.

@@ -126,9 +126,7 @@ Friend NotInheritable Class Doc_ListeTaureauxAdn
                                                                     Where (Not tx.HasReferenceGenetique) And tx.HasDescendants
                                                                     Select tx
                                                                     Order By tx.DateNaissance))
-        ' Demande du 19/07/2021 (ticket n°650071)
         ' 2ième catégorie : "Supposition de paternité sur descendants" pour les mâles sans descendants.
-        ' Demande du 09/08/2022 (ticket n°681732)
         ' Autoriser les animaux sans naissance au-delà de la limite d'âge (en mois)
         Dim coll_SansRg As TaureauPotentielCollection = TaureauPotentielCollection.NewInstance(
             (From tx In cheptel.TaureauxPotentiels
