@@ -1456,7 +1456,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             _NbVachesFacturees = _NbVachesMoyenne
 
             ' Protocole de pesée
-            Dim typePrel As TypageProtocolePeseeCL = 0
+            Dim typePrel As TypageProtocolePeseeCL = TypageProtocolePeseeCL.NonDefini
             _ContratAvecZeroVP = False
             _ProtocoleNonValide = False
             ' The first dated passage sets the protocol; a later passage with another protocol
@@ -1464,12 +1464,12 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             ' 0 met after a known one counts as a difference.
             If _Controle1.IsEmpty And _Controle2.IsEmpty And _Controle3.IsEmpty Then
                 _ContratDifferents = False
-                typePrel = 0
+                typePrel = TypageProtocolePeseeCL.NonDefini
             Else
                 _ContratDifferents = False
                 If Not _Controle1.IsEmpty Then
                     If typePrel <> _Controle1.TypeProtocole Then
-                        If typePrel <> 0 Then
+                        If typePrel <> TypageProtocolePeseeCL.NonDefini Then
                             _ContratDifferents = True
                         End If
                         typePrel = _Controle1.TypeProtocole
@@ -1486,7 +1486,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                 End If
                 If Not _Controle2.IsEmpty Then
                     If typePrel <> _Controle2.TypeProtocole Then
-                        If typePrel <> 0 Then
+                        If typePrel <> TypageProtocolePeseeCL.NonDefini Then
                             _ContratDifferents = True
                         End If
                         typePrel = _Controle2.TypeProtocole
@@ -1500,7 +1500,7 @@ Namespace Facturation.Objets.Extractions.GaldeNia
                 End If
                 If Not _Controle3.IsEmpty Then
                     If typePrel <> _Controle3.TypeProtocole Then
-                        If typePrel <> 0 Then
+                        If typePrel <> TypageProtocolePeseeCL.NonDefini Then
                             _ContratDifferents = True
                         End If
                         typePrel = _Controle3.TypeProtocole
@@ -1529,8 +1529,8 @@ Namespace Facturation.Objets.Extractions.GaldeNia
             ' Conseil
             Dim contratConseil As ContratConseilCL = ContratConseilCL.Load(_Cheptel, _DtFinPeriode)
             If contratConseil Is Nothing Then
-                _TypeConseilCalcule = 0
-                _TypeConseilFacture = 0
+                _TypeConseilCalcule = TypageConseilCL.NonDefini
+                _TypeConseilFacture = TypageConseilCL.NonDefini
             Else
                 _TypeConseilCalcule = contratConseil.TypeConseilCLSimplifie
                 _TypeConseilFacture = contratConseil.TypeConseilCLSimplifie
