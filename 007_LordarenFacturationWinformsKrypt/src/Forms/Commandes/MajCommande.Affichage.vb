@@ -99,7 +99,7 @@ Partial Public NotInheritable Class MajCommande
         If (gr.AvecTotalPrix) Then
             lbl_TotalPrix = DirectCast(GrpBox.Panel.Controls.Item("Lbl_GrpTotal_" & gr.Rang.ToNumberInvariantString), ComponentFactory.Krypton.Toolkit.KryptonLabel)
             If (lbl_TotalPrix IsNot Nothing) Then
-                lbl_TotalPrix.Text = CType(Total, Decimal).ToCurrencyString(2) & " HT"
+                lbl_TotalPrix.Text = Total.ToCurrencyString(2) & " HT"
             End If
         End If
 

@@ -169,47 +169,47 @@ Friend NotInheritable Class Doc_Lettre_Cotis_Bovine_SansAvisPrel_FenbeLor
 				' text. At most three paragraphs exist, so nothing is left in the queue.
 				Dim str As String = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement1Titre", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement1A", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement1B", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement2Titre", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement2A", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement2B", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement3Titre", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement3A", str)
 				str = String.Empty
 				If queue.Count > 0 Then
-					str = CType(queue.Dequeue, String)
+					str = queue.Dequeue
 				End If
 				.FormFieldSetValue("Complement3B", str)
 

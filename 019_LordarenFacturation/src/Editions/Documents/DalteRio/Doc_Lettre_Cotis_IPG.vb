@@ -141,7 +141,7 @@ Namespace Editions.Documents.DalteRio
                         'S'il reste une page non imprimée, on l'imprime recto verso
                         nbPages += CInt(Math.Truncate(cotis.NombrePagesLivreBovins / 2) + 1)
                     Else
-                        nbPages += CType(cotis.NombrePagesLivreBovins \ 2, Integer)
+                        nbPages += cotis.NombrePagesLivreBovins \ 2
                     End If
                 End If
                 ' Categorie must hold at least three characters, since Substring(0, 3) throws
