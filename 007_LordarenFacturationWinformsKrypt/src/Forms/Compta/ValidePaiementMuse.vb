@@ -233,7 +233,7 @@ Public NotInheritable Class ValidePaiementMuse
         ' Mode -3 has no TriState equivalent. It loads the unpaid titles (statut 0) and then keeps
         ' only the IPG ones on the client side.
         If validMode < -2 Then
-            statutMode = 0
+            statutMode = TriState.False
             selectionMuse = True
         Else
             ' Modes 0, -1 and -2 map directly onto TriState.False, TriState.True and

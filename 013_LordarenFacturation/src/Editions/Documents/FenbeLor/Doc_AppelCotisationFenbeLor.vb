@@ -109,7 +109,7 @@ Namespace Editions.Documents.FenbeLor
 
                     ' Prise en compte du réglement des talons en région
                     If _NumModele <> NumeroModeleDocument.Defaut And Not (_NumModele = NumeroModeleDocument.Modele3) Then
-                        If (cotis.NumeroTiers.ToDepartement = 67) Then
+                        If (cotis.NumeroTiers.ToDepartement = Departement.DalteRio) Then
                             If (_NumModele <> NumeroModeleDocument.Modele1) Then
                                 GoTo Annulation
                             End If

@@ -31,7 +31,7 @@ Namespace Editions.Documents.Quarelia
         End Function
 
         Protected Overrides Function EstConcernee(ByVal cotis As Cotisation) As Boolean
-            Return (cotis.NumeroTiers.ToDepartement() = 67) = (_NumModele = NumeroModeleDocument.Modele1)
+            Return (cotis.NumeroTiers.ToDepartement() = GallaTor.Objets.References.Departement.DalteRio) = (_NumModele = NumeroModeleDocument.Modele1)
         End Function
 
     End Class

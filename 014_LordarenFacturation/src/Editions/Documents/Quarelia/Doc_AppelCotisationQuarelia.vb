@@ -54,11 +54,11 @@ Namespace Editions.Documents.Quarelia
                 ' throwing.
                 Select Case _Annee
                     Case 2009
-                        If _NumModele = 1 Then
+                        If _NumModele = NumeroModeleDocument.Modele1 Then
                             Return "67 - Appel Cotisation Elevage Quarelia - Année {0}".ToFormatInvariant(_Annee.Notation4Chiffres)
-                        ElseIf _NumModele = 2 Then
+                        ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
                             Return "68 - Appel Cotisation Elevage Quarelia - Année {0}".ToFormatInvariant(_Annee.Notation4Chiffres)
-                        ElseIf _NumModele = 3 Then
+                        ElseIf _NumModele = NumeroModeleDocument.Modele3 Then
                             Return "Appel Cotisation Elevage Quarelia - Année {0}".ToFormatInvariant(_Annee.Notation4Chiffres)
                         Else
                             Return "!! ERROR !!"
@@ -85,16 +85,16 @@ Namespace Editions.Documents.Quarelia
             ' Outside 2009 to 2013, or for a 2009 model other than 1, 2 or 3, no template file is
             ' assigned here.
             If _Annee = 2009 Then
-                If _NumModele = 1 Then
+                If _NumModele = NumeroModeleDocument.Modele1 Then
                     e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\COTIS_DALROLOR_67_Facture.doc"
-                ElseIf _NumModele = 2 Then
+                ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
                     e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\COTIS_DALROLOR_68_Facture.doc"
-                ElseIf _NumModele = 3 Then
+                ElseIf _NumModele = NumeroModeleDocument.Modele3 Then
                     e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\COTIS_DALROLOR_Facture.doc"
                 End If
 
             ElseIf _Annee >= 2010 And _Annee <= 2013 Then
-                If _NumModele = 3 Then
+                If _NumModele = NumeroModeleDocument.Modele3 Then
                     e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\COTIS_DALROLOR_Facture.doc"
                 Else
                     e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\COTIS_DALROLOR_Facture et Modalités de paiement.doc"
@@ -119,11 +119,11 @@ Namespace Editions.Documents.Quarelia
                 Dim okPourTraitement As Boolean
                 ' Models 1 and 2 are split by département: model 1 only prints DalteRio holdings
                 ' and model 2 only the others. Models 0 and 3 print every holding.
-                If _NumModele <> 0 And Not (_NumModele = 3) Then
+                If _NumModele <> NumeroModeleDocument.Modele0 And Not (_NumModele = NumeroModeleDocument.Modele3) Then
                     If cot.NumeroTiers.ToDepartement() = Departement.DalteRio Then
-                        okPourTraitement = (_NumModele = 1)
+                        okPourTraitement = (_NumModele = NumeroModeleDocument.Modele1)
                     Else
-                        okPourTraitement = (_NumModele = 2)
+                        okPourTraitement = (_NumModele = NumeroModeleDocument.Modele2)
                     End If
                 Else
                     okPourTraitement = True
@@ -133,7 +133,7 @@ Namespace Editions.Documents.Quarelia
 
                     ' Only models 0 and 3 print the CodeBarre field, so only they need the Code
                     ' 128 font. Without it the edition is cancelled.
-                    If Not GallaTor.Common.WindowsFont.CheckFont("Code 128") And (_NumModele = 3 Or _NumModele = 0) Then
+                    If Not GallaTor.Common.WindowsFont.CheckFont("Code 128") And (_NumModele = NumeroModeleDocument.Modele3 Or _NumModele = NumeroModeleDocument.Modele0) Then
                         UserMessage.MessageCritical(
                             "Edition impossible",
                             "L'édition de cet appel de cotisation n'est pas possible car la police 'Code 128' n'est pas installée correctement sur votre poste.")
@@ -302,12 +302,12 @@ Namespace Editions.Documents.Quarelia
                         .FormFieldSetValue("Annee5", fac.Annee.Notation4Chiffres)
                         .FormFieldSetValue("MontantTalon", fac.Net.Ttc.ToCurrencyString(2))
 
-                        If _NumModele = 3 Or _NumModele = 0 Then
+                        If _NumModele = NumeroModeleDocument.Modele3 Or _NumModele = NumeroModeleDocument.Modele0 Then
                             .FormFieldSetValue("CodeBarre", cot.SequenceCodeBarrePourImpression)
                         End If
 
                         ' These fields exist only in the template with payment terms.
-                        If _NumModele = 0 Then
+                        If _NumModele = NumeroModeleDocument.Modele0 Then
                             If rang = 0 Then
                                 .FormFieldSetValue("DtLimite1", fac.DateLimitePaiement.ToShortDateString())
                                 .FormFieldSetValue("DtLimite2", fac.DateLimitePaiement.ToShortDateString())

@@ -131,7 +131,7 @@ Namespace Editions.Documents.Quarelia
       ' For 2009, department 67 is printed only with template N1 and every other department only
       ' with N2. A cotisation that does not match the current template is cancelled, so each run
       ' prints just its own department.
-      If (cotisation.NumeroTiers.ToDepartement = 67) Then
+      If (cotisation.NumeroTiers.ToDepartement = Departement.DalteRio) Then
         If (_NumModele <> NumeroModeleDocument.N1) Then
           e.Cancel = True
           Return

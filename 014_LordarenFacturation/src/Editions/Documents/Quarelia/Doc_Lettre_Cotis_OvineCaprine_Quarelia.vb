@@ -53,16 +53,16 @@ Namespace Editions.Documents.Quarelia
       Public Overrides ReadOnly Property Description As String
          Get
             If Me._Annee = 2009 Then
-               If Me._NumModele = 1 Then
+               If Me._NumModele = NumeroModeleDocument.Modele1 Then
                   Return "67 - Lettre - Appel Cotisation Ovine/Caprine - Année {0}".ToFormatInvariant(Me._Annee.Notation4Chiffres)
-               ElseIf Me._NumModele = 2 Then
+               ElseIf Me._NumModele = NumeroModeleDocument.Modele2 Then
                   Return "68 - Lettre - Appel Cotisation Ovine/Caprine - Année {0}".ToFormatInvariant(Me._Annee.Notation4Chiffres)
                End If
 
             ElseIf Me._Annee = 2010 Then
-               If Me._NumModele = 1 Then
+               If Me._NumModele = NumeroModeleDocument.Modele1 Then
                   Return "Lettre - Appel Cotisation Ovine/Caprine - Année {0}".ToFormatInvariant(Me._Annee.Notation4Chiffres)
-               ElseIf Me._NumModele = 2 Then
+               ElseIf Me._NumModele = NumeroModeleDocument.Modele2 Then
                   Return "Lettre - Appel Cotisation Ovine/Caprine - Année {0} (avec possiblité de prél. auto.)".ToFormatInvariant(Me._Annee.Notation4Chiffres)
                End If
 
@@ -92,19 +92,19 @@ Namespace Editions.Documents.Quarelia
 
          ' Years or models that match no branch leave ModeleFileName as the base class set it.
          If Me._Annee = 2009 Then
-            If Me._NumModele = 1 Then
+            If Me._NumModele = NumeroModeleDocument.Modele1 Then
                e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\2009\COTIS_DALROLOR_67_Courrier 2009 Ovins Caprins.doc"
                Return
-            ElseIf Me._NumModele = 2 Then
+            ElseIf Me._NumModele = NumeroModeleDocument.Modele2 Then
                e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\2009\COTIS_DALROLOR_68_Courrier 2009 Ovins Caprins.doc"
                Return
             End If
 
          ElseIf Me._Annee = 2010 Then
-            If Me._NumModele = 1 Then
+            If Me._NumModele = NumeroModeleDocument.Modele1 Then
                e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\2010\COTIS_DALROLOR_Courrier 2010 Ovins Caprins.doc"
                Return
-            ElseIf Me._NumModele = 2 Then
+            ElseIf Me._NumModele = NumeroModeleDocument.Modele2 Then
                e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\2010\COTIS_DALROLOR_Courrier 2010 Ovins Caprins avec prelevement.doc"
                Return
             End If
@@ -171,12 +171,12 @@ Namespace Editions.Documents.Quarelia
          ' The 2009 campaign is split by department. Model 1 keeps only department 67 and model 2
          ' keeps every other department, so each holding passes in exactly one of the two runs.
          ' Any other model cancels all letters.
-         If (objCotis.NumeroTiers.ToDepartement() = 67 AndAlso Me._NumModele = 1) OrElse (objCotis.NumeroTiers.ToDepartement() <> 67 AndAlso Me._NumModele = 2) Then
+         If (objCotis.NumeroTiers.ToDepartement() = GallaTor.Objets.References.Departement.DalteRio AndAlso Me._NumModele = NumeroModeleDocument.Modele1) OrElse (objCotis.NumeroTiers.ToDepartement() <> GallaTor.Objets.References.Departement.DalteRio AndAlso Me._NumModele = NumeroModeleDocument.Modele2) Then
 
             With e.Document
-               ' In mode 2 the edition date is taken from the edition history record. Every other
+               ' For a Duplicata the edition date is taken from the edition history record. Every other
                ' mode prints today's date.
-               If e.ModeEdition = 2 Then
+               If e.ModeEdition = ModeEditionDocument.Duplicata Then
                   .FormFieldSetValue("DtEdition", e.EditHistoView.DateHeureEdition.ToShortDateString())
                Else
                   .FormFieldSetValue("DtEdition", DateTime.Now.ToShortDateString())
@@ -212,9 +212,9 @@ Namespace Editions.Documents.Quarelia
          ' 2010 split on total breeding animals. Model 1 keeps holdings with 100 or fewer and
          ' model 2 keeps those above 100. For example, 100 animals goes to model 1 and 101 goes to
          ' model 2.
-         If Me._NumModele = 1 AndAlso objCotis.TotalReproducteurs > 100 Then
+         If Me._NumModele = NumeroModeleDocument.Modele1 AndAlso objCotis.TotalReproducteurs > 100 Then
             GoTo exclusion
-         ElseIf Me._NumModele = 2 AndAlso objCotis.TotalReproducteurs <= 100 Then
+         ElseIf Me._NumModele = NumeroModeleDocument.Modele2 AndAlso objCotis.TotalReproducteurs <= 100 Then
             GoTo exclusion
          End If
 
@@ -222,17 +222,17 @@ Namespace Editions.Documents.Quarelia
             ' The mark combines two tests. 20 or more breeding goats adds "Bc Cap." and model 2
             ' adds "Prel.". For example, 25 goats under model 2 gives "Bc Cap. - Prel.", and 5
             ' goats under model 1 gives an empty mark.
-            If objCotis.TotalCaprinsReproducteurs >= 20 And Me._NumModele = 2 Then
+            If objCotis.TotalCaprinsReproducteurs >= 20 And Me._NumModele = NumeroModeleDocument.Modele2 Then
                .FormFieldSetValue("InfoEnvoi", "Bc Cap. - Prel.")
-            ElseIf objCotis.TotalCaprinsReproducteurs >= 20 And Me._NumModele <> 2 Then
+            ElseIf objCotis.TotalCaprinsReproducteurs >= 20 And Me._NumModele <> NumeroModeleDocument.Modele2 Then
                .FormFieldSetValue("InfoEnvoi", "Bc Cap.")
-            ElseIf objCotis.TotalCaprinsReproducteurs < 20 And Me._NumModele = 2 Then
+            ElseIf objCotis.TotalCaprinsReproducteurs < 20 And Me._NumModele = NumeroModeleDocument.Modele2 Then
                .FormFieldSetValue("InfoEnvoi", "Prel.")
             Else
                .FormFieldSetValue("InfoEnvoi", String.Empty)
             End If
 
-            If e.ModeEdition = 2 Then
+            If e.ModeEdition = ModeEditionDocument.Duplicata Then
                .FormFieldSetValue("DtEdition", e.EditHistoView.DateHeureEdition.ToShortDateString())
             Else
                .FormFieldSetValue("DtEdition", DateTime.Now.ToShortDateString())
@@ -331,7 +331,7 @@ exclusion:
          Dim numeroTiers = objFacture.Tiers.FormattedNumeroTiers
 
          With e.Document
-            If e.ModeEdition = 2 Then
+            If e.ModeEdition = ModeEditionDocument.Duplicata Then
                .FormFieldSetValue("DtEdition", e.EditHistoView.DateHeureEdition.ToShortDateString())
             Else
                .FormFieldSetValue("DtEdition", DateTime.Now.ToShortDateString())
@@ -413,7 +413,7 @@ exclusion:
          Dim numeroTiers = objFacture.Tiers.FormattedNumeroTiers
 
          With e.Document
-            If e.ModeEdition = 2 Then
+            If e.ModeEdition = ModeEditionDocument.Duplicata Then
                .FormFieldSetValue("DtEdition", e.EditHistoView.DateHeureEdition.ToShortDateString())
             Else
                .FormFieldSetValue("DtEdition", DateTime.Now.ToShortDateString())

@@ -59,9 +59,9 @@ Namespace Editions.Documents.Quarelia
 				' 2009 has two templates told apart by model number 1 or 2. 2010–2012 share one
 				' description. Any other year or model gives "!! ERROR !!".
 				If _Annee = 2009 Then
-					If _NumModele = 1 Then
+					If _NumModele = NumeroModeleDocument.Modele1 Then
 						Return "67 - Lettre - Rappel Cotisation Ovine/Caprine - Année {0}".ToFormatInvariant(_Annee.Notation4Chiffres)
-					ElseIf _NumModele = 2 Then
+					ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
 						Return "68 - Lettre - Rappel Cotisation Ovine/Caprine - Année {0}".ToFormatInvariant(_Annee.Notation4Chiffres)
 					Else
 						Return "!! ERROR !!"
@@ -90,9 +90,9 @@ Namespace Editions.Documents.Quarelia
 			' model 1 or 2.
 			If _Annee = 2009 Then
 				' Attention, Spécifique 2009
-				If _NumModele = 1 Then
+				If _NumModele = NumeroModeleDocument.Modele1 Then
 					e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\2009\COTIS_DALROLOR_67_Courrier Ovins Caprins 2009 RAPPEL.doc"
-				ElseIf _NumModele = 2 Then
+				ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
 					e.ModeleFileName = Me.ModeleDirectory & "\Cotisation\2009\COTIS_DALROLOR_68_Courrier Ovins Caprins 2009 RAPPEL.doc"
 				End If
 
@@ -159,7 +159,7 @@ Namespace Editions.Documents.Quarelia
 			' Department 67 invoices use model 1 and all others use model 2. An invoice reaching
 			' the wrong model is cancelled, so each invoice is printed by only one of the two.
 			If cotis.NumeroTiers.ToDepartement = Departement.DalteRio Then
-				If _NumModele = 1 Then
+				If _NumModele = NumeroModeleDocument.Modele1 Then
 					' ok
 				Else
 					' Mauvais modèle
@@ -167,7 +167,7 @@ Namespace Editions.Documents.Quarelia
 					Exit Sub
 				End If
 
-			ElseIf _NumModele = 2 Then
+			ElseIf _NumModele = NumeroModeleDocument.Modele2 Then
 				' ok
 			Else
 				' Mauvais modèle

@@ -95,7 +95,7 @@ Namespace Editions.Documents.Quarelia
             ' Department 67 contributions print only with the model without the deforestation
             ' company, and all others only with the model that has it. A contribution given the
             ' wrong model is cancelled but still reported handled.
-            If If(cotis.NumeroTiers.ToDepartement = 67,
+            If If(cotis.NumeroTiers.ToDepartement = Departement.DalteRio,
                   _NumModele = NumeroModeleDocument.SansCieDeforestation,
                   _NumModele = NumeroModeleDocument.AvecCieDeforestation) Then
                 With e.Document

@@ -372,7 +372,7 @@ Namespace Objets.Extractions.Quarelia
       End If
 
       For Each c As ContratPeseeCL In _Contrats
-        If c.TypeProtocolePeseeCL = 0 Then
+        If c.TypeProtocolePeseeCL = TypageProtocolePeseeCL.NonDefini Then
           ' CInt turns a VB True into -1; Abs shows it as 1.
           _Errors.Add(06, "Le type de protocole du contrat CL débutant le {0} n'est pas reconnu." & CR & "Détail : RespMesure='{1}'   NbTraiteObsv='{2}'   FreqPassage='{3}'   PresRobot='{4}' ", c.DateDebutContrat.ToShortDateString(), c.ResponsableMesure, c.CodeNombreTraiteObserve, c.FrequencePassage, Math.Abs(CInt(c.PresenceRobot)))
         End If
