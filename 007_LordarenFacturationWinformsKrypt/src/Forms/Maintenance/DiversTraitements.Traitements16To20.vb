@@ -93,7 +93,7 @@ Namespace Forms.Maintenance
           objFacture.RecalculTotaux()
           objFacture.BilanCvo.ForceModified()
 
-          ' Pour forcer le réglement de certains problèmes que l'on ne reproduit pas facilement. (Voir demande 56758 / JIRA 3312)
+          ' Pour forcer le réglement de certains problèmes que l'on ne reproduit pas facilement.
           Dim obs As String = objFacture.Observations
           ' Observations ends up unchanged, but its setter runs twice with a different value, so
           ' any change tracking it does sees a change even when RecalculTotaux altered nothing.
