@@ -178,16 +178,16 @@ ErreurMaj:
             cpt = 1
             For Each adhPrel As AdhesionPrelAuto In adhPrels
 
-                Dim issueTiers As Tiers = adhPrel.Tiers
+                Dim tiersAdh As Tiers = adhPrel.Tiers
 
                 ' A date compared with Nothing is compared with Date.MinValue, so this means the
                 ' tiers has an end of activity.
-                If (issueTiers.DateFinActivite <> Nothing) Then
+                If (tiersAdh.DateFinActivite <> Nothing) Then
 
-                    If (adhPrel.DateDebutAutorisation < issueTiers.DateFinActivite) Then
+                    If (adhPrel.DateDebutAutorisation < tiersAdh.DateFinActivite) Then
 
                         ' Un cheptel non intégré avec DtFinActivite
-                        adhPrel.DateFinAutorisation = issueTiers.DateFinActivite
+                        adhPrel.DateFinAutorisation = tiersAdh.DateFinActivite
 
                     Else
 
@@ -259,10 +259,10 @@ ErreurMaj:
             For Each adhPrel As AdhesionPrelAuto In adhPrels
 
                 Dim bolDateValid As Boolean = True
-                Dim issueTiers As Tiers = adhPrel.Tiers
+                Dim tiersAdh As Tiers = adhPrel.Tiers
 
                 ' Si le tiers n'a pas de fin d'activité, on la fixe au 30/06/2013. La date de fin d'autorisation rétrocède sur le tiers
-                If (issueTiers.DateFinActivite = Nothing) Then
+                If (tiersAdh.DateFinActivite = Nothing) Then
 
                     adhPrel.DateFinAutorisation = New Date(2013, 6, 30)
 
@@ -270,9 +270,9 @@ ErreurMaj:
 
                     ' Si la date de fin d'activité du tiers est inférieure à la date de fin d'autorisation, date de fin d'autorisation prend la date de fin d'activité du tiers.
                     ' Le tiers est sorti de son activité et n'est donc pas intégré dans l'adhésion en cours sur la CARA.
-                    If (issueTiers.DateFinActivite < New Date(2013, 6, 30)) Then
+                    If (tiersAdh.DateFinActivite < New Date(2013, 6, 30)) Then
 
-                        adhPrel.DateFinAutorisation = issueTiers.DateFinActivite
+                        adhPrel.DateFinAutorisation = tiersAdh.DateFinActivite
                         bolDateValid = False
 
                     Else
@@ -287,13 +287,13 @@ ErreurMaj:
                 ' Create Adhésion Prélèvement Auto CARA
                 If (bolDateValid) Then
 
-                    Dim issueCategorie As CategoriePrestation = CategoriePrestation.GetCategoriePrestation(Organisme.GetOrganisme("CARAE"), adhPrel.CodeCategoriePrestation)
+                    Dim categorieCARA As CategoriePrestation = CategoriePrestation.GetCategoriePrestation(Organisme.GetOrganisme("CARAE"), adhPrel.CodeCategoriePrestation)
                     ' With no matching category on CARAE, no copy is made for this authorisation
                     ' and nothing is reported.
-                    If (issueCategorie IsNot Nothing) Then
+                    If (categorieCARA IsNot Nothing) Then
 
-                        Dim issueAdhPrelAuto As Objets.AdhesionPrelAuto = New Objets.AdhesionPrelAuto(Organisme.GetOrganisme("CARAE"), _
-                        issueCategorie, _
+                        Dim adhPrelCARA As Objets.AdhesionPrelAuto = New Objets.AdhesionPrelAuto(Organisme.GetOrganisme("CARAE"), _
+                        categorieCARA, _
                         adhPrel.NumeroTiers) With {
                         .CodeBanque = adhPrel.CodeBanque,
                         .CodeGuichet = adhPrel.CodeGuichet,
@@ -304,15 +304,15 @@ ErreurMaj:
                         .Observations = "Créé automatique par transfert de la CRA vers la CARA."}
 
                         ' Calcule l'IBAN et le Bic
-                        issueAdhPrelAuto.CalculeIban()
-                        If (String.IsNullOrEmpty(issueAdhPrelAuto.Bic)) Then issueAdhPrelAuto.Bic = _TXT_FICTIF
+                        adhPrelCARA.CalculeIban()
+                        If (String.IsNullOrEmpty(adhPrelCARA.Bic)) Then adhPrelCARA.Bic = _TXT_FICTIF
 
                         ' Calcule les dates de début et de fin d'autorisation
-                        Dim debDate As Date = If(issueTiers.DateDebutActivite < adhPrel.DateDebutAutorisation, adhPrel.DateDebutAutorisation, issueTiers.DateDebutActivite)
+                        Dim debDate As Date = If(tiersAdh.DateDebutActivite < adhPrel.DateDebutAutorisation, adhPrel.DateDebutAutorisation, tiersAdh.DateDebutActivite)
                         If (debDate < New Date(2012, 7, 1)) Then debDate = New Date(2012, 7, 1)
-                        issueAdhPrelAuto.DateDebutAutorisation = debDate
-                        issueAdhPrelAuto.DateFinAutorisation = issueTiers.DateFinActivite
-                        adhPrelsCARA.Add(issueAdhPrelAuto)
+                        adhPrelCARA.DateDebutAutorisation = debDate
+                        adhPrelCARA.DateFinAutorisation = tiersAdh.DateFinActivite
+                        adhPrelsCARA.Add(adhPrelCARA)
 
                     End If
 
@@ -381,18 +381,18 @@ ErreurMaj:
             cpt = 1
             For Each adhPrel As AdhesionPrelAuto In adhPrels
 
-                Dim issueTiers As Tiers = adhPrel.Tiers
+                Dim tiersAdh As Tiers = adhPrel.Tiers
 
                 ' Calcule l'IBAN et le Bic
                 adhPrel.CalculeIban()
                 If (String.IsNullOrEmpty(adhPrel.Bic)) Then adhPrel.Bic = _TXT_FICTIF
 
                 ' On ajuste les dates d'autorisation
-                If (issueTiers.DateFinActivite <> Nothing And adhPrel.DateFinAutorisation > issueTiers.DateFinActivite) Then
-                    adhPrel.DateFinAutorisation = issueTiers.DateFinActivite
+                If (tiersAdh.DateFinActivite <> Nothing And adhPrel.DateFinAutorisation > tiersAdh.DateFinActivite) Then
+                    adhPrel.DateFinAutorisation = tiersAdh.DateFinActivite
                 End If
-                If (adhPrel.DateDebutAutorisation < issueTiers.DateDebutActivite) Then
-                    adhPrel.DateDebutAutorisation = issueTiers.DateDebutActivite
+                If (adhPrel.DateDebutAutorisation < tiersAdh.DateDebutActivite) Then
+                    adhPrel.DateDebutAutorisation = tiersAdh.DateDebutActivite
                 End If
                 ' Inconsistent rows are reloaded so their in-memory changes are dropped, and their
                 ' numbers are listed as "A, B" in the message below.
