@@ -79,34 +79,34 @@ Namespace Forms.Compta
             ' Counts selected invoices per tiers: exploitants and grands comptes are keyed by
             ' NumeroDetenteur, other tiers by Numero, and invoices without a tiers or tiers number
             ' are not counted at all.
-            Dim six As New Dictionary(Of String, Int32)              ' pour compteur nv tiers 
+            Dim nbFacturesParTiers As New Dictionary(Of String, Int32)              ' pour compteur nv tiers 
             For Each fact In facturesSelected
                 If fact.Tiers Is Nothing OrElse fact.Tiers.NumeroTiers Is Nothing Then
                     ' abs. tiers
                 Else
                     Dim tiers = fact.Tiers.NumeroTiers
                     If tiers.TypeTiers = TypeTiersEnum.Cheptel Or tiers.TypeTiers = TypeTiersEnum.CheptelOSVosgienne Then
-                        If Not six.ContainsKey(tiers.NumeroDetenteur) Then six.Add(tiers.NumeroDetenteur, 0)
-                        six(tiers.NumeroDetenteur) += 1
+                        If Not nbFacturesParTiers.ContainsKey(tiers.NumeroDetenteur) Then nbFacturesParTiers.Add(tiers.NumeroDetenteur, 0)
+                        nbFacturesParTiers(tiers.NumeroDetenteur) += 1
                     Else
-                        If Not six.ContainsKey(tiers.Numero) Then six.Add(tiers.Numero, 0)
-                        six(tiers.Numero) += 1
+                        If Not nbFacturesParTiers.ContainsKey(tiers.Numero) Then nbFacturesParTiers.Add(tiers.Numero, 0)
+                        nbFacturesParTiers(tiers.Numero) += 1
                     End If
                 End If
             Next
 
             ' nombre de tiers ayant plus d'une facture
-            Dim numOrg = six.Where(Function(t) t.Value > 1).Count
+            Dim nbTiersMultiFactures = nbFacturesParTiers.Where(Function(t) t.Value > 1).Count
             CursorSetDefaut()
-            ' Example: tiers A with 3 selected invoices and tiers B with 1 gives numOrg = 1, so
+            ' Example: tiers A with 3 selected invoices and tiers B with 1 gives nbTiersMultiFactures = 1, so
             ' the confirmation is asked; answering No leaves the selection untouched.
-            If numOrg > 0 Then
+            If nbTiersMultiFactures > 0 Then
                 If UserMessage.MessageQuestion(MessageQuestionType.Important, _
                                                      "Plusieurs factures pour le même tiers", _
                                                      "Dans votre sélection, il y a {0} tier(s) qui ont plus d'une facture." & Environment.NewLine & _
                                                      "Selon le type de facturation, il se peut que la comptabilité va regrouper ces factures sous un même titre." & _
                                                      Environment.NewLine & "Voulez-vous vraiment créer cette demande de facturation avec ces éléments ?",
-                                                     numOrg) = UserMessageResponse.No _
+                                                     nbTiersMultiFactures) = UserMessageResponse.No _
                     Then Return
             End If
 
