@@ -38,7 +38,7 @@ Namespace Forms.Maintenance
                 Return False
             End If
 
-            Dim rollbackScripts As Stack(Of String) = New Stack(Of String)()
+            Dim pendingDeletes As Stack(Of String) = New Stack(Of String)()
             Dim listeDemandes As HashSet(Of Integer) = New HashSet(Of Integer)()
             Dim parametresCvo As ParamCvo = ParamCvo.NewInstance()
 
@@ -74,7 +74,7 @@ Namespace Forms.Maintenance
                         .Facultatif = ta.Facultatif,
                         .FacultatifActiveDefaut = ta.FacultatifActiveDefaut}
                     cotis.Articles.Add(ta2)
-                    rollbackScripts.Push("DELETE FROM dbo.FAC_TYPE_COTIS_ARTICLES WHERE IdTypeCotisationArticle={0};".ToFormatInvariant(ta.IdTypeCotisationArticle))
+                    pendingDeletes.Push("DELETE FROM dbo.FAC_TYPE_COTIS_ARTICLES WHERE IdTypeCotisationArticle={0};".ToFormatInvariant(ta.IdTypeCotisationArticle))
                 End If
             Next
             ' The new type must be saved before the loop, because every new contribution is built
@@ -256,8 +256,8 @@ Namespace Forms.Maintenance
             ' The original type's CVO article rows are deleted only here, after every contribution
             ' and billing request has been handled. The stack pops them in reverse order of
             ' queuing.
-            Do While rollbackScripts.Count > 0
-                Dim script As String = rollbackScripts.Pop()
+            Do While pendingDeletes.Count > 0
+                Dim script As String = pendingDeletes.Pop()
                 If Not db.ExecuteNonQuery(CommandType.Text, script).Success Then Return False
             Loop
 
