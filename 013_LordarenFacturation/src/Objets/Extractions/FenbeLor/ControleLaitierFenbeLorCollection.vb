@@ -108,15 +108,15 @@ Public NotInheritable Class ControleLaitierFenbeLorCollection
             searchDept = "%"
         End If
 
-        Dim guideWorker As InterServicesDataWorker = InterServicesDataWorker.NewInstance()
+        Dim dw As InterServicesDataWorker = InterServicesDataWorker.NewInstance()
         Dim collection As ControleLaitierFenbeLorCollection = ControleLaitierFenbeLorCollection.NewInstance
         ' The worker's events are connected only around GetDataTable, so the handler hears the
         ' extraction progress and is detached before any early return.
-        ConnectDataProcessingEvents(collection, guideWorker, handler)
+        ConnectDataProcessingEvents(collection, dw, handler)
 
         ' @CdAnnee takes the two-digit year notation, while @Periode prefixes periode with the
         ' four-digit one, e.g. "2009" & "03" gives "200903".
-        Dim dt As DataTable = guideWorker.GetDataTable(handler, CommandType.StoredProcedure, "dbo.sp_extract_cheptel_for_Controle_Laitier_Quarelia", _
+        Dim dt As DataTable = dw.GetDataTable(handler, CommandType.StoredProcedure, "dbo.sp_extract_cheptel_for_Controle_Laitier_Quarelia", _
                                              New SqlParameter("@CdAnnee", an.Notation2Chiffres), _
                                              New SqlParameter("@CdPrestation", prest.IdPrestation), _
                                              New SqlParameter("@Departement", searchDept), _
@@ -125,7 +125,7 @@ Public NotInheritable Class ControleLaitierFenbeLorCollection
                                              New SqlParameter("@DtDebPeriode", dtDebPeriode), _
                                              New SqlParameter("@DtFinPeriode", dtFinPeriode))
 
-        DisconnectDataProcessingEvents(collection, guideWorker, handler)
+        DisconnectDataProcessingEvents(collection, dw, handler)
 
         ' Callers must handle both a Nothing result here and an empty collection below.
         If dt Is Nothing Then
@@ -163,13 +163,13 @@ Public NotInheritable Class ControleLaitierFenbeLorCollection
         Dim idx As Integer = 0
         Dim batchGuid As Guid = Guid.NewGuid
         For Each kvp As KeyValuePair(Of IdentifiantCheptel, List(Of ContratPeseeCL)) In dicoCheptels
-            Dim umCheptel As UniteLaitiere = UniteLaitiere.Load(kvp.Key)
+            Dim ul As UniteLaitiere = UniteLaitiere.Load(kvp.Key)
             ' The herd is read as of the period end date, the date quoted in the message below.
             Dim ch As Cheptel = Cheptel.Load(kvp.Key, dtFinPeriode)
 
             ' A herd lacking either record only raises a message; loading continues with the next
             ' herd.
-            If umCheptel Is Nothing Then
+            If ul Is Nothing Then
                 UserMessage.MessageCritical("Incohérence de données dans l'InfoCentre", _
                     "Aucun enregistrement (Vue CL_UL) n'a été trouvé pour le cheptel {0}." & Environment.NewLine & _
                     "Le chargement de la facturation de ce cheptel va être ignoré.", kvp.Key)
@@ -178,7 +178,7 @@ Public NotInheritable Class ControleLaitierFenbeLorCollection
                     "Aucun enregistrement (Table TIERS) à la date du {1} n'a été trouvé pour le cheptel {0} ." & Environment.NewLine & _
                     "Le chargement de la facturation de ce cheptel va être ignoré.", kvp.Key, dtFinPeriode.ToShortDateString)
             Else
-                Dim itemControle As New ControleLaitierFenbeLor(umCheptel, ch, kvp.Value, periode, dtDebPeriode, dtFinPeriode, facturationSpeciale)
+                Dim itemControle As New ControleLaitierFenbeLor(ul, ch, kvp.Value, periode, dtDebPeriode, dtFinPeriode, facturationSpeciale)
                 collection.Fill(True, itemControle, idx, dicoCheptels.Count, batchGuid)
             End If
 

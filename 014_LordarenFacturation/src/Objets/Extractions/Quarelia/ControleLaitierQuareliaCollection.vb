@@ -110,14 +110,14 @@ Namespace Objets.Extractions.Quarelia
 				strDepartement = "%"
 			End If
 
-			Dim dam As InterServicesDataWorker = InterServicesDataWorker.NewInstance()
+			Dim dw As InterServicesDataWorker = InterServicesDataWorker.NewInstance()
 			Dim _coll As ControleLaitierQuareliaCollection = ControleLaitierQuareliaCollection.NewInstance()
 
 			' The handler is attached to the worker only for the query, then detached.
-			ConnectDataProcessingEvents(_coll, dam, handler)
+			ConnectDataProcessingEvents(_coll, dw, handler)
 			' @Periode is the four-digit year followed by periode, for example 2015 and "03" give
 			' "201503".
-			Dim dt As DataTable = dam.GetDataTable(handler, _
+			Dim dt As DataTable = dw.GetDataTable(handler, _
 				CommandType.StoredProcedure, _
 				"dbo.sp_extract_cheptel_for_Controle_Laitier_Quarelia", _
 				New Microsoft.Data.SqlClient.SqlParameter("@CdAnnee", an.Notation2Chiffres), _
@@ -128,7 +128,7 @@ Namespace Objets.Extractions.Quarelia
 				New Microsoft.Data.SqlClient.SqlParameter("@DtDebPeriode", dtDebPeriode), _
 				New Microsoft.Data.SqlClient.SqlParameter("@DtFinPeriode", dtFinPeriode))
 
-			DisconnectDataProcessingEvents(_coll, dam, handler)
+			DisconnectDataProcessingEvents(_coll, dw, handler)
 
 			' A null table yields Nothing, not an empty collection.
 			If dt Is Nothing Then
