@@ -434,7 +434,7 @@ CANCEL_WRITE:
 			Dim typeCotis As TypeCotisation = cotis.TypeCotisation
 			' UBE figures and the livre des bovins are those of the year before the cotisation, so
 			' a 2011 letter shows 2010 data.
-			Dim cvo As Lordaren.Elevage.Objets.Statistiques.CalculUbe _
+			Dim ube As Lordaren.Elevage.Objets.Statistiques.CalculUbe _
 				= Lordaren.Elevage.Objets.Statistiques.CalculUbe.Load( _
 						New Elevage.Objets.Belterex.IdentifiantCheptel(cotis.NumeroTiers), _
 						(cotis.Annee - 1))
@@ -566,7 +566,7 @@ CANCEL_WRITE:
 
 				' With no UBE data the user is warned and writing stops here. The complement and
 				' phone fields are then not written for this letter.
-				If (cvo Is Nothing) Then
+				If (ube Is Nothing) Then
 					GallaTor.UI.Core.UserMessage.MessageCritical _
 						("Erreur chargement C.V.O", _
 						"Aucune donnée C.V.O détaillée n'a pu être chargée pour le cheptel {0}." _
@@ -575,20 +575,20 @@ CANCEL_WRITE:
 					Return False
 
 				Else
-					.FormFieldSetValue("NbJVache", cvo.NombreJoursVache.ToNumberString())
-					.FormFieldSetValue("NbJGenisse", cvo.NombreJoursGenisse.ToNumberString())
-					.FormFieldSetValue("NbJMale", cvo.NombreJoursMale.ToNumberString())
+					.FormFieldSetValue("NbJVache", ube.NombreJoursVache.ToNumberString())
+					.FormFieldSetValue("NbJGenisse", ube.NombreJoursGenisse.ToNumberString())
+					.FormFieldSetValue("NbJMale", ube.NombreJoursMale.ToNumberString())
 
 					' Animal-days divided by 365.25 give the average head count over the year:
 					' 7305 cow-days shows 20.00.
-					.FormFieldSetValue("MoyVache", (cvo.NombreJoursVache / 365.25).ToNumberString(2))
-					.FormFieldSetValue("MoyGenisse", (cvo.NombreJoursGenisse / 365.25).ToNumberString(2))
-					.FormFieldSetValue("MoyMale", (cvo.NombreJoursMale / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyVache", (ube.NombreJoursVache / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyGenisse", (ube.NombreJoursGenisse / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyMale", (ube.NombreJoursMale / 365.25).ToNumberString(2))
 
-					.FormFieldSetValue("UbeVache", cvo.UbeVache.ToNumberString(2))
-					.FormFieldSetValue("UbeAutre", cvo.UbeAutresBovins.ToNumberString(2))
+					.FormFieldSetValue("UbeVache", ube.UbeVache.ToNumberString(2))
+					.FormFieldSetValue("UbeAutre", ube.UbeAutresBovins.ToNumberString(2))
 					' The total is the cow UBE plus the other-bovine UBE.
-					.FormFieldSetValue("UbeTotal", (cvo.UbeVache + cvo.UbeAutresBovins).ToNumberString(2))
+					.FormFieldSetValue("UbeTotal", (ube.UbeVache + ube.UbeAutresBovins).ToNumberString(2))
 				End If
 
 
@@ -746,7 +746,7 @@ CANCEL_WRITE:
 			Dim cotis As Cotisation = e.DataEntity
 			Dim appel As Facture = cotis.Facture
 			Dim typeCotis As TypeCotisation = cotis.TypeCotisation
-			Dim cvo As Lordaren.Elevage.Objets.Statistiques.CalculUbe _
+			Dim ube As Lordaren.Elevage.Objets.Statistiques.CalculUbe _
 				= Lordaren.Elevage.Objets.Statistiques.CalculUbe.Load( _
 						New Elevage.Objets.Belterex.IdentifiantCheptel(cotis.NumeroTiers), _
 						(cotis.Annee - 1))
@@ -866,7 +866,7 @@ CANCEL_WRITE:
 				End If
 
 
-				If (cvo Is Nothing) Then
+				If (ube Is Nothing) Then
 					GallaTor.UI.Core.UserMessage.MessageCritical _
 						("Erreur chargement C.V.O", _
 						"Aucune donnée C.V.O détaillée n'a pu être chargée pour le cheptel {0}." _
@@ -875,17 +875,17 @@ CANCEL_WRITE:
 					Return False
 
 				Else
-					.FormFieldSetValue("NbJVache", cvo.NombreJoursVache.ToNumberString())
-					.FormFieldSetValue("NbJGenisse", cvo.NombreJoursGenisse.ToNumberString())
-					.FormFieldSetValue("NbJMale", cvo.NombreJoursMale.ToNumberString())
+					.FormFieldSetValue("NbJVache", ube.NombreJoursVache.ToNumberString())
+					.FormFieldSetValue("NbJGenisse", ube.NombreJoursGenisse.ToNumberString())
+					.FormFieldSetValue("NbJMale", ube.NombreJoursMale.ToNumberString())
 
-					.FormFieldSetValue("MoyVache", (cvo.NombreJoursVache / 365.25).ToNumberString(2))
-					.FormFieldSetValue("MoyGenisse", (cvo.NombreJoursGenisse / 365.25).ToNumberString(2))
-					.FormFieldSetValue("MoyMale", (cvo.NombreJoursMale / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyVache", (ube.NombreJoursVache / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyGenisse", (ube.NombreJoursGenisse / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyMale", (ube.NombreJoursMale / 365.25).ToNumberString(2))
 
-					.FormFieldSetValue("UbeVache", cvo.UbeVache.ToNumberString(2))
-					.FormFieldSetValue("UbeAutre", cvo.UbeAutresBovins.ToNumberString(2))
-					.FormFieldSetValue("UbeTotal", (cvo.UbeVache + cvo.UbeAutresBovins).ToNumberString(2))
+					.FormFieldSetValue("UbeVache", ube.UbeVache.ToNumberString(2))
+					.FormFieldSetValue("UbeAutre", ube.UbeAutresBovins.ToNumberString(2))
+					.FormFieldSetValue("UbeTotal", (ube.UbeVache + ube.UbeAutresBovins).ToNumberString(2))
 				End If
 
 
@@ -1043,7 +1043,7 @@ CANCEL_WRITE:
 			Dim cotis As Cotisation = e.DataEntity
 			Dim appel As Facture = cotis.Facture
 			Dim typeCotis As TypeCotisation = cotis.TypeCotisation
-			Dim cvo As Lordaren.Elevage.Objets.Statistiques.CalculUbe _
+			Dim ube As Lordaren.Elevage.Objets.Statistiques.CalculUbe _
 				= Lordaren.Elevage.Objets.Statistiques.CalculUbe.Load( _
 						New Elevage.Objets.Belterex.IdentifiantCheptel(cotis.NumeroTiers), _
 						(cotis.Annee - 1))
@@ -1162,7 +1162,7 @@ CANCEL_WRITE:
 				End If
 
 
-				If (cvo Is Nothing) Then
+				If (ube Is Nothing) Then
 					GallaTor.UI.Core.UserMessage.MessageCritical _
 						("Erreur chargement C.V.O", _
 						"Aucune donnée C.V.O détaillée n'a pu être chargée pour le cheptel {0}." _
@@ -1171,17 +1171,17 @@ CANCEL_WRITE:
 					Return False
 
 				Else
-					.FormFieldSetValue("NbJVache", cvo.NombreJoursVache.ToNumberString())
-					.FormFieldSetValue("NbJGenisse", cvo.NombreJoursGenisse.ToNumberString())
-					.FormFieldSetValue("NbJMale", cvo.NombreJoursMale.ToNumberString())
+					.FormFieldSetValue("NbJVache", ube.NombreJoursVache.ToNumberString())
+					.FormFieldSetValue("NbJGenisse", ube.NombreJoursGenisse.ToNumberString())
+					.FormFieldSetValue("NbJMale", ube.NombreJoursMale.ToNumberString())
 
-					.FormFieldSetValue("MoyVache", (cvo.NombreJoursVache / 365.25).ToNumberString(2))
-					.FormFieldSetValue("MoyGenisse", (cvo.NombreJoursGenisse / 365.25).ToNumberString(2))
-					.FormFieldSetValue("MoyMale", (cvo.NombreJoursMale / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyVache", (ube.NombreJoursVache / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyGenisse", (ube.NombreJoursGenisse / 365.25).ToNumberString(2))
+					.FormFieldSetValue("MoyMale", (ube.NombreJoursMale / 365.25).ToNumberString(2))
 
-					.FormFieldSetValue("UbeVache", cvo.UbeVache.ToNumberString(2))
-					.FormFieldSetValue("UbeAutre", cvo.UbeAutresBovins.ToNumberString(2))
-					.FormFieldSetValue("UbeTotal", (cvo.UbeVache + cvo.UbeAutresBovins).ToNumberString(2))
+					.FormFieldSetValue("UbeVache", ube.UbeVache.ToNumberString(2))
+					.FormFieldSetValue("UbeAutre", ube.UbeAutresBovins.ToNumberString(2))
+					.FormFieldSetValue("UbeTotal", (ube.UbeVache + ube.UbeAutresBovins).ToNumberString(2))
 				End If
 
 
