@@ -29,8 +29,8 @@ Partial Public NotInheritable Class DiversTraitements
             Return True
         End If
 
-        Dim presation As Prestation = Traitement25_GetPrestationCIE(typeCot)
-        If presation Is Nothing Then
+        Dim prestCIE As Prestation = Traitement25_GetPrestationCIE(typeCot)
+        If prestCIE Is Nothing Then
             UserMessage.MessageCritical("Prestation CIE non trouvée !", "La prestation CIE pour l'espèce '{0}' n'est pas définie.", typeCot.CodeEspece)
             Return False
         End If
@@ -53,7 +53,7 @@ Partial Public NotInheritable Class DiversTraitements
 
 
         StatusSetInfo(FormIcons.Processing, "{0} - Création de la nouvelle cotisation CIE", typeCot.Libelle)
-        Dim typeCotCIE = New TypeCotisation() With {.Campagne = typeCot.Campagne, .Espece = typeCot.Espece, .Organisme = org, .Prestation = presation, .Libelle = typeCot.Libelle & " (CIE)", .ModeSelection = typeCot.ModeSelection, .DepartementSelection = typeCot.DepartementSelection, .SousTypeCotisation = typeCot.SousTypeCotisation, .CodeOrganismePrestation = typeCot.CodeOrganismePrestation, .DateRechercheActifOC = typeCot.DateRechercheActifOC}
+        Dim typeCotCIE = New TypeCotisation() With {.Campagne = typeCot.Campagne, .Espece = typeCot.Espece, .Organisme = org, .Prestation = prestCIE, .Libelle = typeCot.Libelle & " (CIE)", .ModeSelection = typeCot.ModeSelection, .DepartementSelection = typeCot.DepartementSelection, .SousTypeCotisation = typeCot.SousTypeCotisation, .CodeOrganismePrestation = typeCot.CodeOrganismePrestation, .DateRechercheActifOC = typeCot.DateRechercheActifOC}
 
 
         'Suppression des articles

@@ -43,7 +43,7 @@ Namespace Editions.Documents.Quarelia
             MyBase.OnDocumentBeginWriteData(e)
             If e Is Nothing Then Throw New ArgumentNullException("e")
 
-            Dim tiersChamage As Cheptel = Nothing
+            Dim cheptel As Cheptel = Nothing
             Dim adresseCourrier As GallaTor.Objets.Core.IAdresse
 
             Dim fact = e.DataEntity
@@ -51,9 +51,9 @@ Namespace Editions.Documents.Quarelia
             Dim numTiers As String = fact.Tiers.FormattedNumeroTiers
             ' Only farm tiers are tried as Cheptel. If the cast gives Nothing, the invoice's own
             ' address is used as the mail address.
-            If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then tiersChamage = TryCast(fact.Tiers, Cheptel)
+            If fact.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then cheptel = TryCast(fact.Tiers, Cheptel)
 
-            adresseCourrier = If(tiersChamage Is Nothing, CType(fact, GallaTor.Objets.Core.IAdresse), tiersChamage.AdresseCourrier)
+            adresseCourrier = If(cheptel Is Nothing, CType(fact, GallaTor.Objets.Core.IAdresse), cheptel.AdresseCourrier)
             ' Called before any amount, VAT group or total is read below.
             fact.RecalculTotaux()
             ' -----------------------------------------------------

@@ -70,17 +70,17 @@ Namespace Objets.ModeleCommande.DalteRio
 
             ' These checks only apply when the third party is a Cheptel. Any other tiers goes
             ' straight to the base validation.
-            Dim ceptel As Cheptel = TryCast(cde.Tiers, Cheptel)
-            If ceptel IsNot Nothing Then
+            Dim cheptel As Cheptel = TryCast(cde.Tiers, Cheptel)
+            If cheptel IsNot Nothing Then
                 Dim titre As String = "Commande - Saisie incomplète [ID: {0}]".ToFormatInvariant(cde.IdCommande)
                 ' Both an active "P" production and at least one active "P" site are required.
                 ' Either failure warns the user and returns False without running the base checks.
-                Dim production = ceptel.GetProductionActive("P")
+                Dim production = cheptel.GetProductionActive("P")
                 If production Is Nothing Then
                     GallaTor.UI.Core.UserMessage.MessageWarning(titre, "Le cheptel qui passe commande n'est pas actif au niveau de l'espèce porcine !")
                     Return False
                 End If
-                Dim sites = ceptel.GetEntitesActives("P")
+                Dim sites = cheptel.GetEntitesActives("P")
                 If sites.Count = 0 Then
                     GallaTor.UI.Core.UserMessage.MessageWarning(titre, "Le cheptel qui passe commande n'a pas de site porcin actif !")
                     Return False
