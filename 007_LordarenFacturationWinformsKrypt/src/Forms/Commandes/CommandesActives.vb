@@ -403,9 +403,9 @@ Partial Public NotInheritable Class CommandesActives
          cmbDepartement.InitializeFromOrganisme(c.Organisme)
       End If
 
-      Dim priceStorage As ModeleCommande.CatalogueBonCommande = ModeleCommande.CatalogueBonCommande.NewInstance
+      Dim catalogue As ModeleCommande.CatalogueBonCommande = ModeleCommande.CatalogueBonCommande.NewInstance
       ' An empty template list disables the combo and the Create button.
-      _ListeBons = If(c Is Nothing Or ctlAnnee.Annee Is Nothing, ModeleCommande.BonCommandeCollection.NewInstance, priceStorage.GetBons(c, ctlAnnee.Annee))
+      _ListeBons = If(c Is Nothing Or ctlAnnee.Annee Is Nothing, ModeleCommande.BonCommandeCollection.NewInstance, catalogue.GetBons(c, ctlAnnee.Annee))
       Me.dBindNewCde.DataSource = _ListeBons
 
       Me.Combo_NewCde.Enabled = dBindNewCde.Count > 0

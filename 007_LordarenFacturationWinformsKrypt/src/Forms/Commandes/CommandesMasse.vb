@@ -357,14 +357,14 @@ EndTraitementCdes:
 
     Private Sub LoadCombos()
         ' On initialise le combo pour la modalité
-        Dim udl As GallaTor.UI.Specialized.RefDiversComboItemCollection = New GallaTor.UI.Specialized.RefDiversComboItemCollection
+        Dim items As GallaTor.UI.Specialized.RefDiversComboItemCollection = New GallaTor.UI.Specialized.RefDiversComboItemCollection
         ' Only the codes F and P are loaded from the FATYFA reference list.
         Dim typesFact As List(Of String) = New List(Of String)(New String() {"F", "P"})
 
         For Each rd As RefFacturationDivers In RefFacturationDiversCollection.Load("FATYFA", typesFact)
-            udl.Add(rd)
+            items.Add(rd)
         Next
-        Me.cmbTypeFacture.Initialize(udl)
+        Me.cmbTypeFacture.Initialize(items)
 
         Me.LoadPrestations()
         Me.LoadTarifs()
@@ -379,14 +379,14 @@ EndTraitementCdes:
         End If
 
         ' On initialise la nouvelle liste
-        Dim udl As IntegerComboItemCollection = New IntegerComboItemCollection
+        Dim items As IntegerComboItemCollection = New IntegerComboItemCollection
         ' On charge la liste spécifique
         For Each ref As Objets.Prestation In Objets.PrestationCollection.Load(Me.ctlOrganisme.Organisme, Me.txtDateValeur.Value)
-            udl.Add(ref.IdPrestation, ref.LibellePrestation, ref)
+            items.Add(ref.IdPrestation, ref.LibellePrestation, ref)
         Next
 
         ' On réinitialise le contrôle
-        Me.cmbPrestations.Initialize(udl)
+        Me.cmbPrestations.Initialize(items)
 
     End Sub
 
@@ -397,14 +397,14 @@ EndTraitementCdes:
         Else
 
             ' On initialise la nouvelle liste
-            Dim udl As IntegerComboItemCollection = New IntegerComboItemCollection
+            Dim items As IntegerComboItemCollection = New IntegerComboItemCollection
             ' On charge la liste spécifique
             For Each ref As TarifArticle In TarifArticleCollection.Load(Me.txtDateValeur.Value, Me.ctlOrganisme.Organisme, GallaTor.Objets.Core.TriState.UseDefault)
-                udl.Add(ref.IdTarifArticle, ref.Libelle, ref)
+                items.Add(ref.IdTarifArticle, ref.Libelle, ref)
             Next
 
             ' On réinitialise le contrôle
-            Me.cmbTarifsArticle.Initialize(udl)
+            Me.cmbTarifsArticle.Initialize(items)
         End If
 
         ' On efface la liste des articles

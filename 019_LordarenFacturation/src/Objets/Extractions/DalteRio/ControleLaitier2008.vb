@@ -158,8 +158,8 @@ Public NotInheritable Class ControleLaitier2008
         ' Billing type is "F"/"Facture" when the herd has no direct-debit subscription in the
         ' CLAIT category at month-end. It is "P"/"Prélèvement" when it has one or more.
         Dim catPrestCL As CategoriePrestation = CategoriePrestation.GetCategoriePrestation(Organisme.GetOrganisme(DalteRioGlobals.ServiceElevage67), "CLAIT")
-        Dim listeAdhesionsPrelAuto As Integer = AdhesionPrelAuto.GetCount(Me._Cheptel.NumeroCheptel, catPrestCL, Me._DtFinMois, True)
-        If listeAdhesionsPrelAuto = 0 Then 'adhérent = Facture
+        Dim nbAdhesionsPrelAuto As Integer = AdhesionPrelAuto.GetCount(Me._Cheptel.NumeroCheptel, catPrestCL, Me._DtFinMois, True)
+        If nbAdhesionsPrelAuto = 0 Then 'adhérent = Facture
             Me._TypeFacture = "F"
             Me._LibelleTypeFacture = "Facture"
         Else 'contrat de PrelevementAuto
