@@ -199,7 +199,7 @@ Public NotInheritable Class CtlMajLotCde
     ''' <summary>
     ''' Enregistrer la modification du lot
     ''' </summary>
-    Private Sub Modififier(ByVal allowClosing As Boolean)
+    Private Sub Modifier(ByVal allowClosing As Boolean)
 
         If _Lot Is Nothing Then Exit Sub
         ' A batch that fails validation raises no event, so the host never hears of the attempt.
@@ -290,7 +290,7 @@ Public NotInheritable Class CtlMajLotCde
 
     Private Sub Btn_Modifier_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_Modifier.Click
         If _Lot IsNot Nothing AndAlso _Lot.Validate() = False Then Exit Sub
-        Call Modififier(True)
+        Call Modifier(True)
         Reset()
     End Sub
 
