@@ -55,7 +55,7 @@ Namespace Editions.Documents.FenbeLor
             Dim Facture = DataEntity.Facture
             Dim Sepa = Facture.Sepa
             Dim DtEdition As DateTime
-            Dim PrelevementAuto As Lordaren.Elevage.Objets.Belterex.Cheptel = Nothing
+            Dim Cheptel As Lordaren.Elevage.Objets.Belterex.Cheptel = Nothing
             Dim Adresse As GallaTor.Objets.Core.IAdresse
             Dim LibelleCheptel As String = Facture.Tiers.FormattedNumeroTiers
 
@@ -63,9 +63,9 @@ Namespace Editions.Documents.FenbeLor
             ' Any other tiers, including a failed TryCast, falls back to the address held on the
             ' invoice.
             If Facture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
-                PrelevementAuto = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
+                Cheptel = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
             End If
-            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
+            Adresse = If(Cheptel Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), Cheptel.AdresseCourrier)
 
             If Sepa IsNot Nothing Then
                 If Sepa.TypeInitialisationSepa = Facturation.Objets.TypeInitSepa.ReprisePrelNational Then
@@ -160,15 +160,15 @@ Namespace Editions.Documents.FenbeLor
             Dim Facture = DataEntity.Facture
             Dim Sepa = Facture.Sepa
             Dim DtEdition As DateTime
-            Dim PrelevementAuto As Lordaren.Elevage.Objets.Belterex.Cheptel = Nothing
+            Dim Cheptel As Lordaren.Elevage.Objets.Belterex.Cheptel = Nothing
             Dim Adresse As GallaTor.Objets.Core.IAdresse
             Dim LibelleCheptel As String = Facture.Tiers.FormattedNumeroTiers
 
             If Facture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
-                PrelevementAuto = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
+                Cheptel = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
             End If
 
-            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
+            Adresse = If(Cheptel Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), Cheptel.AdresseCourrier)
 
             If Sepa IsNot Nothing Then
                 ' For a ReprisePrelNational initialisation this is the complement of the switch

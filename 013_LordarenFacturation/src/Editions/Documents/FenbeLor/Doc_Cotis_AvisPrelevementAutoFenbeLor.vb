@@ -79,7 +79,7 @@ Namespace Editions.Documents.FenbeLor
         Private Shared Sub Write_PrelNational(e As GallaTor.Objets.Editions.DocumentWriteDataEventArgs(Of Cotisation, WordDocument))
 
             Dim avis As Objets.Facture = e.DataEntity.Facture ' Facture du prélèvement
-            Dim cotisation As Objets.Prestation = avis.Prestation ' Type de la prestation
+            Dim prestation As Objets.Prestation = avis.Prestation ' Type de la prestation
             '
             If (avis.TauxRemiseFacture <> 0) Then
                 ' Discounted invoices are cancelled before anything is written, so the template
@@ -135,9 +135,9 @@ Namespace Editions.Documents.FenbeLor
                 Call .FormFieldSetValue("CPVilleFact", avis.CodePostalCommune)
 
                 If (String.IsNullOrEmpty(avis.LibelleAnneeMoisCL)) Then
-                    typeAvis = cotisation.LibellePrestationForPrint
+                    typeAvis = prestation.LibellePrestationForPrint
                 Else
-                    typeAvis = cotisation.LibellePrestationForPrint & " - " & avis.LibelleAnneeMoisCL
+                    typeAvis = prestation.LibellePrestationForPrint & " - " & avis.LibelleAnneeMoisCL
                 End If
                 Call .FormFieldSetValue("TypeAvis", typeAvis)
                 Call .FormFieldSetValue("DtEcheance", avis.DemandeFacturation.DateReglement.ToShortDateString)
@@ -152,7 +152,7 @@ Namespace Editions.Documents.FenbeLor
                 ' typeAvis is reused here for the controller line. A single space is written when
                 ' no sector applies.
                 typeAvis = " "
-                If (Not String.IsNullOrEmpty(avis.SecteurCL) AndAlso (cotisation IsNot Nothing) AndAlso cotisation.CodeCategorie = "CLAIT") Then
+                If (Not String.IsNullOrEmpty(avis.SecteurCL) AndAlso (prestation IsNot Nothing) AndAlso prestation.CodeCategorie = "CLAIT") Then
                     Dim secteurCl As Lordaren.Elevage.Objets.Belterex.Secteur = Nothing
                     ' The sector is looked up only for CLAIT services whose sector code exists. In
                     ' every other case the field keeps the single space.
@@ -251,7 +251,7 @@ Namespace Editions.Documents.FenbeLor
         Private Shared Sub Write_Sepa(e As GallaTor.Objets.Editions.DocumentWriteDataEventArgs(Of Cotisation, WordDocument))
 
             Dim avis As Objets.Facture = e.DataEntity.Facture ' Facture du prélèvement
-            Dim cotisation As Objets.Prestation = avis.Prestation ' Type de la prestation
+            Dim prestation As Objets.Prestation = avis.Prestation ' Type de la prestation
             Dim sepaMuse As SepaMuse = avis.Sepa
             '
             If (avis.TauxRemiseFacture <> 0) Then
@@ -309,9 +309,9 @@ Namespace Editions.Documents.FenbeLor
                 Call .FormFieldSetValue("CPVilleFact", avis.CodePostalCommune)
 
                 If (String.IsNullOrEmpty(avis.LibelleAnneeMoisCL)) Then
-                    typeAvis = cotisation.LibellePrestationForPrint
+                    typeAvis = prestation.LibellePrestationForPrint
                 Else
-                    typeAvis = cotisation.LibellePrestationForPrint & " - " & avis.LibelleAnneeMoisCL
+                    typeAvis = prestation.LibellePrestationForPrint & " - " & avis.LibelleAnneeMoisCL
                 End If
                 Call .FormFieldSetValue("TypeAvis", typeAvis)
                 Call .FormFieldSetValue("DtEcheance", avis.DemandeFacturation.DateReglement.ToShortDateString)
@@ -321,7 +321,7 @@ Namespace Editions.Documents.FenbeLor
                 Call .FormFieldSetValue("InfoBanque", sepaMuse.NomBanque & " IBAN : " & sepaMuse.Iban & " - BIC : " & sepaMuse.Bic & ".")
 
                 typeAvis = " "
-                If (Not String.IsNullOrEmpty(avis.SecteurCL) AndAlso (cotisation IsNot Nothing) AndAlso cotisation.CodeCategorie = "CLAIT") Then
+                If (Not String.IsNullOrEmpty(avis.SecteurCL) AndAlso (prestation IsNot Nothing) AndAlso prestation.CodeCategorie = "CLAIT") Then
                     Dim secteurCl As Lordaren.Elevage.Objets.Belterex.Secteur = Nothing
                     If (Lordaren.Elevage.Objets.Belterex.Secteur.SecteurExists(avis.SecteurCL)) Then
                         secteurCl = Lordaren.Elevage.Objets.Belterex.Secteur.GetSecteur(avis.SecteurCL)

@@ -48,16 +48,16 @@ Namespace Editions.Documents.FenbeLor
             Dim Facture = e.DataEntity
             Dim Prestation = Facture.Prestation
             Dim DtEdition As Date
-            Dim PrelevementAuto As Lordaren.Elevage.Objets.Belterex.Cheptel = Nothing
+            Dim Cheptel As Lordaren.Elevage.Objets.Belterex.Cheptel = Nothing
             Dim Adresse As GallaTor.Objets.Core.IAdresse
             Dim LibelleCheptel As String = Facture.Tiers.FormattedNumeroTiers
             Dim typeFact As String
 
             If Facture.Tiers.NumeroTiers.TypeTiers = InterServices.Objets.TypeTiersEnum.Cheptel Then
-                PrelevementAuto = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
+                Cheptel = TryCast(Facture.Tiers, Lordaren.Elevage.Objets.Belterex.Cheptel)
             End If
 
-            Adresse = If(PrelevementAuto Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), PrelevementAuto.AdresseCourrier)
+            Adresse = If(Cheptel Is Nothing, DirectCast(Facture, GallaTor.Objets.Core.IAdresse), Cheptel.AdresseCourrier)
 
             ' Recalculated before anything is read, so the TVA groups and Net totals printed below
             ' match the current articles.
