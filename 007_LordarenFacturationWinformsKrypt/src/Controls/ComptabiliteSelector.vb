@@ -301,13 +301,13 @@ Namespace Controls
         ' gets no default.
         If coll.Count > 0 Then
 
-          Dim ch As LordarenUser = TryCast(CurrentUser, LordarenUser)
+          Dim usr As LordarenUser = TryCast(CurrentUser, LordarenUser)
 
-          If ch IsNot Nothing Then
-            If ch.Organisme IsNot Nothing AndAlso ch.Organisme.Comptabilite IsNot Nothing Then
-              If comptabilites.Contains(ch.Organisme.Comptabilite) Then
+          If usr IsNot Nothing Then
+            If usr.Organisme IsNot Nothing AndAlso usr.Organisme.Comptabilite IsNot Nothing Then
+              If comptabilites.Contains(usr.Organisme.Comptabilite) Then
                 'Préselection de la comptabilité correspondant à l'organisme du user connecté
-                defaultComptabiliteId = ch.Organisme.CodeComptabilite
+                defaultComptabiliteId = usr.Organisme.CodeComptabilite
               End If
             End If
           End If

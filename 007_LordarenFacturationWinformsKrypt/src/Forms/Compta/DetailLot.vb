@@ -547,12 +547,12 @@ Namespace Forms.Compta
                 Dim nb As Integer = CInt(Me.txtNbFactMaxToSelect.Value)
 
                 ' Sélectionne tous les éléments.
-                For Each prest As Facture In Me.Factures
+                For Each fact As Facture In Me.Factures
                     ' Selection starts from the first invoice in list order. Invoices that were
                     ' already selected count toward the limit, and those past the limit are not
                     ' deselected. With a limit of 3 and 10 invoices, invoices 1 to 3 are set and
                     ' the loop stops.
-                    prest.Selected = True
+                    fact.Selected = True
 
                     ' Limite le nombre d'éléments à sélectionner.
                     nb -= 1
