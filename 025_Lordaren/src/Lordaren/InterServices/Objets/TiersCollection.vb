@@ -377,8 +377,8 @@ Namespace Lordaren.InterServices.Objets
             End If
          End If
 
-         oPrmDenomination.Value = CType(SqlServerWorker.FillParameter(denomination), Object)
-         oPrmCommune.Value = CType(SqlServerWorker.FillParameter(commune), Object)
+         oPrmDenomination.Value = SqlServerWorker.FillParameter(denomination)
+         oPrmCommune.Value = SqlServerWorker.FillParameter(commune)
 
          '( Les doublons sont filtres par la procedure stockee *)
          Dim datTable As DataTable = dataWorker.GetDataTable(handler,

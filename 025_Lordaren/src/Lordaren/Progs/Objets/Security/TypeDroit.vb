@@ -438,7 +438,7 @@ Namespace Lordaren.Progs.Objets.Security
             For Each AffectDroit As AffectationDroit In Me.Profils
                 ' The first failed child deletion returns False and the parent is never deleted.
                 ' Assignments deleted before the failure are not restored by this method.
-                If Not DirectCast(AffectDroit, UpdatableDataEntity).Delete() Then Return False
+                If Not AffectDroit.Delete() Then Return False
             Next
 
             ' Appeler le traitement de suppression  classique
@@ -464,11 +464,11 @@ Namespace Lordaren.Progs.Objets.Security
             ' Mettre à jour la collection des profils
             For Each AffectDroit As AffectationDroit In Me.Profils
                 ' Vérifier si à ajouter (objet non supprimé)
-                If DirectCast(AffectDroit, UpdatableDataEntity).DataState <> DataState.Deleted Then
+                If AffectDroit.DataState <> DataState.Deleted Then
                     ' Ecrire la valeur mise à jour dans l'affectation
                     AffectDroit.MajCodeTypeDroit(Me.IdTypeDroit)
                     ' Sauvegarder l'enregistrement dans la source de données
-                    If Not DirectCast(AffectDroit, UpdatableDataEntity).SaveToDatabase() Then
+                    If Not AffectDroit.SaveToDatabase() Then
                         ' Annuler la mise à jour
                         Return False
                     End If
