@@ -59,9 +59,7 @@ public sealed class SerilogFactory : ILoggerFactory
 
 	public static SerilogFactory Create(SerilogSinks sink, LogEventLevel logLevel)
 	{
-		SerilogFactory loggerFactory = new SerilogFactory(sink, logLevel);
-
-		return loggerFactory;
+		return new SerilogFactory(sink, logLevel);
 	}
 
 	/// <summary>

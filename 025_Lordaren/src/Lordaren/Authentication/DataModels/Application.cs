@@ -30,9 +30,7 @@ public sealed class Application : DataModel<ApplicationId, Application>, IApplic
 
     public static Application Create(string nom, string code)
     {
-        var appli = new Application(nom, code);
-
-        return appli;
+        return new Application(nom, code);
     }
 
     /// <summary>
@@ -53,8 +51,6 @@ public sealed class Application : DataModel<ApplicationId, Application>, IApplic
         Nom = poco.Nom;
         Code = poco.Code;
 
-        var id = new ApplicationId(poco.Id);
-
-        return id;
+        return new ApplicationId(poco.Id);
     }
 }

@@ -33,8 +33,7 @@ public sealed class Ressource : DataModel<RessourceId, Ressource>, IRessource
     /// </summary>
     public static Ressource Create(ApplicationId applicationId, string code, string libelle)
     {
-        var newObject = new Ressource(applicationId, code, libelle);
-        return newObject;
+        return new Ressource(applicationId, code, libelle);
     }
 
     /// <summary>

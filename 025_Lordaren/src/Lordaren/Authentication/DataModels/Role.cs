@@ -32,8 +32,7 @@ public sealed class Role : DataModel<RoleId, Role>, IRole
     /// </summary>
     public static Role Create(ApplicationId applicationId, string code, string description)
     {
-        var newObject = new Role(applicationId, code, description);
-        return newObject;
+        return new Role(applicationId, code, description);
     }
 
     /// <summary>

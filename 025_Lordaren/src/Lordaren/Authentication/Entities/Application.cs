@@ -32,9 +32,7 @@ public sealed class Application : Entity<ApplicationId, Application>, IApplicati
     /// </summary>
     public static Application Create(string nom, string code)
     {
-        var model = new Application(nom, code);
-
-        return model;
+        return new Application(nom, code);
     }
 
     /// <summary>

@@ -31,8 +31,7 @@ namespace Lordaren.Authentication.Entities
 
         public static Ressource Create(ApplicationId applicationId, string code, string libelle)
         {
-            Ressource ressource = new(applicationId, code, libelle);
-            return ressource;
+            return new Ressource(applicationId, code, libelle);
         }
 
         /// <summary>

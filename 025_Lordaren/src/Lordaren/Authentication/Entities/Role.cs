@@ -28,8 +28,7 @@ namespace Lordaren.Authentication.Entities
 
         public static Role Create(ApplicationId applicationId, string code, string description)
         {
-            Role role = new(applicationId, code, description);
-            return role;
+            return new Role(applicationId, code, description);
         }
 
         /// <summary>

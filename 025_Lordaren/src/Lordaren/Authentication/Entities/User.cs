@@ -214,8 +214,7 @@ namespace Lordaren.Authentication.Entities
             // must be filled in separately or they stay empty after a reload.
             _roles = new HashSet<RoleId>();
 
-            var retVal = new UserId(poco.Id);
-            return retVal;
+            return new UserId(poco.Id);
         }
 
         /// <summary>

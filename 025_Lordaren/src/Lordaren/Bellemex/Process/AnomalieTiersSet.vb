@@ -45,9 +45,7 @@ Public NotInheritable Class AnomalieTiersSet
 
         ' The key uses the numeric value of the enum. For example, Numero "T12" with an anomaly of
         ' value 4 gives "T12-4", so renumbering the enum changes every key.
-        Dim res = String.Concat(ti.Numero, "-", CInt(anomalie).ToString())
-
-        Return res
+        Return String.Concat(ti.Numero, "-", CInt(anomalie).ToString())
 
     End Function
 

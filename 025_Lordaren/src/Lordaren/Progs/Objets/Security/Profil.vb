@@ -583,8 +583,7 @@ Namespace Lordaren.Progs.Objets.Security
 		''' </summary>
 		''' <returns>Retourne une collection <see cref="ProfilCollection"/> vide</returns>
 		Public Shared Function NewInstance() As ProfilCollection
-			Dim col As New ProfilCollection
-			Return col
+			Return New ProfilCollection
 		End Function
 		''' <summary>
 		''' Création d'une nouvelle instance de <see cref="ProfilCollection"/> à partir d'un <see cref="IEnumerable(Of Profil)"/>
