@@ -110,9 +110,8 @@ namespace Lordaren.Authentication.Entities
             string allowedOrganismes, string courriel, string identifiantBellemex)
         {
             // "LP" marks a local account; IsDomainUser only recognises "AD".
-            var retVal = new User("LP", login,
+            return new User("LP", login,
                 string.Empty, nomCourt, nom, prenom, cdOrganisme, allowedOrganismes, courriel, identifiantBellemex);
-            return retVal;
         }
 
         /// <summary>
@@ -124,9 +123,8 @@ namespace Lordaren.Authentication.Entities
         {
             // The domain is passed through, but an empty one is still turned into null by the
             // constructor.
-            var retVal = new User("AD", login, domaine,
+            return new User("AD", login, domaine,
                 nomCourt, nom, prenom, cdOrganisme, allowedOrganismes, courriel, identifiantBellemex);
-            return retVal;
         }
 
         #endregion
