@@ -113,7 +113,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
 			// Loads every archived bull-sampling list document; each one is checked on its own and
 			// is either kept or deleted.
-			var ele = EditHistoViewElevageCollection.Load((IdPublipostage)20202, ModeEdition.AperçuSaisieDossier);
+			var ele = EditHistoViewElevageCollection.Load(IdPublipostage.ListeTaureauxAnalyseAdnQuarelia, ModeEdition.AperçuSaisieDossier);
 			if (ele == null || ele.Count == 0)
 			{
 				UserMessage.MessageWarning(@"Fin du traitement", @"Aucune édition de liste de prélèvement de taureaux n'a été trouvée.");

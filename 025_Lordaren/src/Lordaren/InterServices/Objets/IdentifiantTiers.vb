@@ -737,9 +737,9 @@ Namespace Lordaren.InterServices.Objets
         Public Function ToDepartement() As GallaTor.Objets.References.Departement
             ' Only the exact type Cheptel is mapped; CheptelOSVosgienne and all other types return
             ' 0. The test reads as (_Type = Cheptel) = False.
-            If _Type = TypeTiersEnum.Cheptel = False Then Return CType(0, References.Departement)
+            If _Type = TypeTiersEnum.Cheptel = False Then Return References.Departement.Aucun
 
-            If String.IsNullOrEmpty(_Numero) Then Return CType(0, References.Departement)
+            If String.IsNullOrEmpty(_Numero) Then Return References.Departement.Aucun
 
             ' Suppression des espaces
             Dim copyNum As String = _Numero.Trim()
@@ -749,10 +749,10 @@ Namespace Lordaren.InterServices.Objets
             ' non-numeric prefix such as "2A123456" also gives 0.
             If copyNum.Length = 8 Then
                 Dim num As Integer
-                If Not Integer.TryParse(copyNum.Substring(0, 2), num) Then Return CType(0, References.Departement)
+                If Not Integer.TryParse(copyNum.Substring(0, 2), num) Then Return References.Departement.Aucun
                 Return CType(If(num <= 95, num, 0), References.Departement)
             Else
-                Return CType(0, References.Departement)
+                Return References.Departement.Aucun
             End If
         End Function
 
