@@ -145,7 +145,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
 			var recon =
 				reconMin.Where(ed =>
-					ed.CodeModele == 20203 &&
+					ed.CodeModele == (int)IdPublipostage.CourrierResignatureAdhesionCpbQuarelia2009 &&
 					ed.DateHeureEdition <= dtMax &&
 					ed.DateHeureEdition >= dtMin
 				);
