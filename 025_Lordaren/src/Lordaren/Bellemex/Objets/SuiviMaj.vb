@@ -156,27 +156,27 @@ Namespace Lordaren.Bellemex.Objets
 
 		Public Function GetMaxDateLastModif() As Date
 			Using dw As InterServices.Data.InterServicesDataWorker = InterServices.Data.InterServicesDataWorker.NewInstance
-				Dim mada As Object
+				Dim maxDate As Object
 
 				' Only the listed table names are handled, each mapped to its own
 				' modification-date column. Any other name throws, so a newly tracked table needs
 				' its own Case.
 				Select Case Me.TableName
-					Case "ENTERPRISE" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(EntUpD) FROM octave.ENTERPRISE;")
-					Case "LOCATION" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(LocUpd) FROM octave.[LOCATION];")
-					Case "LIEUGEOGRAPHIQUE" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(LgUpD) FROM octave.LIEUGEOGRAPHIQUE;")
-					Case "ACTOR" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(ActUpD) FROM octave.ACTOR;")
-					Case "PRODUCT" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(PrdUpD) FROM octave.PRODUCT;")
-					Case "TARIF_PRODUIT" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(TpUpD) FROM octave.TARIF_PRODUIT;")
-					Case "OPPORTUNITY" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(OppUpd) FROM octave.OPPORTUNITY;")
-					Case "BAF" : mada = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(BfUpd) FROM octave.BAF;")
+					Case "ENTERPRISE" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(EntUpD) FROM octave.ENTERPRISE;")
+					Case "LOCATION" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(LocUpd) FROM octave.[LOCATION];")
+					Case "LIEUGEOGRAPHIQUE" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(LgUpD) FROM octave.LIEUGEOGRAPHIQUE;")
+					Case "ACTOR" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(ActUpD) FROM octave.ACTOR;")
+					Case "PRODUCT" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(PrdUpD) FROM octave.PRODUCT;")
+					Case "TARIF_PRODUIT" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(TpUpD) FROM octave.TARIF_PRODUIT;")
+					Case "OPPORTUNITY" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(OppUpd) FROM octave.OPPORTUNITY;")
+					Case "BAF" : maxDate = dw.ExecuteScalar(CommandType.Text, "SELECT MAX(BfUpd) FROM octave.BAF;")
 
 					Case Else : Throw New InvalidOperationException("La table '{0}' n'est pas prise en charge par la fonction GetMaxLastModif().".ToFormatInvariant(Me.TableName))
 				End Select
 
 				' MAX over an empty table returns NULL, which comes back as DBNull. In that case 1
 				' January 1800 is returned, so the caller always gets a date.
-				Return If(mada Is System.DBNull.Value, New Date(1800, 1, 1), mada)
+				Return If(maxDate Is System.DBNull.Value, New Date(1800, 1, 1), maxDate)
 			End Using
 		End Function
 

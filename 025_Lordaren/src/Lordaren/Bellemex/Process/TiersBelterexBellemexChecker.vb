@@ -240,11 +240,11 @@ Public Class TiersBelterexBellemexChecker
                     End If
 
                     ' NOUVELLE VERIFICATION. CODECHEPTEL DOIT ÊTRE RENSEIGNÉ.
-                    Dim activetWithCheptel As IEnumerable(Of LieuGeographique) = activeLg.
+                    Dim activeWithCheptel As IEnumerable(Of LieuGeographique) = activeLg.
                                                                        Where(Function(lg) lg.Numero = ti.NumeroTiers.ToString)
                     ' A site matches only when its Numero equals the text of NumeroTiers.ToString
                     ' exactly, so any formatting difference means no match.
-                    If activetWithCheptel Is Nothing OrElse Not activetWithCheptel.Any Then
+                    If activeWithCheptel Is Nothing OrElse Not activeWithCheptel.Any Then
                         returnValue.Result = TiersBellemexCheckResultType.EtablissementNoLieuGeographiqueActifWithCheptel
                         returnValue.UserMessage = "L'entreprise Bellemex <{2}> rattachée au tiers <{0} - {1}> ne possède aucun lieu géographique actif avec le numéro <{3}> dans BELLEMEX." _
                                             .ToFormatInvariant(ti.FormattedNumeroTiersInsecable, ti.Denomination, ent.CodeBellemex, ti.NumeroTiers.ToString)
@@ -253,7 +253,7 @@ Public Class TiersBelterexBellemexChecker
                     Else
                         ' Count enumerates the filtered sequence again. Two or more matching
                         ' active sites are reported as an anomaly rather than one being picked.
-                        If activetWithCheptel.Count > 1 Then
+                        If activeWithCheptel.Count > 1 Then
                             ' Trop de lieux géographiques ont été trouvés.  IMPOSSIBLE
                             returnValue.Result = TiersBellemexCheckResultType.EtablissementToManyLieuGeographiqueActifWithCheptel
                             returnValue.UserMessage = "Le détenteur <{2}> lié au tiers <{0} - {1}> est rattaché à plusieurs lieux géographiques actifs avec le numéro <{3}> de la base BELLEMEX." _
@@ -264,7 +264,7 @@ Public Class TiersBelterexBellemexChecker
                     End If
 
                     ' Chargement de l'établissement et du lieu géographique.
-                    Dim lg01 As LieuGeographique = activetWithCheptel(0)
+                    Dim lg01 As LieuGeographique = activeWithCheptel(0)
                     ' Exactly one active site matches at this point, so element 0 is that site.
                     ' Its establishment is reloaded by the id held on the site, and the
                     ' establishment's cessation date is tested below independently of the active
@@ -357,11 +357,11 @@ Public Class TiersBelterexBellemexChecker
                     End If
 
                     ' Chargement de l'entreprise.
-                    Dim manyent As EntrepriseBellemex = EntrepriseBellemex.LoadEntId(lg01.EntrepriseId)
+                    Dim lgEnt As EntrepriseBellemex = EntrepriseBellemex.LoadEntId(lg01.EntrepriseId)
                     ' The enterprise is loaded from the site's EntrepriseId rather than taken from
                     ' ent, so the comparison below can detect a site attached to another
                     ' enterprise.
-                    If manyent Is Nothing Then
+                    If lgEnt Is Nothing Then
                         ' Le chargement de l'entreprise échoué.
                         returnValue.Result = TiersBellemexCheckResultType.LieuGeographiqueNoEnterprise
                         returnValue.UserMessage = "Une erreur s'est produite pour charger l'entreprise <{2}> rattachée au lieu géographique <{0} - {1}>." _
@@ -372,11 +372,11 @@ Public Class TiersBelterexBellemexChecker
 
                     ' Enterprises are matched on ExternalTableId. The message shows the site's
                     ' enterprise in {2} and the expected one in {3}.
-                    If ent.ExternalTableId <> manyent.ExternalTableId Then
+                    If ent.ExternalTableId <> lgEnt.ExternalTableId Then
                         ' Le lieu géographique n'est pas rattachée à la bonne entreprise.
                         returnValue.Result = TiersBellemexCheckResultType.LieuGeographiqueNotCorrectEnterprise
                         returnValue.UserMessage = "L'entreprise Bellemex <{2}> rattachée au tiers <{0} - {1}> est différente de l'entreprise Bellemex attendue ({3})." _
-                                            .ToFormatInvariant(ti.FormattedNumeroTiersInsecable, ti.Denomination, manyent.CodeBellemex, ent.CodeBellemex)
+                                            .ToFormatInvariant(ti.FormattedNumeroTiersInsecable, ti.Denomination, lgEnt.CodeBellemex, ent.CodeBellemex)
                         If ignoredAnomalies.Contains(ti.NumeroTiers, returnValue.Result) Then Exit Select
                         Return returnValue
                     End If

@@ -25,7 +25,7 @@ Namespace Lordaren.ComptaMuse.Objets
         Private _CodeComptabiliteMuse As String 'COCOMP
         Private _NumeroMandat As Integer 'NUMAND
         Private _CodeEtablissement As String 'COETAB
-        Private _JounalLiquidation As String 'JOLIQU
+        Private _JournalLiquidation As String 'JOLIQU
         Private _NumeroLiquidation As Integer 'NOLIQU
 
 #End Region
@@ -75,7 +75,7 @@ Namespace Lordaren.ComptaMuse.Objets
             Me._TypeLiquidation = typeLiquidation
             Me._Exercice = exercice
             Me._CodeComptabiliteMuse = codeComptabilite
-            Me._JounalLiquidation = journLiquidation
+            Me._JournalLiquidation = journLiquidation
             Me._NumeroLiquidation = numLiquidation
             Me._NumeroMandat = numMandat
         End Sub
@@ -102,7 +102,7 @@ Namespace Lordaren.ComptaMuse.Objets
             writer.WriteOptimized(Me._CodeComptabiliteMuse)
             writer.WriteOptimized(Me._NumeroMandat)
             writer.WriteOptimized(Me._CodeEtablissement)
-            writer.WriteOptimized(Me._JounalLiquidation)
+            writer.WriteOptimized(Me._JournalLiquidation)
             writer.WriteOptimized(Me._NumeroLiquidation)
         End Sub
 
@@ -119,7 +119,7 @@ Namespace Lordaren.ComptaMuse.Objets
                 Me._CodeComptabiliteMuse = .ReadOptimizedString()
                 Me._NumeroMandat = .ReadOptimizedInt32()
                 Me._CodeEtablissement = .ReadOptimizedString()
-                Me._JounalLiquidation = .ReadOptimizedString()
+                Me._JournalLiquidation = .ReadOptimizedString()
                 Me._NumeroLiquidation = .ReadOptimizedInt32()
             End With
         End Sub
@@ -285,7 +285,7 @@ Namespace Lordaren.ComptaMuse.Objets
         ''' <summary>MUSE: Jour de la liquidation</summary>
         Public ReadOnly Property JournalLiquidation() As String
             Get
-                Return Me._JounalLiquidation
+                Return Me._JournalLiquidation
             End Get
         End Property
 

@@ -168,17 +168,17 @@ Namespace Lordaren.Progs.Objets.Security
         ''' la source de données.</returns>
         Private Shared Function LoadAll(ByVal handler As EventHandler(Of DataProcessingEventArgs)) As RegisteredUserCollection
             ' Instancier un objet de travail
-            Dim DediacedManager As ProgsDataWorker = ProgsDataWorker.NewInstance()
+            Dim DedicatedManager As ProgsDataWorker = ProgsDataWorker.NewInstance()
             ' Instancier une nouvelle collection
             Dim ReturnCol As RegisteredUserCollection = NewInstance()
             ' Connecter les événements de l'objet de travail à cette
             ' collection d'entité : permet de propager les événements 
             ' de chargement et de traitement des données
-            ConnectDataProcessingEvents(ReturnCol, DediacedManager, handler)
+            ConnectDataProcessingEvents(ReturnCol, DedicatedManager, handler)
 
             ' Exécuter la méthode de chargement de la collection
             ' et récupération d'un datatable
-            Dim ColTable As DataTable = DediacedManager.GetDataTable(handler,
+            Dim ColTable As DataTable = DedicatedManager.GetDataTable(handler,
                                                                      CommandType.StoredProcedure,
                                                                      "progs.sp_getcol_AUTH_USERS_All")
 
@@ -196,7 +196,7 @@ Namespace Lordaren.Progs.Objets.Security
 
             ' Déconnecter les événements de l'objet de travail à cette
             ' collection d'entité
-            DisconnectDataProcessingEvents(ReturnCol, DediacedManager, handler)
+            DisconnectDataProcessingEvents(ReturnCol, DedicatedManager, handler)
 
             ' Retourner la valeur
             Return ReturnCol
@@ -215,17 +215,17 @@ Namespace Lordaren.Progs.Objets.Security
             If prof Is Nothing Then Throw New ArgumentNullException("prof")
 
             ' Instancier un objet de travail
-            Dim DediacedManager As ProgsDataWorker = ProgsDataWorker.NewInstance()
+            Dim DedicatedManager As ProgsDataWorker = ProgsDataWorker.NewInstance()
             ' Instancier une nouvelle collection
             Dim ReturnCol As RegisteredUserCollection = NewInstance()
             ' Connecter les événements de l'objet de travail à cette
             ' collection d'entité : permet de propager les événements 
             ' de chargement et de traitement des données
-            ConnectDataProcessingEvents(ReturnCol, DediacedManager, handler)
+            ConnectDataProcessingEvents(ReturnCol, DedicatedManager, handler)
 
             ' Exécuter la méthode de chargement de la collection
             ' et récupération d'un datatable
-            Dim ColTable As DataTable = DediacedManager.GetDataTable(handler,
+            Dim ColTable As DataTable = DedicatedManager.GetDataTable(handler,
                                                                      CommandType.StoredProcedure,
                                                                      "progs.sp_getcol_AUTH_USERS_Profil",
                                                                      New SqlParameter("@CdProfil", prof.IdProfil))
@@ -242,7 +242,7 @@ Namespace Lordaren.Progs.Objets.Security
 
             ' Déconnecter les événements de l'objet de travail à cette
             ' collection d'entité
-            DisconnectDataProcessingEvents(ReturnCol, DediacedManager, handler)
+            DisconnectDataProcessingEvents(ReturnCol, DedicatedManager, handler)
 
             ' Retourner la valeur
             Return ReturnCol
@@ -261,17 +261,17 @@ Namespace Lordaren.Progs.Objets.Security
             If prof Is Nothing Then Throw New ArgumentNullException("prof")
 
             ' Instancier un objet de travail
-            Dim DediacedManager As ProgsDataWorker = ProgsDataWorker.NewInstance()
+            Dim DedicatedManager As ProgsDataWorker = ProgsDataWorker.NewInstance()
             ' Instancier une nouvelle collection
             Dim ReturnCol As RegisteredUserCollection = NewInstance()
             ' Connecter les événements de l'objet de travail à cette
             ' collection d'entité : permet de propager les événements 
             ' de chargement et de traitement des données
-            ConnectDataProcessingEvents(ReturnCol, DediacedManager, handler)
+            ConnectDataProcessingEvents(ReturnCol, DedicatedManager, handler)
 
             ' Exécuter la méthode de chargement de la collection
             ' et récupération d'un datatable
-            Dim ColTable As DataTable = DediacedManager.GetDataTable(handler,
+            Dim ColTable As DataTable = DedicatedManager.GetDataTable(handler,
                                                                      CommandType.StoredProcedure,
                                                                      "progs.sp_getcol_AUTH_USERS_DisponibleProfil",
                                                                      New SqlParameter("@CdProfil", prof.IdProfil))
@@ -288,7 +288,7 @@ Namespace Lordaren.Progs.Objets.Security
 
             ' Déconnecter les événements de l'objet de travail à cette
             ' collection d'entité
-            DisconnectDataProcessingEvents(ReturnCol, DediacedManager, handler)
+            DisconnectDataProcessingEvents(ReturnCol, DedicatedManager, handler)
 
             ' Retourner la valeur
             Return ReturnCol
