@@ -287,20 +287,20 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
 			// onward each use a different prefix. Only 2022 adds a half-year suffix, for example
 			// "CAIAE*IPGBO_2022_S2" from July onward. Years before 2011 reach the default branch
 			// and return without any message.
-			var anneeSaize = new Annee(DateTime.Now);
+			var anneeCourante = new Annee(DateTime.Now);
 			string nomBon;
 			string semestre = DateTime.Now.Month <= 6 ? "S1" : "S2";
-			switch (anneeSaize.AnneeNumber) {
+			switch (anneeCourante.AnneeNumber) {
 				case 2011:
 				case 2012: {
-						nomBon = "CRAEL*IPGBO_{0}".ToFormatInvariant(anneeSaize.Notation4Chiffres);
+						nomBon = "CRAEL*IPGBO_{0}".ToFormatInvariant(anneeCourante.Notation4Chiffres);
 						break;
 					}
 
 				case 2013:
 				case 2014:
 				case 2015: {
-						nomBon = "CARAE*IPGBO_{0}".ToFormatInvariant(anneeSaize.Notation4Chiffres);
+						nomBon = "CARAE*IPGBO_{0}".ToFormatInvariant(anneeCourante.Notation4Chiffres);
 						break;
 					}
 
@@ -310,18 +310,18 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
 				case 2019:
 				case 2020:
 				case 2021: {
-						nomBon = "CAIAE*IPGBO_{0}".ToFormatInvariant(anneeSaize.Notation4Chiffres);
+						nomBon = "CAIAE*IPGBO_{0}".ToFormatInvariant(anneeCourante.Notation4Chiffres);
 						break;
 					}
 
 				case 2022: {
-						nomBon = "CAIAE*IPGBO_{0}_{1}".ToFormatInvariant(anneeSaize.Notation4Chiffres, semestre);
+						nomBon = "CAIAE*IPGBO_{0}_{1}".ToFormatInvariant(anneeCourante.Notation4Chiffres, semestre);
 						break;
 					}
 
 				default: {
-						if (anneeSaize.AnneeNumber >= 2023) {
-							nomBon = "CAIAE*IPGBO_{0}".ToFormatInvariant(anneeSaize.Notation4Chiffres);
+						if (anneeCourante.AnneeNumber >= 2023) {
+							nomBon = "CAIAE*IPGBO_{0}".ToFormatInvariant(anneeCourante.Notation4Chiffres);
 						} else {
 							return;
 						}
@@ -345,19 +345,19 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
 
 		private void Mnu_Fact_GestMat_SaisieBC_Bovins_Tout_Manuel_Click(object sender, EventArgs e) {
 			var date = DateTime.Now;
-			var anneeSaize = new Annee(date);
+			var anneeCourante = new Annee(date);
 			string nomBon;
 
 			// The half-year suffix is computed for every year but used only for 2022.
 			string semestre = DateTime.Now.Month <= 6 ? "S1" : "S2";
-			switch (anneeSaize.AnneeNumber) {
+			switch (anneeCourante.AnneeNumber) {
 				case 2021: {
-						nomBon = "CAIAE*IPGBO_{0}_MANUEL".ToFormatInvariant(anneeSaize.Notation4Chiffres);
+						nomBon = "CAIAE*IPGBO_{0}_MANUEL".ToFormatInvariant(anneeCourante.Notation4Chiffres);
 						break;
 					}
 
 				case 2022: {
-						nomBon = "CAIAE*IPGBO_{0}_MANUEL_{1}".ToFormatInvariant(anneeSaize.Notation4Chiffres, semestre);
+						nomBon = "CAIAE*IPGBO_{0}_MANUEL_{1}".ToFormatInvariant(anneeCourante.Notation4Chiffres, semestre);
 						break;
 					}
 
@@ -365,8 +365,8 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms {
 						// Unlike the material grid, years before 2021 also get the yearly manual
 						// name, so the else branch is unreachable: every year not matched above
 						// satisfies the condition.
-						if (anneeSaize.AnneeNumber >= 2023 || anneeSaize.AnneeNumber < 2021) {
-							nomBon = "CAIAE*IPGBO_{0}_MANUEL".ToFormatInvariant(anneeSaize.Notation4Chiffres);
+						if (anneeCourante.AnneeNumber >= 2023 || anneeCourante.AnneeNumber < 2021) {
+							nomBon = "CAIAE*IPGBO_{0}_MANUEL".ToFormatInvariant(anneeCourante.Notation4Chiffres);
 						} else {
 							return;
 						}

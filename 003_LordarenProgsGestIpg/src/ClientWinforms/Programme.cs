@@ -123,15 +123,15 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private bool LoadWithSplashScreen(ContexteExecution context)
         {
-            var splask = new SplashScreenWpf2013();
+            var splash = new SplashScreenWpf2013();
             // Lets keyboard input reach a modeless WPF window hosted inside a Windows Forms
             // message loop.
-            System.Windows.Forms.Integration.ElementHost.EnableModelessKeyboardInterop(splask);
+            System.Windows.Forms.Integration.ElementHost.EnableModelessKeyboardInterop(splash);
 
             var splashViewModel = new SplashScreenViewModel();
-            splask.DataContext = splashViewModel;
+            splash.DataContext = splashViewModel;
 
-            splask.Show();
+            splash.Show();
 
             if(!InitProgram(splashViewModel, context))
             {
@@ -139,7 +139,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             }
 
             splashViewModel.SetMessage(500, "Lancement du programme ...");
-            splask.Close();
+            splash.Close();
 
             return true;
         }
@@ -170,9 +170,9 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
         /// </summary>
         private bool InitProgram(IUpdateSplashScreen splash, ContexteExecution context)
         {
-            bool bEstAfficheMessageSpalsh = (splash != null);
+            bool bEstAfficheMessageSplash = (splash != null);
 
-            if (bEstAfficheMessageSpalsh)
+            if (bEstAfficheMessageSplash)
             {
                 splash.SetMessage(500, "Archivage des anciens logs ...");
             }
@@ -182,7 +182,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // plain fields. Under the test harness the update check is always skipped.
             if (!_isRunningWithAppTesteur & _checkForUpdate)
             {
-                if (bEstAfficheMessageSpalsh)
+                if (bEstAfficheMessageSplash)
                 {
                     splash.SetMessage(500, "Recherche d'une mise à jour du programme ...");
                 }
@@ -194,13 +194,13 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                 }
             }
 
-            if (bEstAfficheMessageSpalsh)
+            if (bEstAfficheMessageSplash)
             {
                 splash.SetMessage(500, "Initialisation de la couche d'accès aux données ...");
             }
             InitDataProviders(context);
             
-            if (bEstAfficheMessageSpalsh)
+            if (bEstAfficheMessageSplash)
             {
                 splash.SetMessage(500, "Test de la connexion à la base de données ...");
             }
@@ -209,7 +209,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                 return false;
             }
 
-            if (bEstAfficheMessageSpalsh)
+            if (bEstAfficheMessageSplash)
             {
                 splash.SetMessage(500, "Initialisation de l'application ...");
             }
@@ -220,13 +220,13 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
                 return false;
             }
 
-            if (bEstAfficheMessageSpalsh)
+            if (bEstAfficheMessageSplash)
             {
                 splash.SetMessage(500, "Réinitialisation du cache ...");
             }
             InitResetCache();
 
-            if (bEstAfficheMessageSpalsh)
+            if (bEstAfficheMessageSplash)
             {
                 splash.SetMessage(500, "Initialisation de l'utilisateur ...");
             }

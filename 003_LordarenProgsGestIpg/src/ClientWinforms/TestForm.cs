@@ -75,7 +75,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             // While this flag is set, the change handlers only clear the dependent selectors
             // instead of loading them, so filling the test controls does not trigger loads.
             _isLoading = true;
-            InitUserContolTests();
+            InitUserControlTests();
             _isLoading = false;
 
             // Called by hand once loading is over so that the department selector matches the
@@ -87,7 +87,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
             MajAfficheCnxMuse();
         }
 
-        private void InitUserContolTests()
+        private void InitUserControlTests()
         {
             ctlZone.InitializeRegions();
             lblDtDetenteur.Value = DateTime.Now;
