@@ -976,11 +976,11 @@ Namespace Lordaren.Progs.Objets.Security
             End If
 
             ' Interroge la base pour voir si une autre classe utilise l'entité
-            Dim table As Object = ProgsDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, "progs.sp_getused_AUTH_USERS",
+            Dim result As Object = ProgsDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, "progs.sp_getused_AUTH_USERS",
                                                                             New SqlParameter("@CdUser", util.IdUser))
 
             ' Transformer le résultat en valeur booléenne
-            Return CType(table, Integer) > 0
+            Return CType(result, Integer) > 0
 
         End Function
 
@@ -999,12 +999,12 @@ Namespace Lordaren.Progs.Objets.Security
             If util Is Nothing Then Throw New ArgumentNullException("util")
 
             ' Interroge la base pour voir s'il y a un autre utilisateur qui possède la même identité Windows
-            Dim table As Object = ProgsDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, "progs.sp_getexists_AUTH_USERS",
+            Dim result As Object = ProgsDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, "progs.sp_getexists_AUTH_USERS",
                                                                             New SqlParameter("@WindowsIdentity", util.WindowsIdentity),
                                                                             New SqlParameter("@NomCourt", util.NomCourt))
 
             ' Transformer le résultat en valeur booléenne
-            Return CType(table, Integer) > 0
+            Return CType(result, Integer) > 0
 
         End Function
 
@@ -1015,11 +1015,11 @@ Namespace Lordaren.Progs.Objets.Security
         ''' <returns>True si un utilisateur possède cet identifiant, ou False sinon</returns>
         Private Shared Function IdExists(ByVal idUser As Integer) As Boolean
             ' Interroge la base pour voir s'il y a un utilisateur qui possède cet identifiant
-            Dim table As Object = ProgsDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, "progs.sp_getexists_AUTH_USERS_From_ID",
+            Dim result As Object = ProgsDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, "progs.sp_getexists_AUTH_USERS_From_ID",
                                                                             New SqlParameter("@IdUser", idUser))
 
             ' Transformer le résultat en valeur booléenne
-            Return CType(table, Integer) > 0
+            Return CType(result, Integer) > 0
 
         End Function
 
