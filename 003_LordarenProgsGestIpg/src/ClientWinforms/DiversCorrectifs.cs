@@ -135,7 +135,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 
 
 				// 1) Vérifier si une Reconduction depuis l'édition d'une liste de prelevement
-				var reconMin = EditHistoViewElevageCollection.Load(cheptel);
+				var editionsCheptel = EditHistoViewElevageCollection.Load(cheptel);
 
 				// A renewal letter counts as sent with the list when its timestamp is within one
 				// minute either side, inclusive. For example, a list at 10:00:30 matches a 20203
@@ -144,7 +144,7 @@ namespace Lordaren.Progs.GestIpg.ClientWinforms
 				var dtMax = cur.DateHeureEdition.AddMinutes(+1);
 
 			var recon =
-				reconMin.Where(ed =>
+				editionsCheptel.Where(ed =>
 					ed.CodeModele == (int)IdPublipostage.CourrierResignatureAdhesionCpbQuarelia2009 &&
 					ed.DateHeureEdition <= dtMax &&
 					ed.DateHeureEdition >= dtMin
