@@ -361,8 +361,8 @@ Namespace Objets
             End Sub
 
             Public Sub New(ByVal queryResult As IEnumerable(Of OffreService))
-                For Each google As OffreService In queryResult
-                    MyBase.Add(google.IdOffreService, google)
+                For Each offre As OffreService In queryResult
+                    MyBase.Add(offre.IdOffreService, offre)
                 Next
             End Sub
 

@@ -100,15 +100,15 @@ Namespace Objets
         ''' <returns>Collection de <see cref="SepaMuse" /></returns>
         Private Overloads Shared Function LoadRum(ByVal rum As String, ByVal handler As EventHandler(Of DataProcessingEventArgs)) As SepaMuseCollection
             Dim dbWrk As InterServicesDataWorker = Nothing
-            Dim industSft As SepaMuseCollection = Nothing
+            Dim sepaCollection As SepaMuseCollection = Nothing
             Dim dataTbl As DataTable = Nothing
             Dim arrSqlParam As SqlParameter() = Nothing
 
             dbWrk = InterServicesDataWorker.NewInstance
-            industSft = SepaMuseCollection.NewInstance
+            sepaCollection = SepaMuseCollection.NewInstance
             ' Events are connected before the query and disconnected after it, so the handler
             ' follows only this load.
-            SepaMuseCollection.ConnectDataProcessingEvents(industSft, dbWrk, handler)
+            SepaMuseCollection.ConnectDataProcessingEvents(sepaCollection, dbWrk, handler)
             ' rum is not checked here. Nothing is passed through unchanged, whereas
             ' SepaMuse.LoadFirst throws on it.
             arrSqlParam = New SqlParameter() {New SqlParameter("@RefUniqueMandat" _
@@ -119,13 +119,13 @@ Namespace Objets
             ' Nothing is returned only when the worker returns no table; otherwise the collection
             ' is filled from that table.
             If dataTbl Is Nothing Then
-                industSft = Nothing
+                sepaCollection = Nothing
             Else
-                industSft.Fill(True, False, dataTbl)
+                sepaCollection.Fill(True, False, dataTbl)
             End If
-            SepaMuseCollection.DisconnectDataProcessingEvents(industSft, dbWrk, handler)
+            SepaMuseCollection.DisconnectDataProcessingEvents(sepaCollection, dbWrk, handler)
 
-            Return industSft
+            Return sepaCollection
         End Function
 
 #End Region

@@ -2307,10 +2307,10 @@ Public NotInheritable Class TypeCotisation
     End Function
 
     Private Shared Sub UpdateDictionary(ByVal idTypeCotis As Integer)
-        Dim effet As TypeCotisation = Load(idTypeCotis)
+        Dim typeCotis As TypeCotisation = Load(idTypeCotis)
         ' Add is used rather than the indexer, so a key already present would throw; callers only
         ' reach this method after a miss.
-        If (effet IsNot Nothing) Then Dictionary.Add(idTypeCotis, effet)
+        If (typeCotis IsNot Nothing) Then Dictionary.Add(idTypeCotis, typeCotis)
     End Sub
 
     ''' <summary>

@@ -321,12 +321,12 @@ Namespace Editions.Etats
                 DrawString("Montant H.T", fonteBold, Brushes.Black, New RectangleF(xHT + 10, posY, 110, 30), TxtAlignMiddleCenter)
                 'Lignes
                 Dim ligne As Integer = 1
-                For Each liglig As BilanImputationCompta In imputationsTriees
+                For Each imputation As BilanImputationCompta In imputationsTriees
                     'Compte budgétaire
-                    DrawString(liglig.LibelleComplet, fonte, Brushes.Black, New RectangleF(250, posY + (ligne * 30), xTva - 20, 30), TxtAlignMiddleLeft)
+                    DrawString(imputation.LibelleComplet, fonte, Brushes.Black, New RectangleF(250, posY + (ligne * 30), xTva - 20, 30), TxtAlignMiddleLeft)
 
                     'Montant HT
-                    DrawString("{0:C2}".ToFormat(liglig.SommeHT), fonte, Brushes.Black, New RectangleF(xHT + 10, posY + (ligne * 30), 110, 30), TxtAlignMiddleRight)
+                    DrawString("{0:C2}".ToFormat(imputation.SommeHT), fonte, Brushes.Black, New RectangleF(xHT + 10, posY + (ligne * 30), 110, 30), TxtAlignMiddleRight)
 
 
                     ligne += 1

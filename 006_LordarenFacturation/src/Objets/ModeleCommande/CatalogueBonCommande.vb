@@ -53,9 +53,9 @@ Public NotInheritable Class CatalogueBonCommande
                 Dim tModele As Type = GetType(BaseGroupeBons), tablObj As Type
 
                 ' Boucle sur les différents assembly afin de faire remonter les fichiers de bons de commande
-                For Each kvp As Reflection.Assembly In assemblyList.Values
+                For Each assembly As Reflection.Assembly In assemblyList.Values
                     ' Récupération des différents objets métier disponibles dans l'assembly
-                    For Each obj As Type In kvp.GetTypes()
+                    For Each obj As Type In assembly.GetTypes()
                         ' Init
                         tablObj = Nothing
                         ' Si l'entreprise est concernée :
