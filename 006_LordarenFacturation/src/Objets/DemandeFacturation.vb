@@ -1055,7 +1055,7 @@ Namespace Objets
 
 		Public Property CodeOrganisme() As String
 			Get
-				Return CType(MyBase.CodeOrganisme, String)
+				Return MyBase.CodeOrganisme
 			End Get
 			Set(ByVal value As String)
 				MyBase.CodeOrganisme = value

@@ -1374,7 +1374,7 @@ Namespace Objets
 
     Public Overloads Shared Function Load(ByVal dtActif As Date, ByVal cdOrganisme As String, ByVal cdCategorie As String, ByVal cdReference As String) As TarifArticle
 
-      Dim db As InterServicesDataWorker = CType(InterServicesDataWorker.NewInstance(), InterServicesDataWorker)
+      Dim db As InterServicesDataWorker = InterServicesDataWorker.NewInstance()
       ' The time part of dtActif is dropped, so any time on the same day finds the same tarif.
       ' Returns Nothing when no tarif is active for that day.
       Dim dRow As DataRow = db.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_TARIF_ARTICLE_ActifCategorieReferenceOrganisme", _

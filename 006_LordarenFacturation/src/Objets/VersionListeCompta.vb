@@ -207,13 +207,9 @@ Namespace Objets
             End Get
         End Property
 
-        ''' <summary>
-        ''' DirectCast throws InvalidCastException if the base holds an organisation of another
-        ''' type.
-        ''' </summary>
         Public Overloads Property Organisme As Lordaren.InterServices.Objets.Organisme
             Get
-                Return DirectCast(MyBase.Organisme, Lordaren.InterServices.Objets.Organisme)
+                Return MyBase.Organisme
             End Get
             Set(value As Lordaren.InterServices.Objets.Organisme)
                 MyBase.Organisme = value

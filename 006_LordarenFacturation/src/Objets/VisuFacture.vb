@@ -55,33 +55,33 @@ Namespace Objets
                 ' InternalDeserializeOwnedData reads them back in exactly the same order and with
                 ' matching reader methods. A field added, removed or moved here must change at the
                 ' same position there, or every later field is read wrong.
-                .WriteOptimized(CType(_DtCreation, DateTime))
-                .WriteOptimized(CType(_DtValeur, DateTime))
-                .WriteOptimized(CType(_CdCommande, Int32))
-                .WriteOptimized(CType(_CdComplementCotisation, Int32))
+                .WriteOptimized(_DtCreation)
+                .WriteOptimized(_DtValeur)
+                .WriteOptimized(_CdCommande)
+                .WriteOptimized(_CdComplementCotisation)
                 .WriteObject(_NumeroTiers)
-                .WriteOptimized(CType(_TypeFacture, String))
-                .WriteOptimized(CType(_NumOrdre, Int16))
+                .WriteOptimized(_TypeFacture)
+                .WriteOptimized(_NumOrdre)
                 .WriteObject(_Annee)
-                .WriteOptimized(CType(_CdPrestation, Int32))
-                .WriteOptimized(CType(_Statut, String))
-                .WriteOptimized(CType(_TotalTtc, Decimal))
-                .WriteOptimized(CType(_TotalPaye, Decimal))
-                .WriteOptimized(CType(_ResteAPayer, Decimal))
-                .WriteOptimized(CType(_CdDemandeFact, Int32))
-                .WriteOptimized(CType(_DtMiseEnFact, DateTime))
-                .WriteOptimized(CType(_DtLimitePaiement, DateTime))
+                .WriteOptimized(_CdPrestation)
+                .WriteOptimized(_Statut)
+                .WriteOptimized(_TotalTtc)
+                .WriteOptimized(_TotalPaye)
+                .WriteOptimized(_ResteAPayer)
+                .WriteOptimized(_CdDemandeFact)
+                .WriteOptimized(_DtMiseEnFact)
+                .WriteOptimized(_DtLimitePaiement)
                 ' The Write/ReadBoolean pairs are kept apart from the optimized writers. Using the
                 ' wrong pair shifts every field read after it.
-                .Write(CType(_Annule, Boolean))
-                .WriteOptimized(CType(_AnneeMoisCL, String))
-                .WriteOptimized(CType(_NumTitre, Int32))
-                .WriteOptimized(CType(_DtTitre, DateTime))
+                .Write(_Annule)
+                .WriteOptimized(_AnneeMoisCL)
+                .WriteOptimized(_NumTitre)
+                .WriteOptimized(_DtTitre)
                 .WriteObject(_StatutFact)
                 ' The loaded flag travels with the linked orders. A copy whose orders were already
                 ' loaded keeps them without querying again, and a copy with the flag False loads
                 ' them on first access.
-                .Write(CType(_Loaded_CommandesBellemex, Boolean))
+                .Write(_Loaded_CommandesBellemex)
                 .WriteObject(_CommandesBellemex)
             End With
         End Sub
@@ -665,7 +665,7 @@ Namespace Objets
 #Region "Partie shared"
 
         Protected Overloads Shared Function ReadData(idFacture As Integer) As System.Data.DataRow
-            Return CType(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance, Lordaren.InterServices.Data.InterServicesDataWorker).GetDataRow(System.Data.CommandType.StoredProcedure, "dbo.sp_get_V_FAC_VISU_FACTURE", _
+            Return Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(System.Data.CommandType.StoredProcedure, "dbo.sp_get_V_FAC_VISU_FACTURE", _
                                          New SqlParameter("@IdFacture", idFacture))
         End Function
 
@@ -689,7 +689,7 @@ Namespace Objets
             If numFact < 0 Then
                 Return Nothing
             Else
-                Dim dRow As DataRow = CType(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance, Lordaren.InterServices.Data.InterServicesDataWorker).GetDataRow(System.Data.CommandType.StoredProcedure, "dbo.sp_get_V_FAC_VISU_FACTURE_NumAnneeOrganisme", _
+                Dim dRow As DataRow = Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(System.Data.CommandType.StoredProcedure, "dbo.sp_get_V_FAC_VISU_FACTURE_NumAnneeOrganisme", _
                                          New SqlParameter("@NumOrdre", numFact), _
                                          New SqlParameter("@Annee", cdAnnee), _
                                          New SqlParameter("@CdOrganisme", orga.IdOrganisme))

@@ -21,7 +21,7 @@ Namespace UI
                 Throw New ArgumentNullException("currentBordAtm")
             End If
             ' The field stores the result of Copy() rather than the instance passed in.
-            _CurrentBordereauAtm = CType(currentBordAtm.Copy(), Lordaren.Facturation.Objets.BordereauAtm)
+            _CurrentBordereauAtm = currentBordAtm.Copy()
             _Action = action
         End Sub
 
