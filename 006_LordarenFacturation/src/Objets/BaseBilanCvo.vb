@@ -629,7 +629,7 @@ Namespace Objets
                     New SqlParameter("@" & espece & "NbPieces", SqlDbType.Int) With {.Value = montant.NombrePieces}}
         End Function
 
-        ' Implémentation de la IsDirty pour contrer le problème du Github #40
+        ' Implémentation de la IsDirty :
         ' Si la saisie générant le Cvo est en erreur (Assujetie + Année 2014 + pas de date),
         ' et qu'un Cvo HT existe ==> IsDirty doit remonter qu'il faut sauvegarder le Bilan pour 
         ' 1. déclencher les event de vidage de l'erreur GC 

@@ -550,7 +550,7 @@ Partial Public Class Facture
 
         ' Créateur de la facture
         Dim type As InterServices.Objets.TypeTiersEnum = CType(CInt(dRow("TypeTiers")), Global.Lordaren.InterServices.Objets.TypeTiersEnum)
-        ' #4632 : incident survenu sur la 45521, probablement un ancien enregistrement issu d'anciennes versions de Pringles ??
+        ' Incident survenu sur la 45521, probablement un ancien enregistrement issu d'anciennes versions de Pringles ??
         If type = Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel And Not dRow.IsNull("NumDetenteur") Then
             ' The holder number is attached only when the row is of holder type and NumDetenteur
             ' is not NULL, and it is trimmed. Other holder rows load without it, and OnValidating
@@ -717,7 +717,7 @@ Partial Public Class Facture
 
         ' Enregistrement du bilanCVO (s'il est chargé en mémoire et modifié)
         If BilanCvo IsNot Nothing Then
-            ' #4201 : on ne supprime que si le détenteur est passé à "non issu de la création"
+            ' On ne supprime que si le détenteur est passé à "non issu de la création"
             If Not BilanCvo.HasCvo AndAlso Not BilanCvo.Delete Then
                 ' A bilan that no longer has CVO is marked for deletion first. The save that
                 ' follows then runs in both cases, removing the row or writing the new totals.

@@ -18,7 +18,7 @@ Namespace Objets
     Implements IFactureEntity
     Implements IElementBordereauAtm
 
-#Region " Étape 10 : LoadRelated Primaires "
+#Region " LoadRelated Primaires "
 
 #Region " Paiements "
 
@@ -251,7 +251,7 @@ Namespace Objets
     End Sub
 #End Region
 
-#End Region ' Étape 10 : LoadRelated Primaires
+#End Region ' LoadRelated Primaires
 
 #Region " Éditions "
 
