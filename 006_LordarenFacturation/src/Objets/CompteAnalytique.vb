@@ -386,8 +386,7 @@ Namespace Objets
             Get
                 ' Only the code is held on the entity. Each read looks the object up again through
                 ' Comptabilite.GetComptabilite.
-                Dim compt = Lordaren.InterServices.Objets.Comptabilite.GetComptabilite(_CdComptabilite)
-                Return compt
+                Return Lordaren.InterServices.Objets.Comptabilite.GetComptabilite(_CdComptabilite)
             End Get
             Set(value As Comptabilite)
                 ' Assigning Nothing stores an empty string, not Nothing.

@@ -527,8 +527,7 @@ Namespace Objets
         ' Empty when the label is empty or the amount is zero, so a zero-priced tarif shows no
         ' label. Example: label " Forfait " and 12.5 give "Forfait [ 12.50 ]", with the amount in
         ' the current culture's currency format.
-        Dim _return As String = If(String.IsNullOrEmpty(_Libelle) Or _MontantUnitHT = 0.0D, String.Empty, ("{1} [ {0:C2} ]".ToFormat(_MontantUnitHT, _Libelle.Trim)))
-        Return _return
+        Return If(String.IsNullOrEmpty(_Libelle) Or _MontantUnitHT = 0.0D, String.Empty, ("{1} [ {0:C2} ]".ToFormat(_MontantUnitHT, _Libelle.Trim)))
       End Get
     End Property
 
@@ -543,8 +542,7 @@ Namespace Objets
         ' Same rule as LibellePrixHT, with the category/reference code in front. Example:
         ' "AB___123 : Forfait [ 12.50 ]", with the amount in the current culture's currency
         ' format.
-        Dim _return As String = If(String.IsNullOrEmpty(_Libelle) Or _MontantUnitHT = 0.0D Or String.IsNullOrEmpty(Me.CodeCatRefComplet), String.Empty, ("{2} : {1} [ {0:C2} ]".ToFormat(_MontantUnitHT, _Libelle.Trim, CodeCatRefComplet)))
-        Return _return
+        Return If(String.IsNullOrEmpty(_Libelle) Or _MontantUnitHT = 0.0D Or String.IsNullOrEmpty(Me.CodeCatRefComplet), String.Empty, ("{2} : {1} [ {0:C2} ]".ToFormat(_MontantUnitHT, _Libelle.Trim, CodeCatRefComplet)))
       End Get
     End Property
 
