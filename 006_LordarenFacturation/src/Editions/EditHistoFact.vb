@@ -450,7 +450,7 @@ Namespace Editions
 #Region "Chargement"
 
         Private Shared Function ReadData(ByVal idEditHisto As Integer) As DataRow
-            Dim worker As SqlServerWorker = CType(InterServicesDataWorker.NewInstance, SqlServerWorker)
+            Dim worker As SqlServerWorker = InterServicesDataWorker.NewInstance
             Return worker.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_EDI_HISTO_Id", New SqlParameter("@IdEditHisto", idEditHisto))
         End Function
 

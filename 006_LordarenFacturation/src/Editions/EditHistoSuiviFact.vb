@@ -134,7 +134,7 @@ Namespace Editions
       ''' result is 0. CByte throws OverflowException for any value above 255.
       ''' </summary>
       Protected Overrides Function LoadRangMaximum() As Byte
-         Dim o As Object = CType(InterServicesDataWorker.NewInstance(), SqlServerWorker).ExecuteScalar(CommandType.StoredProcedure, _
+         Dim o As Object = InterServicesDataWorker.NewInstance().ExecuteScalar(CommandType.StoredProcedure, _
                                                                                           "dbo.sp_getmax_FAC_EDI_HISTO_SUIVI", _
                                                                                           New SqlParameter("@CdEditHisto", Me.CodeEditHisto))
          Return CByte(If(o Is Nothing OrElse o Is DBNull.Value, _
@@ -147,7 +147,7 @@ Namespace Editions
 #Region " Chargement des données "
 
       Private Shared Function ReadData(ByVal cdEditHisto As Integer, ByVal rang As Byte) As DataRow
-         Return CType(InterServicesDataWorker.NewInstance(), SqlServerWorker).GetDataRow(CommandType.StoredProcedure, _
+         Return InterServicesDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, _
                                                                                                  "dbo.sp_get_FAC_EDI_HISTO_SUIVI", _
                                                                                                  New SqlParameter("@CdEditHisto", cdEditHisto), _
                                                                                                  New SqlParameter("@Rang", rang))

@@ -327,7 +327,7 @@ Namespace Editions
       ''' The view is keyed by history id and rank. When no row matches, the result is Nothing.
       ''' </summary>
       Private Shared Function ReadData(ByVal idEditHisto As Integer, ByVal rang As Byte) As DataRow
-         Return CType(InterServicesDataWorker.NewInstance(), SqlServerWorker).GetDataRow(CommandType.StoredProcedure, _
+         Return InterServicesDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, _
                                                                                                  "dbo.sp_get_V_FAC_EDI_HISTO", _
                                                                                                  New SqlParameter("@IdEditHisto", idEditHisto), _
                                                                                                  New SqlParameter("@Rang", rang))

@@ -1564,7 +1564,7 @@ Namespace Objets
         ''' key does not exist is up to the worker.
         ''' </summary>
         Protected Friend Shared Function ReadDataFromId(ByVal idBilanCvo As Integer) As DataRow
-            Return CType(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance, SqlServerWorker).GetDataRow(CommandType.StoredProcedure, _
+            Return Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, _
                                                                                                "dbo.sp_get_FAC_BILAN_CVO", _
                                                                                                New SqlParameter("@IdBilanCvo", idBilanCvo))
         End Function

@@ -309,7 +309,7 @@ Namespace Objets
 
         Private Shared Function ReadData(ByVal idCategorie As String, _
                                          ByVal codeOrganisme As String) As DataRow
-            Return CType(InterServicesDataWorker.NewInstance(), GallaTor.Data.SqlServer.SqlServerWorker).GetDataRow(CommandType.StoredProcedure, _
+            Return InterServicesDataWorker.NewInstance().GetDataRow(CommandType.StoredProcedure, _
                                                                                                                      "dbo.sp_get_FAC_CATEGORIE_ARTICLE", _
                                                                                                                      New SqlParameter("@IdCategorie", idCategorie), _
                                                                                                                      New SqlParameter("@CdOrganisme", codeOrganisme))
@@ -332,7 +332,7 @@ Namespace Objets
             If cat Is Nothing Then Throw New ArgumentNullException("cat")
 
             Dim nbRef As Integer = _
-                CInt(CType(InterServicesDataWorker.NewInstance(), GallaTor.Data.SqlServer.SqlServerWorker). _
+                CInt(InterServicesDataWorker.NewInstance(). _
                       ExecuteScalar(CommandType.StoredProcedure, _
                                     "dbo.sp_getused_FAC_CATEGORIE_ARTICLE", _
                                     New SqlParameter("@CdOrganisme", orga.IdOrganisme), _
@@ -350,7 +350,7 @@ Namespace Objets
             If cat Is Nothing Then Throw New ArgumentNullException("cat")
 
             Dim nbCat As Integer = _
-                CInt(CType(InterServicesDataWorker.NewInstance(), GallaTor.Data.SqlServer.SqlServerWorker). _
+                CInt(InterServicesDataWorker.NewInstance(). _
                       ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getexists_FAC_CATEGORIE_ARTICLE", _
                                     New SqlParameter("@CdOrganisme", orga.IdOrganisme), _
                                     New SqlParameter("@IdCategorie", cat.IdCategorie)))

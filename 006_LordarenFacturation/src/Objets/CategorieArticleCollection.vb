@@ -86,7 +86,7 @@ Namespace Objets
 
             ConnectDataProcessingEvents(col, w, handler)
             Dim dt As DataTable = _
-                CType(w, GallaTor.Data.SqlServer.SqlServerWorker) _
+                w _
                     .GetDataTable(handler, _
                                   CommandType.StoredProcedure, "dbo.sp_getcol_FAC_CATEGORIE_ARTICLE_All")
 
@@ -112,7 +112,7 @@ Namespace Objets
 
             ConnectDataProcessingEvents(col, w, handler)
             Dim dt As DataTable = _
-                CType(w, GallaTor.Data.SqlServer.SqlServerWorker) _
+                w _
                     .GetDataTable(handler, _
                                   CommandType.StoredProcedure, "dbo.sp_getcol_FAC_CATEGORIE_ARTICLE_Organisme", _
                                                                New SqlParameter("@CdOrganisme", orga.IdOrganisme))

@@ -462,7 +462,7 @@ Namespace Objets
             If (cat Is Nothing) Then
                 Throw New ArgumentNullException("cat")
             End If
-            Dim EstCoTriUsed As Integer = CInt(CType(InterServicesDataWorker.NewInstance, SqlServerWorker).ExecuteScalar(CommandType.StoredProcedure, _
+            Dim EstCoTriUsed As Integer = CInt(InterServicesDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure, _
                                                                                                                         "dbo.sp_getUsed_REF_CATEGORIE_ATM_VOLAILLE", _
                                                                                                                         New SqlParameter("@IDCategorieAtmVolaille", cat.IdCategorieAtmVolaille)))
             ' Any count above zero counts as "used". The count only decides whether the category
@@ -491,7 +491,7 @@ Namespace Objets
             DtFinValiditeParam.Value = SqlServerWorker.FillParameter(cat.DateFinValidite)
             TypeVolaillepPram.Value = SqlServerWorker.FillParameter(cat.CodeTypeVolaille)
 
-            Dim nbChevauchements As Integer = CInt(CType(sqlWorker, SqlServerWorker).ExecuteScalar(CommandType.StoredProcedure, _
+            Dim nbChevauchements As Integer = CInt(sqlWorker.ExecuteScalar(CommandType.StoredProcedure, _
                                                                                  "dbo.sp_getchevauchement_REF_CATEGORIE_ATM_VOLAILLE", _
                                                                                  idCategorieAtmVolaillepPram, _
                                                                                  TypeVolaillepPram, _

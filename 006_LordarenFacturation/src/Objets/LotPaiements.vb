@@ -584,7 +584,7 @@ Namespace Objets
 #End Region
 
         Private Shared Function ReadData(ByVal idLotPaiement As Integer) As DataRow
-            Return CType(InterServices.Data.InterServicesDataWorker.NewInstance, SqlServerWorker).GetDataRow(CommandType.StoredProcedure, _
+            Return InterServices.Data.InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, _
                                                                                                                 "dbo.sp_get_FAC_LOTPAIEMENTS", _
                                                                                                                 New Microsoft.Data.SqlClient.SqlParameter("@IdLotPaiements", idLotPaiement))
         End Function

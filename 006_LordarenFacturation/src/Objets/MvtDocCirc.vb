@@ -244,7 +244,7 @@ Namespace Objets
         End Function
 
         Private Shared Function ReadData(ByVal idMvtDocCirc As Integer) As DataRow
-            Dim dRow As DataRow = DirectCast(InterServicesDataWorker.NewInstance(), SqlServerWorker) _
+            Dim dRow As DataRow = InterServicesDataWorker.NewInstance() _
                                      .GetDataRow(CommandType.StoredProcedure,
                                                  "dbo.sp_get_MVT_DOC_CIRC",
                                                  New Microsoft.Data.SqlClient.SqlParameter("@IdMvtDocCirc", idMvtDocCirc))

@@ -66,7 +66,7 @@ Namespace Objets
             Dim knownCol As MvtDocCircCollection = NewInstance()
             ConnectDataProcessingEvents(knownCol, dbWorker, handler)
 
-            Dim dTable As DataTable = DirectCast(dbWorker, SqlServerWorker).GetDataTable(handler, CommandType.StoredProcedure,
+            Dim dTable As DataTable = dbWorker.GetDataTable(handler, CommandType.StoredProcedure,
                                                                                          "dbo.sp_getcol_MVT_DOC_CIRC")
 
             If dTable Is Nothing Then

@@ -311,7 +311,7 @@ Namespace Objets
         ''' Load treats a Nothing result as "offer not found".
         ''' </summary>
         Private Shared Function ReadData(ByVal idOffreService As Integer) As DataRow
-            Dim dRow As DataRow = CType(InterServicesDataWorker.NewInstance, SqlServerWorker) _
+            Dim dRow As DataRow = InterServicesDataWorker.NewInstance _
                                     .GetDataRow(CommandType.StoredProcedure, _
                                                  "dbo.sp_get_FAC_OFFRE_SERVICE", _
                                                  New Microsoft.Data.SqlClient.SqlParameter("@IdOffreService", (idOffreService)))
@@ -322,7 +322,7 @@ Namespace Objets
         Public Shared Function IsUsed(ByVal os As OffreService) As Boolean
             If os Is Nothing Then Throw New ArgumentNullException("os")
             Dim cmd As Integer
-            cmd = CType(CType(InterServicesDataWorker.NewInstance(), SqlServerWorker) _
+            cmd = CType(InterServicesDataWorker.NewInstance() _
                                     .ExecuteScalar(CommandType.StoredProcedure, _
                                                  "dbo.sp_getused_FAC_OFFRE_SERVICE", _
                                                  New Microsoft.Data.SqlClient.SqlParameter("@CdOffreService", os.IdOffreService)), _

@@ -94,7 +94,7 @@ Namespace Objets
             Dim knownCol As OffreServiceCollection = NewInstance()
             ConnectDataProcessingEvents(knownCol, dbWorker, handler)
 
-            Dim dTable As DataTable = DirectCast(dbWorker, SqlServerWorker).GetDataTable(handler, CommandType.StoredProcedure, _
+            Dim dTable As DataTable = dbWorker.GetDataTable(handler, CommandType.StoredProcedure, _
                                                                                          "dbo.sp_getcol_FAC_OFFRE_SERVICE_All")
             If dTable Is Nothing Then
                 knownCol = Nothing
@@ -125,7 +125,7 @@ Namespace Objets
             Dim knownCol As OffreServiceCollection = NewInstance()
             ConnectDataProcessingEvents(knownCol, dbWorker, handler)
 
-            Dim dTable As DataTable = DirectCast(dbWorker, SqlServerWorker).GetDataTable(handler, CommandType.StoredProcedure, _
+            Dim dTable As DataTable = dbWorker.GetDataTable(handler, CommandType.StoredProcedure, _
                                                                                          "dbo.sp_getcol_FAC_OFFRE_SERVICE_Organisme", _
                                                                                          New Microsoft.Data.SqlClient.SqlParameter("@CdOrganisme", cdOrga))
 

@@ -525,8 +525,7 @@ Namespace Objets
 
 #Region "Shared"
         Private Shared Function ReadData(ByVal idPrest As Integer) As DataRow
-            ' CType throws InvalidCastException if the worker is not a SqlServerWorker.
-            Dim sql As SqlServer.SqlServerWorker = CType(InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServer.SqlServerWorker)
+            Dim sql As SqlServer.SqlServerWorker = InterServices.Data.InterServicesDataWorker.NewInstance()
             Return sql.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_PRESTATIONS_Id", New SqlParameter("@IdPrestation", idPrest))
         End Function
 
@@ -540,7 +539,7 @@ Namespace Objets
 
         Private Shared Function Load(ByVal orga As Organisme, ByVal codePrestation As String) As Prestation
             If orga Is Nothing Then Throw New ArgumentNullException("orga")
-            Dim sql As SqlServer.SqlServerWorker = CType(InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServer.SqlServerWorker)
+            Dim sql As SqlServer.SqlServerWorker = InterServices.Data.InterServicesDataWorker.NewInstance()
             Dim dr As DataRow = sql.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_PRESTATIONS_Code", New SqlParameter("@CdOrganisme", orga.IdOrganisme), New SqlParameter("@CodePrestation", codePrestation))
             If dr IsNot Nothing Then
                 Return New Prestation(dr, 1)
@@ -552,14 +551,14 @@ Namespace Objets
             If prest Is Nothing Then Throw New ArgumentNullException("prest")
             ' The prestation counts as used when the procedure returns a count above zero. A
             ' Nothing result converts to 0 and counts as unused.
-            Return CInt(DirectCast(InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServer.SqlServerWorker).ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getused_FAC_PRESTATIONS", New SqlParameter("@CdPrestation", prest.IdPrestation))) > 0
+            Return CInt(InterServices.Data.InterServicesDataWorker.NewInstance().ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getused_FAC_PRESTATIONS", New SqlParameter("@CdPrestation", prest.IdPrestation))) > 0
         End Function
 
         Public Shared Function IdExists(ByVal orga As Organisme, ByVal codePrestation As String) As Boolean
             If orga Is Nothing Then Throw New ArgumentNullException("orga")
             ' The code string is passed in a parameter named @CdPrestation, which IsUsed fills
             ' with the integer id.
-            Return CInt(DirectCast(InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServer.SqlServerWorker).ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getexists_FAC_PRESTATIONS", New SqlParameter("@CdOrganisme", orga.IdOrganisme), New SqlParameter("@CdPrestation", codePrestation))) > 0
+            Return CInt(InterServices.Data.InterServicesDataWorker.NewInstance().ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getexists_FAC_PRESTATIONS", New SqlParameter("@CdOrganisme", orga.IdOrganisme), New SqlParameter("@CdPrestation", codePrestation))) > 0
         End Function
 
         Public Shared Function EstIncoherent(ByVal prest As Prestation) As Boolean
@@ -571,7 +570,7 @@ Namespace Objets
             p.Value = SqlServer.SqlServerWorker.FillParameter(prest.IdPrestation)
             dDeb.Value = SqlServer.SqlServerWorker.FillParameter(prest.DateDebutValidite)
             dFin.Value = SqlServer.SqlServerWorker.FillParameter(prest.DateFinValidite)
-            Return CInt(DirectCast(sql, SqlServer.SqlServerWorker).ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getIncoherent_FAC_PRESTATION", p, dDeb, dFin)) > 0
+            Return CInt(sql.ExecuteScalar(CommandType.StoredProcedure, "dbo.sp_getIncoherent_FAC_PRESTATION", p, dDeb, dFin)) > 0
         End Function
 
 #Region "Gestion du cache : les prestations sont invariables"

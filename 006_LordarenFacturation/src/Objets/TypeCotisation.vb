@@ -2175,7 +2175,7 @@ Public NotInheritable Class TypeCotisation
     ''' Reads one row by id through the stored procedure. Load treats a Nothing result as not found.
     ''' </summary>
     Private Shared Function ReadData(ByVal idTypeCotis As Integer) As DataRow
-        Dim dbw As SqlServerWorker = DirectCast(InterServicesDataWorker.NewInstance(), SqlServerWorker)
+        Dim dbw As SqlServerWorker = InterServicesDataWorker.NewInstance()
 
         Dim dr As DataRow = dbw.GetDataRow(CommandType.StoredProcedure, _
                                            "dbo.sp_get_FAC_TYPE_COTISATION_Id", _
@@ -2215,7 +2215,7 @@ Public NotInheritable Class TypeCotisation
             Case Else : param_dept = "%"
         End Select
 
-        Dim dbw As SqlServerWorker = DirectCast(InterServicesDataWorker.NewInstance(), SqlServerWorker)
+        Dim dbw As SqlServerWorker = InterServicesDataWorker.NewInstance()
         Dim dr As DataRow = dbw.GetDataRow(CommandType.StoredProcedure, _
                                             "dbo.sp_get_FAC_TYPE_COTISATION", _
                                            New SqlParameter("@CdCampagne", an.Notation2Chiffres), _
@@ -2235,7 +2235,7 @@ Public NotInheritable Class TypeCotisation
     Public Shared Function IsUsed(ByVal typeCotis As TypeCotisation) As Boolean
         If (typeCotis Is Nothing) Then Throw New ArgumentNullException("typeCotis")
 
-        Dim dbw As SqlServerWorker = DirectCast(InterServicesDataWorker.NewInstance(), SqlServerWorker)
+        Dim dbw As SqlServerWorker = InterServicesDataWorker.NewInstance()
         Dim res As Integer = CInt(dbw.ExecuteScalar(CommandType.StoredProcedure, _
                                                     "dbo.sp_getused_FAC_TYPE_COTISATION", _
                                                     New SqlParameter("@CdTypeCotisation", typeCotis.IdTypeCotisation)))

@@ -584,8 +584,7 @@ Public NotInheritable Class TypeCotisationArticle
 #Region " MÉTHODES DE CHARGEMENT "
 
 	Private Shared Function ReadData(ByVal idTypeCotisArticle As Integer) As System.Data.DataRow
-		' CType throws InvalidCastException if the data worker is not a SqlServerWorker.
-		Return CType(InterServicesDataWorker.NewInstance, SqlServerWorker).GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_TYPE_COTIS_ARTICLES", _
+		Return InterServicesDataWorker.NewInstance.GetDataRow(CommandType.StoredProcedure, "dbo.sp_get_FAC_TYPE_COTIS_ARTICLES", _
 			New SqlParameter("@IdTypeCotisationArticle", idTypeCotisArticle))
 	End Function
 

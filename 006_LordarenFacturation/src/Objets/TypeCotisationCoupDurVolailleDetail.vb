@@ -280,7 +280,7 @@ Namespace Objets
 #Region "Méthodes de classe spécifiques aux entités documents"
 
         Private Shared Function ReadData(idTypeCotisationDetailCoupDurVolaille As Integer) As DataRow
-            Return DirectCast(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance(), GallaTor.Data.SqlServer.SqlServerWorker).GetDataRow(
+            Return Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance().GetDataRow(
                 CommandType.StoredProcedure,
                 "dbo.sp_get_FAC_TYPE_COTISATION_DETAIL_CDVOL",
                 New Microsoft.Data.SqlClient.SqlParameter("@IdTypeCotisationDetailCoupDurVolaille", idTypeCotisationDetailCoupDurVolaille))

@@ -100,7 +100,7 @@ Namespace Objets
             ' The event connection brackets the query: it is made before GetDataTable and undone
             ' after the fill.
             ConnectDataProcessingEvents(list, worker, handler)
-            Dim dTable As DataTable = DirectCast(worker, GallaTor.Data.SqlServer.SqlServerWorker).GetDataTable(
+            Dim dTable As DataTable = worker.GetDataTable(
                                             handler,
                                             CommandType.StoredProcedure,
                                             "dbo.sp_getcol_FAC_TYPE_COTISATION_DETAIL_CDVOL",

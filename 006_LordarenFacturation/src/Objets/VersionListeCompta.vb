@@ -327,7 +327,7 @@ Namespace Objets
         End Sub
 
         Private Shared Function ReadData(idVersion As Integer) As DataRow
-            Return DirectCast(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServerWorker).GetDataRow(
+            Return Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance().GetDataRow(
                 CommandType.StoredProcedure,
                 "dbo.sp_get_FAC_VERSION_LISTE_COMPTA",
                 New Microsoft.Data.SqlClient.SqlParameter("@IdVersion", idVersion))
@@ -347,7 +347,7 @@ Namespace Objets
                 Throw New ArgumentNullException("typeCotis")
             End If
             ' Returns Nothing when the type has no version with that number.
-            Dim dRow As DataRow = DirectCast(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServerWorker).GetDataRow(
+            Dim dRow As DataRow = Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance().GetDataRow(
                 CommandType.StoredProcedure,
                 "dbo.sp_get_FAC_VERSION_LISTE_COMPTA_TypeCotisationVersion",
                 New Microsoft.Data.SqlClient.SqlParameter("@CdTypeCotisation", typeCotis.IdTypeCotisation),
@@ -368,7 +368,7 @@ Namespace Objets
             If typeCotis Is Nothing Then
                 Throw New ArgumentNullException("typeCotis")
             End If
-            Dim res As Object = DirectCast(Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance(), SqlServerWorker).ExecuteScalar(
+            Dim res As Object = Lordaren.InterServices.Data.InterServicesDataWorker.NewInstance().ExecuteScalar(
                                                     CommandType.StoredProcedure,
                                                     "dbo.sp_getmax_FAC_VERSION_LISTE_COMPTA",
                                                     New Microsoft.Data.SqlClient.SqlParameter("@CdTypeCotisation", typeCotis.IdTypeCotisation))
