@@ -200,7 +200,7 @@ Namespace Objets
         ''' the parent here, unlike a database load where it is always True.
         ''' </summary>
         Private Sub InitializeCVO(ByVal parent As ITotauxCvo)
-            With CType(parent, ITotauxCvo) 'cast nécessaire pour séparer 2 PropertyGroup de nom similaire.
+            With parent
                 _HasCvo = .HasCvo
                 _Bovin = .CvoBovin
                 _ForfaitBovin = .CvoForfaitBovin
@@ -1380,7 +1380,7 @@ Namespace Objets
             'Verifier que c'est la même Facture, mais pas forcement la même instance
             If _CdExterne <> idParent Or _TypeBilanCvo <> typeParent Then Throw New InvalidOperationException("Le parent modifié n'est pas le même que celui qui compose ce bilan C.V.O")
 
-            With CType(parent, ITotauxCvo)  'permet séparer 2 PG identiques mais qui ont une struct différente.
+            With parent
                 'On passe par des variables de membres à la place direct propriétés.
                 If _HasCvo <> .HasCvo Then
                     OnPropertyChanging("HasCvo")

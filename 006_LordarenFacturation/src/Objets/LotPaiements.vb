@@ -345,7 +345,7 @@ Namespace Objets
                 ' All four conditions are needed, otherwise "N/A". Example: lot 12, accounting
                 ' code "AB", year notation "05" gives "LP012-AB05".
                 If Organisme IsNot Nothing AndAlso Organisme.HasComptabilite AndAlso _Annee IsNot Nothing AndAlso _NumLot Then
-                    Return CStr("LP{0}-{1}{2}").ToFormatInvariant(LibelleNumeroLot, Organisme.CodeComptabilite, _Annee.Notation2Chiffres)
+                    Return "LP{0}-{1}{2}".ToFormatInvariant(LibelleNumeroLot, Organisme.CodeComptabilite, _Annee.Notation2Chiffres)
                 Else
                     Return "N/A"
                 End If
