@@ -244,12 +244,10 @@ Namespace Objets
         End Function
 
         Private Shared Function ReadData(ByVal idMvtDocCirc As Integer) As DataRow
-            Dim dRow As DataRow = InterServicesDataWorker.NewInstance() _
+            Return InterServicesDataWorker.NewInstance() _
                                      .GetDataRow(CommandType.StoredProcedure,
                                                  "dbo.sp_get_MVT_DOC_CIRC",
                                                  New Microsoft.Data.SqlClient.SqlParameter("@IdMvtDocCirc", idMvtDocCirc))
-
-            Return dRow
         End Function
 
         ''' <summary>

@@ -311,12 +311,10 @@ Namespace Objets
         ''' Load treats a Nothing result as "offer not found".
         ''' </summary>
         Private Shared Function ReadData(ByVal idOffreService As Integer) As DataRow
-            Dim dRow As DataRow = InterServicesDataWorker.NewInstance _
+            Return InterServicesDataWorker.NewInstance _
                                     .GetDataRow(CommandType.StoredProcedure, _
                                                  "dbo.sp_get_FAC_OFFRE_SERVICE", _
                                                  New Microsoft.Data.SqlClient.SqlParameter("@IdOffreService", (idOffreService)))
-
-            Return dRow
         End Function
 
         Public Shared Function IsUsed(ByVal os As OffreService) As Boolean

@@ -2177,12 +2177,9 @@ Public NotInheritable Class TypeCotisation
     Private Shared Function ReadData(ByVal idTypeCotis As Integer) As DataRow
         Dim dbw As SqlServerWorker = InterServicesDataWorker.NewInstance()
 
-        Dim dr As DataRow = dbw.GetDataRow(CommandType.StoredProcedure, _
+        Return dbw.GetDataRow(CommandType.StoredProcedure, _
                                            "dbo.sp_get_FAC_TYPE_COTISATION_Id", _
                                            New SqlParameter("@IdTypeCotisation", idTypeCotis))
-
-
-        Return dr
     End Function
 
     Private Shared Function Load(ByVal idTypeCotis As Integer) As TypeCotisation
