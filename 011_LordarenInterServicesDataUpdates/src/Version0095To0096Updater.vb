@@ -33,9 +33,6 @@ Namespace Lordaren.InterServices.Data.Updates
             MAJ_TRANS_DETTE_ATM()
         End Sub
 
-        ''' <summary>
-        ''' SF-JIRA002 : 2025-08-01
-        ''' </summary>
         Private Sub MAJ_TYPE_COTISATION()
             ' Espece is matched with LIKE and the other three parameters with equality. Passing
             ' '%' for @Espece returns every species for that campaign and pair of organisations,

@@ -550,7 +550,7 @@ Partial Public Class Facture
 
         ' Créateur de la facture
         Dim type As InterServices.Objets.TypeTiersEnum = CType(CInt(dRow("TypeTiers")), Global.Lordaren.InterServices.Objets.TypeTiersEnum)
-        ' Incident survenu sur la 45521, probablement un ancien enregistrement issu d'anciennes versions de Pringles ??
+        ' Incident : probablement un ancien enregistrement issu d'anciennes versions de Pringles ??
         If type = Lordaren.InterServices.Objets.TypeTiersEnum.Cheptel And Not dRow.IsNull("NumDetenteur") Then
             ' The holder number is attached only when the row is of holder type and NumDetenteur
             ' is not NULL, and it is trimmed. Other holder rows load without it, and OnValidating

@@ -155,7 +155,7 @@ Namespace Editions.Documents.DalteRio
                 Dim format As String = If(facture.Articles.NombreElementsContainsDecimales, "N2", "N0")
                 For Each article As Article In facture.Articles
                     .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 1, article.NombreElement.ToCustomString(format))
-                    'AT->108514 : Prise en compte des observations du Tarif si existe <- REQ 2024 Forfaitisation de la cotisation GDS 67
+                    'Prise en compte des observations du Tarif si existe <- REQ 2024 Forfaitisation de la cotisation GDS 67
                     If String.IsNullOrEmpty(article.Observations) Then
                         .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 2, article.TarifArticleLibelle)
                     Else
@@ -163,7 +163,7 @@ Namespace Editions.Documents.DalteRio
                         ' label.
                         .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 2, ("{0}" & vbCrLf & "({1})").ToFormatInvariant(article.TarifArticleLibelle, article.Observations))
                     End If
-                    'FIN AT->108514 : Prise en compte des observations du Tarif si existe <- REQ 2024 Forfaitisation de la cotisation GDS 67
+                    'FIN Prise en compte des observations du Tarif si existe <- REQ 2024 Forfaitisation de la cotisation GDS 67
                     .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 3, article.TarifArticleMontantUnitHT.ToCurrencyString(2))
                     .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 4, article.Net.HT.ToCurrencyString(2))
                     .TableauSetValeurCellule("Tableau_Articles", 2 + int_i, 5, article.TarifArticleCodeTva)

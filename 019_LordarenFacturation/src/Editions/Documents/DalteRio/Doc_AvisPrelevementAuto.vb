@@ -14,8 +14,8 @@ Namespace Editions.Documents.DalteRio
     ''' </summary>
     ''' <remarks></remarks>
     ''' <history>
-    ''' AT->103063 : Modif modèle avec erreur de NomEleveur -> pas trouvé. Sur la demande on doit appeler destinataire et non nomeleveur futur amendement à creer <- 14/02/2023
-    ''' AT->100912 : Modification de l'edition des avis de prélèvement suite au passage CL en prestation<- 05/01/2023 TICKET GLPI 2916
+    ''' Modif modèle avec erreur de NomEleveur -> pas trouvé. Sur la demande on doit appeler destinataire et non nomeleveur futur amendement à creer <- 14/02/2023
+    ''' Modification de l'edition des avis de prélèvement suite au passage CL en prestation<- 05/01/2023
     ''' </history>
     Friend NotInheritable Class Doc_AvisPrelevementAuto
         Inherits LordarenWordDocument(Of Facture)
