@@ -77,6 +77,28 @@ Public Class ElevageTests
         Assert.Equal("252", jours.InfoAnnee)
     End Sub
 
+    ' A commune's link to a rendering plant is a row of its own, keyed by the row's id; a Corsican
+    ' INSEE code, with a letter, loads as it is.
+    <Fact>
+    Public Sub CorsicanCommuneLinkToARenderingPlantLoads()
+        Dim table As New System.Data.DataTable()
+        For Each col As String In {"IdCommune", "CodeInsee", "CdEtabEquarissage", "DtDebut", "DtFin"}
+            table.Columns.Add(col, GetType(Object))
+        Next
+        Dim row As System.Data.DataRow = table.NewRow()
+        row("IdCommune") = 12
+        row("CodeInsee") = "2A004"
+        row("CdEtabEquarissage") = "ATEMAX"
+        row("DtDebut") = New Date(2015, 1, 1)
+        row("DtFin") = DBNull.Value
+
+        Dim lien = DirectCast(Activator.CreateInstance(GetType(Lordaren.Elevage.Objets.References.EquarissageCommune), System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, {row, 1}, Nothing),
+                              Lordaren.Elevage.Objets.References.EquarissageCommune)
+
+        Assert.Equal("2A004", lien.CodeInsee)
+        Assert.Equal(12, lien.IdCommune)
+    End Sub
+
     ' The accounting list of a contribution campaign is written to a new workbook, on a sheet named
     ' after the campaign, and saved where the user chose.
     <Fact>

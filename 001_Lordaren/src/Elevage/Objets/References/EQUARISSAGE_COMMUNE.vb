@@ -125,8 +125,7 @@ Namespace Elevage.Objets.References
         ''' </summary>
         Protected Overrides ReadOnly Property ReloadDataRow() As DataRow
             Get
-                ' The original row is read again by IdCommune, the key derived from the INSEE
-                ' code.
+                ' The original row is read again by IdCommune, the row's key.
                 Return ReadData(IdCommune)
             End Get
         End Property
@@ -140,10 +139,9 @@ Namespace Elevage.Objets.References
         Protected Overrides Sub FillEntityFromDataRow(dRow As DataRow, rowPosition As Integer)
             If (dRow Is Nothing) Then Throw New ArgumentNullException("dRow")
 
-            ' The primary key is the numeric value of the INSEE code, so the code must be all
-            ' digits for CInt to succeed, and leading zeros are lost: "01004" gives key 1004.
-            ' IdCommune and IdentiteEntiteMetier both read this key.
-            MyBase.SetObjectDatabasePrimaryKeyValue(CInt(dRow.Item("CodeInsee")))
+            ' The primary key is the row's own IdCommune, not the INSEE code, which may hold a
+            ' letter (Corsica, "2A004"). IdCommune and IdentiteEntiteMetier both read this key.
+            MyBase.SetObjectDatabasePrimaryKeyValue(CInt(dRow.Item("IdCommune")))
             _CodeInsee = dRow("CodeInsee").ToString()
             _CdEtabEquarissage = dRow("CdEtabEquarissage").ToString()
             _DtDebut = CDate(dRow("DtDebut"))
