@@ -76,6 +76,17 @@ Public Class ElevageObjetsTests
         Assert.Equal(New Date(2015, 6, 1), copie.DateDerniereReferenceGenetique)
     End Sub
 
+    ' The count of a product over a period in a department compares the first two characters of the
+    ' herd numbers with the department, so the department goes out as its two-digit number, with
+    ' its leading zero.
+    <Fact>
+    Public Sub ProductCountInADepartmentSendsTheDepartmentNumber()
+        Dim sent As String = SavedCommands.CommandsSent(
+            Sub() LigneCdeOvinCaprinCollection.GetCountProduitPeriode("Pince Fet", New Date(2017, 1, 11), New Date(2019, 12, 31), GallaTor.Objets.References.Departement._05))
+
+        Assert.Contains("@Departement = 05", sent)
+    End Sub
+
     ' The milking-robot protocols (second code R) count as robot whatever their number of passes.
     <Fact>
     Public Sub RobotProtocolsOfSixAndEightPassesAreRobot()

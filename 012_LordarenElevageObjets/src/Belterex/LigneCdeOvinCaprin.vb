@@ -460,13 +460,14 @@ Namespace Belterex
                                           ByVal dtFinRech As Date,
                                           ByVal dept As GallaTor.Objets.References.Departement) As Integer
 
-            ' The department object is passed as the value of @Departement.
+            ' @Departement is char(2) and is compared with the first two characters of the herd
+            ' number, so the department goes out as its two-digit number ("67", "05").
             Dim rslt As Object = BelterexDataWorker.NewInstance.ExecuteScalar(CommandType.StoredProcedure,
                                                                            "belterex.sp_getcount_COMOC_ProduitPeriode",
                                                                            New SqlParameter("@LibPdt", libProduit),
                                                                            New SqlParameter("@DtDeb", dtDebutRech),
                                                                            New SqlParameter("@DtFin", dtFinRech),
-                                                                           New SqlParameter("@Departement", dept))
+                                                                           New SqlParameter("@Departement", dept.ToNumberString()))
 
             ' A Nothing result gives 0; any other value is converted with CInt.
             If (rslt IsNot Nothing) Then
