@@ -187,7 +187,7 @@ Public Class Cotisation
 
   Private _AvecDocCircOC As Boolean
 
-  Private _NombreDocCircOC As Boolean
+  Private _NombreDocCircOC As Integer
 
   ''' <summary>
   ''' CodeTransfertDetteAtm reads as 0 when unset, the same as an explicit 0.
@@ -935,13 +935,13 @@ Public Class Cotisation
   End Property
 
   ''' <summary>
-  ''' Propriété : NombreDocCircOC (Boolean)
+  ''' Propriété : NombreDocCircOC (Int32)
   ''' </summary>
-  Public Property NombreDocCircOC() As Boolean
+  Public Property NombreDocCircOC() As Integer
     Get
       Return _NombreDocCircOC
     End Get
-    Set(ByVal value As Boolean)
+    Set(ByVal value As Integer)
       _NombreDocCircOC = value
     End Set
   End Property
