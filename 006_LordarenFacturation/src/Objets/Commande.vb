@@ -1762,11 +1762,13 @@ Namespace Objets
 				' unsaved change made through the FactureXxx setters is lost when the invoice is
 				' reloaded.
 				If _Facture Is Nothing Then
+					_CdFacture = 0
 					_Annule = False
 					_DtAnnulation = Date.MinValue
 					_MotifAnnulation = String.Empty
 					_UserAnnulation = String.Empty
 				Else
+					_CdFacture = _Facture.IdFacture
 					_Annule = _Facture.Annule
 					_DtAnnulation = _Facture.DateAnnulation
 					_MotifAnnulation = _Facture.MotifAnnulation
