@@ -118,12 +118,14 @@ Namespace Objets
                 ' cancellation.
                 _Facture = If(Me.IdComplementCotisation = 0, Nothing, Facture.Load(Me))
                 If _Facture Is Nothing Then
+                    _CdFacture = 0
                     _FactureAdresse = New Adresse
                     _Annule = Nothing
                     _DtAnnulation = Nothing
                     _MotifAnnulation = String.Empty
                     _UserAnnulation = String.Empty
                 Else
+                    _CdFacture = _Facture.IdFacture
                     _FactureAdresse = New Adresse(_Facture)
                     _Annule = _Facture.Annule
                     _DtAnnulation = _Facture.DateAnnulation
