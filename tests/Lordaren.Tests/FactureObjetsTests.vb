@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
+Imports GallaTor.Objets.References
 Imports Lordaren.Facturation.Objets
 
 Public Class FactureObjetsTests
@@ -46,6 +47,18 @@ Public Class FactureObjetsTests
         End Using
 
         Assert.Equal(2500D, restored.QuantiteCaisseCoupDur)
+    End Sub
+
+    ' A new contribution whose articles were never read is copied (a serialization round trip)
+    ' with its comment.
+    <Fact>
+    Public Sub ContributionWhoseArticlesWereNeverReadIsCopied()
+        Dim cotisation As New Cotisation(New TypeCotisation With {.Campagne = New Annee(2024)})
+        cotisation.Commentaire = "Appel 2024"
+
+        Dim copie = cotisation.Copy()
+
+        Assert.Equal("Appel 2024", copie.Commentaire)
     End Sub
 
     ' A milk-recording extraction row keeps its comment and its Cetomir option through a copy
