@@ -159,6 +159,25 @@ Public Class FacturationWinformsTests
         End Using
     End Sub
 
+    ''' <summary>The bank details control reports each box left once, the last one too when the focus leaves the control.</summary>
+    <Fact>
+    Public Sub BankDetailsReportEachBoxLeftOnce()
+        Using form As New Form()
+            Dim rib As New Controls.CtlRib()
+            Dim other As New TextBox() With {.Top = 40}
+            form.Controls.AddRange({rib, other})
+            Dim raised As New List(Of String)
+            AddHandler rib.Validating, Sub(s, e) raised.Add("Validating")
+            AddHandler rib.Validated, Sub(s, e) raised.Add("Validated")
+            form.Show()
+            Find(Of Control)(rib, "Txt_CodeBanque").Select()
+            Find(Of Control)(rib, "Txt_CodeGuichet").Select()
+            Assert.Equal({"Validating", "Validated"}, raised)
+            other.Select()
+            Assert.Equal({"Validating", "Validated", "Validating", "Validated"}, raised)
+        End Using
+    End Sub
+
     ''' <summary>A billing request is not created without an object, nor a direct-debit one without a due date.</summary>
     <Fact>
     Public Sub BillingRequestNeedsAnObjectAndADirectDebitADueDate()

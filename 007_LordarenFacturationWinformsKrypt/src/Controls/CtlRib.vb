@@ -18,8 +18,10 @@ Namespace Controls
             ' Must match the height OnResize enforces.
             Me.Height = Me.Txt_NomBanque.Height + 1
 
-            ' Validation of any inner box is relayed to this control's own Validating and
-            ' Validated events. A form handling those events then sees each box being left.
+            ' Validation of an inner box is relayed to this control's own Validating and
+            ' Validated events while the focus stays in this control. A form handling those events
+            ' then sees each box being left; when the focus leaves this control, the framework
+            ' raises them itself, once.
             AddHandler Me.Txt_CodeBanque.Validating, AddressOf HandleValidating
             AddHandler Me.Txt_CodeGuichet.Validating, AddressOf HandleValidating
             AddHandler Me.Txt_NumCompte.Validating, AddressOf HandleValidating
@@ -170,10 +172,11 @@ System.ComponentModel.Bindable(True)> _
         ''' keeps focus in the inner box.
         ''' </summary>
         Private Sub HandleValidating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-            Me.OnValidating(e)
+            ' No active control: the focus leaves this control, which the framework validates next.
+            If Me.ActiveControl IsNot Nothing Then Me.OnValidating(e)
         End Sub
         Private Sub HandleValidated(ByVal sender As Object, ByVal e As System.EventArgs)
-            Me.OnValidated(e)
+            If Me.ActiveControl IsNot Nothing Then Me.OnValidated(e)
         End Sub
 
     End Class
