@@ -159,6 +159,31 @@ Public Class FacturationWinformsTests
         End Using
     End Sub
 
+    ''' <summary>The cap on the payments of a new slip is the user's entry and leaves the slip's number as it is.</summary>
+    <Fact>
+    Public Sub SlipPaymentsCapLeavesTheSlipNumber()
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        ' The slip's contribution type (none, code 0) is known, so that showing the slip reads no server.
+        Dim types = DirectCast(GetType(TypeCotisation).GetProperty("Dictionary", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), Dictionary(Of Integer, TypeCotisation))
+        types.Add(0, New TypeCotisation())
+        Try
+            Dim bord As New Bordereau With {.NumeroOrdre = 7}
+            Using form As New Form()
+                Dim ctl As New Controls.CtlFactureMajBordereau()
+                form.Controls.Add(ctl)
+                form.Show()
+                DirectCast(GetType(Controls.CtlFactureMajBordereau).GetProperty("dBindBordereau", flags).GetValue(ctl), BindingSource).DataSource = bord
+                Dim cap = Find(Of LabeledDecimalTextBox)(ctl, "txtNbMaxPaiements")
+                Assert.NotEqual("7", cap.Text)
+                cap.Text = "25"
+                GetType(Control).GetMethod("OnValidating", flags).Invoke(cap, {New System.ComponentModel.CancelEventArgs()})
+                Assert.Equal(7S, bord.NumeroOrdre)
+            End Using
+        Finally
+            types.Remove(0)
+        End Try
+    End Sub
+
     ''' <summary>The bank details control reports each box left once, the last one too when the focus leaves the control.</summary>
     <Fact>
     Public Sub BankDetailsReportEachBoxLeftOnce()

@@ -264,7 +264,6 @@ Partial Public NotInheritable Class CtlFactureMajBordereau
         'txtNbMaxPaiements
         '
         Me.txtNbMaxPaiements.ContentBackColor = System.Drawing.Color.Empty
-        Me.txtNbMaxPaiements.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.dBindBordereau, "NumeroOrdre", True))
         Me.txtNbMaxPaiements.ErrorContentBackColor = System.Drawing.Color.LightSalmon
         Me.txtNbMaxPaiements.ErrorTextColor = System.Drawing.Color.Red
         Me.txtNbMaxPaiements.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
