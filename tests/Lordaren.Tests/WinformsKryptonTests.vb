@@ -9,8 +9,9 @@ Imports Lordaren.Winforms.Krypton.Controls
 Imports Lordaren.Winforms.Krypton.Forms.Security
 
 ''' <summary>
-''' The screens and controls of Lordaren.Winforms.Krypton (part 022), up to their first call to a
-''' server: their designers, resources and the rules that run without data.
+''' The screens and controls of Lordaren.Winforms.Krypton (part 022), and the bovine selector of
+''' part 008, up to their first call to a server: their designers, resources and the rules that
+''' run without data.
 ''' </summary>
 Public Class WinformsKryptonTests
 
@@ -66,6 +67,22 @@ Public Class WinformsKryptonTests
                        Assert.False(selector.NumeroTiersComplete)
                    End Using
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BovinSelectorRaisesOneChangeWhenItsHandlerSetsTheBovin()
+        Using selector As New Lordaren.Elevage.Winforms.Krypton.Controls.Belterex.BovinSelector()
+            Dim raised As Integer = 0
+            ' The handler writes the number it looked up back into the selector; a few rounds at most.
+            AddHandler selector.BovinChanged,
+                Sub()
+                    raised += 1
+                    If raised < 5 Then selector.Bovin = New Lordaren.Elevage.Objets.Belterex.IdentifiantBovin("FR", "1234567890")
+                End Sub
+            selector.Controls.Find("txtNumBovin", True)(0).Text = "1234567890"
+            selector.GetType().GetMethod("txtNumBovin_Leave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(selector, {selector, EventArgs.Empty})
+            Assert.Equal(1, raised)
+        End Using
     End Sub
 
     <Fact>

@@ -150,10 +150,11 @@ Public NotInheritable Class BovinSelector
         End If
         txtNumBovin.Text = Me._Bovin.NumeroNational
         ' Only the Leave handlers set the flag, so assigning Bovin or calling ResetBovin never
-        ' raises BovinChanged. The flag is cleared after each raise.
+        ' raises BovinChanged. The flag is cleared before each raise, so a handler that assigns
+        ' Bovin or calls ResetBovin does not raise it again.
         If Me._RaiseChangedEvent Then
-            OnBovinChanged(System.EventArgs.Empty)
             Me._RaiseChangedEvent = False
+            OnBovinChanged(System.EventArgs.Empty)
         End If
     End Sub
 
