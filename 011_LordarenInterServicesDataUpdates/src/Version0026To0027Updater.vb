@@ -23,7 +23,7 @@ Namespace Lordaren.InterServices.Data.Updates
 
 			' Nullable, so existing rows take NULL without needing a default. It must come before
 			' the updates and the procedure below, which both reference the column.
-			MyBase.Enqueue("ALTER TABLE dbo.REF_ORGANISME ADD NomService varchar(30) NULL;")
+			MyBase.Enqueue("ALTER TABLE dbo.REF_ORGANISME ADD NomService varchar(50) NULL;")
 			' Only these two organisations get a service name; every other row keeps NULL. An
 			' IdOrganisme that is absent updates zero rows and raises no error.
 			MyBase.Enqueue("UPDATE dbo.REF_ORGANISME SET NomService='Service Elevage' WHERE IdOrganisme='CRAEL';")

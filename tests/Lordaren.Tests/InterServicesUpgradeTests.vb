@@ -84,6 +84,17 @@ Public Class InterServicesUpgradeTests
     End Sub
 
     <Fact>
+    Public Sub Step26To27AddsTheServiceNameAsWideAsTheProcedureTakesIt()
+        Dim sql As String = String.Join(vbLf, FilledSql(StepFrom(26)))
+
+        ' A 40-character service name passes the procedure's parameter; the column must hold it too.
+        Dim column As String = Text.RegularExpressions.Regex.Match(sql, "ADD NomService (varchar\(\d+\))").Groups(1).Value
+        Dim parameter As String = Text.RegularExpressions.Regex.Match(sql, "@NomService (varchar\(\d+\))").Groups(1).Value
+        Assert.Equal("varchar(50)", parameter)
+        Assert.Equal(parameter, column)
+    End Sub
+
+    <Fact>
     Public Sub Step170WritesOneQualRowForAMuseLedgerWithSeveralOpenPeriods()
         ' A MUSE ledger used by two organisms whose open periods start on different dates gives
         ' two snapshot rows; the QUAL period (ledger, LOGI, 2023-01-01) must be queued only once.
