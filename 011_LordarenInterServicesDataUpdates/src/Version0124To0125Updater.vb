@@ -38,7 +38,8 @@ Namespace Lordaren.InterServices.Data.Updates
       ' procedure.
       MyBase.Enqueue("ALTER TABLE octave.ENTERPRISE_ADRESSE ALTER COLUMN EntPays varchar(38);")
       ' EntPaysLibelle becomes varchar(38) and is exposed by the view as Pays. The sync procedure
-      ' declares @EntPaysLibelle as varchar(250), so the column length decides what can be stored.
+      ' declares @EntPaysLibelle as varchar(38) too, so a longer label is cut to 38 characters
+      ' rather than failing the insert or update.
       MyBase.Enqueue("ALTER TABLE octave.ENTERPRISE_ADRESSE ALTER COLUMN EntPaysLibelle varchar(38);")
 
       ' Only address rows with TypeAdresse = 1 are joined, so an enterprise that has no such
@@ -121,7 +122,7 @@ Namespace Lordaren.InterServices.Data.Updates
                              "  	@EntCommuneLibelle varchar(250)," + Environment.NewLine +
                              "  	@EntInsee varchar(5)," + Environment.NewLine +
                              "  	@EntPays varchar(38)," + Environment.NewLine +
-                             "  	@EntPaysLibelle varchar(250)," + Environment.NewLine +
+                             "  	@EntPaysLibelle varchar(38)," + Environment.NewLine +
                              "  	@EntCedex varchar(20)," + Environment.NewLine +
                              "  	@EntCodeCedex varchar(16)," + Environment.NewLine +
                              "  	@EntCodeCedexLibelle varchar(250)" + Environment.NewLine +

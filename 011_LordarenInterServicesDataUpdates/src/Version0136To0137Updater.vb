@@ -412,7 +412,7 @@ Namespace Lordaren.InterServices.Data.Updates
                              "  	@LgCommuneLibelle varchar(250)," & Environment.NewLine &
                              "  	@LgInsee varchar(5)," & Environment.NewLine &
                              "  	@LgPays varchar(16)," & Environment.NewLine &
-                             "  	@LgPaysLibelle varchar(250)," & Environment.NewLine &
+                             "  	@LgPaysLibelle varchar(38)," & Environment.NewLine &
                              "  	@LgCedex varchar(20)," & Environment.NewLine &
                              "  	@LgCodeCedex varchar(16)," & Environment.NewLine &
                              "  	@LgCodeCedexLibelle varchar(250)" & Environment.NewLine &

@@ -387,7 +387,7 @@ Namespace Lordaren.InterServices.Data.Updates
         "  	@LocCommuneLibelle varchar(250)," & Environment.NewLine &
         "  	@LocInsee varchar(5)," & Environment.NewLine &
         "  	@LocPays varchar(16)," & Environment.NewLine &
-        "  	@LocPaysLibelle varchar(250)," & Environment.NewLine &
+        "  	@LocPaysLibelle varchar(38)," & Environment.NewLine &
         "  	@LocCedex varchar(20)," & Environment.NewLine &
         "  	@LocCodeCedex varchar(16)," & Environment.NewLine &
         "  	@LocCodeCedexLibelle varchar(250)" & Environment.NewLine &

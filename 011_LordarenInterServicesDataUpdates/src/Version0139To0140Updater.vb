@@ -208,7 +208,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "  	@EntCommuneLibelle varchar(250)," + Environment.NewLine +
                     "  	@EntInsee varchar(5)," + Environment.NewLine +
                     "  	@EntPays varchar(38)," + Environment.NewLine +
-                    "  	@EntPaysLibelle varchar(250)," + Environment.NewLine +
+                    "  	@EntPaysLibelle varchar(38)," + Environment.NewLine +
                     "  	@EntCedex varchar(20)," + Environment.NewLine +
                     "  	@EntCodeCedex varchar(16)," + Environment.NewLine +
                     "  	@EntCodeCedexLibelle varchar(250)," + Environment.NewLine +
@@ -345,7 +345,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "  	@LocCommuneLibelle varchar(250)," + Environment.NewLine +
                     "  	@LocInsee varchar(5)," + Environment.NewLine +
                     "  	@LocPays varchar(38)," + Environment.NewLine +
-                    "  	@LocPaysLibelle varchar(250)," + Environment.NewLine +
+                    "  	@LocPaysLibelle varchar(38)," + Environment.NewLine +
                     "  	@LocCedex varchar(20)," + Environment.NewLine +
                     "  	@LocCodeCedex varchar(16)," + Environment.NewLine +
                     "  	@LocCodeCedexLibelle varchar(250)," + Environment.NewLine +
@@ -482,7 +482,7 @@ Friend NotInheritable Class Version0139To0140Updater
                     "  	@LgCommuneLibelle varchar(250)," + Environment.NewLine +
                     "  	@LgInsee varchar(5)," + Environment.NewLine +
                     "  	@LgPays varchar(38)," + Environment.NewLine +
-                    "  	@LgPaysLibelle varchar(250)," + Environment.NewLine +
+                    "  	@LgPaysLibelle varchar(38)," + Environment.NewLine +
                     "  	@LgCedex varchar(20)," + Environment.NewLine +
                     "  	@LgCodeCedex varchar(16)," + Environment.NewLine +
                     "  	@LgCodeCedexLibelle varchar(250)," + Environment.NewLine +

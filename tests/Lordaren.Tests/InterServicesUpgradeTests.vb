@@ -95,6 +95,22 @@ Public Class InterServicesUpgradeTests
     End Sub
 
     <Fact>
+    Public Sub AddressSyncProceduresTakeTheCountryLabelNoWiderThanItsColumn()
+        ' A label the parameter takes but the column cannot hold would stop the whole address row.
+        For Each version As Integer In {124, 136, 137, 139}
+            Dim sql As String = String.Join(vbLf, FilledSql(StepFrom(version)))
+            Dim column As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(sql, "[^@\w]\w+PaysLibelle (varchar\(\d+\))")
+            Dim parameters As Text.RegularExpressions.MatchCollection = Text.RegularExpressions.Regex.Matches(sql, "@\w+PaysLibelle (varchar\(\d+\))")
+
+            Assert.Equal("varchar(38)", column.Groups(1).Value)
+            Assert.Equal(If(version = 139, 3, 1), parameters.Count)
+            For Each parameter As Text.RegularExpressions.Match In parameters
+                Assert.Equal(column.Groups(1).Value, parameter.Groups(1).Value)
+            Next
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Step170WritesOneQualRowForAMuseLedgerWithSeveralOpenPeriods()
         ' A MUSE ledger used by two organisms whose open periods start on different dates gives
         ' two snapshot rows; the QUAL period (ledger, LOGI, 2023-01-01) must be queued only once.
