@@ -56,11 +56,11 @@ Namespace Editions.Documents.FenbeLor
 
 
             Dim numcheptel = factureCourante.Tiers.FormattedNumeroTiers
-            ' The amount due excludes the CVO. For example, a net of 120.00 TTC with a CVO of
-            ' 20.00 TTC gives 100.00. It is read before RecalculTotaux, so it uses the totals as
-            ' they stand on entry.
-            Dim montantAPayer = If(factureCourante.HasCvo, factureCourante.Net.Ttc - factureCourante.CvoTotal.Ttc, factureCourante.Net.Ttc)
             factureCourante.RecalculTotaux()
+            ' The amount due excludes the CVO. For example, a net of 120.00 TTC with a CVO of
+            ' 20.00 TTC gives 100.00. It is read after RecalculTotaux, so it uses the recalculated
+            ' totals.
+            Dim montantAPayer = If(factureCourante.HasCvo, factureCourante.Net.Ttc - factureCourante.CvoTotal.Ttc, factureCourante.Net.Ttc)
             ' Once the letter has been edited, its first edition date is reused so that a reprint
             ' shows the same date. Otherwise today's date is used.
             Dim dtEdition = If(factureCourante.EditionLettreAbandonCvo Is Nothing, DateTime.Now, factureCourante.EditionLettreAbandonCvo.SuiviInitial.DateHeureEdition)
