@@ -1199,7 +1199,7 @@ Namespace Objets.Extractions.Quarelia
       ' The reduction can only be true for periods ending in 2011 or 2012; any other year clears
       ' it. It reads _NbVachesFacturees, so it must run again after every change to that count.
       ' That is why both the billed-cows setter and Calculer call it.
-      _AvecReducConseil = anneeFin = 2011 Or anneeFin = 2012 AndAlso _NbVachesFacturees <> 0 And _NbVachesFacturees < 40
+      _AvecReducConseil = (anneeFin = 2011 Or anneeFin = 2012) AndAlso _NbVachesFacturees <> 0 And _NbVachesFacturees < 40
       Me.OnPropertyChanged("AvecReductionConseil")
 
     End Sub
