@@ -599,15 +599,16 @@ Namespace Process.Extractions.Quarelia
                     commande.TypePaiement = ""
                     commande.Commentaire = controleLaitier.Commentaire
 
-                    Dim articleCotisationBase As New CFO.CdeArticle()
+                    Dim articleCotisationBase As CFO.CdeArticle = Nothing
                     Dim articleBase As New CFO.CdeArticle()
-                    Dim articleLocationRobot As New CFO.CdeArticle()
+                    Dim articleLocationRobot As CFO.CdeArticle = Nothing
 
                     ' A herd exempt from the base fee gets no base fee tariff. Every other herd is
                     ' billed NombreCotisationBase units of COT_BASE.
                     If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
+                        articleCotisationBase = New CFO.CdeArticle()
                         articleCotisationBase.CodeCommande = -1
                         articleCotisationBase.NombreElement = controleLaitier.NombreCotisationBase
                         articleCotisationBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "COT_BASE")
@@ -684,6 +685,7 @@ Namespace Process.Extractions.Quarelia
                         ' Ajout de l'article champ 'Location Préleveur Robot'.
                         If controleLaitier.LocationPreleveurRobot = True And _Elements(i).ExemptLocationPreleveurRobot = False And _Elements(i).NombreLocationPreleveurRobot > 0 Then
 
+                            articleLocationRobot = New CFO.CdeArticle()
                             articleLocationRobot.CodeCommande = -1
                             articleLocationRobot.NombreElement = _Elements(i).NombreLocationPreleveurRobot
                             articleLocationRobot.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "LOC_PR_ROB")
@@ -773,15 +775,16 @@ Namespace Process.Extractions.Quarelia
                     commande.TypePaiement = String.Empty
                     commande.Commentaire = controleLaitier.Commentaire
 
-                    Dim articleCotisationBase As New CFO.CdeArticle()
+                    Dim articleCotisationBase As CFO.CdeArticle = Nothing
                     Dim articleBase As New CFO.CdeArticle()
                     ' This is the second protocol line, priced from the CO_ tariff code that pairs
                     ' with the VP_ code.
                     Dim articleBaseCO As New CFO.CdeArticle()
-                    Dim articleLocationRobot As New CFO.CdeArticle()
+                    Dim articleLocationRobot As CFO.CdeArticle = Nothing
 
                     If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
+                        articleCotisationBase = New CFO.CdeArticle()
                         articleCotisationBase.CodeCommande = -1
                         articleCotisationBase.NombreElement = controleLaitier.NombreCotisationBase
                         articleCotisationBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "COT_BASE")
@@ -860,6 +863,7 @@ Namespace Process.Extractions.Quarelia
                         ' Ajout de l'article champ 'Location Préleveur Robot'.
                         If controleLaitier.LocationPreleveurRobot = True And _Elements(i).ExemptLocationPreleveurRobot = False And _Elements(i).NombreLocationPreleveurRobot > 0 Then
 
+                            articleLocationRobot = New CFO.CdeArticle()
                             articleLocationRobot.CodeCommande = -1
                             articleLocationRobot.NombreElement = _Elements(i).NombreLocationPreleveurRobot
                             articleLocationRobot.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "LOC_PR_ROB")
