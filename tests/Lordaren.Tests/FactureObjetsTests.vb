@@ -75,4 +75,26 @@ Public Class FactureObjetsTests
         Assert.True(copie.AvecCetomir)
     End Sub
 
+    ' A Muse remainders file that sits in the current directory is read without being
+    ' overwritten or deleted by the working copy of the import.
+    <Fact>
+    Public Sub MuseRemaindersFileInTheCurrentDirectoryIsKept()
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Dim museFile As String = IO.Path.Combine(folder, "restes.csv")
+        Dim header As String = "Etablissement;Comptabilite;Exercice;Code_journal;Numero_de_brouilard;Mois_comptable;Libelle_ecriture;Compte_impute;" &
+            "Libelle_du_compte;Lettrage;Nature_de_tiers;Code_tiers;Raison_sociale;Date_d_ecriture;Montant_debit;Montant_credit"
+        IO.File.WriteAllText(museFile, header & Environment.NewLine)
+        Dim previous As String = IO.Directory.GetCurrentDirectory()
+        Try
+            IO.Directory.SetCurrentDirectory(folder)
+            Assert.Empty(ResteMuseImportCollection.Load(New FileInfo(museFile)))
+        Finally
+            IO.Directory.SetCurrentDirectory(previous)
+        End Try
+
+        Assert.Equal(header & Environment.NewLine, IO.File.ReadAllText(museFile))
+        IO.Directory.Delete(folder, True)
+    End Sub
+
 End Class

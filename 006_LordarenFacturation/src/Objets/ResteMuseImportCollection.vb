@@ -88,6 +88,11 @@ Namespace Objets
 
             ' copie du fichier dans le répertoire courant
             Dim strCopy As String = IO.Directory.GetCurrentDirectory() & "\" & museFile.Name
+            ' A file that already sits in the current directory would be its own copy, overwritten
+            ' and then deleted: its copy goes to a temporary file instead.
+            If String.Equals(museFile.DirectoryName, IO.Directory.GetCurrentDirectory(), StringComparison.OrdinalIgnoreCase) Then
+                strCopy = IO.Path.GetTempFileName()
+            End If
 
             ' lecture du fichier à importer
             Dim i As Integer = 0
