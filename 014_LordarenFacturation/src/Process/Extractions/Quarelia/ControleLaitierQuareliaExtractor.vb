@@ -948,15 +948,16 @@ Namespace Process.Extractions.Quarelia
                     commande.TypePaiement = String.Empty
                     commande.Commentaire = controleLaitier.Commentaire
 
-                    Dim articleCotisationBase As New CFO.CdeArticle()
+                    Dim articleCotisationBase As CFO.CdeArticle = Nothing
                     Dim articleBase As New CFO.CdeArticle()
                     Dim articleConseil As New CFO.CdeArticle()
                     Dim articleConseilDeltaEleveur As New CFO.CdeArticle()
-                    Dim articleLocationRobot As New CFO.CdeArticle()
+                    Dim articleLocationRobot As CFO.CdeArticle = Nothing
 
                     If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
+                        articleCotisationBase = New CFO.CdeArticle()
                         articleCotisationBase.CodeCommande = -1
                         articleCotisationBase.NombreElement = controleLaitier.NombreCotisationBase
                         articleCotisationBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "COT_BASE")
@@ -1055,6 +1056,7 @@ Namespace Process.Extractions.Quarelia
                         ' Ajout de l'article champ 'Location Préleveur Robot'.
                         If controleLaitier.LocationPreleveurRobot = True And controleLaitier.ExemptLocationPreleveurRobot = False And controleLaitier.NombreLocationPreleveurRobot > 0 Then
 
+                            articleLocationRobot = New CFO.CdeArticle()
                             articleLocationRobot.CodeCommande = -1
                             articleLocationRobot.NombreElement = _Elements(i).NombreLocationPreleveurRobot
                             articleLocationRobot.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "LOC_PR_ROB")
@@ -1151,15 +1153,16 @@ Namespace Process.Extractions.Quarelia
                     commande.TypePaiement = ""
                     commande.Commentaire = controleLaitier.Commentaire
 
-                    Dim articleCotisationBase As New CFO.CdeArticle()
+                    Dim articleCotisationBase As CFO.CdeArticle = Nothing
                     Dim articleBase As New CFO.CdeArticle()
                     Dim articleConseil As New CFO.CdeArticle()
                     Dim articleConseilDeltaEleveur As New CFO.CdeArticle()
-                    Dim articleLocationRobot As New CFO.CdeArticle()
+                    Dim articleLocationRobot As CFO.CdeArticle = Nothing
 
                     If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
+                        articleCotisationBase = New CFO.CdeArticle()
                         articleCotisationBase.CodeCommande = -1
                         articleCotisationBase.NombreElement = controleLaitier.NombreCotisationBase
                         articleCotisationBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "COT_BASE")
@@ -1245,6 +1248,7 @@ Namespace Process.Extractions.Quarelia
                         ' Ajout de l'article champ 'Location Préleveur Robot'.
                         If controleLaitier.LocationPreleveurRobot = True And controleLaitier.ExemptLocationPreleveurRobot = False And controleLaitier.NombreLocationPreleveurRobot > 0 Then
 
+                            articleLocationRobot = New CFO.CdeArticle()
                             articleLocationRobot.CodeCommande = -1
                             articleLocationRobot.NombreElement = controleLaitier.NombreLocationPreleveurRobot
                             articleLocationRobot.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "LOC_PR_ROB")
@@ -1333,15 +1337,16 @@ Namespace Process.Extractions.Quarelia
                     commande.TypePaiement = String.Empty
                     commande.Commentaire = controleLaitier.Commentaire
 
-                    Dim articleCotisationBase As New CFO.CdeArticle()
+                    Dim articleCotisationBase As CFO.CdeArticle = Nothing
                     Dim articleBase As New CFO.CdeArticle()
                     Dim articleConseil As New CFO.CdeArticle()
                     Dim articleConseilDeltaEleveur As New CFO.CdeArticle()
-                    Dim articleLocationRobot As New CFO.CdeArticle()
+                    Dim articleLocationRobot As CFO.CdeArticle = Nothing
 
                     If controleLaitier.BallmannExemptCotisationBase = False Then
                         ' Ajout de l'article champ "Base".
 
+                        articleCotisationBase = New CFO.CdeArticle()
                         articleCotisationBase.CodeCommande = -1
                         articleCotisationBase.NombreElement = controleLaitier.NombreCotisationBase
                         articleCotisationBase.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "COT_BASE")
@@ -1429,6 +1434,7 @@ Namespace Process.Extractions.Quarelia
                         ' Ajout de l'article champ 'Location Préleveur Robot'.
                         If controleLaitier.LocationPreleveurRobot = True And controleLaitier.ExemptLocationPreleveurRobot = False And controleLaitier.NombreLocationPreleveurRobot > 0 Then
 
+                            articleLocationRobot = New CFO.CdeArticle()
                             articleLocationRobot.CodeCommande = -1
                             articleLocationRobot.NombreElement = _Elements(i).NombreLocationPreleveurRobot
                             articleLocationRobot.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "LOC_PR_ROB")
