@@ -27,6 +27,18 @@ Public Class FenbeLorQuareliaTests
         Assert.DoesNotContain(40108, codes2015)
     End Sub
 
+    ' The sheep/goat dues calls have documents up to a last year (FenbeLor 2015, Quarelia 2012), so
+    ' no later year offers them.
+    <Theory>
+    <InlineData(41103, "CARAE", 2015)>
+    <InlineData(21103, "CRAEL", 2012)>
+    Public Sub CatalogueOffersSheepGoatCallOnlyUpToItsLastYear(numero As Integer, organisme As String, derniereAnnee As Integer)
+        Dim catalogue = FacturationEditionsCatalogue.NewInstance()
+
+        Assert.Contains(numero, catalogue.GetEditions(New Annee(derniereAnnee), organisme).Select(Function(m) m.CodeModele))
+        Assert.DoesNotContain(numero, catalogue.GetEditions(New Annee(derniereAnnee + 1), organisme).Select(Function(m) m.CodeModele))
+    End Sub
+
     ' Quarelia's 2009 bovine dues print one recap per template: the regular call gives Doc01 to
     ' Doc04 (67 with and without the N98 refund, 68, 68 CVO only), the flat-rate call Modele5
     ' (67 CVO only) and Modele4; a recap built without a number prints nothing.

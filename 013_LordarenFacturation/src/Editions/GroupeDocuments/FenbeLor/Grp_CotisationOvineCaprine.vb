@@ -62,7 +62,7 @@ Friend NotInheritable Class Grp_CotisationOvineCaprine
 
     Public Overrides ReadOnly Property Annees As AnneeCollection
         Get
-            Return Annee.GetAnnees(2013)
+            Return Annee.GetAnnees(2013, 2015)
         End Get
     End Property
 

@@ -1042,8 +1042,8 @@ Namespace Editions.Publipostages.FenbeLor
 
         Public Overrides ReadOnly Property Annees As GallaTor.Objets.References.AnneeCollection
             Get
-                ' Single-year list; only 2013 is offered for sheep/goat mass edition.
-                Return Annee.GetAnnees(2013)
+                ' Only 2013 to 2015 are offered, the years its groups have documents for.
+                Return Annee.GetAnnees(2013, 2015)
             End Get
         End Property
 

@@ -99,7 +99,7 @@ Namespace Editions.Publipostages.Quarelia
 #Region " IEditionAnnexe "
         Public Overrides ReadOnly Property Annees() As AnneeCollection
             Get
-                Return Annee.GetAnnees(2009)
+                Return Annee.GetAnnees(2009, 2012)
             End Get
         End Property
 
