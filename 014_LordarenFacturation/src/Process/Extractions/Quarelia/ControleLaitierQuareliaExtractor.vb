@@ -619,7 +619,7 @@ Namespace Process.Extractions.Quarelia
                     articleBase.CodeCommande = -1
                     articleBase.NombreElement = controleLaitier.NombreVachesFacturees
                     articleBase.Observations = If(controleLaitier.BallmannExemptCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO exempt de cotisation", controleLaitier.LibelleListeControles)
-                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO", controleLaitier.LibelleListeControles)
+                    articleBase.Observations = If(controleLaitier.BallmannDemiCotisationBase = True, controleLaitier.LibelleListeControles & " - Cheptel PRINONO", articleBase.Observations)
 
                     ' Only the branches that set this flag allow the rental line added below.
                     Dim locationRobotAutorisee As Boolean = False
@@ -808,7 +808,7 @@ Namespace Process.Extractions.Quarelia
                     If controleLaitier.BallmannDemiCotisationBase = True Then
                         articleBase.Observations = controleLaitier.LibelleListeControles & " - Cheptel PRINONO"
                         articleBaseCO.Observations = controleLaitier.LibelleListeControles & " - Cheptel PRINONO"
-                    Else
+                    ElseIf controleLaitier.BallmannExemptCotisationBase = False Then
                         articleBase.Observations = controleLaitier.LibelleListeControles
                         articleBaseCO.Observations = controleLaitier.LibelleListeControles
                     End If
