@@ -1033,10 +1033,10 @@ Namespace Process.Extractions.Quarelia
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11R")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9")
-                        If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9R")
+                        If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9R")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5")
-                        If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5R")
+                        If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5R")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp11 Then
                         ' The simple advice types have no reduction variant.
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_11")
@@ -1230,10 +1230,10 @@ Namespace Process.Extractions.Quarelia
                         If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_11R")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro9 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9")
-                        If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9R")
+                        If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_9R")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Pro5 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5")
-                        If controleLaitier.AvecReductionConseil Then articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5R")
+                        If controleLaitier.AvecReductionConseil Then articleConseilDeltaEleveur.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_PRO_5R")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp11 Then
                         articleConseil.TarifArticle = CFO.TarifArticle.Load(commande.DateValeur, commande.CodeOrganisme, "CLAIT", "CO_SIMP_11")
                     ElseIf typeConseilFacture = CEOA.TypageConseilCL.Simp9 Then
