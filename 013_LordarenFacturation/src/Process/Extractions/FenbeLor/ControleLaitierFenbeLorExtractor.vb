@@ -535,10 +535,11 @@ Namespace Process.Extractions.FenbeLor
 								a4.TarifArticle = TarifArticle.Load(c.DateValeur, c.CodeOrganisme, "CLAIT", "LOC_PR_ROB")
 							End If
 
-							' Articles are added in a fixed order: base fee, cows, advisory,
-							' sampler rental. If any one fails Validate, the whole order for this
-							' farm is dropped and the line stays in the grid.
-							If a IsNot Nothing Then
+							' Articles are added in a fixed order: base fee (unless the farm is
+							' exempt from it), cows, advisory, sampler rental. If any one fails
+							' Validate, the whole order for this farm is dropped and the line stays
+							' in the grid.
+							If a IsNot Nothing AndAlso elt.BallmannExemptCotisationBase = False Then
 								If a.Validate = False Then
 									Continue For
 								Else
@@ -861,7 +862,7 @@ Namespace Process.Extractions.FenbeLor
 							' Same all-or-nothing rule as 2013. A failed Validate on any article
 							' drops the order, and the farm stays in the grid. The subsidy article
 							' and its complement are added after the advisory article.
-							If a2014_1 IsNot Nothing Then
+							If a2014_1 IsNot Nothing AndAlso elt.BallmannExemptCotisationBase = False Then
 								If a2014_1.Validate = False Then
 									Continue For
 								Else
@@ -1242,7 +1243,7 @@ Namespace Process.Extractions.FenbeLor
 								Continue For
 							Else
 
-								If a2014_1 IsNot Nothing Then
+								If a2014_1 IsNot Nothing AndAlso elt.BallmannExemptCotisationBase = False Then
 									If a2014_1.Validate = False Then
 										Continue For
 									Else
