@@ -588,7 +588,10 @@ ERROR_EXIT:
       End Function
 
       Protected Overrides Function DependanceUpdateBeforeModifying() As Boolean
-         RegenererFacture()
+         ' Same regeneration and same lock exception as in OnValidating.
+         If Not If(_ModeSpecial, Me.InternalRegenererFacture(False, True), Me.RegenererFacture) And Not _LockRegenererFacture Then
+            Return False
+         End If
 
          If Me.Facture IsNot Nothing Then
             If Not Me.Facture.SaveToDatabase Then
