@@ -110,6 +110,9 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			Dim adresse As IAdresse = complementCot.Tiers.AdresseCourrier
 			listeTiers = facture.Tiers.FormattedNumeroTiers
 
+			' Recalcul des totaux nécessaire pour avoir le montant correctemnt arrondi au centime d'euro
+			facture.RecalculTotaux()
+
 			' Calcul du montant total net TTC (montants net total - cvo total)
 			If facture.HasCvo Then
 				' Example: net 250.00 TTC with 30.00 TTC of CVO gives 220.00.
@@ -117,9 +120,6 @@ Namespace Facturation.Editions.Documents.GaldeNia
 			Else
 				montantTotal = facture.Net.Ttc
 			End If
-
-			' Recalcul des totaux nécessaire pour avoir le montant correctemnt arrondi au centime d'euro
-			facture.RecalculTotaux()
 
 			' Date de l'édition
 			dateCourrier = If(facture.EditionLettreAbandonCvo Is Nothing, Date.Now, facture.EditionLettreAbandonCvo.SuiviInitial.DateHeureEdition)
