@@ -833,7 +833,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                     Else
                         ' An article that fails Validate abandons the whole order, not just that
                         ' article. Nothing is saved for the herd and its row stays in the list.
-                        If cdeCotisationBase IsNot Nothing Then
+                        If cdeCotisationBase IsNot Nothing AndAlso cdeCotisationBase.TarifArticle IsNot Nothing Then
                             If cdeCotisationBase.Validate Then
                                 cde.Articles.Add(cdeCotisationBase)
                             Else
@@ -873,14 +873,14 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 Continue For
                             End If
                         End If
-                        If cdeLPR IsNot Nothing Then
+                        If cdeLPR IsNot Nothing AndAlso cdeLPR.TarifArticle IsNot Nothing Then
                             If cdeLPR.Validate Then
                                 cde.Articles.Add(cdeLPR)
                             Else
                                 Continue For
                             End If
                         End If
-                        If cdeCetomir IsNot Nothing Then
+                        If cdeCetomir IsNot Nothing AndAlso cdeCetomir.TarifArticle IsNot Nothing Then
                             If cdeCetomir.Validate Then
                                 cde.Articles.Add(cdeCetomir)
                             Else
@@ -1096,7 +1096,7 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                                     cdeCetomir.Tag)
                         Continue For
                     Else
-                        If cdeCotisationBase IsNot Nothing Then
+                        If cdeCotisationBase IsNot Nothing AndAlso cdeCotisationBase.TarifArticle IsNot Nothing Then
                             If cdeCotisationBase.Validate Then
                                 cde.Articles.Add(cdeCotisationBase)
                             Else
@@ -1118,14 +1118,14 @@ Namespace Facturation.Process.Extractions.GaldeNia
                                 Continue For
                             End If
                         End If
-                        If cdeLPR IsNot Nothing Then
+                        If cdeLPR IsNot Nothing AndAlso cdeLPR.TarifArticle IsNot Nothing Then
                             If cdeLPR.Validate Then
                                 cde.Articles.Add(cdeLPR)
                             Else
                                 Continue For
                             End If
                         End If
-                        If cdeCetomir IsNot Nothing Then
+                        If cdeCetomir IsNot Nothing AndAlso cdeCetomir.TarifArticle IsNot Nothing Then
                             If cdeCetomir.Validate Then
                                 cde.Articles.Add(cdeCetomir)
                             Else
