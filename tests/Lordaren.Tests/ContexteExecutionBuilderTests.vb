@@ -1,4 +1,8 @@
+Imports System.Reflection
+Imports GallaTor.Common
 Imports GallaTor.Config
+Imports Lordaren.Core.Data
+Imports Lordaren.Progs.Data
 Imports Lordaren.Progs.Objets.Security
 
 ' A refused context is shown in a message box: not run beside the tests that answer the dialogs they open.
@@ -31,6 +35,16 @@ Public Class ContexteExecutionBuilderTests
         Assert.Equal(10433, ctx.OldServeurSql.ServerPort)
         Assert.Equal(1433, ctx.NewServeurSql.ServerPort)
         Assert.Equal("concepteur@chambre.example", ctx.MailConcepteur)
+    End Sub
+
+    ''' <summary>The workers compare this name with their context's server to know whether to rebuild.</summary>
+    <Fact>
+    Public Sub SqlWorkerOnAServerWithoutPortGivesThatServerName()
+        Dim server As New ServerInformation("SRV-SQL")
+        Dim worker = DirectCast(Activator.CreateInstance(GetType(ProgsDataWorker), BindingFlags.Instance Or BindingFlags.NonPublic, Nothing,
+                                                         {LordarenSqlServerWorker.BuildConnectionStringFromContext(server, "EDE"), "EDE"}, Nothing), ProgsDataWorker)
+
+        Assert.Equal(server.ServerNameOrIp, worker.ServerNameOrIp)
     End Sub
 
     <Fact>

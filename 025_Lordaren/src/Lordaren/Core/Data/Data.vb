@@ -155,12 +155,12 @@ Namespace Lordaren.Core.Data
 
         ''' <summary>
         ''' Parses Serveur in the "host,port" form, so "srv,1433" gives "srv". A value with no comma
-        ''' gives an empty string.
+        ''' is the server name itself.
         ''' </summary>
         Public ReadOnly Property ServerNameOrIp As String
             Get
                 If String.IsNullOrEmpty(MyBase.Serveur) = True Then Return String.Empty
-                If MyBase.Serveur.Contains(",") = False Then Return String.Empty
+                If MyBase.Serveur.Contains(",") = False Then Return MyBase.Serveur
                 Return MyBase.Serveur.Split(","c)(0)
             End Get
         End Property
