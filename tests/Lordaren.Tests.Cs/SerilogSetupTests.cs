@@ -31,6 +31,17 @@ public class SerilogSetupTests
 	}
 
 	[Fact]
+	public void CreateLogger_AfterDefaultWasUnregistered_SaysDefaultIsNotKnown()
+	{
+		using var factory = SerilogFactory.Create(SerilogSinks.Debug, LogEventLevel.Information);
+		factory.UnregisterConfiguration("DEFAULT");
+
+		var error = Assert.Throws<InvalidOperationException>(() => factory.CreateLogger("Test"));
+
+		Assert.Equal("DEFAULT is not a known configuration name", error.Message);
+	}
+
+	[Fact]
 	public void SetupSerilog_TheRegisteredSerilogWritesWhereTheCallerAdded()
 	{
 		var collector = new Collector();

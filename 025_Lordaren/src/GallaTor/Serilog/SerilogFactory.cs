@@ -85,11 +85,13 @@ public sealed class SerilogFactory : ILoggerFactory
 
 	/// <summary>
 	/// Builds the Serilog logger for the current configuration at most once and caches it with its
-	/// factory; later calls reuse them.
+	/// factory; later calls reuse them. A current name no longer registered (DEFAULT unregistered)
+	/// throws InvalidOperationException.
 	/// </summary>
 	public Microsoft.Extensions.Logging.ILogger CreateLogger(string categoryName)
 	{
-		var config = _configs[_currentConfigName];
+		if (!_configs.TryGetValue(_currentConfigName, out var config))
+			throw new InvalidOperationException(CB_Serilog.SerilogFactory_SetCurrentConfigName_InvalidOperationException.ToFormatInvariant(_currentConfigName));
 
 		// Déjà en cache
 
