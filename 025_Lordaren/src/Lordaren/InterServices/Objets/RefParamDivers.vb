@@ -160,9 +160,11 @@ Namespace Lordaren.InterServices.Objets
 
       Dim dic As RefParamDiversDictionary = RefParamDiversDictionary.NewInstance
 
-      If Not dic.ContainsKey(code) Then Throw New InvalidOperationException(String.Format("Le paramètre '{0}' n'a pas été trouvé dans la table des paramètres globaux.", code))
+      SyncLock dic
+        If Not dic.ContainsKey(code) Then Throw New InvalidOperationException(String.Format("Le paramètre '{0}' n'a pas été trouvé dans la table des paramètres globaux.", code))
 
-      Return dic.Item(code)
+        Return dic.Item(code)
+      End SyncLock
     End Function
 
     Public Shared Function GetTexteParam(ByVal code As String) As String

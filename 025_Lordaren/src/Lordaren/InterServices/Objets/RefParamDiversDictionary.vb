@@ -43,11 +43,14 @@ Namespace Lordaren.InterServices.Objets
       ' Cleared before adding so rows deleted from the table also disappear here.
       Dim rows As System.Collections.IEnumerable = RefParamDiversCollection.Load
       If rows Is Nothing Then Return
-      Me.Clear()
+      ' Readers look up under the same lock (RefParamDivers.GrabDicEntry), so none sees a half-filled cache.
+      SyncLock Me
+        Me.Clear()
 
-      For Each rd As RefParamDivers In rows
-        Me.Add(rd.CodeRef, rd)
-      Next
+        For Each rd As RefParamDivers In rows
+          Me.Add(rd.CodeRef, rd)
+        Next
+      End SyncLock
 
     End Sub
 
