@@ -95,6 +95,11 @@ Namespace Facturation.Process.Export
                     workSheet.Cells(numLigne, 10).NumberFormat = "#,##0.00 €"
                     workSheet.Cells(numLigne, 11).Value2 = facts.LibelleStatutCourt
                     workSheet.Cells(numLigne, 12).Value2 = facts.LibelleModePaiement
+                    workSheet.Cells(numLigne, 13).NumberFormat = "dd/mm/yyyy"
+                    ' An unset Date equals Nothing, so that cell stays empty but keeps its date format.
+                    If facts.DateValidationBordereau <> Nothing Then
+                        workSheet.Cells(numLigne, 13).Value2 = facts.DateValidationBordereau
+                    End If
                     workSheet.Cells(numLigne, 14).Value2 = "'" & facts.LibelleNumeroTitre
                 Next
 
