@@ -147,13 +147,10 @@ Namespace Lordaren.InterServices.Data.Updates
                                 "LgModId",
                                 "PRIMARY" )
 
-            ' SQL Server treats NULLs as equal in a unique index. Only one row may therefore have
-            ' a NULL LgCodeIdentification. A sync call that gives a second row an existing code,
-            ' or a second NULL, fails on this index even though LgId is new.
-            EnqueueCreateUniqueIndex( "octave.LIEUGEOGRAPHIQUE",
-                                      "LIEUGEOGRAPHIQUE_uq",
-                                      "LgCodeIdentification",
-                                      "PRIMARY" )
+            ' The index leaves out NULLs, so any number of places may have no
+            ' LgCodeIdentification. A sync call that gives a second row an existing code fails on
+            ' this index even though LgId is new.
+            Enqueue( "CREATE UNIQUE NONCLUSTERED INDEX LIEUGEOGRAPHIQUE_uq ON octave.LIEUGEOGRAPHIQUE (LgCodeIdentification) WHERE LgCodeIdentification IS NOT NULL ON [PRIMARY];" )
 
             ' LgId is the primary key, so this returns at most one row.
             EnqueueWithInfo( "CREATE PROCEDURE octave.sp_get_LIEUGEOGRAPHIQUE_Id" & Environment.NewLine &

@@ -102,8 +102,9 @@ Namespace Lordaren.InterServices.Data.Updates
       EnqueueCreateIndex("octave.LOCATION", "LOCATION_idx8", "LocCreId", "PRIMARY")
       EnqueueCreateIndex("octave.LOCATION", "LOCATION_idx9", "LocModId", "PRIMARY")
       ' LocEtabId is the only uniquely indexed lookup column. A sync that gives one LocId the
-      ' LocEtabId already held by another row fails on this index.
-      EnqueueCreateUniqueIndex("octave.LOCATION", "LOCATION_uq", "LocEtabId", "PRIMARY")
+      ' LocEtabId already held by another row fails on this index. The index leaves out NULLs, so
+      ' any number of rentals may have no LocEtabId.
+      Enqueue("CREATE UNIQUE NONCLUSTERED INDEX LOCATION_uq ON octave.LOCATION (LocEtabId) WHERE LocEtabId IS NOT NULL ON [PRIMARY];")
 
       ' The lookup procedures return SELECT *, so adding, removing or reordering a column in the
       ' CREATE TABLE above changes the result set every caller reads.

@@ -111,6 +111,14 @@ Public Class InterServicesUpgradeTests
     End Sub
 
     <Fact>
+    Public Sub SyncedPlacesAndRentalsMayHaveNoCodeOrEstablishmentMoreThanOnce()
+        ' A second place without identification code, or rental without establishment, is ordinary:
+        ' the unique index on the nullable column must leave NULLs out.
+        Assert.Contains("CREATE UNIQUE NONCLUSTERED INDEX LIEUGEOGRAPHIQUE_uq ON octave.LIEUGEOGRAPHIQUE (LgCodeIdentification) WHERE LgCodeIdentification IS NOT NULL ON [PRIMARY];", FilledSql(StepFrom(136)))
+        Assert.Contains("CREATE UNIQUE NONCLUSTERED INDEX LOCATION_uq ON octave.LOCATION (LocEtabId) WHERE LocEtabId IS NOT NULL ON [PRIMARY];", FilledSql(StepFrom(137)))
+    End Sub
+
+    <Fact>
     Public Sub Step170WritesOneQualRowForAMuseLedgerWithSeveralOpenPeriods()
         ' A MUSE ledger used by two organisms whose open periods start on different dates gives
         ' two snapshot rows; the QUAL period (ledger, LOGI, 2023-01-01) must be queued only once.
