@@ -7,12 +7,8 @@ Public Class DemandeFacturation
 #Region "DECLARATIONS PROPRIETES"
 
     Private _IdDemFact As Integer
-    ''' <summary>
-    ''' Each Char field holds exactly one character. When never set it holds Chr(0), not an empty
-    ''' string.
-    ''' </summary>
-    Private _CodeOrganisme As Char
-    Private _Annee As Char
+    Private _CodeOrganisme As String
+    Private _Annee As String
     Private _NumDemande As Date
     ''' <summary>
     ''' Date is a value type, so a date that is never set reads as Date.MinValue (1 January 0001)
@@ -20,15 +16,19 @@ Public Class DemandeFacturation
     ''' </summary>
     Private _DateCreation As Date
     Private _DateCompta As Date
+    ''' <summary>
+    ''' Each Char field holds exactly one character. When never set it holds Chr(0), not an empty
+    ''' string.
+    ''' </summary>
     Private _TypeFacture As Char
     Private _DateEcheance As Date
     Private _DateReglement As Date
-    Private _LibelleObjet As Char
-    Private _Observations As Char
+    Private _LibelleObjet As String
+    Private _Observations As String
     Private _DateTransCompta As Date
     Private _ModeTransCompta As Char
-    Private _UserTransCompta As Char
-    Private _ModeRegroupementFact As Char
+    Private _UserTransCompta As String
+    Private _ModeRegroupementFact As String
     ''' <summary>
     ''' The three counts have independent setters. Nothing here keeps NombreTitresRenseignes in line
     ''' with NombreFactures.
@@ -54,20 +54,20 @@ Public Class DemandeFacturation
         End Set
     End Property
 
-    Public Property CodeOrganisme() As Char
+    Public Property CodeOrganisme() As String
         Get
             Return _CodeOrganisme
         End Get
-        Set(ByVal value As Char)
+        Set(ByVal value As String)
             _CodeOrganisme = value
         End Set
     End Property
 
-    Public Property Annee() As Char
+    Public Property Annee() As String
         Get
             Return _Annee
         End Get
-        Set(ByVal value As Char)
+        Set(ByVal value As String)
             _Annee = value
         End Set
     End Property
@@ -126,20 +126,20 @@ Public Class DemandeFacturation
         End Set
     End Property
 
-    Public Property LibelleObjet() As Char
+    Public Property LibelleObjet() As String
         Get
             Return _LibelleObjet
         End Get
-        Set(ByVal value As Char)
+        Set(ByVal value As String)
             _LibelleObjet = value
         End Set
     End Property
 
-    Public Property Observations() As Char
+    Public Property Observations() As String
         Get
             Return _Observations
         End Get
-        Set(ByVal value As Char)
+        Set(ByVal value As String)
             _Observations = value
         End Set
     End Property
@@ -162,20 +162,20 @@ Public Class DemandeFacturation
         End Set
     End Property
 
-    Public Property UserTransCompta() As Char
+    Public Property UserTransCompta() As String
         Get
             Return _UserTransCompta
         End Get
-        Set(ByVal value As Char)
+        Set(ByVal value As String)
             _UserTransCompta = value
         End Set
     End Property
 
-    Public Property ModeRegroupementFact() As Char
+    Public Property ModeRegroupementFact() As String
         Get
             Return _ModeRegroupementFact
         End Get
-        Set(ByVal value As Char)
+        Set(ByVal value As String)
             _ModeRegroupementFact = value
         End Set
     End Property
