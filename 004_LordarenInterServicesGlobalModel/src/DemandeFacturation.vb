@@ -9,7 +9,7 @@ Public Class DemandeFacturation
     Private _IdDemFact As Integer
     Private _CodeOrganisme As String
     Private _Annee As String
-    Private _NumDemande As Date
+    Private _NumDemande As Short
     ''' <summary>
     ''' Date is a value type, so a date that is never set reads as Date.MinValue (1 January 0001)
     ''' rather than Nothing. An unset date cannot be told apart from that value.
@@ -72,11 +72,11 @@ Public Class DemandeFacturation
         End Set
     End Property
 
-    Public Property NumDemande() As Date
+    Public Property NumDemande() As Short
         Get
             Return _NumDemande
         End Get
-        Set(ByVal value As Date)
+        Set(ByVal value As Short)
             _NumDemande = value
         End Set
     End Property
