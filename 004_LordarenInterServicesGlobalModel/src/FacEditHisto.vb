@@ -20,10 +20,6 @@ Public Class FacEditHisto
     ''' nothing keeps the two consistent.
     ''' </summary>
     Private _ExtLinkType As Byte
-    ''' <summary>
-    ''' CodeOrganisme is a String here but a Char in DemandeFacturation. Matching the two requires
-    ''' an explicit conversion.
-    ''' </summary>
     Private _CodeOrganisme As String
     Private _CodePaysTiers As String
     Private _TypeTiers As Integer
