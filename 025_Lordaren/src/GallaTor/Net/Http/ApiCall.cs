@@ -1,4 +1,5 @@
 using static GallaTor.Net.Http.ApiCallExtensions;
+using System.Net.Http;
 
 namespace GallaTor.Net.Http;
 
@@ -8,5 +9,10 @@ namespace GallaTor.Net.Http;
 /// </summary>
 public class ApiCall<TRequest> : EmptyApiCall, IRequestApiCall<TRequest>
 {
+    public ApiCall(HttpMethod method, string baseRoute, int version, TRequest payload) : base(method, baseRoute, version)
+    {
+        Payload = payload;
+    }
+
     public TRequest Payload { get; init; }
 }
